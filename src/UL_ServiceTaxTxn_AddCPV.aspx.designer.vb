@@ -1,0 +1,1511 @@
+Option Strict On
+Option Explicit On
+
+
+Namespace WELNONO
+Partial Public Class UL_ServiceTaxTxn_AddCPV
+
+    '''<summary>
+    '''btnChildMnu control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents btnChildMnu As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''BtnParent control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents BtnParent As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''BtnClose control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents BtnClose As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''BtnHome control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents BtnHome As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''BtnLogout control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents BtnLogout As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''BtnExit control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents BtnExit As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''BtnHelp control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents BtnHelp As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''btnGetIt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents btnGetIt As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''Xml1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents Xml1 As Global.System.Web.UI.WebControls.Xml
+
+    '''<summary>
+    '''Xml2 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents Xml2 As Global.System.Web.UI.WebControls.Xml
+
+    '''<summary>
+    '''msgvalue control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents msgvalue As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''btnGHUHidden control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents btnGHUHidden As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''HDNCommon control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HDNCommon As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''HdnPageQryStrVal control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HdnPageQryStrVal As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''HdnScrType control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HdnScrType As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''HdnErrMsgvalue control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HdnErrMsgvalue As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''btnHdnErrMsg control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents btnHdnErrMsg As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''txtGetIt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents txtGetIt As Global.System.Web.UI.HtmlControls.HtmlInputText
+
+    '''<summary>
+    '''btnToolHidden control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents btnToolHidden As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''ToolTxt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents ToolTxt As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''PrevToolTxt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents PrevToolTxt As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''HdnErrMsgTxt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HdnErrMsgTxt As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''HdnMenuID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HdnMenuID As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''HdnScreenID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HdnScreenID As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''Hdnxml control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents Hdnxml As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''hdndt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents hdndt As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''LBLCmpName control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LBLCmpName As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''tdMenuPath control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents tdMenuPath As Global.System.Web.UI.HtmlControls.HtmlTableCell
+
+    '''<summary>
+    '''tdBankName control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents tdBankName As Global.System.Web.UI.HtmlControls.HtmlTableCell
+
+    '''<summary>
+    '''tdPrdDesc control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents tdPrdDesc As Global.System.Web.UI.HtmlControls.HtmlTableCell
+
+    '''<summary>
+    '''tdBusDt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents tdBusDt As Global.System.Web.UI.HtmlControls.HtmlTableCell
+
+    '''<summary>
+    '''sbModifiedBy control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents sbModifiedBy As Global.System.Web.UI.HtmlControls.HtmlTableCell
+
+    '''<summary>
+    '''sbModifiedDate control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents sbModifiedDate As Global.System.Web.UI.HtmlControls.HtmlTableCell
+
+    '''<summary>
+    '''sbRecStatus control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents sbRecStatus As Global.System.Web.UI.HtmlControls.HtmlTableCell
+
+    '''<summary>
+    '''sbRecModifiedStatus control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents sbRecModifiedStatus As Global.System.Web.UI.HtmlControls.HtmlTableCell
+
+    '''<summary>
+    '''sbUsrPnl control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents sbUsrPnl As Global.System.Web.UI.HtmlControls.HtmlTableCell
+
+    '''<summary>
+    '''sbDatePnl control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents sbDatePnl As Global.System.Web.UI.HtmlControls.HtmlTableCell
+
+    '''<summary>
+    '''sbOprTag control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents sbOprTag As Global.System.Web.UI.HtmlControls.HtmlTableCell
+
+    '''<summary>
+    '''sbProcess control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents sbProcess As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''HdnStrTag control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HdnStrTag As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''HDN_HDU_PK_ID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HDN_HDU_PK_ID As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''HdnDynTlBrChange control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HdnDynTlBrChange As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''HDN_URL control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HDN_URL As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''HDNDisableAll control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HDNDisableAll As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''hdnGrdRecStatus control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents hdnGrdRecStatus As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''btnAddToGRDTranDet control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents btnAddToGRDTranDet As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''CBOTxnCyID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents CBOTxnCyID As Global.System.Web.UI.WebControls.DropDownList
+
+    '''<summary>
+    '''CBOTxnType control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents CBOTxnType As Global.System.Web.UI.WebControls.DropDownList
+
+    '''<summary>
+    '''DTXTAcctID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents DTXTAcctID As Global.System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''DTXTBrID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents DTXTBrID As Global.System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''DTXTGlHeadID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents DTXTGlHeadID As Global.System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''DTXTPrdID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents DTXTPrdID As Global.System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''DTXTAcctID1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents DTXTAcctID1 As Global.System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''DTXTBrID1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents DTXTBrID1 As Global.System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''DTXTGlHeadID1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents DTXTGlHeadID1 As Global.System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''DTXTPrdID1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents DTXTPrdID1 As Global.System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''GRDTranDet control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents GRDTranDet As Global.WELNONO.Grid
+
+    '''<summary>
+    '''HDNBOID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HDNBOID As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''HDNIBTNo control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HDNIBTNo As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''HDNInsGrpID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HDNInsGrpID As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''HDNOprBrID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HDNOprBrID As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''HDNOptnID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HDNOptnID As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''HDNOptnType control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HDNOptnType As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''HDNOptnTypeID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HDNOptnTypeID As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''HDNTxnIDHdr control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HDNTxnIDHdr As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''HDNTxnInsGrpSlNo control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HDNTxnInsGrpSlNo As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''LBLBusnDt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LBLBusnDt As Global.System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''LCBOTxnCyID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LCBOTxnCyID As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LCBOTxnType control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LCBOTxnType As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LLBLBusnDt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LLBLBusnDt As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LMULNarration control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LMULNarration As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LMULNarration1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LMULNarration1 As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTTDValueDt_TEXT control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTTDValueDt_TEXT As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTTNCrAmt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTTNCrAmt As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTTNDrAmt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTTNDrAmt As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTAcctID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTAcctID As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTBrID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTBrID As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTFASTxnID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTFASTxnID As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTGlHeadID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTGlHeadID As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTPrdID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTPrdID As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTBrID1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTBrID1 As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTPrdID1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTPrdID1 As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTGLHeadID1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTGLHeadID1 As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTAcctID1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTAcctID1 As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTSTApp control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTSTApp As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTSTRegNo control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTSTRegNo As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTSTPercent control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTSTPercent As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTSTAmt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTSTAmt As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTSTEligiblePercentage control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTSTEligiblePercentage As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTSTGrossAmt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTSTGrossAmt As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTTDSApp control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTTDSApp As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTTDSPanNo control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTTDSPanNo As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTTDSPercent control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTTDSPercent As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTTDSAmt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTTDSAmt As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTTLimit control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTTLimit As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTTCumAmt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTTCumAmt As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''MULNarration control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents MULNarration As Global.System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''MULNarration1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents MULNarration1 As Global.System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''TTDValueDt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTDValueDt As Global.TTDateWeb.TTControl.TTDateWeb
+
+    '''<summary>
+    '''TTFTXTAcctID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTFTXTAcctID As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''TTFTXTBrID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTFTXTBrID As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''TTFTXTFASTxnID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTFTXTFASTxnID As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''TTFTXTGlHeadID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTFTXTGlHeadID As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''TTFTXTPrdID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTFTXTPrdID As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''TTFTXTAcctID1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTFTXTAcctID1 As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''TTFTXTBrID1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTFTXTBrID1 As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''TTFTXTGlHeadID1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTFTXTGlHeadID1 As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''TTFTXTPrdID1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTFTXTPrdID1 As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''TTNCrAmt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTNCrAmt As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TTNDrAmt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTNDrAmt As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''VTXTBrID1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents VTXTBrID1 As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''VTXTPrdID1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents VTXTPrdID1 As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''VTXTGLHeadID1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents VTXTGLHeadID1 As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''VTXTAcctID1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents VTXTAcctID1 As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''VCBOTDSApp control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents VCBOTDSApp As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''VCBOSTApp control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents VCBOSTApp As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''TXTBrID1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TXTBrID1 As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TXTPrdID1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TXTPrdID1 As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TXTGLHeadID1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TXTGLHeadID1 As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TXTAcctID1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TXTAcctID1 As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TXTTDSPanNo control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TXTTDSPanNo As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TXTSTApp control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TXTSTApp As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TXTTDSApp control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TXTTDSApp As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TTNSTRegNo control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTNSTRegNo As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TTNSTPercent control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTNSTPercent As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TTNSTAmt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTNSTAmt As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TTNSTEligiblePercentage control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTNSTEligiblePercentage As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TTNSTGrossAmt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTNSTGrossAmt As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TTNTDSPercent control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTNTDSPercent As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TTNTDSAmt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTNTDSAmt As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TTNTLimit control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTNTLimit As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TTNTCumAmt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTNTCumAmt As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''LTXTCHQNo control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTCHQNo As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''TXTCHQNo control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TXTCHQNo As Global.System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''VTXTCHQNo control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents VTXTCHQNo As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTTDChqDt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTTDChqDt As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''TTDCHQDt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTDCHQDt As Global.TTDateWeb.TTControl.TTDateWeb
+
+    '''<summary>
+    '''VTTDCHQDt_TEXT control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents VTTDCHQDt_TEXT As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTInFavour control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTInFavour As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''TXTInFavour control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TXTInFavour As Global.System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''VTXTInFavour control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents VTXTInFavour As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''TTNChquehAmt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TTNChquehAmt As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TXTAcctID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TXTAcctID As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TXTBrID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TXTBrID As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TXTFASTxnID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TXTFASTxnID As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TXTGlHeadID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TXTGlHeadID As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TXTPrdID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TXTPrdID As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''VCBOTxnCyID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents VCBOTxnCyID As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''VCBOTxnType control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents VCBOTxnType As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''VGRDTranDet control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents VGRDTranDet As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''VLBLBusnDt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents VLBLBusnDt As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''VTTDValueDt_TEXT control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents VTTDValueDt_TEXT As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''VTTNCrAmt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents VTTNCrAmt As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''VTTNDrAmt control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents VTTNDrAmt As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''VTXTAcctID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents VTXTAcctID As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''VTXTBrID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents VTXTBrID As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''VTXTFASTxnID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents VTXTFASTxnID As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''VTXTGlHeadID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents VTXTGlHeadID As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''VTXTPrdID control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents VTXTPrdID As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''LTXTPGCaption control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents LTXTPGCaption As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''btnHidden control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents btnHidden As Global.System.Web.UI.HtmlControls.HtmlInputButton
+
+    '''<summary>
+    '''divDet control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents divDet As Global.System.Web.UI.HtmlControls.HtmlGenericControl
+
+    '''<summary>
+    '''divKeyF control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents divKeyF As Global.System.Web.UI.HtmlControls.HtmlGenericControl
+
+    '''<summary>
+    '''HDNQryVUAcronym control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents HDNQryVUAcronym As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+
+    '''<summary>
+    '''TXTStCode control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TXTStCode As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TXTGSTNo control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TXTGSTNo As Global.TTtext.FRW.TTtext
+
+    '''<summary>
+    '''TXTGST control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents TXTGST As Global.TTtext.FRW.TTtext
+End Class
+End Namespace
