@@ -54,7 +54,7 @@ Public Class Attachment
         Dim rawFile As Byte() = Client.DownloadData(SavePath)
         FilePath = SavePath
         Session("Filepath") = FilePath
-        ScriptManager.RegisterClientScriptBlock(Me, Me.GetType(), "rates" & FilePath, "openWindow('UI_OpenAttachment.aspx');", True)
+        ScriptManager.RegisterClientScriptBlock(Me, Me.GetType(), "rates" & FilePath, "openWindow('UI_OpenAttachment.aspx?filename=" & HttpUtility.UrlEncode(lblfilename.Text) & "');", True)
     End Sub
 End Class
 End Namespace

@@ -1,0 +1,1 @@
+<%@ Application Inherits="WELNONO.Global_asax" %>
