@@ -1,4 +1,4 @@
-Imports WELNONOFRW.FRW.Global_asax
+Imports WELNONO.Global_asax
 Imports WELNONOFRW.FRW
 Imports WELNONO
 Imports WELNONOFRW.FRW.TTDeveloper

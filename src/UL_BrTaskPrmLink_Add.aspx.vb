@@ -122,7 +122,7 @@ Partial Class UL_BrTaskPrmLink_Add : Inherits System.Web.UI.Page
     ''' This type must match the type the markup declares for this control ID, or the page fails
     ''' when it is built.
     ''' </summary>
-    Protected WithEvents GRDPrmDet As Grid
+    Protected WithEvents GRDPrmDet As Global.WELNONOFRW.FRW.TTTableControl.Grid
     Protected WithEvents HDNOprBrID As System.Web.UI.HtmlControls.HtmlInputHidden
     Protected WithEvents HDNTskBrLnk_FK As System.Web.UI.HtmlControls.HtmlInputHidden
     Protected WithEvents LBLNote As System.Web.UI.WebControls.TextBox

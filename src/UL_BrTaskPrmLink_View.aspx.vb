@@ -92,7 +92,7 @@ Partial Public Class UL_BrTaskPrmLink_View
     Protected WithEvents CBOExecTime As System.Web.UI.WebControls.DropDownList
     Protected WithEvents DTXTBrId As System.Web.UI.WebControls.TextBox
     Protected WithEvents DTXTTaskId As System.Web.UI.WebControls.TextBox
-    Protected WithEvents GRDPrmDet As Grid
+    Protected WithEvents GRDPrmDet As Global.WELNONOFRW.FRW.TTTableControl.Grid
     Protected WithEvents HDNOprBrID As System.Web.UI.HtmlControls.HtmlInputHidden
     Protected WithEvents HDNTskBrLnk_FK As System.Web.UI.HtmlControls.HtmlInputHidden
     Protected WithEvents LCBOExecTime As System.Web.UI.WebControls.Label

@@ -61,7 +61,7 @@ Partial Public Class UL_EODLog_Add
     Protected WithEvents LTTDBusnsDt_TEXT As System.Web.UI.WebControls.Label
     Protected WithEvents LCBOExecTime As System.Web.UI.WebControls.Label
     Protected WithEvents LTXTBrId As System.Web.UI.WebControls.Label
-    Protected WithEvents GRDFailedTsk As Grid
+    Protected WithEvents GRDFailedTsk As Global.WELNONOFRW.FRW.TTTableControl.Grid
     Protected WithEvents LTXTPGCaption As System.Web.UI.WebControls.Label
     Protected WithEvents btnHidden As System.Web.UI.HtmlControls.HtmlInputButton
     Protected WithEvents divDet As System.Web.UI.HtmlControls.HtmlGenericControl

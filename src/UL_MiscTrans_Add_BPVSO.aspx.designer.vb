@@ -230,7 +230,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
     '''<summary>
     '''GRDTranDet control.
     '''</summary>
-    Protected WithEvents GRDTranDet As Grid
+    Protected WithEvents GRDTranDet As Global.WELNONOFRW.FRW.TTTableControl.Grid
 
     '''<summary>
     '''HDNBOID control.

@@ -111,7 +111,7 @@ Partial Public Class UL_MiscTrans_Add_CPVST
     Protected WithEvents DTXTBrID As System.Web.UI.WebControls.TextBox
     Protected WithEvents DTXTGlHeadID As System.Web.UI.WebControls.TextBox
     Protected WithEvents DTXTPrdID As System.Web.UI.WebControls.TextBox
-    Protected WithEvents GRDTranDet As WELNONO.Grid
+    Protected WithEvents GRDTranDet As Global.WELNONOFRW.FRW.TTTableControl.Grid
     Protected WithEvents HDNBOID As System.Web.UI.HtmlControls.HtmlInputHidden
     Protected WithEvents HDNIBTNo As System.Web.UI.HtmlControls.HtmlInputHidden
     Protected WithEvents HDNInsGrpID As System.Web.UI.HtmlControls.HtmlInputHidden

@@ -337,7 +337,7 @@ Partial Public Class UL_MiscTrans_Add_CPV
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents GRDTranDet As Global.Grid
+    Protected WithEvents GRDTranDet As Global.WELNONOFRW.FRW.TTTableControl.Grid
 
     '''<summary>
     '''HDNBOID control.

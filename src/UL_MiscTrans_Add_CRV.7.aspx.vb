@@ -2,7 +2,7 @@ Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports System.Web.UI.HtmlControls
 Imports System.Web.Security
-Imports WELNONOFRW.FRW.Global_asax
+Imports WELNONO.Global_asax
 Imports System.Web
 
 #Region "  Page Class Declaration "

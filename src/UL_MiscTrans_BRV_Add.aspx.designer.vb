@@ -418,7 +418,7 @@ Partial Public Class UL_MiscTrans_BRV_Add
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents GRDTranDet As Global.Web.UI.WebControls.Grid
+    Protected WithEvents GRDTranDet As Global.WELNONOFRW.FRW.TTTableControl.Grid
 
     '''<summary>
     '''HDNBOID control.

@@ -489,7 +489,7 @@ Namespace WELNONO
         '''Auto-generated field.
         '''To modify move field declaration from designer file to code-behind file.
         '''</remarks>
-        Protected WithEvents GRDTranDet As Grid
+        Protected WithEvents GRDTranDet As Global.WELNONOFRW.FRW.TTTableControl.Grid
 
         '''<summary>
         '''HDNBOID control.

@@ -95,7 +95,7 @@ Namespace WELNONO
         Protected WithEvents DVLBBrID As System.Web.UI.WebControls.TextBox
         Protected WithEvents DVLBGlHeadID As System.Web.UI.WebControls.TextBox
         Protected WithEvents DVLBPrdID As System.Web.UI.WebControls.TextBox
-        Protected WithEvents GRDTranDet As WELNONO.Grid
+        Protected WithEvents GRDTranDet As Global.WELNONOFRW.FRW.TTTableControl.Grid
         Protected WithEvents HDNBOID As System.Web.UI.HtmlControls.HtmlInputHidden
         Protected WithEvents HDNInsGrpID As System.Web.UI.HtmlControls.HtmlInputHidden
         Protected WithEvents HDNOprBrID As System.Web.UI.HtmlControls.HtmlInputHidden

@@ -109,7 +109,7 @@ Partial Class UL_ServiceTaxTxn
     ''' Global. makes the name resolve from the root namespace. Without it, WELNONO.Grid written
     ''' inside Namespace WELNONO could be looked up relative to the enclosing namespace instead.
     ''' </summary>
-    Protected WithEvents GRDTranDet As Global.WELNONO.Grid
+    Protected WithEvents GRDTranDet As Global.WELNONOFRW.FRW.TTTableControl.Grid
     Protected WithEvents HDNBOID As System.Web.UI.HtmlControls.HtmlInputHidden
     Protected WithEvents HDNIBTNo As System.Web.UI.HtmlControls.HtmlInputHidden
     Protected WithEvents HDNInsGrpID As System.Web.UI.HtmlControls.HtmlInputHidden

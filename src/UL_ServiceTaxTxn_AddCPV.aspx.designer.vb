@@ -516,7 +516,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents GRDTranDet As Global.WELNONO.Grid
+    Protected WithEvents GRDTranDet As Global.WELNONOFRW.FRW.TTTableControl.Grid
 
     '''<summary>
     '''HDNBOID control.

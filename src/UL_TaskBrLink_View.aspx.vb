@@ -66,7 +66,7 @@ Partial Public Class UL_TaskBrLink_View
     Protected WithEvents BTNFrequency As Global.System.Web.UI.HtmlControls.HtmlInputButton
     Protected WithEvents CBOExecTime As Global.System.Web.UI.WebControls.DropDownList
     Protected WithEvents DTXTBrId As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents GRDTaskDetails As Grid
+    Protected WithEvents GRDTaskDetails As Global.WELNONOFRW.FRW.TTTableControl.Grid
     Protected WithEvents HDNFreqDet As Global.System.Web.UI.HtmlControls.HtmlInputHidden
     Protected WithEvents HDNOprBrID As Global.System.Web.UI.HtmlControls.HtmlInputHidden
     Protected WithEvents LBTNFrequency As Global.System.Web.UI.WebControls.Label

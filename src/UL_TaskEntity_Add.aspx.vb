@@ -75,7 +75,7 @@ Partial Public Class UL_TaskEntity_Add
     Protected WithEvents CBOTaskType As Global.System.Web.UI.WebControls.DropDownList
     Protected WithEvents CHKOptionalPrm As Global.System.Web.UI.WebControls.CheckBox
     Protected WithEvents CHKOutputPrm As Global.System.Web.UI.WebControls.CheckBox
-    Protected WithEvents GRDParamDet As Grid
+    Protected WithEvents GRDParamDet As Global.WELNONOFRW.FRW.TTTableControl.Grid
     Protected WithEvents HDNOprBrID As Global.System.Web.UI.HtmlControls.HtmlInputHidden
     Protected WithEvents HDNPrmId As Global.System.Web.UI.HtmlControls.HtmlInputHidden
     Protected WithEvents LCBOBasedOn As Global.System.Web.UI.WebControls.Label

@@ -51,7 +51,7 @@ Partial Public Class UL_TaskEntity_View
     Protected WithEvents btnAddToGRDParamDet As System.Web.UI.HtmlControls.HtmlInputButton
     Protected WithEvents CHKOptionalPrm As System.Web.UI.WebControls.CheckBox
     Protected WithEvents CHKOutputPrm As System.Web.UI.WebControls.CheckBox
-    Protected WithEvents GRDParamDet As Grid
+    Protected WithEvents GRDParamDet As Global.WELNONOFRW.FRW.TTTableControl.Grid
     Protected WithEvents HDNOprBrID As System.Web.UI.HtmlControls.HtmlInputHidden
     Protected WithEvents HDNPrmId As System.Web.UI.HtmlControls.HtmlInputHidden
     Protected WithEvents LCHKOptionalPrm As System.Web.UI.WebControls.Label

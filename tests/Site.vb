@@ -33,7 +33,7 @@ Public Class Site
     ''' <summary>The form's inputs (name and value) and each select's chosen option, as a browser would post them.</summary>
     Public Function FormFields() As Dictionary(Of String, String)
         Dim fields As New Dictionary(Of String, String)
-        For Each m As Match In Regex.Matches(Html, "<input\b[^>]*>", RegexOptions.IgnoreCase)
+        For Each m As Match In Regex.Matches(Html, "<input\b(?:[^>""]|""[^""]*"")*>", RegexOptions.IgnoreCase)
             Dim tag = m.Value
             Dim type = Attr(tag, "type").ToLower()
             Dim name = Attr(tag, "name")

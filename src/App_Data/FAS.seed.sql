@@ -1,0 +1,41 @@
+-- Seed data of the FAS data store (see FAS.schema.sql).
+INSERT INTO SAM_tBranch VALUES ('001', 'Head Office', 'Welnono Bank', 'Welnono Finance Ltd', '14/12/2026', 'INR', 'EN');
+INSERT INTO SAM_tUser VALUES ('admin', 'Administrator', 'admin123', 'ADMIN', '001', 'EN');
+INSERT INTO SAM_tUser VALUES ('clerk', 'Counter Clerk', 'clerk123', 'CLERK', '001', 'EN');
+INSERT INTO SAM_tProduct VALUES ('FAS', 'Finance Accounting System');
+
+INSERT INTO SAM_tMenu VALUES ('FAS', '', 'UI_MainMenu', 'Main Menu', 'FAS', '/UI_MainMenu.aspx', 'M', 'MM', 'N', 0);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('CLERK', 'FAS', 'V');
+
+INSERT INTO FRW_tListItem VALUES ('CY', 'Indian Rupee', 'INR', 1);
+INSERT INTO FRW_tListItem VALUES ('CY', 'US Dollar', 'USD', 2);
+
+-- start: sign-in and menu
+-- The message of the menu-rights check (WELNONO.SAM.ClsSecurity.FuncisMnuValid).
+INSERT INTO FRW_tResource VALUES ('SAM_MnuNotAllowed', 'EN', 'MSG', 'You are not allowed to open this screen.');
+
+-- OM: UL_MiscTrans_Add_CRV
+INSERT INTO SAM_tMenu VALUES ('FAS101', 'FAS', 'UL_MiscTrans_Add_CRV', 'Cash Receipt Voucher', 'FAS > Cash Receipt Voucher', '/UL_MiscTrans_Add_CRV.aspx', 'S', 'CRV', 'N', 10);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS101', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS101_PGCaption', 'EN', 'CAPTION', 'Cash Receipt Voucher');
+INSERT INTO FRW_tListItem VALUES ('TXNTYP', 'Credit', 'C', 1);
+INSERT INTO FRW_tListItem VALUES ('TXNTYP', 'Debit', 'D', 2);
+-- Messages of the OM (OM_Base: OM0nn; the cash receipt voucher: OMCRVnn). {0} a key or caption, {1} a line number.
+INSERT INTO FRW_tResource VALUES ('OM001', 'EN', 'MSG', '{0} is required.');
+INSERT INTO FRW_tResource VALUES ('OM002', 'EN', 'MSG', 'No record found for {0}.');
+INSERT INTO FRW_tResource VALUES ('OM003', 'EN', 'MSG', 'Record {0} already exists.');
+INSERT INTO FRW_tResource VALUES ('OM004', 'EN', 'MSG', 'Record {0} saved; it awaits authorisation.');
+INSERT INTO FRW_tResource VALUES ('OM005', 'EN', 'MSG', 'Record {0} saved as a draft.');
+INSERT INTO FRW_tResource VALUES ('OM006', 'EN', 'MSG', 'Record {0} deleted.');
+INSERT INTO FRW_tResource VALUES ('OM007', 'EN', 'MSG', 'Record {0} authorised.');
+INSERT INTO FRW_tResource VALUES ('OM008', 'EN', 'MSG', 'Record {0} rejected.');
+INSERT INTO FRW_tResource VALUES ('OM009', 'EN', 'MSG', 'No draft found for {0}.');
+INSERT INTO FRW_tResource VALUES ('OM010', 'EN', 'MSG', 'No unauthorised record found for {0}.');
+INSERT INTO FRW_tResource VALUES ('OM011', 'EN', 'MSG', 'There is no draft to open.');
+INSERT INTO FRW_tResource VALUES ('OM012', 'EN', 'MSG', 'This action is not available on this screen.');
+INSERT INTO FRW_tResource VALUES ('OM013', 'EN', 'MSG', 'There is no unauthorised record to open.');
+INSERT INTO FRW_tResource VALUES ('OMCRV01', 'EN', 'MSG', 'Select the Transaction Type of line {1}.');
+INSERT INTO FRW_tResource VALUES ('OMCRV02', 'EN', 'MSG', 'Select the Currency ID of line {1}.');
+INSERT INTO FRW_tResource VALUES ('OMCRV03', 'EN', 'MSG', 'Enter the GL Head ID or the Account ID of line {1}.');
+INSERT INTO FRW_tResource VALUES ('OMCRV04', 'EN', 'MSG', 'The amount of line {1} must be greater than zero.');
