@@ -54,6 +54,57 @@ Public Class Site
         Return fields
     End Function
 
+    ''' <summary>Signs in through /UI_login.aspx and returns the page it lands on (the main menu).</summary>
+    Public Function SignIn(usr As String, pwd As String) As String
+        [Get]("/UI_login.aspx")
+        Return Submit(New Dictionary(Of String, String) From {{"TXTUsrId", usr}, {"TXTPwd", pwd}, {"BtnSignIn", "Sign in"}})
+    End Function
+
+    ''' <summary>Signs in and opens the screen from the main menu by the text of its link.</summary>
+    Public Function OpenFromMenu(menuName As String, Optional usr As String = "admin", Optional pwd As String = "admin123") As String
+        SignIn(usr, pwd)
+        Dim m = Regex.Match(Html, "<a href=""([^""]*)""[^>]*>" & Regex.Escape(WebUtility.HtmlEncode(menuName)) & "</a>")
+        If Not m.Success Then Throw New InvalidOperationException("no menu row " & menuName & " in " & Html)
+        Return [Get](WebUtility.HtmlDecode(m.Groups(1).Value))
+    End Function
+
+    ''' <summary>Clicks a toolbar button as FAS.js does: the action code in ToolTxt, then a postback by btnToolHidden.</summary>
+    Public Function Toolbar(code As String, Optional values As IDictionary(Of String, String) = Nothing) As String
+        Dim all As New Dictionary(Of String, String) From {{"PrevToolTxt", Field("ToolTxt")}, {"ToolTxt", code}}
+        If values IsNot Nothing Then
+            For Each kv In values
+                all(kv.Key) = kv.Value
+            Next
+        End If
+        Return PostBack("btnToolHidden", all)
+    End Function
+
+    ''' <summary>Posts the form back as the given control's client click does (__doPostBack).</summary>
+    Public Function PostBack(target As String, Optional values As IDictionary(Of String, String) = Nothing) As String
+        Dim all As New Dictionary(Of String, String) From {{"__EVENTTARGET", target}, {"__EVENTARGUMENT", ""}}
+        If values IsNot Nothing Then
+            For Each kv In values
+                all(kv.Key) = kv.Value
+            Next
+        End If
+        Return Submit(all)
+    End Function
+
+    ''' <summary>The text of the message the page shows through FnDispMsg ("" when it shows none).</summary>
+    Public Function Message() As String
+        Dim m = Regex.Match(Html, "FnDispMsg\('((?:[^'\\]|\\.)*)'")
+        If Not m.Success Then Return ""
+        Dim xml = Regex.Unescape(m.Groups(1).Value)
+        Dim v = Regex.Match(xml, "<MSGVALUE>(.*?)</MSGVALUE>", RegexOptions.Singleline)
+        Return WebUtility.HtmlDecode(If(v.Success, v.Groups(1).Value, xml))
+    End Function
+
+    ''' <summary>The value a field of the page holds now.</summary>
+    Public Function Field(name As String) As String
+        Dim fields = FormFields()
+        Return If(fields.ContainsKey(name), fields(name), Nothing)
+    End Function
+
     Public Shared Function Attr(tag As String, name As String) As String
         Dim m = Regex.Match(tag, "\b" & name & "\s*=\s*(""([^""]*)""|'([^']*)')", RegexOptions.IgnoreCase)
         If Not m.Success Then Return ""
