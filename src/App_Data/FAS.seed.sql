@@ -39,3 +39,12 @@ INSERT INTO FRW_tResource VALUES ('OMCRV01', 'EN', 'MSG', 'Select the Transactio
 INSERT INTO FRW_tResource VALUES ('OMCRV02', 'EN', 'MSG', 'Select the Currency ID of line {1}.');
 INSERT INTO FRW_tResource VALUES ('OMCRV03', 'EN', 'MSG', 'Enter the GL Head ID or the Account ID of line {1}.');
 INSERT INTO FRW_tResource VALUES ('OMCRV04', 'EN', 'MSG', 'The amount of line {1} must be greater than zero.');
+
+-- OM: UL_MiscTrans_BRV_Add
+INSERT INTO SAM_tMenu VALUES ('FAS170', 'FAS', 'UL_MiscTrans_BRV_Add', 'Bank Receipt Voucher', 'FAS > Bank Receipt Voucher', '/UL_MiscTrans_BRV_Add.aspx', 'S', 'BRV', 'N', 170);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS170', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS170_PGCaption', 'EN', 'CAPTION', 'Bank Receipt Voucher');
+INSERT INTO FRW_tListItem VALUES ('ISTYP', 'Cheque', 'CHQ', 1);
+INSERT INTO FRW_tListItem VALUES ('ISTYP', 'Demand Draft', 'DD', 2);
+INSERT INTO FRW_tListItem VALUES ('ISTYP', 'Pay Order', 'PO', 3);
+INSERT INTO FRW_tResource VALUES ('OMBRV01', 'EN', 'MSG', 'Select the Instrument Type.');
