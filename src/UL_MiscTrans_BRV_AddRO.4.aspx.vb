@@ -1,5 +1,6 @@
 Imports System.IO
 Imports System.Xml
+Imports Xml = System.Xml
 Imports System.Web
 Imports WELNONOFRW.FRW
 

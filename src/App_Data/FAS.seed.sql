@@ -48,3 +48,8 @@ INSERT INTO FRW_tListItem VALUES ('ISTYP', 'Cheque', 'CHQ', 1);
 INSERT INTO FRW_tListItem VALUES ('ISTYP', 'Demand Draft', 'DD', 2);
 INSERT INTO FRW_tListItem VALUES ('ISTYP', 'Pay Order', 'PO', 3);
 INSERT INTO FRW_tResource VALUES ('OMBRV01', 'EN', 'MSG', 'Select the Instrument Type.');
+
+-- OM: UL_MiscTrans_BRV_AddRO
+INSERT INTO SAM_tMenu VALUES ('FAS171', 'FAS', 'UL_MiscTrans_BRV_AddRO', 'Bank Receipt Voucher with Office Note', 'FAS > Bank Receipt Voucher with Office Note', '/UL_MiscTrans_BRV_AddRO.aspx', 'S', 'BRVRO', 'N', 171);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS171', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS171_PGCaption', 'EN', 'CAPTION', 'Bank Receipt Voucher with Office Note');

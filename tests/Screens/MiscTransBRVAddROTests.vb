@@ -1,0 +1,37 @@
+Imports System.IO
+
+''' <summary>The bank receipt voucher with an office note (UL_MiscTrans_BRV_AddRO), driven through the site.</summary>
+Public Class MiscTransBRVAddROTests
+    <Fact>
+    Public Sub SavesAVoucherWithItsNoteAndRenamesTheNoteOnApproval()
+        Dim dir = Path.Combine(Environment.GetEnvironmentVariable("FAS_ROOT"), "Attachments")
+        Dim note = "ro_" & Guid.NewGuid().ToString("N") & ".pdf"
+        File.WriteAllText(Path.Combine(dir, note), "office note")
+        Dim site As New Site
+        site.OpenFromMenu("Bank Receipt Voucher with Office Note")
+        site.Toolbar("N")
+        site.Toolbar("C", New Dictionary(Of String, String) From {{"CBOTxnType", "C"}, {"TXTGlHeadID", "GL100"}, {"TTNCrAmt", "0"}, {"CBOInstrTypCd", "CHQ"}})
+        Assert.Equal("The amount of line 1 must be greater than zero.", site.Message())
+        site.Toolbar("C", New Dictionary(Of String, String) From {
+            {"CBOInstrTypCd", "CHQ"}, {"TTNChequeNo", "4455"}, {"CBOTxnType", "D"}, {"TXTAcctID", "AC9"}, {"TTNDrAmt", "75"}, {"lblfilename", note}})
+        Dim id = Text.RegularExpressions.Regex.Match(site.Message(), "Record (\d+) saved").Groups(1).Value
+        Assert.NotEqual("", id)
+        site.Toolbar("Z")
+        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
+        Assert.Equal(note, site.Field("lblfilename"))
+        Assert.Equal("4455", site.Field("TTNChequeNo"))
+        Assert.Equal("AC9", site.Field("TXTAcctID"))
+
+        site.Toolbar("Z")
+        site.Toolbar("U", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
+        site.Toolbar("A")
+        Assert.Equal("Record " & id & " authorised.", site.Message())
+        Dim renamed = "001_14122026_" & id & ".pdf"
+        Assert.True(File.Exists(Path.Combine(dir, renamed)))
+        Assert.False(File.Exists(Path.Combine(dir, note)))
+        File.Delete(Path.Combine(dir, renamed))
+        site.Toolbar("Z")
+        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
+        Assert.Equal(renamed, site.Field("lblfilename"))
+    End Sub
+End Class
