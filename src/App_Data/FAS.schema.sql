@@ -18,11 +18,11 @@ CREATE TABLE FRW_tAuditTrail (AuditId INTEGER PRIMARY KEY AUTOINCREMENT, UnqId T
 -- Vouchers: one header row a voucher (key FASTxnID, a running number; VchType the screen that made it, CRV a cash
 -- receipt voucher; RecStatus F draft, U unauthorised, A authorised, R rejected) and its lines (SlNo 1, 2, ...).
 CREATE TABLE INT_tMiscTxnHdr (FASTxnID TEXT PRIMARY KEY, VchType TEXT, IsRvrsl TEXT, BusnDt TEXT, InsGrpID TEXT, TTNDAcctlsas TEXT, cashamt TEXT,
-    InstrTyp TEXT, InstrNo REAL, InstrAmt REAL, InstrDt TEXT, DrawnBnk TEXT, DrawnBr TEXT, ChequeNo REAL, Attach TEXT,
+    InstrTyp TEXT, InstrNo REAL, InstrAmt REAL, InstrDt TEXT, DrawnBnk TEXT, DrawnBr TEXT, ChequeNo REAL, Attach TEXT, preadvpay TEXT,
     RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT);
 CREATE TABLE INT_tMiscTxnDet (FASTxnID TEXT REFERENCES INT_tMiscTxnHdr(FASTxnID), SlNo INTEGER, TxnType TEXT, TxnCyID TEXT, ValueDt TEXT,
     DBrID TEXT, BrID TEXT, DPrdID TEXT, PrdID TEXT, DGlHeadID TEXT, GlHeadID TEXT, DAcctID TEXT, AcctID TEXT, DrAmt REAL, CrAmt REAL,
-    Narration TEXT, TxnInsGrpSlNo TEXT, TxnIDHdr TEXT, OptnType TEXT, OptnTypeID TEXT, OptnID TEXT, TTNDAcctlsas TEXT,
+    Narration TEXT, TxnInsGrpSlNo TEXT, TxnIDHdr TEXT, OptnType TEXT, OptnTypeID TEXT, OptnID TEXT, TTNDAcctlsas TEXT, EMICHG TEXT,
     PRIMARY KEY (FASTxnID, SlNo));
 
 -- OM: UL_MiscTrans_BRV_Add
@@ -31,3 +31,7 @@ CREATE TABLE INT_tMiscTxnDet (FASTxnID TEXT REFERENCES INT_tMiscTxnHdr(FASTxnID)
 
 -- OM: UL_MiscTrans_BRV_AddRO
 -- Its bank receipt vouchers (VchType BRV) keep the attached office note's file name in INT_tMiscTxnHdr.Attach.
+
+-- OM: UL_MiscTrans_BRV_Add_bulk
+-- Its bank receipt vouchers (VchType BRV) keep prepayment or advance payment in INT_tMiscTxnHdr.preadvpay and each
+-- line's EMI change in INT_tMiscTxnDet.EMICHG.

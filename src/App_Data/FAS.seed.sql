@@ -53,3 +53,10 @@ INSERT INTO FRW_tResource VALUES ('OMBRV01', 'EN', 'MSG', 'Select the Instrument
 INSERT INTO SAM_tMenu VALUES ('FAS171', 'FAS', 'UL_MiscTrans_BRV_AddRO', 'Bank Receipt Voucher with Office Note', 'FAS > Bank Receipt Voucher with Office Note', '/UL_MiscTrans_BRV_AddRO.aspx', 'S', 'BRVRO', 'N', 171);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS171', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS171_PGCaption', 'EN', 'CAPTION', 'Bank Receipt Voucher with Office Note');
+
+-- OM: UL_MiscTrans_BRV_Add_bulk
+INSERT INTO SAM_tMenu VALUES ('FAS172', 'FAS', 'UL_MiscTrans_BRV_Add_bulk', 'Bank Receipt Voucher (Bulk)', 'FAS > Bank Receipt Voucher (Bulk)', '/UL_MiscTrans_BRV_Add_bulk.aspx', 'S', 'BRVB', 'N', 172);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS172', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS172_PGCaption', 'EN', 'CAPTION', 'Bank Receipt Voucher (Bulk)');
+INSERT INTO FRW_tListItem VALUES ('EMICHANGE', 'Reduce the EMI', 'EMI', 1);
+INSERT INTO FRW_tListItem VALUES ('EMICHANGE', 'Reduce the tenure', 'TENURE', 2);
