@@ -35,3 +35,6 @@ CREATE TABLE INT_tMiscTxnDet (FASTxnID TEXT REFERENCES INT_tMiscTxnHdr(FASTxnID)
 -- OM: UL_MiscTrans_BRV_Add_bulk
 -- Its bank receipt vouchers (VchType BRV) keep prepayment or advance payment in INT_tMiscTxnHdr.preadvpay and each
 -- line's EMI change in INT_tMiscTxnDet.EMICHG.
+
+-- OM: UL_MiscTrans_Add_bulk
+-- Miscellaneous transaction vouchers in bulk (VchType MISC) in INT_tMiscTxnHdr/Det, with Attach, preadvpay and EMICHG.

@@ -60,3 +60,10 @@ INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS172', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS172_PGCaption', 'EN', 'CAPTION', 'Bank Receipt Voucher (Bulk)');
 INSERT INTO FRW_tListItem VALUES ('EMICHANGE', 'Reduce the EMI', 'EMI', 1);
 INSERT INTO FRW_tListItem VALUES ('EMICHANGE', 'Reduce the tenure', 'TENURE', 2);
+
+-- OM: UL_MiscTrans_Add_bulk
+INSERT INTO SAM_tMenu VALUES ('FAS173', 'FAS', 'UL_MiscTrans_Add_bulk', 'Miscellaneous Transaction (Bulk)', 'FAS > Miscellaneous Transaction (Bulk)', '/UL_MiscTrans_Add_bulk.aspx', 'S', 'MTB', 'N', 173);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS173', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS173_PGCaption', 'EN', 'CAPTION', 'Miscellaneous Transaction (Bulk)');
+INSERT INTO FRW_tListItem VALUES ('PREADV', 'Prepayment', 'P', 1);
+INSERT INTO FRW_tListItem VALUES ('PREADV', 'Advance payment', 'A', 2);
