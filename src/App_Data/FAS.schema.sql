@@ -18,7 +18,7 @@ CREATE TABLE FRW_tAuditTrail (AuditId INTEGER PRIMARY KEY AUTOINCREMENT, UnqId T
 -- Vouchers: one header row a voucher (key FASTxnID, a running number; VchType the screen that made it, CRV a cash
 -- receipt voucher; RecStatus F draft, U unauthorised, A authorised, R rejected) and its lines (SlNo 1, 2, ...).
 CREATE TABLE INT_tMiscTxnHdr (FASTxnID TEXT PRIMARY KEY, VchType TEXT, IsRvrsl TEXT, BusnDt TEXT, InsGrpID TEXT, TTNDAcctlsas TEXT, cashamt TEXT,
-    InstrTyp TEXT, InstrNo REAL, InstrAmt REAL, InstrDt TEXT, DrawnBnk TEXT, DrawnBr TEXT, ChequeNo REAL, Attach TEXT, preadvpay TEXT,
+    InstrTyp TEXT, InstrNo REAL, InstrAmt REAL, InstrDt TEXT, DrawnBnk TEXT, DrawnBr TEXT, ChequeNo REAL, Attach TEXT, preadvpay TEXT, EMICHG TEXT,
     RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT);
 CREATE TABLE INT_tMiscTxnDet (FASTxnID TEXT REFERENCES INT_tMiscTxnHdr(FASTxnID), SlNo INTEGER, TxnType TEXT, TxnCyID TEXT, ValueDt TEXT,
     DBrID TEXT, BrID TEXT, DPrdID TEXT, PrdID TEXT, DGlHeadID TEXT, GlHeadID TEXT, DAcctID TEXT, AcctID TEXT, DrAmt REAL, CrAmt REAL,
@@ -38,3 +38,7 @@ CREATE TABLE INT_tMiscTxnDet (FASTxnID TEXT REFERENCES INT_tMiscTxnHdr(FASTxnID)
 
 -- OM: UL_MiscTrans_Add_bulk
 -- Miscellaneous transaction vouchers in bulk (VchType MISC) in INT_tMiscTxnHdr/Det, with Attach, preadvpay and EMICHG.
+
+-- OM: UL_MiscTrans_Add_CRV_bulk
+-- Cash receipt vouchers saved in bulk (VchType CRV) use INT_tMiscTxnHdr.preadvpay and INT_tMiscTxnHdr.EMICHG (one EMI change a
+-- voucher here, where UL_MiscTrans_Add_bulk and UL_MiscTrans_BRV_Add_bulk keep one a line).

@@ -67,3 +67,8 @@ INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS173', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS173_PGCaption', 'EN', 'CAPTION', 'Miscellaneous Transaction (Bulk)');
 INSERT INTO FRW_tListItem VALUES ('PREADV', 'Prepayment', 'P', 1);
 INSERT INTO FRW_tListItem VALUES ('PREADV', 'Advance payment', 'A', 2);
+
+-- OM: UL_MiscTrans_Add_CRV_bulk
+INSERT INTO SAM_tMenu VALUES ('FAS174', 'FAS', 'UL_MiscTrans_Add_CRV_bulk', 'Cash Receipt Voucher (Bulk)', 'FAS > Cash Receipt Voucher (Bulk)', '/UL_MiscTrans_Add_CRV_bulk.aspx', 'S', 'CRVB', 'N', 174);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS174', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS174_PGCaption', 'EN', 'CAPTION', 'Cash Receipt Voucher (Bulk)');
