@@ -39,3 +39,9 @@ INSERT INTO FRW_tResource VALUES ('OMCRV01', 'EN', 'MSG', 'Select the Transactio
 INSERT INTO FRW_tResource VALUES ('OMCRV02', 'EN', 'MSG', 'Select the Currency ID of line {1}.');
 INSERT INTO FRW_tResource VALUES ('OMCRV03', 'EN', 'MSG', 'Enter the GL Head ID or the Account ID of line {1}.');
 INSERT INTO FRW_tResource VALUES ('OMCRV04', 'EN', 'MSG', 'The amount of line {1} must be greater than zero.');
+
+-- framework messages
+-- P038 is appended to a business-rule message (BREXCEPTIONS) before the yes/no override question, hence the
+-- leading space; P039 is the question shown after an add is confirmed on a screen that has a child page.
+INSERT INTO FRW_tResource VALUES ('P038', 'EN', 'MSG', ' Do you want to continue?');
+INSERT INTO FRW_tResource VALUES ('P039', 'EN', 'MSG', 'Do you want to enter the details on the next screen?');
