@@ -30,21 +30,21 @@ Namespace WELNONO
                 End If
 
                 Dim drUsr As DataRow = dsUsr.Tables(0).Rows(0)
-                Dim StrLang As String = FnStr(drUsr("LangId"))
-                If StrLang = "" Then StrLang = FnStr(drUsr("DefLangId"))
+                Dim StrLang As String = clsUIFunctions.FnStr(drUsr("LangId"))
+                If StrLang = "" Then StrLang = clsUIFunctions.FnStr(drUsr("DefLangId"))
                 Dim dtNow As DateTime = Now
 
-                Session("evUsrId") = FnStr(drUsr("UsrId"))
-                Session("evJobRole") = FnStr(drUsr("JobRole"))
-                Session("evBrId") = FnStr(drUsr("BrId"))
-                Session("evBrName") = FnStr(drUsr("BrName"))
-                Session("evBnkName") = FnStr(drUsr("BnkName"))
-                Session("evCmpName") = FnStr(drUsr("CmpName"))
-                Session("evBusnsDt") = FnStr(drUsr("BusnsDt"))
-                Session("evBrCyId") = FnStr(drUsr("BrCyId"))
-                Session("evBrDefLangId") = FnStr(drUsr("DefLangId"))
+                Session("evUsrId") = clsUIFunctions.FnStr(drUsr("UsrId"))
+                Session("evJobRole") = clsUIFunctions.FnStr(drUsr("JobRole"))
+                Session("evBrId") = clsUIFunctions.FnStr(drUsr("BrId"))
+                Session("evBrName") = clsUIFunctions.FnStr(drUsr("BrName"))
+                Session("evBnkName") = clsUIFunctions.FnStr(drUsr("BnkName"))
+                Session("evCmpName") = clsUIFunctions.FnStr(drUsr("CmpName"))
+                Session("evBusnsDt") = clsUIFunctions.FnStr(drUsr("BusnsDt"))
+                Session("evBrCyId") = clsUIFunctions.FnStr(drUsr("BrCyId"))
+                Session("evBrDefLangId") = clsUIFunctions.FnStr(drUsr("DefLangId"))
                 Session("evUsrBrwLang") = StrLang
-                Session("evPrdDesc") = FnStr(objDb.FnExecScalar("SELECT PrdName FROM SAM_tProduct WHERE PrdId = @p0", "FAS"))
+                Session("evPrdDesc") = clsUIFunctions.FnStr(objDb.FnExecScalar("SELECT PrdName FROM SAM_tProduct WHERE PrdId = @p0", "FAS"))
                 Session("evLogDt") = Format(dtNow, Global_asax.DateFormat)
                 Session("evLogTime") = Format(dtNow, "HH:mm:ss")
                 Session("evDateTime") = Format(dtNow, Global_asax.DateFormat & " HH:mm:ss")
@@ -57,10 +57,5 @@ Namespace WELNONO
                 Throw
             End Try
         End Sub
-
-        Private Shared Function FnStr(ByVal objVal As Object) As String
-            If objVal Is Nothing OrElse IsDBNull(objVal) Then Return ""
-            Return CStr(objVal)
-        End Function
     End Class
 End Namespace

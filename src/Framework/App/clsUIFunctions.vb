@@ -94,7 +94,8 @@ Namespace WELNONO
             Throw New NotSupportedException("Unauthorised records of " & StrScrId & " are opened through the screen's OM (evOprtnTag U).")
         End Function
 
-        Private Shared Function FnStr(ByVal objVal As Object) As String
+        ''' <summary>A data value as text; DBNull and Nothing give "".</summary>
+        Friend Shared Function FnStr(ByVal objVal As Object) As String
             If objVal Is Nothing OrElse IsDBNull(objVal) Then Return ""
             Return CStr(objVal)
         End Function

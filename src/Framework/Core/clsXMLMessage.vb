@@ -76,7 +76,8 @@ Namespace WELNONOFRW.FRW.TTXMLMessage
             Return ""
         End Function
 
-        Private Shared Sub FnSetEntVar(ByRef ColnEntVar() As Collection, ByVal StrName As String, ByVal StrValue As String)
+        ''' <summary>Sets an entity variable by name; a name not yet there is added.</summary>
+        Friend Shared Sub FnSetEntVar(ByRef ColnEntVar() As Collection, ByVal StrName As String, ByVal StrValue As String)
             If Not ColnEntVar Is Nothing Then
                 For Each objCol As Collection In ColnEntVar
                     If Not objCol Is Nothing AndAlso CStr(objCol.Item("NAME")) = StrName Then

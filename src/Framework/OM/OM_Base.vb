@@ -715,22 +715,7 @@ Namespace WELNONO.FAS.OM
         End Function
 
         Protected Sub FnSetEntVar(ByVal StrName As String, ByVal StrValue As String)
-            If Not ColnEntVar Is Nothing Then
-                For Each objCol As Collection In ColnEntVar
-                    If Not objCol Is Nothing AndAlso CStr(objCol.Item("NAME")) = StrName Then
-                        If objCol.Contains("INNERTEXT") Then objCol.Remove("INNERTEXT")
-                        objCol.Add(StrValue, "INNERTEXT")
-                        Exit Sub
-                    End If
-                Next
-                ReDim Preserve ColnEntVar(ColnEntVar.Length)
-            Else
-                ReDim ColnEntVar(0)
-            End If
-            Dim objNew As New Collection
-            objNew.Add(StrValue, "INNERTEXT")
-            objNew.Add(StrName, "NAME")
-            ColnEntVar(ColnEntVar.Length - 1) = objNew
+            clsXMLMessage.FnSetEntVar(ColnEntVar, StrName, StrValue)
         End Sub
 
         ' evRecStatus, evRecModifiedStatus, evModifiedBy, evModifiedDate of the main table's row
