@@ -8,6 +8,7 @@ Imports WELNONO.ShrScreen.Revolving
 Imports WELNONOFRW.FRW
 Imports System.Web.UI.WebControls
 Imports WELNONO.FAS.OM
+Imports FRW = WELNONOFRW.FRW
 Namespace WELNONO
 Partial Public Class UL_EODLog_Add
     Inherits System.Web.UI.Page

@@ -5,6 +5,7 @@ Imports System.Web.UI.WebControls
 Imports WELNONO.FAS.OM
 Imports WELNONOFRW.FRW.TTDeveloper.StrManip
 Imports WELNONOFRW.FRW.TTXMLMessage
+Imports Xml = System.Xml
 Namespace WELNONO
 Partial Public Class UL_EODLog_Add
     Inherits System.Web.UI.Page

@@ -23,3 +23,15 @@ CREATE TABLE INT_tMiscTxnDet (FASTxnID TEXT REFERENCES INT_tMiscTxnHdr(FASTxnID)
     DBrID TEXT, BrID TEXT, DPrdID TEXT, PrdID TEXT, DGlHeadID TEXT, GlHeadID TEXT, DAcctID TEXT, AcctID TEXT, DrAmt REAL, CrAmt REAL,
     Narration TEXT, TxnInsGrpSlNo TEXT, TxnIDHdr TEXT, OptnType TEXT, OptnTypeID TEXT, OptnID TEXT, TTNDAcctlsas TEXT,
     PRIMARY KEY (FASTxnID, SlNo));
+
+-- OM: UL_ReadyForEOD_Add
+-- A branch made ready for a day end (key BrID, BusnsDt the branch's business date, Freq of list FREQ).
+CREATE TABLE FAS_tReadyForEOD (BrID TEXT, BusnsDt TEXT, Freq TEXT, DBrID TEXT, OprBrID TEXT,
+    RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT,
+    PRIMARY KEY (BrID, BusnsDt, Freq));
+
+-- OM: UL_EODLog_Add
+-- The EOD log: one row a day end run of a branch, frequency (ExecTime, list FREQ) and business date.
+CREATE TABLE FAS_tEODLog (BrId TEXT, ExecTime TEXT, BusnsDt TEXT, Status TEXT, ExecBy TEXT, ExecDt TEXT,
+    RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT,
+    PRIMARY KEY (BrId, ExecTime, BusnsDt));

@@ -39,3 +39,17 @@ INSERT INTO FRW_tResource VALUES ('OMCRV01', 'EN', 'MSG', 'Select the Transactio
 INSERT INTO FRW_tResource VALUES ('OMCRV02', 'EN', 'MSG', 'Select the Currency ID of line {1}.');
 INSERT INTO FRW_tResource VALUES ('OMCRV03', 'EN', 'MSG', 'Enter the GL Head ID or the Account ID of line {1}.');
 INSERT INTO FRW_tResource VALUES ('OMCRV04', 'EN', 'MSG', 'The amount of line {1} must be greater than zero.');
+
+-- OM: UL_EODLog_Add
+INSERT INTO SAM_tMenu VALUES ('FAS150', 'FAS', 'UL_EODLog_Add', 'EOD Log', 'FAS > EOD Log', '/UL_EODLog_Add.aspx', 'S', 'EODL', 'N', 150);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS150', 'NMDVZCAPRFHGULE');
+-- A second branch, whose business date the EOD status screen's log query names (ADY, EOD, 31-12-2005).
+INSERT INTO SAM_tBranch VALUES ('ADY', 'Adyar', 'Welnono Bank', 'Welnono Finance Ltd', '31/12/2005', 'INR', 'EN');
+-- Day end frequencies (list FREQ: the EOD log, Ready for EOD).
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'EOD', 'EOD', 1);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'EOM', 'EOM', 2);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'EOY', 'EOY', 3);
+INSERT INTO FRW_tResource VALUES ('OMEOD01', 'EN', 'MSG', 'No branch {0}.');
+INSERT INTO FRW_tResource VALUES ('OMEOD02', 'EN', 'MSG', 'Branch {0} is not ready for {1} of {2}.');
+INSERT INTO FRW_tResource VALUES ('OMEOD03', 'EN', 'MSG', '{1} of {2} has already run for branch {0}.');
+INSERT INTO FRW_tResource VALUES ('OMEOD04', 'EN', 'MSG', '{1} of {2} executed for branch {0}.');

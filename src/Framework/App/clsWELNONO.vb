@@ -1,3 +1,5 @@
+Imports TTDataAccess.FRW.TTDataAccess
+
 Namespace WELNONO.DAL_WELNONO
     ''' <summary>The data of the screens' selector (TTSelector) pop-ups.</summary>
     Public Class clsWELNONO
@@ -8,7 +10,7 @@ Namespace WELNONO.DAL_WELNONO
 
         ''' <summary>
         ''' The rows of selector query StrSPName ("NAME:PARAM1.PARAM2...") as {DataSet XML, its XSD}, the two inputs of
-        ''' StrManip.FnXMLToDS. A query whose data no table holds yet gives an empty DataSet (no tables).
+        ''' StrManip.FnXMLToDS.
         ''' StrUnqId is the session's unique id.
         ''' </summary>
         Public Function FnRtnXMLForTTSel(ByVal StrUnqId As String, ByVal StrSPName As String) As String()
@@ -17,8 +19,11 @@ Namespace WELNONO.DAL_WELNONO
                 Dim dsSel As DataSet
                 Select Case StrName
                     Case "FAS_sViewEODLog"
-                        ' The EOD log of a branch, run and business date (BrId.ExecTime.BusnsDt): no table holds it yet.
-                        dsSel = New DataSet
+                        ' The EOD log (FAS_tEODLog) of a branch, frequency and business date (BrId.ExecTime.BusnsDt;
+                        ' the date as dd/MM/yyyy or dd-MM-yyyy).
+                        Dim StrParams() As String = Split(Mid(StrSPName, Len(StrName) + 2) & "..", ".")
+                        dsSel = New DAComCon().FnGetDataSet("SELECT BrId, ExecTime, BusnsDt, Status, ExecBy, ExecDt FROM FAS_tEODLog " & _
+                            "WHERE BrId = @p0 AND ExecTime = @p1 AND BusnsDt = @p2 ORDER BY ExecDt", Trim(StrParams(0)), Trim(StrParams(1)), Replace(Trim(StrParams(2)), "-", "/"))
                     Case Else
                         Throw New ArgumentException("Unknown selector query " & StrName)
                 End Select

@@ -329,8 +329,13 @@ Namespace WELNONO.FAS.OM
                 Case "", "Z", "L"
                     Return "-1"
                 Case Else
-                    Return FnMsg("OM012", "VALIDATIONS")
+                    Return FnOtherOprtn(StrTag)
             End Select
+        End Function
+
+        ' An action the base does not do (E execute, ...): refused unless the screen's OM does it.
+        Protected Overridable Function FnOtherOprtn(ByVal StrTag As String) As String
+            Return FnMsg("OM012", "VALIDATIONS")
         End Function
 
         ' N: a new record. A running-number key is made when it is saved; a key typed by the user
