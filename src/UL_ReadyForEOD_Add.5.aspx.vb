@@ -66,7 +66,7 @@ Namespace WELNONO
                             ' The session key is the function tag followed by CALLED, so a
                             ' function tag of XYZ gives XYZCALLED holding F.
                             Session.Add(functionTag + "CALLED", "F")
-                            FnChangeColValues("evOprtnTag", Action, blnFrmShowMsg:=False)
+                            FnChangeColValues("evOprtnTag", Action, Append:=False)
                             ' Collection values are saved before redirecting so that the add page
                             ' request finds them in storage and session.
                             AsgnEntColintoStorage()
@@ -93,7 +93,7 @@ Namespace WELNONO
                         End If
                         ' View never redirects. It always sets the tag and reopens the main page,
                         ' whatever the current mode.
-                        FnChangeColValues("evOprtnTag", Action, blnFrmShowMsg:=False)
+                        FnChangeColValues("evOprtnTag", Action, Append:=False)
                         ProcMainPgOpenAction()
 
                     Case "D"
@@ -289,11 +289,11 @@ Namespace WELNONO
                         End If
                         ' Print never redirects, even from view mode. The tag reads P only while
                         ' ProcPrintAction runs, then reverts to the letter saved in PreTBAction.
-                        FnChangeColValues("evOprtnTag", Action, blnFrmShowMsg:=False)
+                        FnChangeColValues("evOprtnTag", Action, Append:=False)
                         ProcPrintAction()
                         ' The saved value is the last character of the tag at entry, so the
                         ' restored tag is a single letter.
-                        FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), blnFrmShowMsg:=False)
+                        FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), Append:=False)
 
                     Case "H"
 
@@ -380,7 +380,7 @@ Namespace WELNONO
                             ProcExecuteAction()
                             ' Restoring here means the saves after the Select store the earlier
                             ' action letter, not E.
-                            FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), blnFrmShowMsg:=False)
+                            FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), Append:=False)
 
                         End If
                 End Select

@@ -6,6 +6,18 @@ Public Class EODLogAddTests
     End Function
 
     <Fact>
+    Public Sub ExecutesTheDayEndOfAReadyBranchAndShowsItsLog()
+        Dim site As New Site
+        Dim dt = ReadyForEODAddTests.NewBusnsDt()
+        ReadyForEODAddTests.MakeReady(site, "001", "EOD", dt)
+        site.OpenFromMenu("EOD Log")
+        Assert.Equal("EOD of " & dt & " executed for branch 001.", Execute(site, "001", "EOD", dt))
+        site.PostBack("btnHidden")
+        Assert.Contains("data-values=""001|EOD|" & dt & "|Completed|admin|", site.Html)
+        Assert.Equal("EOD of " & dt & " has already run for branch 001.", Execute(site, "001", "EOD", dt))
+    End Sub
+
+    <Fact>
     Public Sub RefusesAMissingBranchAnUnknownBranchAndABranchNotReady()
         Dim site As New Site
         site.OpenFromMenu("EOD Log")
