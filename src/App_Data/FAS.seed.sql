@@ -57,3 +57,7 @@ INSERT INTO FRW_tResource VALUES ('OMEOD04', 'EN', 'MSG', '{1} of {2} executed f
 -- OM: UL_ReadyForEOD_Add
 INSERT INTO SAM_tMenu VALUES ('FAS151', 'FAS', 'UL_ReadyForEOD_Add', 'Ready for EOD', 'FAS > Ready for EOD', '/UL_ReadyForEOD_Add.aspx', 'S', 'RFEOD', 'N', 151);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS151', 'NMDVZCAPRFHGULE');
+
+-- OM: UL_ViewEODStatus_Add
+INSERT INTO SAM_tMenu VALUES ('FAS152', 'FAS', 'UL_ViewEODStatus_Add', 'View EOD Status', 'FAS > View EOD Status', '/UL_ViewEODStatus_Add.aspx', 'S', 'VEODS', 'N', 152);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS152', 'NMDVZCAPRFHGULE');

@@ -313,6 +313,8 @@ Namespace WELNONO.FAS.OM
             Dim StrTag As String = UCase(Trim(FnEntVar("evOprtnTag")))
             Dim StrAct As String = Left(StrTag, 1)
             Dim StrSub As String = If(StrTag.Length > 1, Right(StrTag, 1), "")
+            ' A screen that saves no record (a list) has only the actions its OM does.
+            If Tables.Count = 0 AndAlso StrAct <> "" AndAlso InStr("NMGVHUDAR", StrAct) > 0 Then Return FnOtherOprtn(StrTag)
             Select Case StrAct
                 Case "N"
                     If StrSub = "" Then Return FnOpenNew()

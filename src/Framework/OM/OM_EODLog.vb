@@ -1,5 +1,3 @@
-Imports System.Globalization
-
 Namespace WELNONO.FAS.OM
 
     '---------------------------------------------------------------------------
@@ -10,7 +8,8 @@ Namespace WELNONO.FAS.OM
     '                 have been made ready for that day end (Ready for EOD screen, FAS_tReadyForEOD,
     '                 not a draft or rejected) and must not have run it yet; the run is written to
     '                 the EOD log (FAS_tEODLog, one row a run), which the screens' selector query
-    '                 FAS_sViewEODLog reads (clsWELNONO.FnRtnXMLForTTSel).
+    '                 FAS_sViewEODLog reads (clsWELNONO.FnRtnXMLForTTSel). It declares no table
+    '                 of its own, so the record actions are refused (OM012).
     '---------------------------------------------------------------------------
     Public Class OM_EODLog
         Inherits OM_Base
@@ -19,7 +18,6 @@ Namespace WELNONO.FAS.OM
 
         Public Sub New()
             MyBase.New()
-            FnSaveTable(KeyTable, "BrId,ExecTime,BusnsDt", "", "FAS_tEODLog")
             FnDefault("TBLCONTROL", "BusnsDt", "evBusnsDt")
             FnServeList("FREQ")
         End Sub
