@@ -1,4 +1,4 @@
-<%@ Page Inherits="WELNONO.UL_EODLog_Add" %>
+<%@ Page Inherits="WELNONO.UL_EODLog_Add" AutoEventWireup="false" %>
 <%@ Register TagPrefix="tt" Namespace="TTtext.FRW" Assembly="WELNONO" %>
 <%@ Register TagPrefix="td2" Namespace="TTDateWeb.TTControl" Assembly="WELNONO" %>
 <%@ Register TagPrefix="grd" Namespace="WELNONOFRW.FRW.TTTableControl" Assembly="WELNONO" %>

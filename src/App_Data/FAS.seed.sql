@@ -61,3 +61,7 @@ INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS151', 'NMDVZCAPRFHGULE');
 -- OM: UL_ViewEODStatus_Add
 INSERT INTO SAM_tMenu VALUES ('FAS152', 'FAS', 'UL_ViewEODStatus_Add', 'View EOD Status', 'FAS > View EOD Status', '/UL_ViewEODStatus_Add.aspx', 'S', 'VEODS', 'N', 152);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS152', 'NMDVZCAPRFHGULE');
+
+-- Page: TskSchldr1 (the task schedule dialog)
+INSERT INTO SAM_tMenu VALUES ('FAS153', 'FAS', 'TskSchldr1', 'Task Scheduler', 'FAS > Task Scheduler', '/TskSchldr1.aspx', 'S', 'TSKS', 'N', 153);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS153', 'NMDVZCAPRFHGULE');
