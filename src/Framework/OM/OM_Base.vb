@@ -313,6 +313,8 @@ Namespace WELNONO.FAS.OM
             Dim StrTag As String = UCase(Trim(FnEntVar("evOprtnTag")))
             Dim StrAct As String = Left(StrTag, 1)
             Dim StrSub As String = If(StrTag.Length > 1, Right(StrTag, 1), "")
+            ' A screen that saves no record (a list) has only the actions its OM does.
+            If Tables.Count = 0 AndAlso StrAct <> "" AndAlso InStr("NMGVHUDAR", StrAct) > 0 Then Return FnOtherOprtn(StrTag)
             Select Case StrAct
                 Case "N"
                     If StrSub = "" Then Return FnOpenNew()
@@ -329,8 +331,13 @@ Namespace WELNONO.FAS.OM
                 Case "", "Z", "L"
                     Return "-1"
                 Case Else
-                    Return FnMsg("OM012", "VALIDATIONS")
+                    Return FnOtherOprtn(StrTag)
             End Select
+        End Function
+
+        ' An action the base does not do (E execute, ...): refused unless the screen's OM does it.
+        Protected Overridable Function FnOtherOprtn(ByVal StrTag As String) As String
+            Return FnMsg("OM012", "VALIDATIONS")
         End Function
 
         ' N: a new record. A running-number key is made when it is saved; a key typed by the user
