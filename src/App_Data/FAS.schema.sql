@@ -23,3 +23,13 @@ CREATE TABLE INT_tMiscTxnDet (FASTxnID TEXT REFERENCES INT_tMiscTxnHdr(FASTxnID)
     DBrID TEXT, BrID TEXT, DPrdID TEXT, PrdID TEXT, DGlHeadID TEXT, GlHeadID TEXT, DAcctID TEXT, AcctID TEXT, DrAmt REAL, CrAmt REAL,
     Narration TEXT, TxnInsGrpSlNo TEXT, TxnIDHdr TEXT, OptnType TEXT, OptnTypeID TEXT, OptnID TEXT, TTNDAcctlsas TEXT,
     PRIMARY KEY (FASTxnID, SlNo));
+
+-- OM: UL_TaskEntity_Add (and UL_TaskEntity_View)
+-- Tasks: one row a task (key TaskId as typed; TaskType SP stored procedure with its SP name QryTxt, CM component
+-- with its path, names and return type) and its parameters (SlNo 1, 2, ...; PrmId the parameter's id, OptionalPrm and
+-- OutputPrm Y/N).
+CREATE TABLE FAS_tTaskEntity (TaskId TEXT PRIMARY KEY, TaskName TEXT, BasedOn TEXT, TaskType TEXT, QryTxt TEXT, Path TEXT, CompName TEXT,
+    CompNameSpace TEXT, CompClass TEXT, CompFnName TEXT, CompFnRtnType TEXT,
+    RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT);
+CREATE TABLE FAS_tTaskPrmEntity (TaskId TEXT REFERENCES FAS_tTaskEntity(TaskId), SlNo INTEGER, PrmId TEXT, PrmName TEXT, PrmType TEXT,
+    OptionalPrm TEXT, OutputPrm TEXT, PRIMARY KEY (TaskId, SlNo));

@@ -39,3 +39,20 @@ INSERT INTO FRW_tResource VALUES ('OMCRV01', 'EN', 'MSG', 'Select the Transactio
 INSERT INTO FRW_tResource VALUES ('OMCRV02', 'EN', 'MSG', 'Select the Currency ID of line {1}.');
 INSERT INTO FRW_tResource VALUES ('OMCRV03', 'EN', 'MSG', 'Enter the GL Head ID or the Account ID of line {1}.');
 INSERT INTO FRW_tResource VALUES ('OMCRV04', 'EN', 'MSG', 'The amount of line {1} must be greater than zero.');
+
+-- OM: UL_TaskEntity_Add
+INSERT INTO SAM_tMenu VALUES ('FAS140', 'FAS', 'UL_TaskEntity_Add', 'Task Entity', 'FAS > Task Entity', '/UL_TaskEntity_Add.aspx', 'S', 'TSK', 'N', 140);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS140', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS140_PGCaption', 'EN', 'CAPTION', 'Task Entity Details');
+INSERT INTO FRW_tListItem VALUES ('TSKTY', 'Stored Procedure', 'SP', 1);
+INSERT INTO FRW_tListItem VALUES ('TSKTY', 'Component', 'CM', 2);
+INSERT INTO FRW_tListItem VALUES ('BSDON', 'Branch', 'BR', 1);
+INSERT INTO FRW_tListItem VALUES ('BSDON', 'Bank', 'BK', 2);
+INSERT INTO FRW_tListItem VALUES ('DATTYP', 'String', 'STRING', 1);
+INSERT INTO FRW_tListItem VALUES ('DATTYP', 'Integer', 'INTEGER', 2);
+INSERT INTO FRW_tListItem VALUES ('DATTYP', 'Decimal', 'DECIMAL', 3);
+INSERT INTO FRW_tListItem VALUES ('DATTYP', 'Date', 'DATE', 4);
+INSERT INTO FRW_tListItem VALUES ('DATTYP', 'Boolean', 'BOOLEAN', 5);
+-- Messages of the task OM (OMTSKnn). {0} a caption, {1} a parameter's line or the task type.
+INSERT INTO FRW_tResource VALUES ('OMTSK01', 'EN', 'MSG', 'Enter the {0} of parameter {1}.');
+INSERT INTO FRW_tResource VALUES ('OMTSK02', 'EN', 'MSG', 'Enter the {0}: task type {1} needs it.');
