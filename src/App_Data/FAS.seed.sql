@@ -56,3 +56,8 @@ INSERT INTO FRW_tListItem VALUES ('DATTYP', 'Boolean', 'BOOLEAN', 5);
 -- Messages of the task OM (OMTSKnn). {0} a caption, {1} a parameter's line or the task type.
 INSERT INTO FRW_tResource VALUES ('OMTSK01', 'EN', 'MSG', 'Enter the {0} of parameter {1}.');
 INSERT INTO FRW_tResource VALUES ('OMTSK02', 'EN', 'MSG', 'Enter the {0}: task type {1} needs it.');
+
+-- OM: UL_TaskEntity_View
+INSERT INTO SAM_tMenu VALUES ('FAS141', 'FAS', 'UL_TaskEntity_View', 'Task Entity View', 'FAS > Task Entity View', '/UL_TaskEntity_View.aspx', 'S', 'TSK', 'N', 141);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS141', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS141_PGCaption', 'EN', 'CAPTION', 'Task Entity View');
