@@ -329,7 +329,7 @@ Partial Public Class UL_TaskBrLink_Add
         End Try
     End Sub
 
-    Private Sub ProcAsgnCaptn(ByRef xmlDoc As Xml.XmlDocument, ByVal DView As Data.DataView)
+    Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As Data.DataView)
         Dim strPrefix As String
         Try
             Dim Cnt As Integer
@@ -354,7 +354,7 @@ Partial Public Class UL_TaskBrLink_Add
         End Try
     End Sub
 
-    Private Sub ProcAsgnValToCaptn(ByRef xmlDoc As Xml.XmlDocument)
+    Private Sub ProcAsgnValToCaptn(ByRef xmlDoc As XmlDocument)
         Try
             Dim ModuleId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
 

@@ -33,3 +33,11 @@ CREATE TABLE FAS_tTaskEntity (TaskId TEXT PRIMARY KEY, TaskName TEXT, BasedOn TE
     RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT);
 CREATE TABLE FAS_tTaskPrmEntity (TaskId TEXT REFERENCES FAS_tTaskEntity(TaskId), SlNo INTEGER, PrmId TEXT, PrmName TEXT, PrmType TEXT,
     OptionalPrm TEXT, OutputPrm TEXT, PRIMARY KEY (TaskId, SlNo));
+
+-- OM: UL_TaskBrLink_Add (and UL_TaskBrLink_View)
+-- The tasks a branch runs at an execution time (key BrId + ExecTime; FreqDet the frequency details) and the tasks
+-- (SlNo 1, 2, ...): a task entity, its purpose, start and end dates, sequence number, predecessor and successor.
+CREATE TABLE FAS_tTaskBrLink (BrId TEXT, ExecTime TEXT, DBrId TEXT, FreqDet TEXT,
+    RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT, PRIMARY KEY (BrId, ExecTime));
+CREATE TABLE FAS_tTaskBrLinkDet (BrId TEXT, ExecTime TEXT, SlNo INTEGER, TaskId TEXT REFERENCES FAS_tTaskEntity(TaskId), DTaskId TEXT, Purpose TEXT,
+    StartDt TEXT, EndDt TEXT, SeqNo INTEGER, Predec INTEGER, Success INTEGER, PRIMARY KEY (BrId, ExecTime, SlNo));

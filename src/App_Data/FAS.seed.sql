@@ -61,3 +61,19 @@ INSERT INTO FRW_tResource VALUES ('OMTSK02', 'EN', 'MSG', 'Enter the {0}: task t
 INSERT INTO SAM_tMenu VALUES ('FAS141', 'FAS', 'UL_TaskEntity_View', 'Task Entity View', 'FAS > Task Entity View', '/UL_TaskEntity_View.aspx', 'S', 'TSK', 'N', 141);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS141', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS141_PGCaption', 'EN', 'CAPTION', 'Task Entity View');
+
+-- OM: UL_TaskBrLink_Add
+INSERT INTO SAM_tMenu VALUES ('FAS142', 'FAS', 'UL_TaskBrLink_Add', 'Task Branch Link', 'FAS > Task Branch Link', '/UL_TaskBrLink_Add.aspx', 'S', 'TBL', 'N', 142);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS142', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS142_PGCaption', 'EN', 'CAPTION', 'Task Branch Link');
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'Beginning of Day', 'BOD', 1);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'End of Day', 'EOD', 2);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'End of Month', 'EOM', 3);
+-- Messages of the task branch link OM (OMTBLnn). {0} a branch, task or caption, {1} a task's line.
+INSERT INTO FRW_tResource VALUES ('OMTBL01', 'EN', 'MSG', 'Branch {0} does not exist.');
+INSERT INTO FRW_tResource VALUES ('OMTBL02', 'EN', 'MSG', 'Enter the {0} of task line {1}.');
+INSERT INTO FRW_tResource VALUES ('OMTBL03', 'EN', 'MSG', 'Add at least one task to the branch.');
+INSERT INTO FRW_tResource VALUES ('OMTBL04', 'EN', 'MSG', 'Task {0} of line {1} is not a task entity.');
+INSERT INTO FRW_tResource VALUES ('OMTBL05', 'EN', 'MSG', 'Task {0} of line {1} is already linked above.');
+INSERT INTO FRW_tResource VALUES ('OMTBL06', 'EN', 'MSG', 'The {0} of task line {1} is not a date (dd/mm/yyyy).');
+INSERT INTO FRW_tResource VALUES ('OMTBL07', 'EN', 'MSG', 'The End Date of task line {1} is before its Start Date.');
