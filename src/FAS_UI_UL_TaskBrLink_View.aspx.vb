@@ -50,7 +50,7 @@ Namespace WELNONO
 
         Private Sub ProcCancelAction()
             Try
-                If Not IsChildPage() Then
+                If Not IsChildPage Then
                     FnClearParentFrmCtls()
                     FnClearParentFrmKeyCtls()
                 End If
@@ -88,7 +88,7 @@ Namespace WELNONO
                 'Clear Controls based on Key/Non Key Fields
                 If ViewState("ClrKeyFlds") = True Then
                     FnClearKeyCtls()
-                    If Not IsChildPage() Then
+                    If Not IsChildPage Then
                         FnClearParentFrmKeyCtls()
                     End If
                     If Not IsStartupScriptRegistered("focus") Then
@@ -97,7 +97,7 @@ Namespace WELNONO
                 End If
                 If ViewState("ClrNonKeyFlds") = True Then
                     FnClearCtls()
-                    If Not IsChildPage() Then
+                    If Not IsChildPage Then
                         FnClearParentFrmCtls()
                     End If
                     If Not IsStartupScriptRegistered("focus") Then
@@ -141,7 +141,7 @@ Namespace WELNONO
                     FnShowMsgPage(ToolTxt.Value.Trim, False)
                     Exit Sub
                 Else
-                    If Not IsChildPage() Then FnClearParentFrmCtls()
+                    If Not IsChildPage Then FnClearParentFrmCtls()
                     FnClearCtls()
                     FnRetriveFromDs()
                     ViewState("ClrKeyFlds") = False
@@ -169,7 +169,7 @@ Namespace WELNONO
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     ViewState("DoLdCMenu") = "Y"
-                    If IsChildPage() Then
+                    If IsChildPage Then
                         Response.Redirect(StrOpenPageName & "?ACR=" & strAccessRights & "&MID=" & StrMenuID & "&SCR=" & strScrID & "&MPT=" & strMenuPath & "&CHILD=YES", False)
                     Else
                         Response.Redirect(StrOpenPageName & "?ACR=" & strAccessRights & "&MID=" & StrMenuID & "&SCR=" & strScrID & "&MPT=" & strMenuPath, False)
@@ -310,7 +310,7 @@ Namespace WELNONO
                         FnChangeColValues("evOprtnTag", "G", False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
-                        If IsChildPage() Then
+                        If IsChildPage Then
                             Response.Redirect(StrAddPageName & "?ACR=" & strAccessRights & "&MID=" & StrMenuID & "&SCR=" & strScrID & "&MPT=" & strMenuPath & "&CHILD=YES", False)
                         Else
                             Response.Redirect(StrAddPageName & "?ACR=" & strAccessRights & "&MID=" & StrMenuID & "&SCR=" & strScrID & "&MPT=" & strMenuPath, False)
@@ -330,7 +330,7 @@ Namespace WELNONO
                         FnChangeColValues("evOprtnTag", "H", False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
-                        If IsChildPage() Then
+                        If IsChildPage Then
                             Response.Redirect(StrAddPageName & "?ACR=" & strAccessRights & "&MID=" & StrMenuID & "&SCR=" & strScrID & "&MPT=" & strMenuPath & "&CHILD=YES", False)
                         Else
                             Response.Redirect(StrAddPageName & "?ACR=" & strAccessRights & "&MID=" & StrMenuID & "&SCR=" & strScrID & "&MPT=" & strMenuPath, False)
@@ -350,7 +350,7 @@ Namespace WELNONO
                         FnChangeColValues("evOprtnTag", "U", False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
-                        If IsChildPage() Then
+                        If IsChildPage Then
                             Response.Redirect(StrAddPageName & "?ACR=" & strAccessRights & "&MID=" & StrMenuID & "&SCR=" & strScrID & "&MPT=" & strMenuPath & "&CHILD=YES", False)
                         Else
                             Response.Redirect(StrAddPageName & "?ACR=" & strAccessRights & "&MID=" & StrMenuID & "&SCR=" & strScrID & "&MPT=" & strMenuPath, False)

@@ -68,7 +68,8 @@ INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS142', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS142_PGCaption', 'EN', 'CAPTION', 'Task Branch Link');
 INSERT INTO FRW_tListItem VALUES ('FREQ', 'Beginning of Day', 'BOD', 1);
 INSERT INTO FRW_tListItem VALUES ('FREQ', 'End of Day', 'EOD', 2);
-INSERT INTO FRW_tListItem VALUES ('FREQ', 'End of Month', 'EOM', 3);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'Beginning of Month', 'BOM', 3);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'End of Month', 'EOM', 4);
 -- Messages of the task branch link OM (OMTBLnn). {0} a branch, task or caption, {1} a task's line.
 INSERT INTO FRW_tResource VALUES ('OMTBL01', 'EN', 'MSG', 'Branch {0} does not exist.');
 INSERT INTO FRW_tResource VALUES ('OMTBL02', 'EN', 'MSG', 'Enter the {0} of task line {1}.');
@@ -77,3 +78,8 @@ INSERT INTO FRW_tResource VALUES ('OMTBL04', 'EN', 'MSG', 'Task {0} of line {1} 
 INSERT INTO FRW_tResource VALUES ('OMTBL05', 'EN', 'MSG', 'Task {0} of line {1} is already linked above.');
 INSERT INTO FRW_tResource VALUES ('OMTBL06', 'EN', 'MSG', 'The {0} of task line {1} is not a date (dd/mm/yyyy).');
 INSERT INTO FRW_tResource VALUES ('OMTBL07', 'EN', 'MSG', 'The End Date of task line {1} is before its Start Date.');
+
+-- OM: UL_TaskBrLink_View
+INSERT INTO SAM_tMenu VALUES ('FAS143', 'FAS', 'UL_TaskBrLink_View', 'Task Branch Link View', 'FAS > Task Branch Link View', '/UL_TaskBrLink_View.aspx', 'S', 'TBL', 'N', 143);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS143', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS143_PGCaption', 'EN', 'CAPTION', 'Task Branch Link View');

@@ -11,7 +11,8 @@ Namespace WELNONO.FAS.OM
     '                 the grid (TBLCONTROL.TaskDetails_GrdXml), or with no grid rows the entry
     '                 fields when a task id is given. A link needs at least one task; each task
     '                 must be a saved task entity, once in the link, with a sequence number and a
-    '                 start date, and an end date not before its start.
+    '                 start date, and an end date not before its start. An opened link shows its
+    '                 tasks in the grid and the first one in the task fields.
     '---------------------------------------------------------------------------
     Public Class OM_TaskBrLink
         Inherits OM_Base
@@ -100,6 +101,13 @@ Namespace WELNONO.FAS.OM
             FnSetCell(drCtl, "TaskDetails_TotXml", "")
             FnSetCell(drCtl, "TaskDetails_DelRows", "")
             FnSetCell(drCtl, "TaskDetails_GridRecCnt", objTasks.Count)
+            ' The task fields of the header row show the first task.
+            If dtRows.Rows.Count > 0 Then
+                Dim drMain As DataRow = FnDsRow0(MainTable)
+                For Each StrCol As String In arrDetCols
+                    If dtRows.Columns.Contains(StrCol) Then FnSetCell(drMain, StrCol, dtRows.Rows(0)(StrCol))
+                Next
+            End If
         End Sub
 
         Private Function FnBranchName(ByVal StrBrId As String) As String
