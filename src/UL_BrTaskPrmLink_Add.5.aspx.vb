@@ -95,7 +95,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
             ViewState("ClrKeyFlds") = False
             ViewState("ClrNonKeyFlds") = False
             FnShowNonKeyFlds(True)
-            FnEnableBtnCtls()
+            FnEnableBtnCtls(True)
         Catch
             Throw
         End Try
@@ -120,7 +120,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
             'next iteration of clear
             ViewState("ClrNonKeyFlds") = True
             FnShowNonKeyFlds(True)
-            FnEnableBtnCtls()
+            FnEnableBtnCtls(True)
         Catch
             Throw
         End Try
@@ -166,7 +166,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
             FnShowNonKeyFlds(True, False)
             FnEnableCtls(False)
             FnEnableSubCtls(False)
-            FnEnableBtnCtls()
+            FnEnableBtnCtls(True)
         Catch
             Throw
         End Try

@@ -41,3 +41,11 @@ CREATE TABLE FAS_tTaskBrLink (BrId TEXT, ExecTime TEXT, DBrId TEXT, FreqDet TEXT
     RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT, PRIMARY KEY (BrId, ExecTime));
 CREATE TABLE FAS_tTaskBrLinkDet (BrId TEXT, ExecTime TEXT, SlNo INTEGER, TaskId TEXT REFERENCES FAS_tTaskEntity(TaskId), DTaskId TEXT, Purpose TEXT,
     StartDt TEXT, EndDt TEXT, SeqNo INTEGER, Predec INTEGER, Success INTEGER, PRIMARY KEY (BrId, ExecTime, SlNo));
+
+-- OM: UL_BrTaskPrmLink_Add (and UL_BrTaskPrmLink_View)
+-- The values of a task's parameters for a branch and an execution time (key BrId + ExecTime + TaskId; TskBrLnk_FK
+-- the SlNo of the task's row in FAS_tTaskBrLinkDet) and the values (SlNo 1, 2, ...; PrmId a parameter of the task).
+CREATE TABLE FAS_tTaskPrmLink (BrId TEXT, ExecTime TEXT, TaskId TEXT REFERENCES FAS_tTaskEntity(TaskId), DBrId TEXT, DTaskId TEXT, TskBrLnk_FK TEXT, Note TEXT,
+    RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT, PRIMARY KEY (BrId, ExecTime, TaskId));
+CREATE TABLE FAS_tTaskPrmLinkDet (BrId TEXT, ExecTime TEXT, TaskId TEXT, SlNo INTEGER, PrmId TEXT, PrmName TEXT, Prmvalue TEXT, OptionalPrm TEXT,
+    OutputPrm TEXT, PRIMARY KEY (BrId, ExecTime, TaskId, SlNo));

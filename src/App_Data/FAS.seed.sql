@@ -70,6 +70,8 @@ INSERT INTO FRW_tListItem VALUES ('FREQ', 'Beginning of Day', 'BOD', 1);
 INSERT INTO FRW_tListItem VALUES ('FREQ', 'End of Day', 'EOD', 2);
 INSERT INTO FRW_tListItem VALUES ('FREQ', 'Beginning of Month', 'BOM', 3);
 INSERT INTO FRW_tListItem VALUES ('FREQ', 'End of Month', 'EOM', 4);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'Beginning of Year', 'BOY', 5);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'End of Year', 'EOY', 6);
 -- Messages of the task branch link OM (OMTBLnn). {0} a branch, task or caption, {1} a task's line.
 INSERT INTO FRW_tResource VALUES ('OMTBL01', 'EN', 'MSG', 'Branch {0} does not exist.');
 INSERT INTO FRW_tResource VALUES ('OMTBL02', 'EN', 'MSG', 'Enter the {0} of task line {1}.');
@@ -83,3 +85,14 @@ INSERT INTO FRW_tResource VALUES ('OMTBL07', 'EN', 'MSG', 'The End Date of task 
 INSERT INTO SAM_tMenu VALUES ('FAS143', 'FAS', 'UL_TaskBrLink_View', 'Task Branch Link View', 'FAS > Task Branch Link View', '/UL_TaskBrLink_View.aspx', 'S', 'TBL', 'N', 143);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS143', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS143_PGCaption', 'EN', 'CAPTION', 'Task Branch Link View');
+
+-- OM: UL_BrTaskPrmLink_Add
+INSERT INTO SAM_tMenu VALUES ('FAS144', 'FAS', 'UL_BrTaskPrmLink_Add', 'Branch Task Parameter Link', 'FAS > Branch Task Parameter Link', '/UL_BrTaskPrmLink_Add.aspx', 'S', 'BTP', 'N', 144);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS144', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS144_PGCaption', 'EN', 'CAPTION', 'Branch Task Parameter Link');
+-- Messages of the branch task parameter OM (OMBTPnn).
+INSERT INTO FRW_tResource VALUES ('OMBTP01', 'EN', 'MSG', 'Task {0} is not linked to branch {1} at {2}.');
+INSERT INTO FRW_tResource VALUES ('OMBTP02', 'EN', 'MSG', 'Enter the {0} of value line {1}.');
+INSERT INTO FRW_tResource VALUES ('OMBTP03', 'EN', 'MSG', 'Parameter {0} is not a parameter of task {1}.');
+INSERT INTO FRW_tResource VALUES ('OMBTP04', 'EN', 'MSG', 'Parameter {0} of line {1} is given above.');
+INSERT INTO FRW_tResource VALUES ('OMBTP05', 'EN', 'MSG', 'Enter the value of parameter {0}.');
