@@ -96,3 +96,8 @@ INSERT INTO FRW_tResource VALUES ('OMBTP02', 'EN', 'MSG', 'Enter the {0} of valu
 INSERT INTO FRW_tResource VALUES ('OMBTP03', 'EN', 'MSG', 'Parameter {0} is not a parameter of task {1}.');
 INSERT INTO FRW_tResource VALUES ('OMBTP04', 'EN', 'MSG', 'Parameter {0} of line {1} is given above.');
 INSERT INTO FRW_tResource VALUES ('OMBTP05', 'EN', 'MSG', 'Enter the value of parameter {0}.');
+
+-- OM: UL_BrTaskPrmLink_View
+INSERT INTO SAM_tMenu VALUES ('FAS145', 'FAS', 'UL_BrTaskPrmLink_View', 'Branch Task Parameter Link View', 'FAS > Branch Task Parameter Link View', '/UL_BrTaskPrmLink_View.aspx', 'S', 'BTP', 'N', 145);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS145', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS145_PGCaption', 'EN', 'CAPTION', 'Branch Task Parameter Link View');
