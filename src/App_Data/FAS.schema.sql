@@ -35,3 +35,28 @@ CREATE TABLE FAS_tReadyForEOD (BrID TEXT, BusnsDt TEXT, Freq TEXT, DBrID TEXT, O
 CREATE TABLE FAS_tEODLog (BrId TEXT, ExecTime TEXT, BusnsDt TEXT, Status TEXT, ExecBy TEXT, ExecDt TEXT,
     RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT,
     PRIMARY KEY (BrId, ExecTime, BusnsDt));
+-- OM: UL_TaskEntity_Add (and UL_TaskEntity_View)
+-- Tasks: one row a task (key TaskId as typed; TaskType SP stored procedure with its SP name QryTxt, CM component
+-- with its path, names and return type) and its parameters (SlNo 1, 2, ...; PrmId the parameter's id, OptionalPrm and
+-- OutputPrm Y/N).
+CREATE TABLE FAS_tTaskEntity (TaskId TEXT PRIMARY KEY, TaskName TEXT, BasedOn TEXT, TaskType TEXT, QryTxt TEXT, Path TEXT, CompName TEXT,
+    CompNameSpace TEXT, CompClass TEXT, CompFnName TEXT, CompFnRtnType TEXT,
+    RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT);
+CREATE TABLE FAS_tTaskPrmEntity (TaskId TEXT REFERENCES FAS_tTaskEntity(TaskId), SlNo INTEGER, PrmId TEXT, PrmName TEXT, PrmType TEXT,
+    OptionalPrm TEXT, OutputPrm TEXT, PRIMARY KEY (TaskId, SlNo));
+
+-- OM: UL_TaskBrLink_Add (and UL_TaskBrLink_View)
+-- The tasks a branch runs at an execution time (key BrId + ExecTime; FreqDet the frequency details) and the tasks
+-- (SlNo 1, 2, ...): a task entity, its purpose, start and end dates, sequence number, predecessor and successor.
+CREATE TABLE FAS_tTaskBrLink (BrId TEXT, ExecTime TEXT, DBrId TEXT, FreqDet TEXT,
+    RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT, PRIMARY KEY (BrId, ExecTime));
+CREATE TABLE FAS_tTaskBrLinkDet (BrId TEXT, ExecTime TEXT, SlNo INTEGER, TaskId TEXT REFERENCES FAS_tTaskEntity(TaskId), DTaskId TEXT, Purpose TEXT,
+    StartDt TEXT, EndDt TEXT, SeqNo INTEGER, Predec INTEGER, Success INTEGER, PRIMARY KEY (BrId, ExecTime, SlNo));
+
+-- OM: UL_BrTaskPrmLink_Add (and UL_BrTaskPrmLink_View)
+-- The values of a task's parameters for a branch and an execution time (key BrId + ExecTime + TaskId; TskBrLnk_FK
+-- the SlNo of the task's row in FAS_tTaskBrLinkDet) and the values (SlNo 1, 2, ...; PrmId a parameter of the task).
+CREATE TABLE FAS_tTaskPrmLink (BrId TEXT, ExecTime TEXT, TaskId TEXT REFERENCES FAS_tTaskEntity(TaskId), DBrId TEXT, DTaskId TEXT, TskBrLnk_FK TEXT, Note TEXT,
+    RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT, PRIMARY KEY (BrId, ExecTime, TaskId));
+CREATE TABLE FAS_tTaskPrmLinkDet (BrId TEXT, ExecTime TEXT, TaskId TEXT, SlNo INTEGER, PrmId TEXT, PrmName TEXT, Prmvalue TEXT, OptionalPrm TEXT,
+    OutputPrm TEXT, PRIMARY KEY (BrId, ExecTime, TaskId, SlNo));
