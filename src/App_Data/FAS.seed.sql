@@ -72,3 +72,94 @@ INSERT INTO FRW_tListItem VALUES ('PREADV', 'Advance payment', 'A', 2);
 INSERT INTO SAM_tMenu VALUES ('FAS174', 'FAS', 'UL_MiscTrans_Add_CRV_bulk', 'Cash Receipt Voucher (Bulk)', 'FAS > Cash Receipt Voucher (Bulk)', '/UL_MiscTrans_Add_CRV_bulk.aspx', 'S', 'CRVB', 'N', 174);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS174', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS174_PGCaption', 'EN', 'CAPTION', 'Cash Receipt Voucher (Bulk)');
+-- framework messages
+-- P038 is appended to a business-rule message (BREXCEPTIONS) before the yes/no override question, hence the
+-- leading space; P039 is the question shown after an add is confirmed on a screen that has a child page.
+INSERT INTO FRW_tResource VALUES ('P038', 'EN', 'MSG', ' Do you want to continue?');
+INSERT INTO FRW_tResource VALUES ('P039', 'EN', 'MSG', 'Do you want to enter the details on the next screen?');
+-- OM: UL_EODLog_Add
+INSERT INTO SAM_tMenu VALUES ('FAS150', 'FAS', 'UL_EODLog_Add', 'EOD Log', 'FAS > EOD Log', '/UL_EODLog_Add.aspx', 'S', 'EODL', 'N', 150);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS150', 'NMDVZCAPRFHGULE');
+-- A second branch, whose business date the EOD status screen's log query names (ADY, EOD, 31-12-2005).
+INSERT INTO SAM_tBranch VALUES ('ADY', 'Adyar', 'Welnono Bank', 'Welnono Finance Ltd', '31/12/2005', 'INR', 'EN');
+-- Day end frequencies (list FREQ: the EOD log, Ready for EOD).
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'EOD', 'EOD', 1);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'EOM', 'EOM', 2);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'EOY', 'EOY', 3);
+INSERT INTO FRW_tResource VALUES ('OMEOD01', 'EN', 'MSG', 'No branch {0}.');
+INSERT INTO FRW_tResource VALUES ('OMEOD02', 'EN', 'MSG', 'Branch {0} is not ready for {1} of {2}.');
+INSERT INTO FRW_tResource VALUES ('OMEOD03', 'EN', 'MSG', '{1} of {2} has already run for branch {0}.');
+INSERT INTO FRW_tResource VALUES ('OMEOD04', 'EN', 'MSG', '{1} of {2} executed for branch {0}.');
+
+-- OM: UL_ReadyForEOD_Add
+INSERT INTO SAM_tMenu VALUES ('FAS151', 'FAS', 'UL_ReadyForEOD_Add', 'Ready for EOD', 'FAS > Ready for EOD', '/UL_ReadyForEOD_Add.aspx', 'S', 'RFEOD', 'N', 151);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS151', 'NMDVZCAPRFHGULE');
+
+-- OM: UL_ViewEODStatus_Add
+INSERT INTO SAM_tMenu VALUES ('FAS152', 'FAS', 'UL_ViewEODStatus_Add', 'View EOD Status', 'FAS > View EOD Status', '/UL_ViewEODStatus_Add.aspx', 'S', 'VEODS', 'N', 152);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS152', 'NMDVZCAPRFHGULE');
+
+-- Page: TskSchldr1 (the task schedule dialog)
+INSERT INTO SAM_tMenu VALUES ('FAS153', 'FAS', 'TskSchldr1', 'Task Scheduler', 'FAS > Task Scheduler', '/TskSchldr1.aspx', 'S', 'TSKS', 'N', 153);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS153', 'NMDVZCAPRFHGULE');
+-- OM: UL_TaskEntity_Add
+INSERT INTO SAM_tMenu VALUES ('FAS140', 'FAS', 'UL_TaskEntity_Add', 'Task Entity', 'FAS > Task Entity', '/UL_TaskEntity_Add.aspx', 'S', 'TSK', 'N', 140);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS140', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS140_PGCaption', 'EN', 'CAPTION', 'Task Entity Details');
+INSERT INTO FRW_tListItem VALUES ('TSKTY', 'Stored Procedure', 'SP', 1);
+INSERT INTO FRW_tListItem VALUES ('TSKTY', 'Component', 'CM', 2);
+INSERT INTO FRW_tListItem VALUES ('BSDON', 'Branch', 'BR', 1);
+INSERT INTO FRW_tListItem VALUES ('BSDON', 'Bank', 'BK', 2);
+INSERT INTO FRW_tListItem VALUES ('DATTYP', 'String', 'STRING', 1);
+INSERT INTO FRW_tListItem VALUES ('DATTYP', 'Integer', 'INTEGER', 2);
+INSERT INTO FRW_tListItem VALUES ('DATTYP', 'Decimal', 'DECIMAL', 3);
+INSERT INTO FRW_tListItem VALUES ('DATTYP', 'Date', 'DATE', 4);
+INSERT INTO FRW_tListItem VALUES ('DATTYP', 'Boolean', 'BOOLEAN', 5);
+-- Messages of the task OM (OMTSKnn). {0} a caption, {1} a parameter's line or the task type.
+INSERT INTO FRW_tResource VALUES ('OMTSK01', 'EN', 'MSG', 'Enter the {0} of parameter {1}.');
+INSERT INTO FRW_tResource VALUES ('OMTSK02', 'EN', 'MSG', 'Enter the {0}: task type {1} needs it.');
+
+-- OM: UL_TaskEntity_View
+INSERT INTO SAM_tMenu VALUES ('FAS141', 'FAS', 'UL_TaskEntity_View', 'Task Entity View', 'FAS > Task Entity View', '/UL_TaskEntity_View.aspx', 'S', 'TSK', 'N', 141);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS141', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS141_PGCaption', 'EN', 'CAPTION', 'Task Entity View');
+
+-- OM: UL_TaskBrLink_Add
+INSERT INTO SAM_tMenu VALUES ('FAS142', 'FAS', 'UL_TaskBrLink_Add', 'Task Branch Link', 'FAS > Task Branch Link', '/UL_TaskBrLink_Add.aspx', 'S', 'TBL', 'N', 142);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS142', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS142_PGCaption', 'EN', 'CAPTION', 'Task Branch Link');
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'Beginning of Day', 'BOD', 1);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'End of Day', 'EOD', 2);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'Beginning of Month', 'BOM', 3);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'End of Month', 'EOM', 4);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'Beginning of Year', 'BOY', 5);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'End of Year', 'EOY', 6);
+-- Messages of the task branch link OM (OMTBLnn). {0} a branch, task or caption, {1} a task's line.
+INSERT INTO FRW_tResource VALUES ('OMTBL01', 'EN', 'MSG', 'Branch {0} does not exist.');
+INSERT INTO FRW_tResource VALUES ('OMTBL02', 'EN', 'MSG', 'Enter the {0} of task line {1}.');
+INSERT INTO FRW_tResource VALUES ('OMTBL03', 'EN', 'MSG', 'Add at least one task to the branch.');
+INSERT INTO FRW_tResource VALUES ('OMTBL04', 'EN', 'MSG', 'Task {0} of line {1} is not a task entity.');
+INSERT INTO FRW_tResource VALUES ('OMTBL05', 'EN', 'MSG', 'Task {0} of line {1} is already linked above.');
+INSERT INTO FRW_tResource VALUES ('OMTBL06', 'EN', 'MSG', 'The {0} of task line {1} is not a date (dd/mm/yyyy).');
+INSERT INTO FRW_tResource VALUES ('OMTBL07', 'EN', 'MSG', 'The End Date of task line {1} is before its Start Date.');
+
+-- OM: UL_TaskBrLink_View
+INSERT INTO SAM_tMenu VALUES ('FAS143', 'FAS', 'UL_TaskBrLink_View', 'Task Branch Link View', 'FAS > Task Branch Link View', '/UL_TaskBrLink_View.aspx', 'S', 'TBL', 'N', 143);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS143', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS143_PGCaption', 'EN', 'CAPTION', 'Task Branch Link View');
+
+-- OM: UL_BrTaskPrmLink_Add
+INSERT INTO SAM_tMenu VALUES ('FAS144', 'FAS', 'UL_BrTaskPrmLink_Add', 'Branch Task Parameter Link', 'FAS > Branch Task Parameter Link', '/UL_BrTaskPrmLink_Add.aspx', 'S', 'BTP', 'N', 144);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS144', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS144_PGCaption', 'EN', 'CAPTION', 'Branch Task Parameter Link');
+-- Messages of the branch task parameter OM (OMBTPnn).
+INSERT INTO FRW_tResource VALUES ('OMBTP01', 'EN', 'MSG', 'Task {0} is not linked to branch {1} at {2}.');
+INSERT INTO FRW_tResource VALUES ('OMBTP02', 'EN', 'MSG', 'Enter the {0} of value line {1}.');
+INSERT INTO FRW_tResource VALUES ('OMBTP03', 'EN', 'MSG', 'Parameter {0} is not a parameter of task {1}.');
+INSERT INTO FRW_tResource VALUES ('OMBTP04', 'EN', 'MSG', 'Parameter {0} of line {1} is given above.');
+INSERT INTO FRW_tResource VALUES ('OMBTP05', 'EN', 'MSG', 'Enter the value of parameter {0}.');
+
+-- OM: UL_BrTaskPrmLink_View
+INSERT INTO SAM_tMenu VALUES ('FAS145', 'FAS', 'UL_BrTaskPrmLink_View', 'Branch Task Parameter Link View', 'FAS > Branch Task Parameter Link View', '/UL_BrTaskPrmLink_View.aspx', 'S', 'BTP', 'N', 145);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS145', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS145_PGCaption', 'EN', 'CAPTION', 'Branch Task Parameter Link View');
