@@ -23,3 +23,6 @@ CREATE TABLE INT_tMiscTxnDet (FASTxnID TEXT REFERENCES INT_tMiscTxnHdr(FASTxnID)
     DBrID TEXT, BrID TEXT, DPrdID TEXT, PrdID TEXT, DGlHeadID TEXT, GlHeadID TEXT, DAcctID TEXT, AcctID TEXT, DrAmt REAL, CrAmt REAL,
     Narration TEXT, TxnInsGrpSlNo TEXT, TxnIDHdr TEXT, OptnType TEXT, OptnTypeID TEXT, OptnID TEXT, TTNDAcctlsas TEXT,
     PRIMARY KEY (FASTxnID, SlNo));
+
+-- OM: UL_MiscTrans_Add_CPV
+-- Cash payment vouchers are kept in INT_tMiscTxnHdr / INT_tMiscTxnDet above, VchType CPV.

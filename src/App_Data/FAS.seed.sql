@@ -39,3 +39,8 @@ INSERT INTO FRW_tResource VALUES ('OMCRV01', 'EN', 'MSG', 'Select the Transactio
 INSERT INTO FRW_tResource VALUES ('OMCRV02', 'EN', 'MSG', 'Select the Currency ID of line {1}.');
 INSERT INTO FRW_tResource VALUES ('OMCRV03', 'EN', 'MSG', 'Enter the GL Head ID or the Account ID of line {1}.');
 INSERT INTO FRW_tResource VALUES ('OMCRV04', 'EN', 'MSG', 'The amount of line {1} must be greater than zero.');
+
+-- OM: UL_MiscTrans_Add_CPV
+INSERT INTO SAM_tMenu VALUES ('FAS110', 'FAS', 'UL_MiscTrans_Add_CPV', 'Cash Payment Voucher', 'FAS > Cash Payment Voucher', '/UL_MiscTrans_Add_CPV.aspx', 'S', 'CPV', 'N', 11);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS110', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS110_PGCaption', 'EN', 'CAPTION', 'Cash Payment Voucher');
