@@ -26,3 +26,6 @@ CREATE TABLE INT_tMiscTxnDet (FASTxnID TEXT REFERENCES INT_tMiscTxnHdr(FASTxnID)
 
 -- OM: UL_MiscTrans_Add_CPV
 -- Cash payment vouchers are kept in INT_tMiscTxnHdr / INT_tMiscTxnDet above, VchType CPV.
+
+-- OM: UL_MiscTrans_Add_CPVSO
+-- Its vouchers are kept in INT_tMiscTxnHdr / INT_tMiscTxnDet above, VchType CPVSO.

@@ -44,3 +44,8 @@ INSERT INTO FRW_tResource VALUES ('OMCRV04', 'EN', 'MSG', 'The amount of line {1
 INSERT INTO SAM_tMenu VALUES ('FAS110', 'FAS', 'UL_MiscTrans_Add_CPV', 'Cash Payment Voucher', 'FAS > Cash Payment Voucher', '/UL_MiscTrans_Add_CPV.aspx', 'S', 'CPV', 'N', 11);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS110', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS110_PGCaption', 'EN', 'CAPTION', 'Cash Payment Voucher');
+
+-- OM: UL_MiscTrans_Add_CPVSO
+INSERT INTO SAM_tMenu VALUES ('FAS111', 'FAS', 'UL_MiscTrans_Add_CPVSO', 'Cash Payment Voucher (SO)', 'FAS > Cash Payment Voucher (SO)', '/UL_MiscTrans_Add_CPVSO.aspx', 'S', 'CPVSO', 'N', 12);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS111', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS111_PGCaption', 'EN', 'CAPTION', 'Cash Payment Voucher (SO)');

@@ -1,0 +1,38 @@
+''' <summary>The cash payment voucher UL_MiscTrans_Add_CPVSO, driven through the site as a user does.</summary>
+Public Class MiscTransAddCPVSOTests
+    Private Shared Function NewVoucher(site As Site, values As Dictionary(Of String, String)) As String
+        site.OpenFromMenu("Cash Payment Voucher (SO)")
+        site.Toolbar("N")
+        site.Toolbar("C", values)
+        Return site.Message()
+    End Function
+
+    <Fact>
+    Public Sub SavesAVoucherFetchesItBackAndRejectsIt()
+        Dim site As New Site
+        Dim msg = NewVoucher(site, New Dictionary(Of String, String) From {
+            {"CBOTxnType", "D"}, {"TXTGlHeadID", "GL300"}, {"TTNDrAmt", "42.50"}, {"MULNarration", "Paid & settled"}})
+        Dim m = Text.RegularExpressions.Regex.Match(msg, "Record (\d+) saved")
+        Assert.True(m.Success, msg)
+        site.Toolbar("Z")
+        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        Assert.Equal("", site.Message())
+        Assert.Equal("D", site.Field("CBOTxnType"))
+        Assert.Equal("GL300", site.Field("TXTGlHeadID"))
+        Assert.Equal(42.5, Double.Parse(site.Field("TTNDrAmt"), Globalization.CultureInfo.InvariantCulture))
+        Assert.Equal("Paid & settled", site.Field("MULNarration"))
+        site.Toolbar("Z")
+        site.Toolbar("U", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.Toolbar("R")
+        Assert.Equal("Record " & m.Groups(1).Value & " rejected.", site.Message())
+    End Sub
+
+    <Fact>
+    Public Sub RefusesALineWithoutGLHeadOrAccountAndAnUnknownNumber()
+        Dim site As New Site
+        Assert.Equal("Enter the GL Head ID or the Account ID of line 1.", NewVoucher(site, New Dictionary(Of String, String) From {{"CBOTxnType", "D"}, {"TTNDrAmt", "10"}}))
+        site.Toolbar("Z")
+        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", "999999"}})
+        Assert.Equal("No record found for 999999.", site.Message())
+    End Sub
+End Class
