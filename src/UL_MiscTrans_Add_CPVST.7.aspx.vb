@@ -4,6 +4,7 @@ Imports System.Web.Security
 Imports System.Web.UI
 Imports WELNONOFRW.FRW
 Imports System.Web
+Imports Xml = System.Xml
 
 
 Namespace WELNONO

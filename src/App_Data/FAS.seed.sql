@@ -49,3 +49,8 @@ INSERT INTO FRW_tResource VALUES ('FAS110_PGCaption', 'EN', 'CAPTION', 'Cash Pay
 INSERT INTO SAM_tMenu VALUES ('FAS111', 'FAS', 'UL_MiscTrans_Add_CPVSO', 'Cash Payment Voucher (SO)', 'FAS > Cash Payment Voucher (SO)', '/UL_MiscTrans_Add_CPVSO.aspx', 'S', 'CPVSO', 'N', 12);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS111', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS111_PGCaption', 'EN', 'CAPTION', 'Cash Payment Voucher (SO)');
+
+-- OM: UL_MiscTrans_Add_CPVST (its OM is the cash payment voucher's, OM_MiscTrans_CPV)
+INSERT INTO SAM_tMenu VALUES ('FAS112', 'FAS', 'UL_MiscTrans_Add_CPVST', 'Cash Payment Voucher (ST)', 'FAS > Cash Payment Voucher (ST)', '/UL_MiscTrans_Add_CPVST.aspx', 'S', 'CPVST', 'N', 13);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS112', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS112_PGCaption', 'EN', 'CAPTION', 'Cash Payment Voucher (ST)');
