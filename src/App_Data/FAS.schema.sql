@@ -32,3 +32,6 @@ CREATE TABLE INT_tMiscTxnDet (FASTxnID TEXT REFERENCES INT_tMiscTxnHdr(FASTxnID)
 
 -- OM: UL_MiscTrans_Add_CPVST
 -- Its OM is OM_MiscTrans_CPV: cash payment vouchers in INT_tMiscTxnHdr / INT_tMiscTxnDet above, VchType CPV.
+
+-- OM: UL_MiscTrans_Add_CRVSO
+-- Its vouchers are kept in INT_tMiscTxnHdr / INT_tMiscTxnDet above, VchType CRVSO.

@@ -54,3 +54,8 @@ INSERT INTO FRW_tResource VALUES ('FAS111_PGCaption', 'EN', 'CAPTION', 'Cash Pay
 INSERT INTO SAM_tMenu VALUES ('FAS112', 'FAS', 'UL_MiscTrans_Add_CPVST', 'Cash Payment Voucher (ST)', 'FAS > Cash Payment Voucher (ST)', '/UL_MiscTrans_Add_CPVST.aspx', 'S', 'CPVST', 'N', 13);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS112', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS112_PGCaption', 'EN', 'CAPTION', 'Cash Payment Voucher (ST)');
+
+-- OM: UL_MiscTrans_Add_CRVSO
+INSERT INTO SAM_tMenu VALUES ('FAS113', 'FAS', 'UL_MiscTrans_Add_CRVSO', 'Cash Receipt Voucher (SO)', 'FAS > Cash Receipt Voucher (SO)', '/UL_MiscTrans_Add_CRVSO.aspx', 'S', 'CRVSO', 'N', 14);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS113', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS113_PGCaption', 'EN', 'CAPTION', 'Cash Receipt Voucher (SO)');
