@@ -315,10 +315,10 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
         ' must end with a path separator.
         Dim strpath As String = System.Configuration.ConfigurationSettings.AppSettings.GetValues("OfficeNoteAttach")(0)
         Dim strsrc As String = Server.MapPath(strpath & lblfilename.Text)
-        Dim strdest As String = Server.MapPath(strpath & TXTBrID.Text & "_" & LBLBusnDt.Text & "_" & TXTFASTxnID.Text & strextension)
+        Dim strdest As String = Server.MapPath(strpath & TXTBrID.Text & "_" & LBLBusnDt.Text.Replace("/", "-") & "_" & TXTFASTxnID.Text & strextension)
         ' The label takes the new name before the folder check and the existence check. It changes
         ' even when no file is moved.
-        lblfilename.Text = TXTBrID.Text & "_" & LBLBusnDt.Text & "_" & TXTFASTxnID.Text & strextension
+        lblfilename.Text = TXTBrID.Text & "_" & LBLBusnDt.Text.Replace("/", "-") & "_" & TXTFASTxnID.Text & strextension
 
         Dim strbase As String = Server.MapPath(strpath)
         ' Both the source and the target must resolve inside the attachment folder, or nothing is

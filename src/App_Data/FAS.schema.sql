@@ -17,7 +17,7 @@ CREATE TABLE FRW_tAuditTrail (AuditId INTEGER PRIMARY KEY AUTOINCREMENT, UnqId T
 -- OM: UL_MiscTrans_Add_CRV
 -- Vouchers: one header row a voucher (key FASTxnID, a running number; VchType the screen that made it, CRV a cash
 -- receipt voucher; RecStatus F draft, U unauthorised, A authorised, R rejected) and its lines (SlNo 1, 2, ...).
-CREATE TABLE INT_tMiscTxnHdr (FASTxnID TEXT PRIMARY KEY, VchType TEXT, IsRvrsl TEXT, BusnDt TEXT, InsGrpID TEXT, TTNDAcctlsas TEXT, cashamt TEXT,
+CREATE TABLE INT_tMiscTxnHdr (FASTxnID TEXT PRIMARY KEY, VchType TEXT, IsRvrsl TEXT, BusnDt TEXT, InsGrpID TEXT, TTNDAcctlsas TEXT, cashamt TEXT, Attach TEXT,
     RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT);
 CREATE TABLE INT_tMiscTxnDet (FASTxnID TEXT REFERENCES INT_tMiscTxnHdr(FASTxnID), SlNo INTEGER, TxnType TEXT, TxnCyID TEXT, ValueDt TEXT,
     DBrID TEXT, BrID TEXT, DPrdID TEXT, PrdID TEXT, DGlHeadID TEXT, GlHeadID TEXT, DAcctID TEXT, AcctID TEXT, DrAmt REAL, CrAmt REAL,
@@ -35,3 +35,7 @@ CREATE TABLE INT_tMiscTxnDet (FASTxnID TEXT REFERENCES INT_tMiscTxnHdr(FASTxnID)
 
 -- OM: UL_MiscTrans_Add_CRVSO
 -- Its vouchers are kept in INT_tMiscTxnHdr / INT_tMiscTxnDet above, VchType CRVSO.
+
+-- OM: UL_MiscTrans_Add_TDSCredit
+-- TDS credit vouchers are kept in INT_tMiscTxnHdr / INT_tMiscTxnDet above, VchType TDS; INT_tMiscTxnHdr.Attach (added to
+-- its CREATE above) is the file name of the office note attached to the voucher (in the folder OfficeNoteAttach).

@@ -59,3 +59,8 @@ INSERT INTO FRW_tResource VALUES ('FAS112_PGCaption', 'EN', 'CAPTION', 'Cash Pay
 INSERT INTO SAM_tMenu VALUES ('FAS113', 'FAS', 'UL_MiscTrans_Add_CRVSO', 'Cash Receipt Voucher (SO)', 'FAS > Cash Receipt Voucher (SO)', '/UL_MiscTrans_Add_CRVSO.aspx', 'S', 'CRVSO', 'N', 14);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS113', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS113_PGCaption', 'EN', 'CAPTION', 'Cash Receipt Voucher (SO)');
+
+-- OM: UL_MiscTrans_Add_TDSCredit
+INSERT INTO SAM_tMenu VALUES ('FAS114', 'FAS', 'UL_MiscTrans_Add_TDSCredit', 'TDS Credit Voucher', 'FAS > TDS Credit Voucher', '/UL_MiscTrans_Add_TDSCredit.aspx', 'S', 'TDS', 'N', 15);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS114', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS114_PGCaption', 'EN', 'CAPTION', 'TDS Credit Voucher');
