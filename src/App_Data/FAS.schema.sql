@@ -17,7 +17,7 @@ CREATE TABLE FRW_tAuditTrail (AuditId INTEGER PRIMARY KEY AUTOINCREMENT, UnqId T
 -- OM: UL_MiscTrans_Add_CRV
 -- Vouchers: one header row a voucher (key FASTxnID, a running number; VchType the screen that made it, CRV a cash
 -- receipt voucher; RecStatus F draft, U unauthorised, A authorised, R rejected) and its lines (SlNo 1, 2, ...).
-CREATE TABLE INT_tMiscTxnHdr (FASTxnID TEXT PRIMARY KEY, VchType TEXT, IsRvrsl TEXT, BusnDt TEXT, InsGrpID TEXT, TTNDAcctlsas TEXT, cashamt TEXT,
+CREATE TABLE INT_tMiscTxnHdr (FASTxnID TEXT PRIMARY KEY, VchType TEXT, IsRvrsl TEXT, BusnDt TEXT, InsGrpID TEXT, TTNDAcctlsas TEXT, cashamt TEXT, Attach TEXT,
     RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT);
 CREATE TABLE INT_tMiscTxnDet (FASTxnID TEXT REFERENCES INT_tMiscTxnHdr(FASTxnID), SlNo INTEGER, TxnType TEXT, TxnCyID TEXT, ValueDt TEXT,
     DBrID TEXT, BrID TEXT, DPrdID TEXT, PrdID TEXT, DGlHeadID TEXT, GlHeadID TEXT, DAcctID TEXT, AcctID TEXT, DrAmt REAL, CrAmt REAL,
@@ -60,3 +60,18 @@ CREATE TABLE FAS_tTaskPrmLink (BrId TEXT, ExecTime TEXT, TaskId TEXT REFERENCES 
     RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT, PRIMARY KEY (BrId, ExecTime, TaskId));
 CREATE TABLE FAS_tTaskPrmLinkDet (BrId TEXT, ExecTime TEXT, TaskId TEXT, SlNo INTEGER, PrmId TEXT, PrmName TEXT, Prmvalue TEXT, OptionalPrm TEXT,
     OutputPrm TEXT, PRIMARY KEY (BrId, ExecTime, TaskId, SlNo));
+-- OM: UL_MiscTrans_Add_CPV
+-- Cash payment vouchers are kept in INT_tMiscTxnHdr / INT_tMiscTxnDet above, VchType CPV.
+
+-- OM: UL_MiscTrans_Add_CPVSO
+-- Its vouchers are kept in INT_tMiscTxnHdr / INT_tMiscTxnDet above, VchType CPVSO.
+
+-- OM: UL_MiscTrans_Add_CPVST
+-- Its OM is OM_MiscTrans_CPV: cash payment vouchers in INT_tMiscTxnHdr / INT_tMiscTxnDet above, VchType CPV.
+
+-- OM: UL_MiscTrans_Add_CRVSO
+-- Its vouchers are kept in INT_tMiscTxnHdr / INT_tMiscTxnDet above, VchType CRVSO.
+
+-- OM: UL_MiscTrans_Add_TDSCredit
+-- TDS credit vouchers are kept in INT_tMiscTxnHdr / INT_tMiscTxnDet above, VchType TDS; INT_tMiscTxnHdr.Attach (added to
+-- its CREATE above) is the file name of the office note attached to the voucher (in the folder OfficeNoteAttach).

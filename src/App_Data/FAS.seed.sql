@@ -131,3 +131,27 @@ INSERT INTO FRW_tResource VALUES ('OMBTP05', 'EN', 'MSG', 'Enter the value of pa
 INSERT INTO SAM_tMenu VALUES ('FAS145', 'FAS', 'UL_BrTaskPrmLink_View', 'Branch Task Parameter Link View', 'FAS > Branch Task Parameter Link View', '/UL_BrTaskPrmLink_View.aspx', 'S', 'BTP', 'N', 145);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS145', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS145_PGCaption', 'EN', 'CAPTION', 'Branch Task Parameter Link View');
+-- OM: UL_MiscTrans_Add_CPV
+INSERT INTO SAM_tMenu VALUES ('FAS110', 'FAS', 'UL_MiscTrans_Add_CPV', 'Cash Payment Voucher', 'FAS > Cash Payment Voucher', '/UL_MiscTrans_Add_CPV.aspx', 'S', 'CPV', 'N', 11);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS110', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS110_PGCaption', 'EN', 'CAPTION', 'Cash Payment Voucher');
+
+-- OM: UL_MiscTrans_Add_CPVSO
+INSERT INTO SAM_tMenu VALUES ('FAS111', 'FAS', 'UL_MiscTrans_Add_CPVSO', 'Cash Payment Voucher (SO)', 'FAS > Cash Payment Voucher (SO)', '/UL_MiscTrans_Add_CPVSO.aspx', 'S', 'CPVSO', 'N', 12);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS111', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS111_PGCaption', 'EN', 'CAPTION', 'Cash Payment Voucher (SO)');
+
+-- OM: UL_MiscTrans_Add_CPVST (its OM is the cash payment voucher's, OM_MiscTrans_CPV)
+INSERT INTO SAM_tMenu VALUES ('FAS112', 'FAS', 'UL_MiscTrans_Add_CPVST', 'Cash Payment Voucher (ST)', 'FAS > Cash Payment Voucher (ST)', '/UL_MiscTrans_Add_CPVST.aspx', 'S', 'CPVST', 'N', 13);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS112', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS112_PGCaption', 'EN', 'CAPTION', 'Cash Payment Voucher (ST)');
+
+-- OM: UL_MiscTrans_Add_CRVSO
+INSERT INTO SAM_tMenu VALUES ('FAS113', 'FAS', 'UL_MiscTrans_Add_CRVSO', 'Cash Receipt Voucher (SO)', 'FAS > Cash Receipt Voucher (SO)', '/UL_MiscTrans_Add_CRVSO.aspx', 'S', 'CRVSO', 'N', 14);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS113', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS113_PGCaption', 'EN', 'CAPTION', 'Cash Receipt Voucher (SO)');
+
+-- OM: UL_MiscTrans_Add_TDSCredit
+INSERT INTO SAM_tMenu VALUES ('FAS114', 'FAS', 'UL_MiscTrans_Add_TDSCredit', 'TDS Credit Voucher', 'FAS > TDS Credit Voucher', '/UL_MiscTrans_Add_TDSCredit.aspx', 'S', 'TDS', 'N', 15);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS114', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS114_PGCaption', 'EN', 'CAPTION', 'TDS Credit Voucher');
