@@ -332,7 +332,7 @@ Partial Public Class UL_MiscTrans_Add_bulk
         ' separator, so it must end in one.
         Dim strnewfilename As String = ConfigurationSettings.AppSettings.GetValues("OfficeNoteAttach")(0)
         Dim strpath As String = Server.MapPath(strnewfilename + lblfilename.Text)
-        Dim newnamemapped As String = Server.MapPath(strnewfilename + TXTBrID.Text & "_" & Replace(LBLBusnDt.Text, "/", "") & "_" & TXTFASTxnID.Text & stExt)
+        Dim newnamemapped As String = Server.MapPath(strnewfilename + TXTBrID.Text & "_" & LBLBusnDt.Text.Replace("/", "-") & "_" & TXTFASTxnID.Text & stExt)
         ' Both the current and the target path must lie in the attachment folder. If either does
         ' not, the sub returns before lblfilename or the file changes.
         If Not FnIsInAttachFolder(strnewfilename, strpath) OrElse Not FnIsInAttachFolder(strnewfilename, newnamemapped) Then
@@ -340,7 +340,7 @@ Partial Public Class UL_MiscTrans_Add_bulk
         End If
         ' The label takes the new name even if no file exists at the old path. For example, branch
         ' 101 and transaction 55 with ".pdf" give "101_<BusnDt>_55.pdf".
-        lblfilename.Text = TXTBrID.Text & "_" & Replace(LBLBusnDt.Text, "/", "") & "_" & TXTFASTxnID.Text & stExt
+        lblfilename.Text = TXTBrID.Text & "_" & LBLBusnDt.Text.Replace("/", "-") & "_" & TXTFASTxnID.Text & stExt
 
         If System.IO.File.Exists(strpath) Then
             ' File.Move throws if a file with the new name already exists.

@@ -579,11 +579,11 @@ Partial Public Class UL_MiscTrans_BRV_AddRO
         ' The file name is appended straight to the configured directory with no separator added,
         ' so the OfficeNoteAttach setting has to end with a slash.
         strfilepath = Server.MapPath(AttachDirectory + lblfilename.Text)
-        strFileName = Server.MapPath(AttachDirectory & TXTBrID.Text & "_" & Replace(LBLBusnDt.Text, "/", "") & "_" & TXTFASTxnID.Text & strExtn)
+        strFileName = Server.MapPath(AttachDirectory & TXTBrID.Text & "_" & LBLBusnDt.Text.Replace("/", "-") & "_" & TXTFASTxnID.Text & strExtn)
         ' The stored name is BrID, business date and transaction ID joined by underscores, plus
         ' the original extension. For example, branch "BR1" and transaction "42" with "scan.pdf"
         ' give "BR1_<BusnDt>_42.pdf".
-        lblfilename.Text = TXTBrID.Text & "_" & Replace(LBLBusnDt.Text, "/", "") & "_" & TXTFASTxnID.Text & strExtn
+        lblfilename.Text = TXTBrID.Text & "_" & LBLBusnDt.Text.Replace("/", "-") & "_" & TXTFASTxnID.Text & strExtn
         ' The move happens only when the uploaded file exists and both the old and the new path
         ' resolve inside the attachment root. Otherwise nothing is moved, but lblfilename already
         ' holds the new name. File.Move throws if a file with the new name already exists.

@@ -22,6 +22,7 @@ Public Class MiscTransAddBulkTests
         site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
         Assert.Equal("P", site.Field("CBOPreAdvpay"))
         Assert.Equal(note, site.Field("lblfilename"))
+        Dim busnDt = site.Field("LBLBusnDt").Replace("/", "-")
         Assert.Contains("<AcctID>AC7</AcctID><DrAmt>300.00</DrAmt>", site.Field("GRDTranDet"))
         Assert.Contains("<EMICHG>TENURE</EMICHG>", site.Field("GRDTranDet"))
 
@@ -29,7 +30,7 @@ Public Class MiscTransAddBulkTests
         site.Toolbar("U", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
         site.Toolbar("A")
         Assert.Equal("Record " & id & " authorised.", site.Message())
-        Dim renamed = Path.Combine(dir, "001_14122026_" & id & ".pdf")
+        Dim renamed = Path.Combine(dir, "001_" & busnDt & "_" & id & ".pdf")
         Assert.True(File.Exists(renamed))
         File.Delete(renamed)
     End Sub

@@ -19,6 +19,7 @@ Public Class MiscTransBRVAddROTests
         site.Toolbar("Z")
         site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
         Assert.Equal(note, site.Field("lblfilename"))
+        Dim busnDt = site.Field("LBLBusnDt").Replace("/", "-")
         Assert.Equal("4455", site.Field("TTNChequeNo"))
         Assert.Equal("AC9", site.Field("TXTAcctID"))
 
@@ -26,7 +27,7 @@ Public Class MiscTransBRVAddROTests
         site.Toolbar("U", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
         site.Toolbar("A")
         Assert.Equal("Record " & id & " authorised.", site.Message())
-        Dim renamed = "001_14122026_" & id & ".pdf"
+        Dim renamed = "001_" & busnDt & "_" & id & ".pdf"
         Assert.True(File.Exists(Path.Combine(dir, renamed)))
         Assert.False(File.Exists(Path.Combine(dir, note)))
         File.Delete(Path.Combine(dir, renamed))
