@@ -39,3 +39,8 @@ INSERT INTO FRW_tResource VALUES ('OMCRV01', 'EN', 'MSG', 'Select the Transactio
 INSERT INTO FRW_tResource VALUES ('OMCRV02', 'EN', 'MSG', 'Select the Currency ID of line {1}.');
 INSERT INTO FRW_tResource VALUES ('OMCRV03', 'EN', 'MSG', 'Enter the GL Head ID or the Account ID of line {1}.');
 INSERT INTO FRW_tResource VALUES ('OMCRV04', 'EN', 'MSG', 'The amount of line {1} must be greater than zero.');
+
+-- OM: UL_MiscTrans_Add
+INSERT INTO SAM_tMenu VALUES ('FAS160', 'FAS', 'UL_MiscTrans_Add', 'Miscellaneous Business Operation', 'FAS > Miscellaneous Business Operation', '/UL_MiscTrans_Add.aspx', 'S', 'MTV', 'N', 160);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS160', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS160_PGCaption', 'EN', 'CAPTION', 'Miscellaneous Business Operation');
