@@ -1,6 +1,5 @@
 Imports System.Web.HttpContext
 Imports System
-Imports Microsoft.VisualBasic
 Imports System.Data.SqlClient
 Imports System.Data.OleDb
 Imports System.Xml.XPath
@@ -24,7 +23,7 @@ Imports TTControls.ScrInfoClass
 Imports TTControls.CmnFunctions
 Imports TTControls.Limiters
 Imports TTControls.FormDirection
-Imports Global_asax
+Imports WELNONO.Global_asax
 Imports DAL_FAS.DAL.DAL_FAS
 Imports DAL_FAS.FAS
 Imports System.Web.UI.DataVisualization.Charting

@@ -44,3 +44,8 @@ INSERT INTO FRW_tResource VALUES ('OMCRV04', 'EN', 'MSG', 'The amount of line {1
 INSERT INTO SAM_tMenu VALUES ('FAS160', 'FAS', 'UL_MiscTrans_Add', 'Miscellaneous Business Operation', 'FAS > Miscellaneous Business Operation', '/UL_MiscTrans_Add.aspx', 'S', 'MTV', 'N', 160);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS160', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS160_PGCaption', 'EN', 'CAPTION', 'Miscellaneous Business Operation');
+
+-- OM: UL_MiscTrans_Add_BPV
+INSERT INTO SAM_tMenu VALUES ('FAS161', 'FAS', 'UL_MiscTrans_Add_BPV', 'Bank Payment Voucher', 'FAS > Bank Payment Voucher', '/UL_MiscTrans_Add_BPV.aspx', 'S', 'BPV', 'N', 161);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS161', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS161_PGCaption', 'EN', 'CAPTION', 'Bank Payment Voucher');
