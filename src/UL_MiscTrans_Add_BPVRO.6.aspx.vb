@@ -1,5 +1,6 @@
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
+Imports Xml = System.Xml
 
 Namespace WELNONO
 Partial Public Class UL_MiscTrans_Add_BPVRO

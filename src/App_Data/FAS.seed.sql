@@ -49,3 +49,8 @@ INSERT INTO FRW_tResource VALUES ('FAS160_PGCaption', 'EN', 'CAPTION', 'Miscella
 INSERT INTO SAM_tMenu VALUES ('FAS161', 'FAS', 'UL_MiscTrans_Add_BPV', 'Bank Payment Voucher', 'FAS > Bank Payment Voucher', '/UL_MiscTrans_Add_BPV.aspx', 'S', 'BPV', 'N', 161);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS161', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS161_PGCaption', 'EN', 'CAPTION', 'Bank Payment Voucher');
+
+-- OM: UL_MiscTrans_Add_BPVRO
+INSERT INTO SAM_tMenu VALUES ('FAS162', 'FAS', 'UL_MiscTrans_Add_BPVRO', 'Bank Payment Voucher RO', 'FAS > Bank Payment Voucher RO', '/UL_MiscTrans_Add_BPVRO.aspx', 'S', 'BPVRO', 'N', 162);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS162', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS162_PGCaption', 'EN', 'CAPTION', 'Bank Payment Voucher RO');

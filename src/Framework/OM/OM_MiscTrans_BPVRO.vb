@@ -1,0 +1,20 @@
+Namespace WELNONO.FAS.OM
+
+    '---------------------------------------------------------------------------
+    '	CLASS: 	OM_MiscTrans_BPVRO
+    '   DESCRIPTION : OM of the bank payment voucher screen UL_MiscTrans_Add_BPVRO: the vouchers,
+    '                 lines and checks of the cash receipt voucher (OM_MiscTrans_CRV), of type
+    '                 BPVRO; the header also keeps the cheque (as OM_MiscTrans_BPV) and the office
+    '                 note's file name (Attach), saved as the screen sends them.
+    '---------------------------------------------------------------------------
+    Public Class OM_MiscTrans_BPVRO
+        Inherits OM_MiscTrans_CRV
+
+        Public Sub New()
+            MyBase.New()
+            FnFixValue("INT_tMiscTxnHdr", "VchType", "BPVRO")
+        End Sub
+
+    End Class
+
+End Namespace
