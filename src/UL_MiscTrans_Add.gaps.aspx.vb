@@ -38,6 +38,8 @@ Partial Public Class UL_MiscTrans_Add
         Dim xmlDoc As XmlDocument
         Dim strPrntAxn As String
         Dim objRtn As Object
+        Dim strCalled As String
+        Dim dsCalled As DataSet
         Try
             ' Session.Timeout is in minutes and setTimeout needs milliseconds. For example, 20
             ' minutes gives 20 * 60 * 1000 = 1,200,000 ms.
@@ -184,6 +186,16 @@ Partial Public Class UL_MiscTrans_Add
                     ' toolbar value is already there.
                     HdnDynTlBrChange.Value = ToolTxt.Value & "#P|Y:" & HdnDynTlBrChange.Value
                     Me.ViewState("DefaultOMTask") = Me.ViewState("OMTaskGroup")
+                    ' A toolbar action chosen on the view page (UL_MiscTrans_View), or here in view
+                    ' mode, is left under this screen's CALLED key with the record in the session
+                    ' (see FnToolbarActions): the record's number is taken and the action run.
+                    strCalled = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "CALLED")
+                    dsCalled = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                    If Len(strCalled) = 1 AndAlso Not dsCalled Is Nothing AndAlso dsCalled.Tables.Contains("INT_tMiscTxnHdr") Then
+                        TXTFASTxnID.Text = FnChkDBNull(dsCalled.Tables("INT_tMiscTxnHdr").Rows(0).Item("FASTxnID"), "String")
+                        ToolTxt.Value = strCalled
+                        FnToolbarActions(strCalled, True)
+                    End If
                 End If
             Else
                 StrDetXmlSchema = Me.ViewState("StrDetXmlSchema")

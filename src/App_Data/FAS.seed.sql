@@ -54,3 +54,8 @@ INSERT INTO FRW_tResource VALUES ('FAS161_PGCaption', 'EN', 'CAPTION', 'Bank Pay
 INSERT INTO SAM_tMenu VALUES ('FAS162', 'FAS', 'UL_MiscTrans_Add_BPVRO', 'Bank Payment Voucher RO', 'FAS > Bank Payment Voucher RO', '/UL_MiscTrans_Add_BPVRO.aspx', 'S', 'BPVRO', 'N', 162);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS162', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS162_PGCaption', 'EN', 'CAPTION', 'Bank Payment Voucher RO');
+
+-- OM: UL_MiscTrans_View (the vouchers of every voucher screen, opened by number)
+INSERT INTO SAM_tMenu VALUES ('FAS163', 'FAS', 'UL_MiscTrans_View', 'Voucher View', 'FAS > Voucher View', '/UL_MiscTrans_View.aspx', 'S', 'MTVW', 'N', 163);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS163', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS163_PGCaption', 'EN', 'CAPTION', 'Voucher View');
