@@ -155,3 +155,22 @@ INSERT INTO FRW_tResource VALUES ('FAS113_PGCaption', 'EN', 'CAPTION', 'Cash Rec
 INSERT INTO SAM_tMenu VALUES ('FAS114', 'FAS', 'UL_MiscTrans_Add_TDSCredit', 'TDS Credit Voucher', 'FAS > TDS Credit Voucher', '/UL_MiscTrans_Add_TDSCredit.aspx', 'S', 'TDS', 'N', 15);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS114', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS114_PGCaption', 'EN', 'CAPTION', 'TDS Credit Voucher');
+-- OM: UL_MiscTrans_Add
+INSERT INTO SAM_tMenu VALUES ('FAS160', 'FAS', 'UL_MiscTrans_Add', 'Miscellaneous Business Operation', 'FAS > Miscellaneous Business Operation', '/UL_MiscTrans_Add.aspx', 'S', 'MTV', 'N', 160);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS160', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS160_PGCaption', 'EN', 'CAPTION', 'Miscellaneous Business Operation');
+
+-- OM: UL_MiscTrans_Add_BPV
+INSERT INTO SAM_tMenu VALUES ('FAS161', 'FAS', 'UL_MiscTrans_Add_BPV', 'Bank Payment Voucher', 'FAS > Bank Payment Voucher', '/UL_MiscTrans_Add_BPV.aspx', 'S', 'BPV', 'N', 161);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS161', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS161_PGCaption', 'EN', 'CAPTION', 'Bank Payment Voucher');
+
+-- OM: UL_MiscTrans_Add_BPVRO
+INSERT INTO SAM_tMenu VALUES ('FAS162', 'FAS', 'UL_MiscTrans_Add_BPVRO', 'Bank Payment Voucher RO', 'FAS > Bank Payment Voucher RO', '/UL_MiscTrans_Add_BPVRO.aspx', 'S', 'BPVRO', 'N', 162);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS162', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS162_PGCaption', 'EN', 'CAPTION', 'Bank Payment Voucher RO');
+
+-- OM: UL_MiscTrans_View (the vouchers of every voucher screen, opened by number)
+INSERT INTO SAM_tMenu VALUES ('FAS163', 'FAS', 'UL_MiscTrans_View', 'Voucher View', 'FAS > Voucher View', '/UL_MiscTrans_View.aspx', 'S', 'MTVW', 'N', 163);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS163', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS163_PGCaption', 'EN', 'CAPTION', 'Voucher View');
