@@ -358,7 +358,7 @@ Partial Public Class UL_GLHeadCode_Add
     Private Function FnSetTagValue(ByVal XMLStr As String, ByVal TagName As String, ByVal value As String) As String
         Try
             Dim LoadXMLDoc As New XmlDocument
-            Dim xmlEle As Xml.XmlElement
+            Dim xmlEle As XmlElement
 
             LoadXMLDoc.LoadXml(XMLStr)
             xmlEle = LoadXMLDoc.GetElementsByTagName(TagName).Item(0)

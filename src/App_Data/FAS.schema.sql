@@ -23,3 +23,11 @@ CREATE TABLE INT_tMiscTxnDet (FASTxnID TEXT REFERENCES INT_tMiscTxnHdr(FASTxnID)
     DBrID TEXT, BrID TEXT, DPrdID TEXT, PrdID TEXT, DGlHeadID TEXT, GlHeadID TEXT, DAcctID TEXT, AcctID TEXT, DrAmt REAL, CrAmt REAL,
     Narration TEXT, TxnInsGrpSlNo TEXT, TxnIDHdr TEXT, OptnType TEXT, OptnTypeID TEXT, OptnID TEXT, TTNDAcctlsas TEXT,
     PRIMARY KEY (FASTxnID, SlNo));
+
+-- OM: UL_GLHeadCode_Add
+-- GL heads (key GLHeadId as typed; TopLvlHeadId the head it sits under; flags Y/N; CatgId and BALCATGID its category
+-- and balance sheet category of FAS_tGLCatgMst) and the category master.
+CREATE TABLE FAS_tGLCatgMst (CatgId TEXT PRIMARY KEY, CatgName TEXT);
+CREATE TABLE FAS_tGLHead (GLHeadId TEXT PRIMARY KEY, HeadName TEXT, HeadType TEXT, HeadCatg TEXT, TopLvlHeadId TEXT, PostedHead TEXT,
+    DirectPosting TEXT, MultiCyId TEXT, CyId TEXT, HasLwLvl TEXT, CatgId TEXT, BALCATGID TEXT,
+    RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT);

@@ -39,3 +39,25 @@ INSERT INTO FRW_tResource VALUES ('OMCRV01', 'EN', 'MSG', 'Select the Transactio
 INSERT INTO FRW_tResource VALUES ('OMCRV02', 'EN', 'MSG', 'Select the Currency ID of line {1}.');
 INSERT INTO FRW_tResource VALUES ('OMCRV03', 'EN', 'MSG', 'Enter the GL Head ID or the Account ID of line {1}.');
 INSERT INTO FRW_tResource VALUES ('OMCRV04', 'EN', 'MSG', 'The amount of line {1} must be greater than zero.');
+
+-- OM: UL_GLHeadCode_Add
+INSERT INTO SAM_tMenu VALUES ('FAS130', 'FAS', 'UL_GLHeadCode_Add', 'GL Head Code', 'FAS > GL Head Code', '/UL_GLHeadCode_Add.aspx', 'S', 'GLH', 'N', 30);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS130', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS130_PGCaption', 'EN', 'CAPTION', 'Head Code Creation');
+INSERT INTO FRW_tListItem VALUES ('HDCTG', 'Asset', 'A', 1);
+INSERT INTO FRW_tListItem VALUES ('HDCTG', 'Liability', 'L', 2);
+INSERT INTO FRW_tListItem VALUES ('HDCTG', 'Income', 'I', 3);
+INSERT INTO FRW_tListItem VALUES ('HDCTG', 'Expenditure', 'E', 4);
+INSERT INTO FAS_tGLCatgMst VALUES ('CA', 'Current Assets');
+INSERT INTO FAS_tGLCatgMst VALUES ('CL', 'Current Liabilities');
+INSERT INTO FAS_tGLCatgMst VALUES ('BSA', 'Balance Sheet - Assets');
+INSERT INTO FAS_tGLCatgMst VALUES ('BSL', 'Balance Sheet - Liabilities');
+INSERT INTO FAS_tGLCatgMst VALUES ('PL', 'Profit and Loss');
+INSERT INTO FAS_tGLHead VALUES ('GL000', 'Cash and Bank', 'D', 'A', '', 'N', 'N', 'Y', '', 'Y', 'CA', 'BSA', 'A', 'admin', '01/12/2026 09:00:00', '', '', 'admin', '01/12/2026 09:00:00');
+INSERT INTO FAS_tGLHead VALUES ('GL100', 'Cash in Hand', 'D', 'A', 'GL000', 'Y', 'Y', 'N', 'INR', 'N', 'CA', 'BSA', 'A', 'admin', '01/12/2026 09:00:00', '', '', 'admin', '01/12/2026 09:00:00');
+INSERT INTO FAS_tGLHead VALUES ('GL200', 'Sundry Creditors', 'C', 'L', '', 'Y', 'Y', 'N', 'INR', 'N', 'CL', 'BSL', 'A', 'admin', '01/12/2026 09:00:00', '', '', 'admin', '01/12/2026 09:00:00');
+INSERT INTO FAS_tGLHead VALUES ('GL300', 'Commission Income', 'C', 'I', '', 'Y', 'Y', 'N', 'INR', 'N', 'PL', 'PL', 'A', 'admin', '01/12/2026 09:00:00', '', '', 'admin', '01/12/2026 09:00:00');
+INSERT INTO FRW_tResource VALUES ('OMGLH01', 'EN', 'MSG', 'Select the Currency Id, or tick Multi Currency.');
+INSERT INTO FRW_tResource VALUES ('OMGLH02', 'EN', 'MSG', 'A head cannot be its own Top Level Head ({0}).');
+INSERT INTO FRW_tResource VALUES ('OMGLH03', 'EN', 'MSG', 'Top Level Head {0} does not exist.');
+INSERT INTO FRW_tResource VALUES ('OMGLH04', 'EN', 'MSG', 'Category {0} does not exist.');
