@@ -3,6 +3,7 @@ Imports System.Runtime.InteropServices.Marshal
 Imports System.Web.UI.Page
 Imports System.Web.UI.HtmlControls
 Imports System.Web.UI.WebControls
+Imports Xml = System.Xml
 
 #End Region
 

@@ -525,7 +525,7 @@ Partial Public Class UL_GLHeadCode_View
             FnExecuteValues = ArrString(0)
             ' This runs after the reload so the tasks see the values returned by FnSetToDB, not
             ' the ones just sent.
-            Call FnExecuteTask(IsTblPkCol)
+            Call FnExecuteTask(False)
         Catch ex As Exception
             Throw
         End Try
@@ -542,7 +542,7 @@ Partial Public Class UL_GLHeadCode_View
             ArrString = objOMan.FnSetToDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg))
             objXmlMsg.FuncGetXMLString(ArrString(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
             FnPrintValues = ArrString(0)
-            Call FnExecuteTask(IsTblPkCol)
+            Call FnExecuteTask(False)
         Catch ex As Exception
             Throw
         End Try

@@ -61,3 +61,8 @@ INSERT INTO FRW_tResource VALUES ('OMGLH01', 'EN', 'MSG', 'Select the Currency I
 INSERT INTO FRW_tResource VALUES ('OMGLH02', 'EN', 'MSG', 'A head cannot be its own Top Level Head ({0}).');
 INSERT INTO FRW_tResource VALUES ('OMGLH03', 'EN', 'MSG', 'Top Level Head {0} does not exist.');
 INSERT INTO FRW_tResource VALUES ('OMGLH04', 'EN', 'MSG', 'Category {0} does not exist.');
+
+-- OM: UL_GLHeadCode_View (the GL head code OM, OM_GLHeadCode)
+INSERT INTO SAM_tMenu VALUES ('FAS131', 'FAS', 'UL_GLHeadCode_View', 'GL Head Code View', 'FAS > GL Head Code View', '/UL_GLHeadCode_View.aspx', 'S', 'GLHV', 'N', 31);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS131', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS131_PGCaption', 'EN', 'CAPTION', 'Head Code View');
