@@ -4,6 +4,7 @@ Imports OM_FAS
 Imports System.Web.UI
 Imports TTSelector
 Imports System.Web.UI.WebControls
+Imports Xml = System.Xml
 
 Namespace WELNONO
 Partial Public Class UL_GLEnquiryFT_Add

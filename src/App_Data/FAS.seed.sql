@@ -66,3 +66,27 @@ INSERT INTO FRW_tResource VALUES ('OMGLH04', 'EN', 'MSG', 'Category {0} does not
 INSERT INTO SAM_tMenu VALUES ('FAS131', 'FAS', 'UL_GLHeadCode_View', 'GL Head Code View', 'FAS > GL Head Code View', '/UL_GLHeadCode_View.aspx', 'S', 'GLHV', 'N', 31);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS131', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS131_PGCaption', 'EN', 'CAPTION', 'Head Code View');
+
+-- OM: UL_GLEnquiryFT_Add
+INSERT INTO SAM_tMenu VALUES ('FAS132', 'FAS', 'UL_GLEnquiryFT_Add', 'GL Enquiry', 'FAS > GL Enquiry', '/UL_GLEnquiryFT_Add.aspx', 'S', 'GLE', 'N', 32);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS132', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS132_PGCaption', 'EN', 'CAPTION', 'GL Enquiry');
+INSERT INTO FRW_tListItem VALUES ('GLRep', 'As On Date', 'A', 1);
+INSERT INTO FRW_tListItem VALUES ('GLRep', 'Period', 'P', 2);
+INSERT INTO FRW_tResource VALUES ('OMGLE01', 'EN', 'MSG', 'GL Head {0} comes after GL Head {1}: enter the range in order.');
+INSERT INTO FRW_tResource VALUES ('OMGLE02', 'EN', 'MSG', 'Branch {0} does not exist.');
+INSERT INTO FRW_tResource VALUES ('OMGLE03', 'EN', 'MSG', 'Enter {0} as a date ({1}).');
+INSERT INTO FRW_tResource VALUES ('OMGLE04', 'EN', 'MSG', 'From Date {0} is after To Date {1}.');
+-- Postings of November 2026 for the enquiry screens to find (vouchers GLSEED1-4 of the voucher tables; GLSEED4 is a
+-- draft and is not counted). GL300 in November: credits 5000.00 + 750.25 = 5750.25.
+INSERT INTO INT_tMiscTxnHdr (FASTxnID, VchType, IsRvrsl, BusnDt, RecStatus, CreatedBy, CreatedDt, AuthBy, AuthDt) VALUES ('GLSEED1', 'CRV', 'N', '05/11/2026', 'A', 'admin', '05/11/2026 10:00:00', 'admin', '05/11/2026 17:00:00');
+INSERT INTO INT_tMiscTxnHdr (FASTxnID, VchType, IsRvrsl, BusnDt, RecStatus, CreatedBy, CreatedDt, AuthBy, AuthDt) VALUES ('GLSEED2', 'CPV', 'N', '20/11/2026', 'A', 'admin', '20/11/2026 10:00:00', 'admin', '20/11/2026 17:00:00');
+INSERT INTO INT_tMiscTxnHdr (FASTxnID, VchType, IsRvrsl, BusnDt, RecStatus, CreatedBy, CreatedDt) VALUES ('GLSEED3', 'CRV', 'N', '25/11/2026', 'U', 'admin', '25/11/2026 10:00:00');
+INSERT INTO INT_tMiscTxnHdr (FASTxnID, VchType, IsRvrsl, BusnDt, RecStatus, CreatedBy, CreatedDt) VALUES ('GLSEED4', 'CRV', 'N', '28/11/2026', 'F', 'admin', '28/11/2026 10:00:00');
+INSERT INTO INT_tMiscTxnDet (FASTxnID, SlNo, TxnType, TxnCyID, ValueDt, BrID, PrdID, GlHeadID, AcctID, DrAmt, CrAmt, Narration) VALUES ('GLSEED1', 1, 'D', 'INR', '05/11/2026', '001', 'FAS', 'GL100', '', 5000, 0, 'Commission received in cash');
+INSERT INTO INT_tMiscTxnDet (FASTxnID, SlNo, TxnType, TxnCyID, ValueDt, BrID, PrdID, GlHeadID, AcctID, DrAmt, CrAmt, Narration) VALUES ('GLSEED1', 2, 'C', 'INR', '05/11/2026', '001', 'FAS', 'GL300', 'SB1001', 0, 5000, 'Commission on account SB1001');
+INSERT INTO INT_tMiscTxnDet (FASTxnID, SlNo, TxnType, TxnCyID, ValueDt, BrID, PrdID, GlHeadID, AcctID, DrAmt, CrAmt, Narration) VALUES ('GLSEED2', 1, 'D', 'INR', '20/11/2026', '001', 'FAS', 'GL200', 'SB1001', 1200, 0, 'Creditor paid for account SB1001');
+INSERT INTO INT_tMiscTxnDet (FASTxnID, SlNo, TxnType, TxnCyID, ValueDt, BrID, PrdID, GlHeadID, AcctID, DrAmt, CrAmt, Narration) VALUES ('GLSEED2', 2, 'C', 'INR', '20/11/2026', '001', 'FAS', 'GL100', '', 0, 1200, 'Cash paid');
+INSERT INTO INT_tMiscTxnDet (FASTxnID, SlNo, TxnType, TxnCyID, ValueDt, BrID, PrdID, GlHeadID, AcctID, DrAmt, CrAmt, Narration) VALUES ('GLSEED3', 1, 'D', 'INR', '25/11/2026', '001', 'FAS', 'GL100', '', 750.25, 0, 'Commission received in cash');
+INSERT INTO INT_tMiscTxnDet (FASTxnID, SlNo, TxnType, TxnCyID, ValueDt, BrID, PrdID, GlHeadID, AcctID, DrAmt, CrAmt, Narration) VALUES ('GLSEED3', 2, 'C', 'INR', '25/11/2026', '001', 'FAS', 'GL300', 'SB1001', 0, 750.25, 'Commission on account SB1001');
+INSERT INTO INT_tMiscTxnDet (FASTxnID, SlNo, TxnType, TxnCyID, ValueDt, BrID, PrdID, GlHeadID, AcctID, DrAmt, CrAmt, Narration) VALUES ('GLSEED4', 1, 'C', 'INR', '28/11/2026', '001', 'FAS', 'GL300', 'SB1001', 0, 999, 'Draft commission');

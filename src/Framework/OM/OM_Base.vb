@@ -309,7 +309,8 @@ Namespace WELNONO.FAS.OM
             Return New String() {StrRes, objXmlMsg.FuncSetXMLString(ColnEntVar, DsFlds, StrRtnErrMsg)}
         End Function
 
-        Private Function FnDoOprtn() As String
+        ' The operation evOprtnTag asks for (an OM that keeps no record of its own, an enquiry, overrides it).
+        Protected Overridable Function FnDoOprtn() As String
             Dim StrTag As String = UCase(Trim(FnEntVar("evOprtnTag")))
             Dim StrAct As String = Left(StrTag, 1)
             Dim StrSub As String = If(StrTag.Length > 1, Right(StrTag, 1), "")
