@@ -11,7 +11,6 @@ Imports System.Security.Cryptography
 #Region " Custom Imports "
 Imports WELNONOFRW.FRW
 Imports WELNONOFRW.FRW.TTAuditTrail
-Imports System.Web.IHttpHandler
 Imports System.Web.HttpApplication
 Imports System.Web.SessionState.HttpSessionState
 #End Region

@@ -90,3 +90,12 @@ INSERT INTO INT_tMiscTxnDet (FASTxnID, SlNo, TxnType, TxnCyID, ValueDt, BrID, Pr
 INSERT INTO INT_tMiscTxnDet (FASTxnID, SlNo, TxnType, TxnCyID, ValueDt, BrID, PrdID, GlHeadID, AcctID, DrAmt, CrAmt, Narration) VALUES ('GLSEED3', 1, 'D', 'INR', '25/11/2026', '001', 'FAS', 'GL100', '', 750.25, 0, 'Commission received in cash');
 INSERT INTO INT_tMiscTxnDet (FASTxnID, SlNo, TxnType, TxnCyID, ValueDt, BrID, PrdID, GlHeadID, AcctID, DrAmt, CrAmt, Narration) VALUES ('GLSEED3', 2, 'C', 'INR', '25/11/2026', '001', 'FAS', 'GL300', 'SB1001', 0, 750.25, 'Commission on account SB1001');
 INSERT INTO INT_tMiscTxnDet (FASTxnID, SlNo, TxnType, TxnCyID, ValueDt, BrID, PrdID, GlHeadID, AcctID, DrAmt, CrAmt, Narration) VALUES ('GLSEED4', 1, 'C', 'INR', '28/11/2026', '001', 'FAS', 'GL300', 'SB1001', 0, 999, 'Draft commission');
+
+-- OM: UL_LedgerEnquiry_Add (it reads the postings seeded for UL_GLEnquiryFT_Add; account SB1001 in November 2026:
+-- credits 5000.00 + 750.25, debit 1200.00)
+INSERT INTO SAM_tMenu VALUES ('FAS133', 'FAS', 'UL_LedgerEnquiry_Add', 'Ledger Enquiry', 'FAS > Ledger Enquiry', '/UL_LedgerEnquiry_Add.aspx', 'S', 'LEQ', 'N', 33);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS133', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS133_PGCaption', 'EN', 'CAPTION', 'Ledger Enquiry');
+INSERT INTO FRW_tListItem VALUES ('OPT', 'GL Head', 'G', 1);
+INSERT INTO FRW_tListItem VALUES ('OPT', 'Account', 'A', 2);
+INSERT INTO FRW_tResource VALUES ('OMLED01', 'EN', 'MSG', 'Product {0} does not exist.');
