@@ -80,3 +80,10 @@ CREATE TABLE FAS_tTaskPrmLinkDet (BrId TEXT, ExecTime TEXT, TaskId TEXT, SlNo IN
 -- They keep their vouchers in INT_tMiscTxnHdr/INT_tMiscTxnDet above (VchType MTV, BPV, BPVRO); the header's
 -- Attach (the office note of UL_MiscTrans_Add) and the cheque columns TXTtrBrID..TXTInFavour (the bank payment
 -- vouchers) were added to its CREATE above.
+-- OM: UL_GLHeadCode_Add
+-- GL heads (key GLHeadId as typed; TopLvlHeadId the head it sits under; flags Y/N; CatgId and BALCATGID its category
+-- and balance sheet category of FAS_tGLCatgMst) and the category master.
+CREATE TABLE FAS_tGLCatgMst (CatgId TEXT PRIMARY KEY, CatgName TEXT);
+CREATE TABLE FAS_tGLHead (GLHeadId TEXT PRIMARY KEY, HeadName TEXT, HeadType TEXT, HeadCatg TEXT, TopLvlHeadId TEXT, PostedHead TEXT,
+    DirectPosting TEXT, MultiCyId TEXT, CyId TEXT, HasLwLvl TEXT, CatgId TEXT, BALCATGID TEXT,
+    RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT);
