@@ -224,7 +224,7 @@ Partial Public Class UL_BOEntry_Add
         Try
             Dim XDoc As New System.Xml.XmlDocument
             XDoc.LoadXml(StrRtnErrMsg)
-            Dim XErMsg As Xml.XmlNode = XDoc.SelectSingleNode("ERRMSG")
+            Dim XErMsg As System.Xml.XmlNode = XDoc.SelectSingleNode("ERRMSG")
             If XErMsg.SelectNodes("MSGBOXSET").Count > 0 Then
                 FnMsgBoxSettings(XDoc, StrBtnType, StrYesOrNo, StrDefFocus)
             Else

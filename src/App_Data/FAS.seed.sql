@@ -45,3 +45,16 @@ INSERT INTO FRW_tResource VALUES ('OMCRV04', 'EN', 'MSG', 'The amount of line {1
 -- leading space; P039 is the question shown after an add is confirmed on a screen that has a child page.
 INSERT INTO FRW_tResource VALUES ('P038', 'EN', 'MSG', ' Do you want to continue?');
 INSERT INTO FRW_tResource VALUES ('P039', 'EN', 'MSG', 'Do you want to enter the details on the next screen?');
+
+-- OM: UL_BOEntry_Add
+INSERT INTO SAM_tMenu VALUES ('FAS180', 'FAS', 'UL_BOEntry_Add', 'Business Operation Entry', 'FAS > Business Operation Entry', '/UL_BOEntry_Add.aspx', 'S', 'BOE', 'N', 180);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS180', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS180_PGCaption', 'EN', 'CAPTION', 'Business Operation Entry');
+INSERT INTO FRW_tResource VALUES ('OMBOE01', 'EN', 'MSG', 'Select the {0}.');
+INSERT INTO FRW_tResource VALUES ('OMBOE02', 'EN', 'MSG', 'Enter the {0} or the Account ID.');
+INSERT INTO FRW_tResource VALUES ('OMBOE03', 'EN', 'MSG', 'The {0} must be greater than zero.');
+INSERT INTO FRW_tResource VALUES ('OMBOE04', 'EN', 'MSG', 'The exchange amount and the service tax may not be below zero.');
+INSERT INTO FRW_tResource VALUES ('FAS180_HeadType', 'EN', 'CAPTION', 'Head Type');
+INSERT INTO FRW_tResource VALUES ('FAS180_BusnDt', 'EN', 'CAPTION', 'Business Date');
+INSERT INTO FRW_tResource VALUES ('FAS180_ChequeNo', 'EN', 'CAPTION', 'Cheque No');
+INSERT INTO FRW_tResource VALUES ('FAS180_ChequeDt', 'EN', 'CAPTION', 'Cheque Date');
