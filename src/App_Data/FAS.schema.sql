@@ -18,6 +18,7 @@ CREATE TABLE FRW_tAuditTrail (AuditId INTEGER PRIMARY KEY AUTOINCREMENT, UnqId T
 -- Vouchers: one header row a voucher (key FASTxnID, a running number; VchType the screen that made it, CRV a cash
 -- receipt voucher; RecStatus F draft, U unauthorised, A authorised, R rejected) and its lines (SlNo 1, 2, ...).
 CREATE TABLE INT_tMiscTxnHdr (FASTxnID TEXT PRIMARY KEY, VchType TEXT, IsRvrsl TEXT, BusnDt TEXT, InsGrpID TEXT, TTNDAcctlsas TEXT, cashamt TEXT,
+    IBTNo TEXT,
     RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT);
 CREATE TABLE INT_tMiscTxnDet (FASTxnID TEXT REFERENCES INT_tMiscTxnHdr(FASTxnID), SlNo INTEGER, TxnType TEXT, TxnCyID TEXT, ValueDt TEXT,
     DBrID TEXT, BrID TEXT, DPrdID TEXT, PrdID TEXT, DGlHeadID TEXT, GlHeadID TEXT, DAcctID TEXT, AcctID TEXT, DrAmt REAL, CrAmt REAL,
@@ -34,3 +35,7 @@ CREATE TABLE INT_tBOEntry (InsGrpID TEXT PRIMARY KEY, BusnDt TEXT, HeadType TEXT
     RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT);
 CREATE TABLE INT_tBOEntryDet (InsGrpID TEXT REFERENCES INT_tBOEntry(InsGrpID), SlNo INTEGER, HeadType TEXT, OppBrId TEXT,
     OppAcctId TEXT, OppOprID TEXT, DDAmount REAL, CommAmount REAL, ServiceTax REAL, Narration TEXT, PRIMARY KEY (InsGrpID, SlNo));
+
+-- OM: UL_IBTMiscTran_Add, UL_IBTMiscTran_View
+-- They keep their vouchers in INT_tMiscTxnHdr/INT_tMiscTxnDet above (VchType IBT); the header's IBTNo (the IBT
+-- number) was added to its CREATE above.

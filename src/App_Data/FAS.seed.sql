@@ -58,3 +58,8 @@ INSERT INTO FRW_tResource VALUES ('FAS180_HeadType', 'EN', 'CAPTION', 'Head Type
 INSERT INTO FRW_tResource VALUES ('FAS180_BusnDt', 'EN', 'CAPTION', 'Business Date');
 INSERT INTO FRW_tResource VALUES ('FAS180_ChequeNo', 'EN', 'CAPTION', 'Cheque No');
 INSERT INTO FRW_tResource VALUES ('FAS180_ChequeDt', 'EN', 'CAPTION', 'Cheque Date');
+
+-- OM: UL_IBTMiscTran_Add
+INSERT INTO SAM_tMenu VALUES ('FAS181', 'FAS', 'UL_IBTMiscTran_Add', 'IBT Miscellaneous Business Operation', 'FAS > IBT Miscellaneous Business Operation', '/UL_IBTMiscTran_Add.aspx', 'S', 'IBT', 'N', 181);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS181', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS181_PGCaption', 'EN', 'CAPTION', 'IBT Miscellaneous Business Operation');

@@ -1,0 +1,29 @@
+Namespace WELNONO.FAS.OM
+
+    '---------------------------------------------------------------------------
+    '	CLASS: 	OM_MiscTrans
+    '   DESCRIPTION : OM of the miscellaneous transaction voucher screen (UL_MiscTrans_Add) and of
+    '                 the voucher view (UL_MiscTrans_View). Its vouchers are those of the cash
+    '                 receipt voucher (same tables, lines, checks; see OM_MiscTrans_CRV), but it
+    '                 opens a voucher of any type, so that the view shows what every voucher
+    '                 screen saved. A voucher it adds is of type MTV.
+    '---------------------------------------------------------------------------
+    Public Class OM_MiscTrans
+        Inherits OM_MiscTrans_CRV
+
+        Public Sub New()
+            MyBase.New()
+            FnTable("INT_tMiscTxnHdr").FixedValues.Remove("VchType")
+        End Sub
+
+        Protected Overrides Function FnRowsToSave(ByVal objTbl As OMTable) As List(Of OMRow)
+            Dim objRows As List(Of OMRow) = MyBase.FnRowsToSave(objTbl)
+            If objTbl.DsTable = "INT_tMiscTxnHdr" AndAlso objRows.Count > 0 AndAlso UCase(Left(FnEntVar("evOprtnTag"), 1)) = "N" Then
+                If objRows(0).FnText("VchType") = "" Then objRows(0)("VchType") = "MTV"
+            End If
+            Return objRows
+        End Function
+
+    End Class
+
+End Namespace

@@ -1,0 +1,1052 @@
+Imports System.Xml
+Imports System.Web.UI.WebControls
+Imports WELNONOFRW.FRW.TTErrorHandler
+
+'---------------------------------------------------------------------------
+'   The members of UL_IBTMiscTran_Add that its pieces call but none holds: the page's event
+'   handlers and its dataset methods, written after the sibling voucher screens' same members
+'   (UL_MiscTrans_Add_CRV, UL_IBTMiscTran_View) for this screen's own controls and dataset. Its
+'   vouchers are kept with the other vouchers (INT_tMiscTxnHdr/Det) as type IBT, with their IBT
+'   number.
+'---------------------------------------------------------------------------
+Namespace WELNONO
+Partial Public Class UL_IBTMiscTran_Add
+    Inherits System.Web.UI.Page
+
+#Region "Page and control events"
+
+    Private Sub Page_Init(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Init
+        Try
+            InitializeComponent()
+        Catch ex As Exception
+            ExceptionManager.Publish(ex)
+            Session("TTErrMsg") = TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
+    End Sub
+
+    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+        Dim strScript As String
+        Dim arrMnuValid() As String
+        Dim strLogin As String
+        Dim xmlDoc As XmlDocument
+        Dim strPrntAxn As String
+        Dim objRtn As Object
+        Try
+            strScript = "<script language=javascript> window.setTimeout('FnSessionEnded()'," & CStr(Session.Timeout * 60 * 1000) & ")</script>"
+            RegisterStartupScript("SessionExp", strScript)
+
+            If Session("evUsrId") = "" Then
+                strLogin = "<SCRIPT language='javascript'>FnLinkUp('/UI_login.aspx')</SCRIPT>"
+                RegisterStartupScript("Login", strLogin)
+                Exit Sub
+            End If
+
+            If Not IsPostBack Then
+                FnVerifyChildPage()
+                FnInitScrSessions()
+            Else
+                IsChildPage = CBool(Me.ViewState("IsChildPage"))
+            End If
+
+            Session("UNQID") = Session.SessionID
+
+            arrMnuValid = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString(), Session("evBrId"), Session("evJobRole"), StrErrMsg)
+            If arrMnuValid(0) <> "-1" Then
+                If Me.ViewState("IsFromPostBack") = "True" Then
+                    ProcBtnUp()
+                    Exit Sub
+                End If
+                Me.ViewState("IsFromPostBack") = "True"
+                StrRtnErrMsg = arrMnuValid(1)
+                FnShowMsgPage("PB", False)
+                Exit Sub
+            End If
+
+            If Session("evScrType") <> Nothing And Trim(Session("evScrType")) <> "" Then
+                Me.ViewState("ScrType") = Trim(Session("evScrType"))
+                Session("evScrType") = ""
+                HdnScrType.Value = Trim(Me.ViewState("ScrType"))
+            End If
+
+            GetEntColFrmStorage()
+            ProcRefreshSessions()
+
+            If Not IsPostBack Then
+                If Not IsChildPage Then BtnParent.Visible = False
+                BtnClose.Visible = False
+
+                If Left(FnRtnColValue("evOprtnTag"), 1) <> "V" Then
+                    FnInitDataset()
+                    procInitEntVar()
+                Else
+                    GetDsfldsFrmSession()
+                End If
+
+                ProcAsgnEntValues()
+                StrXmlCaption = FnXMLforCaption()
+                xmlDoc = New XmlDocument
+                xmlDoc.LoadXml(StrXmlCaption)
+                ProcAsgnValToCaptn(xmlDoc)
+                StrXmlCaption = xmlDoc.InnerXml
+                objOMan.ScrXmlCaption = StrXmlCaption
+                Me.ViewState("StrXmlCaption") = StrXmlCaption
+                StrDetXmlSchema = dsFlds.GetXmlSchema()
+                objOMan.ScrXmlSchema = StrDetXmlSchema
+                Me.ViewState("StrDetXmlSchema") = StrDetXmlSchema
+
+                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
+
+                FnFillcombo(CBOTxnType, "TXNTYP")
+                FnFillcombo(CBOTxnCyID, "CY")
+
+                If Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then ProcViewPgOpenAction()
+
+                If Not Session("BtnTriggered") Is Nothing Then
+                    If Session("BtnTriggered") = "btnGetIt" Then
+                        Session.Remove("BtnTriggered")
+                        FnGetItAction()
+                    ElseIf Session("BtnTriggered") = "BtnParent" Or Session("BtnTriggered") = "BtnUp" Then
+                        Session.Remove("BtnTriggered")
+                        Session.Remove("PrntIDs")
+                        strPrntAxn = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        If strPrntAxn = "" Then
+                            Exit Sub
+                        End If
+                        FnChangeColValues("evOprtnTag", strPrntAxn, False)
+                        GetEntColFrmStorage()
+                        GetDsfldsFrmSession()
+                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                        FnExecuteTask(False)
+                        FnRetriveFromDs()
+                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        FnToolbarActions(ToolTxt.Value, True)
+                        dsFlds = CType(Session("Dsflds"), DataSet)
+                        Session.Remove("Dsflds")
+                        FnRetriveFromDs()
+                    End If
+                End If
+
+                If Left(FnRtnColValue("evOprtnTag"), 1) <> "V" Then
+                    If IsChildPage Then
+                        BtnParent.Visible = True
+                        FnInitDataset()
+                        FnRetSessionVar()
+                    Else
+                        BtnClose.Visible = True
+                        If ToolTxt.Value = "Z" Or ToolTxt.Value = "" Then ProcCancelAction()
+                    End If
+                    objRtn = FnPageInitFuncs()
+                    If objRtn <> "-1" Then
+                        Me.ViewState("IsFromPostBack") = "True"
+                        FnShowMsgPage(Left(FnRtnColValue("evOprtnTag"), 1), False)
+                        Exit Sub
+                    End If
+                    FnRetriveFromDs()
+                    HdnDynTlBrChange.Value = ToolTxt.Value & "#P|Y:" & HdnDynTlBrChange.Value
+                    Me.ViewState("DefaultOMTask") = Me.ViewState("OMTaskGroup")
+                End If
+            Else
+                StrDetXmlSchema = Me.ViewState("StrDetXmlSchema")
+                StrXmlCaption = Me.ViewState("StrXmlCaption")
+                objOMan.ScrXmlCaption = StrXmlCaption
+                objOMan.ScrXmlSchema = StrDetXmlSchema
+                GetEntColFrmStorage()
+                GetDsfldsFrmSession()
+            End If
+
+            AsgnEntColintoStorage()
+            AsgnDsfldsintoSession()
+        Catch ex As Exception
+            ExceptionManager.Publish(ex)
+            Session("TTErrMsg") = TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
+    End Sub
+
+    Private Sub Page_PreRender(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.PreRender
+        Dim strScript, strPageId As String
+        Try
+            strPageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            If Not IsPostBack Then
+                If Not Session(strPageId & "PrntTlBarAXN") Is Nothing Then Session.Remove(strPageId & "PrntTlBarAXN")
+                If Not Session(strPageId & "CALLED") Is Nothing Then Session.Remove(strPageId & "CALLED")
+            End If
+            If Not IsStartupScriptRegistered("ExecuteTask") Then FnExecuteTask(True)
+            If Me.ViewState("OMTaskGroup") <> Nothing Then ProcRegStartOMTask(Me.ViewState("OMTaskGroup"), False)
+            strScript = "<script language=JavaScript>"
+            strScript &= "fnOnProcessEnd();<"
+            strScript &= "/script>"
+            RegisterStartupScript("OnProcessEnd", strScript)
+        Catch ex As Exception
+            ExceptionManager.Publish(ex)
+            Session("TTErrMsg") = TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
+    End Sub
+
+    Private Sub btnToolHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnToolHidden.ServerClick
+        Try
+            FnToolbarActions(ToolTxt.Value.Trim(), False)
+        Catch ex As Exception
+            ExceptionManager.Publish(ex)
+            Session("TTErrMsg") = TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
+    End Sub
+
+    Private Sub btnGHUHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGHUHidden.ServerClick
+        Try
+            If HdnErrMsgvalue.Value = "1" Then
+                ToolTxt.Value = "Z"
+                PrevToolTxt.Value = "Z"
+                FnChangeToPreTBAction()
+            Else
+                FnGHUToolBarAction(ToolTxt.Value.Trim(), False)
+            End If
+        Catch ex As Exception
+            ExceptionManager.Publish(ex)
+            Session("TTErrMsg") = TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
+    End Sub
+
+    Private Sub BtnParent_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnParent.ServerClick
+        Try
+            If Session("ACRONYM") <> Nothing Then
+                txtGetIt.Value = Session("ACRONYM")
+                Session("ACRONYM") = Nothing
+                Dim strScript As String = "<script language=javascript>document.getElementById('btnGetIt').click();</script>"
+                RegisterStartupScript("getAcronym", strScript)
+            Else
+                ProcBtnUp()
+                Session("BtnTriggered") = "BtnParent"
+            End If
+        Catch ex As Exception
+            ExceptionManager.Publish(ex)
+            Session("TTErrMsg") = TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
+    End Sub
+
+    Private Sub BtnClose_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BtnClose.ServerClick
+        Try
+            ProcBtnClose()
+        Catch ex As Exception
+            ExceptionManager.Publish(ex)
+            Session("TTErrMsg") = TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
+    End Sub
+
+    Private Sub btnGetIt_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGetIt.ServerClick
+        Try
+            FnGetIt()
+        Catch ex As Exception
+            ExceptionManager.Publish(ex)
+            Session("TTErrMsg") = TTException.GetErrMsg(Err.Number, Err.Description, strlang, ex)
+            Response.Redirect("/Includes/TTErrPage.aspx")
+        End Try
+    End Sub
+
+#End Region
+
+#Region "FASTLink Procedures"
+
+    Private Function FnInitScrSessions()
+        Try
+            Dim StrPgUrl As String = HdnPageQryStrVal.Value
+            If Request.QueryString("MID") <> "" Then
+                HdnPageQryStrVal.Value = Request.QueryString("MID") & "|"
+            Else
+                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrPgUrl, 1) & "|"
+            End If
+            If Request.QueryString("SCR") <> "" Then
+                HdnPageQryStrVal.Value += Request.QueryString("SCR") & "|"
+            Else
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrPgUrl, 2) & "|"
+            End If
+            If Request.QueryString("MPT") <> "" Then
+                HdnPageQryStrVal.Value += Request.QueryString("MPT") & "|"
+            Else
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrPgUrl, 3) & "|"
+            End If
+            If Request.QueryString("ACR") <> "" Then
+                HdnPageQryStrVal.Value += Request.QueryString("ACR")
+            Else
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrPgUrl, 4)
+            End If
+            If FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) <> "" Then
+                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            End If
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnChkDBNull(ByVal strValue As Object, ByVal StrType As Object)
+        Try
+            Select Case UCase(Trim(StrType))
+                Case UCase("String")
+                    If IsDBNull(strValue) Then strValue = ""
+                Case UCase("Int16"), UCase("Int32"), UCase("Int64"), UCase("Double")
+                    If IsDBNull(strValue) Then strValue = 0
+            End Select
+            strValue = Replace(strValue, vbCrLf, "")
+            strValue = Replace(strValue, vbCr, "")
+            strValue = Replace(strValue, vbLf, "")
+            Return Trim(strValue)
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Private Function FnVerifyChildPage()
+        Try
+            If Request.QueryString("CHILD") Is Nothing Then
+                IsChildPage = False
+            ElseIf Request.QueryString("CHILD") = "YES" Then
+                IsChildPage = True
+            ElseIf Request.QueryString("CHILD") = "NO" Then
+                IsChildPage = False
+            End If
+            ViewState("IsChildPage") = IsChildPage
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Private Function FnGetItAction()
+        Try
+            Dim StrPgUrl As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            If Not Session(StrPgUrl & "PrntTlBarAXN") Is Nothing Then
+                If Not Session(StrPgUrl & "CALLED") Is Nothing Then
+                    FnChangeColValues("evOprtnTag", Session(StrPgUrl & "PrntTlBarAXN"), False)
+                    ProcRetKeyFldValFrmSes(Session(StrPgUrl & "CALLED"))
+                End If
+            End If
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Private Function FnOMTaskGroupsProp(ByVal dsFlds As DataSet) As String
+        Try
+            Dim StrTskScripts As String
+            Dim intCount, intDsRwCnt As Integer
+            Dim Action, EnblCtrl, HideCtrl, RdOnlyCtrl, RwHdCtrl, ClrCtrl, FocusToCtrl As String
+            Dim DSrow As DataRow
+            intDsRwCnt = dsFlds.Tables("TBLOMTASK").Rows.Count - 1
+            For intCount = 0 To intDsRwCnt
+                DSrow = dsFlds.Tables("TBLOMTASK").Rows(intCount)
+                Action = Trim(FnChkDBNull(DSrow.Item("CTLID"), "String"))
+                EnblCtrl = LCase(Trim(FnChkDBNull(DSrow.Item("ENABLE"), "String")))
+                HideCtrl = LCase(Trim(FnChkDBNull(DSrow.Item("VISIBLE"), "String")))
+                RdOnlyCtrl = LCase(Trim(FnChkDBNull(DSrow.Item("READONLY"), "String")))
+                RwHdCtrl = LCase(Trim(FnChkDBNull(DSrow.Item("ROWHIDE"), "String")))
+                ClrCtrl = LCase(Trim(FnChkDBNull(DSrow.Item("CLEARCTL"), "String")))
+                FocusToCtrl = Trim(FnChkDBNull(DSrow.Item("FOCUSTOCTRL"), "String"))
+                If Action <> "" Then
+                    StrTskScripts = StrTskScripts & "FnTaskGroupsProp('" & _
+                        Action & "','" & EnblCtrl & "','" & HideCtrl & "','" & _
+                        RdOnlyCtrl & "','" & RwHdCtrl & "','" & ClrCtrl & "')" & vbNewLine
+                    If FocusToCtrl <> "" Then
+                        ViewState("FocusToCtrl") = FocusToCtrl
+                        SetFocus(FocusToCtrl)
+                    End If
+                End If
+                DSrow = Nothing
+            Next
+            Return StrTskScripts
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Private Function FnGetOMTaskGroup(ByVal dsFlds As DataSet)
+        Try
+            Dim StrTskScripts As String
+            StrTskScripts = FnOMTaskGroupsProp(dsFlds)
+            If StrTskScripts <> "" Then
+                If Not IsStartupScriptRegistered("OMTask") Then
+                    ViewState("OMTaskGroup") = StrTskScripts
+                    ProcRegStartOMTask(StrTskScripts, False)
+                Else
+                    ViewState("OMTaskGroup") = StrTskScripts
+                    ProcRegStartOMTask(StrTskScripts, True)
+                End If
+            End If
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Private Function FnAsgnCaptn(ByRef xmlDoc As System.Xml.XmlDocument, _
+                                 ByVal strCaptn As String, _
+                                 ByVal StrName As String, _
+                                 ByVal ResValue As String) As String
+        Try
+            Dim nodPgeCtls As System.Xml.XmlNodeList
+            Dim nodPgeCtl As System.Xml.XmlNode
+            Dim Value As String
+            Dim cvalue As Boolean = False
+            'Multilingual Display Message
+            If ResValue <> Nothing Then
+                Value = "DETAIL/Table[PageCtlName='" & StrName & "']/PageCtlName"
+                nodPgeCtl = xmlDoc.SelectSingleNode(Value)
+                If Not IsNothing(nodPgeCtl) Then
+                    nodPgeCtls = nodPgeCtl.ParentNode.SelectNodes("PageCtlCaption")
+                    If nodPgeCtls.Count > 0 Then
+                        nodPgeCtls.Item(0).InnerText = ResValue
+                        cvalue = True
+                    End If
+                End If
+            End If
+            If cvalue = True Then
+                Return ResValue
+            Else
+                Return strCaptn
+            End If
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Private Function FnRecModifyStatus(Optional ByVal IsFrmErrMsg As Boolean = False)
+        Try
+            Dim StrCompare() As String
+            Dim HdnStrCompare() As String
+            If Not IsFrmErrMsg Then
+                If HdnDynTlBrChange.Value <> "" Then
+                    StrCompare = Split(HdnDynTlBrChange.Value, "#")
+                    If StrCompare(0) <> ToolTxt.Value Then
+                        ViewState("DynTlBar") = HdnDynTlBrChange.Value
+                        HdnDynTlBrChange.Value = ""
+                    End If
+                End If
+            Else
+                If ViewState("DynTlBar") <> "" Then
+                    HdnStrCompare = Split(ViewState("DynTlBar"), "#")
+                    If HdnStrCompare(0) = ToolTxt.Value Then
+                        HdnDynTlBrChange.Value = ViewState("DynTlBar")
+                        ViewState("DynTlBar") = ""
+                    End If
+                End If
+            End If
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Private Function FnFillcombo(ByVal ctrlName As DropDownList, ByVal strPurpose As String)
+        Try
+            Dim Ds As DataSet
+            Dim strSelectedValue As String = ""
+            FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, False)
+            Ds = objTdll.FnXMLToDS(objOMan.FnRtnListItem(strPurpose, objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), False), "")
+            Dim dsItemList As DataTable
+            If Not IsNothing(ctrlName.SelectedItem) Then
+                strSelectedValue = ctrlName.SelectedItem.Value
+            End If
+            ctrlName.Items.Clear()
+            ctrlName.Items.Add(New ListItem("<Select>", ""))
+            If Ds.Tables.Count > 0 Then
+                dsItemList = Ds.Tables(0)
+                Dim nCount As Integer
+                For nCount = 0 To dsItemList.Rows.Count - 1
+                    If dsItemList.Columns.Count > 1 Then
+                        ctrlName.Items.Add(New ListItem(dsItemList.Rows(nCount).Item(0), dsItemList.Rows(nCount).Item(1)))
+                    Else
+                        ctrlName.Items.Add(New ListItem(dsItemList.Rows(nCount).Item(0), dsItemList.Rows(nCount).Item(0)))
+                    End If
+                Next
+                dsItemList = Nothing
+            End If
+            ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String")).Selected = True
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function ProcRetKeyFldValFrmSes(ByVal KeyWords As String)
+        Try
+            Dim intSessVarCount As Integer
+            Dim IntCount As Integer
+            Dim whereArray() As String
+            whereArray = Split(KeyWords, StrSeperator)
+            intSessVarCount = whereArray.Length - 1
+            For IntCount = 3 To intSessVarCount
+                Select Case IntCount
+                    Case 3
+                        TXTIBTNo.Text = whereArray(3).ToString
+                    Case 4
+                        TXTFASTxnID.Text = whereArray(4).ToString
+                    Case 5
+                        TXTBusnDt.Text = whereArray(5).ToString
+                End Select
+            Next
+            If whereArray.Length > 1 Then
+                Select Case whereArray(2)
+                    Case "C"
+                        ToolTxt.Value = "M"
+                    Case ""
+                        ToolTxt.Value = "Z"
+                    Case Else
+                        ToolTxt.Value = whereArray(2)
+                End Select
+                If Not Session("PRIMARYKEY") Is Nothing Then
+                    HDN_HDU_PK_ID.Value = Session("PRIMARYKEY")
+                    BtnParent.Visible = True
+                    FnToolbarActions(ToolTxt.Value, True)
+                End If
+                Session("PRIMARYKEY") = Nothing
+            Else
+                ToolTxt.Value = "Z"
+            End If
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnRetSessionVar()
+        Try
+            If StrScrType = "V" Then
+                ToolTxt.Value = "V"
+            Else
+                ToolTxt.Value = Session("ParentPgAction")
+            End If
+            FnChangeColValues("evOprtnTag", ToolTxt.Value, False)
+            FnAssignToDataset()
+        Catch
+            Throw
+        End Try
+    End Function
+
+#End Region
+
+#Region "FAS.OM CODE"
+
+    Public Function FnSaveValues()
+        Try
+            FnAssignToDataset()
+            FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, False)
+            Dim strRes() As String
+            strRes = objOMan.FnSetToDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), blnAllowOverride)
+            objXmlMsg.FuncGetXMLString(strRes(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
+            FnSaveValues = strRes(0)
+            FnExecuteTask(False)
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnRetValues() As String
+        Try
+            FnAssignToDataset()
+            FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, False)
+            Dim strRes() As String
+            strRes = objOMan.FnFetchFrmDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), blnAllowOverride)
+            objXmlMsg.FuncGetXMLString(strRes(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
+            FnRetValues = strRes(0)
+            FnExecuteTask(False)
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnGetUnauthorised() As String
+        Try
+            FnAssignToDataset()
+            FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, False)
+            Dim strRes() As String
+            strRes = objOMan.FnFetchFrmDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), blnAllowOverride)
+            objXmlMsg.FuncGetXMLString(strRes(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
+            FnGetUnauthorised = strRes(0)
+            FnExecuteTask(False)
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnGetHistoryValues() As String
+        Try
+            FnAssignToDataset()
+            FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, False)
+            Dim strRes() As String
+            strRes = objOMan.FnFetchFrmDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), blnAllowOverride)
+            objXmlMsg.FuncGetXMLString(strRes(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
+            FnGetHistoryValues = strRes(0)
+            FnExecuteTask(False)
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnGetDraftValues() As String
+        Try
+            FnAssignToDataset()
+            FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, False)
+            Dim strRes() As String
+            strRes = objOMan.FnFetchFrmDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), blnAllowOverride)
+            objXmlMsg.FuncGetXMLString(strRes(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
+            FnGetDraftValues = strRes(0)
+            FnExecuteTask(False)
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnDeleteValues() As String
+        Try
+            FnAssignToDataset()
+            FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, False)
+            Dim strRes() As String
+            strRes = objOMan.FnDeleteFrmDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), blnAllowOverride)
+            objXmlMsg.FuncGetXMLString(strRes(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
+            FnDeleteValues = strRes(0)
+            FnExecuteTask(False)
+        Catch
+            Throw
+        End Try
+    End Function
+
+#End Region
+
+#Region "Dataset"
+
+    ' The screen's dataset: TBLCONTROL (IBT number, the grid of lines, the entry amounts),
+    ' INT_tMiscTxnHdr (the voucher, type IBT), INT_tMiscTxnDet (the entry line), TBLCONTROLDEF and
+    ' TBLOMTASK, one row each.
+    Public Function FnInitDataset()
+        Try
+            Dim objdr As Data.DataRow
+            Dim objdc As Data.DataColumnCollection
+            dsFlds = New Data.DataSet
+            dsFlds.DataSetName = "DETAIL"
+
+            dsFlds.Tables.Add("TBLCONTROL")
+            objdr = dsFlds.Tables("TBLCONTROL").NewRow
+            dsFlds.Tables("TBLCONTROL").Rows.Add(objdr)
+            objdc = dsFlds.Tables("TBLCONTROL").Columns
+            With objdc
+                .Add("IBTNo", Type.GetType("System.String"))
+                .Add("TranDet_GrdXml", Type.GetType("System.String"))
+                .Add("TranDet_TotXml", Type.GetType("System.String"))
+                .Add("TranDet_DelRows", Type.GetType("System.String"))
+                .Add("TranDet_GridRecCnt", Type.GetType("System.Int32"))
+                .Add("DrAmt", Type.GetType("System.Double"))
+                .Add("CrAmt", Type.GetType("System.Double"))
+                .Add("OprBrID", Type.GetType("System.String"))
+                .Add("BOID", Type.GetType("System.String"))
+            End With
+
+            dsFlds.Tables.Add("INT_tMiscTxnHdr")
+            objdr = dsFlds.Tables("INT_tMiscTxnHdr").NewRow
+            dsFlds.Tables("INT_tMiscTxnHdr").Rows.Add(objdr)
+            objdc = dsFlds.Tables("INT_tMiscTxnHdr").Columns
+            With objdc
+                .Add("FASTxnID", Type.GetType("System.String"))
+                .Add("VchType", Type.GetType("System.String"))
+                .Add("IBTNo", Type.GetType("System.String"))
+                .Add("BusnDt", Type.GetType("System.String"))
+                .Add("InsGrpID", Type.GetType("System.String"))
+            End With
+
+            dsFlds.Tables.Add("INT_tMiscTxnDet")
+            objdr = dsFlds.Tables("INT_tMiscTxnDet").NewRow
+            dsFlds.Tables("INT_tMiscTxnDet").Rows.Add(objdr)
+            objdc = dsFlds.Tables("INT_tMiscTxnDet").Columns
+            With objdc
+                .Add("TxnType", Type.GetType("System.String"))
+                .Add("TxnCyID", Type.GetType("System.String"))
+                .Add("ValueDt", Type.GetType("System.String"))
+                .Add("DBrID", Type.GetType("System.String"))
+                .Add("BrID", Type.GetType("System.String"))
+                .Add("DPrdID", Type.GetType("System.String"))
+                .Add("PrdID", Type.GetType("System.String"))
+                .Add("DGlHeadID", Type.GetType("System.String"))
+                .Add("GlHeadID", Type.GetType("System.String"))
+                .Add("DAcctID", Type.GetType("System.String"))
+                .Add("AcctID", Type.GetType("System.String"))
+                .Add("Narration", Type.GetType("System.String"))
+                .Add("TxnInsGrpSlNo", Type.GetType("System.String"))
+                .Add("TxnIDHdr", Type.GetType("System.String"))
+                .Add("OptnType", Type.GetType("System.String"))
+                .Add("OptnTypeID", Type.GetType("System.String"))
+                .Add("OptnID", Type.GetType("System.String"))
+            End With
+
+            dsFlds.Tables.Add("TBLCONTROLDEF")
+            objdr = dsFlds.Tables("TBLCONTROLDEF").NewRow
+            dsFlds.Tables("TBLCONTROLDEF").Rows.Add(objdr)
+            objdc = dsFlds.Tables("TBLCONTROLDEF").Columns
+            With objdc
+                .Add("HDU_PK_ID", Type.GetType("System.String"))
+                .Add("URL", Type.GetType("System.String"))
+                .Add("DynTlBrChange", Type.GetType("System.String"))
+                .Add("DisableAll", Type.GetType("System.String"))
+            End With
+
+            dsFlds.Tables.Add("TBLOMTASK")
+            objdr = dsFlds.Tables("TBLOMTASK").NewRow
+            dsFlds.Tables("TBLOMTASK").Rows.Add(objdr)
+            objdc = dsFlds.Tables("TBLOMTASK").Columns
+            With objdc
+                .Add("CTLID", Type.GetType("System.String"))
+                .Add("ENABLE", Type.GetType("System.String"))
+                .Add("VISIBLE", Type.GetType("System.String"))
+                .Add("READONLY", Type.GetType("System.String"))
+                .Add("ROWHIDE", Type.GetType("System.String"))
+                .Add("CLEARCTL", Type.GetType("System.String"))
+                .Add("FOCUSTOCTRL", Type.GetType("System.String"))
+            End With
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnAssignToDataset()
+        Try
+            Dim objdr As Data.DataRow
+            If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
+                objdr = dsFlds.Tables("TBLCONTROL").NewRow
+                dsFlds.Tables("TBLCONTROL").Rows.Add(objdr)
+            End If
+            With dsFlds.Tables("TBLCONTROL").Rows(0)
+                .Item("IBTNo") = TXTIBTNo.Text.ToString
+                .Item("TranDet_GrdXml") = GRDTranDet.GetGridXml
+                .Item("TranDet_TotXml") = GRDTranDet.GetTotXml
+                .Item("TranDet_DelRows") = GRDTranDet.GetDelRows
+                .Item("TranDet_GridRecCnt") = GRDTranDet.GetRecCnt
+                .Item("DrAmt") = TTNDrAmt.NumericValue
+                .Item("CrAmt") = TTNCrAmt.NumericValue
+                .Item("OprBrID") = HDNOprBrID.Value.ToString
+                .Item("BOID") = HDNBOID.Value.ToString
+            End With
+
+            If dsFlds.Tables("INT_tMiscTxnHdr").Rows.Count <= 0 Then
+                objdr = dsFlds.Tables("INT_tMiscTxnHdr").NewRow
+                dsFlds.Tables("INT_tMiscTxnHdr").Rows.Add(objdr)
+            End If
+            With dsFlds.Tables("INT_tMiscTxnHdr").Rows(0)
+                .Item("FASTxnID") = TXTFASTxnID.Text.ToString
+                .Item("VchType") = "IBT"
+                .Item("IBTNo") = TXTIBTNo.Text.ToString
+                .Item("BusnDt") = TXTBusnDt.Text.ToString
+                .Item("InsGrpID") = HDNInsGrpID.Value.ToString
+            End With
+
+            If dsFlds.Tables("INT_tMiscTxnDet").Rows.Count <= 0 Then
+                objdr = dsFlds.Tables("INT_tMiscTxnDet").NewRow
+                dsFlds.Tables("INT_tMiscTxnDet").Rows.Add(objdr)
+            End If
+            With dsFlds.Tables("INT_tMiscTxnDet").Rows(0)
+                .Item("TxnType") = CBOTxnType.SelectedItem.Value.ToString
+                .Item("TxnCyID") = CBOTxnCyID.SelectedItem.Value.ToString
+                .Item("ValueDt") = TTDValueDt.Text.ToString
+                .Item("DBrID") = DTXTBrID.Text.ToString
+                .Item("BrID") = TXTBrID.Text.ToString
+                .Item("DPrdID") = DTXTPrdID.Text.ToString
+                .Item("PrdID") = TXTPrdID.Text.ToString
+                .Item("DGlHeadID") = DTXTGlHeadID.Text.ToString
+                .Item("GlHeadID") = TXTGlHeadID.Text.ToString
+                .Item("DAcctID") = DTXTAcctID.Text.ToString
+                .Item("AcctID") = TXTAcctID.Text.ToString
+                .Item("Narration") = objEncoder.Encode(MULNarration.Text.ToString)
+                .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value.ToString
+                .Item("TxnIDHdr") = HDNTxnIDHdr.Value.ToString
+                .Item("OptnType") = HDNOptnType.Value.ToString
+                .Item("OptnTypeID") = HDNOptnTypeID.Value.ToString
+                .Item("OptnID") = HDNOptnID.Value.ToString
+            End With
+
+            If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
+                objdr = dsFlds.Tables("TBLCONTROLDEF").NewRow
+                dsFlds.Tables("TBLCONTROLDEF").Rows.Add(objdr)
+            End If
+            With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
+                .Item("URL") = HDN_URL.Value.ToString
+                .Item("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
+                .Item("DisableAll") = HDNDisableAll.Value.ToString
+            End With
+
+            If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then
+                objdr = dsFlds.Tables("TBLOMTASK").NewRow
+                dsFlds.Tables("TBLOMTASK").Rows.Add(objdr)
+            End If
+            ProcClearOMTaskDS(dsFlds)
+        Catch
+            Throw
+        End Try
+    End Function
+
+    ' The IBT number shown is the voucher's (INT_tMiscTxnHdr) once one is opened, else the one typed.
+    Public Function FnRetriveFromDs()
+        Try
+            sbRecStatus.InnerText = FnRtnColValue("evRecStatus")
+            sbRecModifiedStatus.InnerText = FnRtnColValue("evRecModifiedStatus")
+            sbModifiedBy.InnerText = FnRtnColValue("evModifiedBy")
+            sbModifiedDate.InnerText = FnRtnColValue("evModifiedDate")
+
+            Dim objdr As Data.DataRow
+            If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
+                objdr = dsFlds.Tables("TBLCONTROL").NewRow
+                dsFlds.Tables("TBLCONTROL").Rows.Add(objdr)
+            End If
+            With dsFlds.Tables("TBLCONTROL").Rows(0)
+                TXTIBTNo.Text = FnChkDBNull(.Item("IBTNo"), "String")
+                GRDTranDet.GetGridXml = FnChkDBNull(.Item("TranDet_GrdXml"), "String")
+                GRDTranDet.GetTotXml = FnChkDBNull(.Item("TranDet_TotXml"), "String")
+                GRDTranDet.GetDelRows = FnChkDBNull(.Item("TranDet_DelRows"), "String")
+                GRDTranDet.GetRecCnt = FnChkDBNull(.Item("TranDet_GridRecCnt"), "Int32")
+                TTNDrAmt.Text = FnChkDBNull(.Item("DrAmt"), "Double")
+                TTNCrAmt.Text = FnChkDBNull(.Item("CrAmt"), "Double")
+                HDNOprBrID.Value = FnChkDBNull(.Item("OprBrID"), "String")
+                HDNBOID.Value = FnChkDBNull(.Item("BOID"), "String")
+            End With
+
+            If dsFlds.Tables("INT_tMiscTxnHdr").Rows.Count <= 0 Then
+                objdr = dsFlds.Tables("INT_tMiscTxnHdr").NewRow
+                dsFlds.Tables("INT_tMiscTxnHdr").Rows.Add(objdr)
+            End If
+            With dsFlds.Tables("INT_tMiscTxnHdr").Rows(0)
+                TXTFASTxnID.Text = FnChkDBNull(.Item("FASTxnID"), "String")
+                If FnChkDBNull(.Item("IBTNo"), "String") <> "" Then TXTIBTNo.Text = FnChkDBNull(.Item("IBTNo"), "String")
+                TXTBusnDt.Text = FnChkDBNull(.Item("BusnDt"), "String")
+                HDNInsGrpID.Value = FnChkDBNull(.Item("InsGrpID"), "String")
+            End With
+
+            If dsFlds.Tables("INT_tMiscTxnDet").Rows.Count <= 0 Then
+                objdr = dsFlds.Tables("INT_tMiscTxnDet").NewRow
+                dsFlds.Tables("INT_tMiscTxnDet").Rows.Add(objdr)
+            End If
+            With dsFlds.Tables("INT_tMiscTxnDet").Rows(0)
+                CBOTxnType.ClearSelection()
+                CBOTxnType.Items.FindByValue(FnChkDBNull(.Item("TxnType"), "String")).Selected = True
+                CBOTxnCyID.ClearSelection()
+                CBOTxnCyID.Items.FindByValue(FnChkDBNull(.Item("TxnCyID"), "String")).Selected = True
+                TTDValueDt.Text = FnChkDBNull(.Item("ValueDt"), "String")
+                DTXTBrID.Text = FnChkDBNull(.Item("DBrID"), "String")
+                TXTBrID.Text = FnChkDBNull(.Item("BrID"), "String")
+                DTXTPrdID.Text = FnChkDBNull(.Item("DPrdID"), "String")
+                TXTPrdID.Text = FnChkDBNull(.Item("PrdID"), "String")
+                DTXTGlHeadID.Text = FnChkDBNull(.Item("DGlHeadID"), "String")
+                TXTGlHeadID.Text = FnChkDBNull(.Item("GlHeadID"), "String")
+                DTXTAcctID.Text = FnChkDBNull(.Item("DAcctID"), "String")
+                TXTAcctID.Text = FnChkDBNull(.Item("AcctID"), "String")
+                MULNarration.Text = objEncoder.Decode(FnChkDBNull(.Item("Narration"), "String"))
+                HDNTxnInsGrpSlNo.Value = FnChkDBNull(.Item("TxnInsGrpSlNo"), "String")
+                HDNTxnIDHdr.Value = FnChkDBNull(.Item("TxnIDHdr"), "String")
+                HDNOptnType.Value = FnChkDBNull(.Item("OptnType"), "String")
+                HDNOptnTypeID.Value = FnChkDBNull(.Item("OptnTypeID"), "String")
+                HDNOptnID.Value = FnChkDBNull(.Item("OptnID"), "String")
+            End With
+
+            If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
+                objdr = dsFlds.Tables("TBLCONTROLDEF").NewRow
+                dsFlds.Tables("TBLCONTROLDEF").Rows.Add(objdr)
+            End If
+            With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
+                HDN_HDU_PK_ID.Value = FnChkDBNull(.Item("HDU_PK_ID"), "String")
+                HDN_URL.Value = FnChkDBNull(.Item("URL"), "String")
+                HdnDynTlBrChange.Value = FnChkDBNull(.Item("DynTlBrChange"), "String")
+                HDNDisableAll.Value = FnChkDBNull(.Item("DisableAll"), "String")
+            End With
+
+            If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then
+                objdr = dsFlds.Tables("TBLOMTASK").NewRow
+                dsFlds.Tables("TBLOMTASK").Rows.Add(objdr)
+            End If
+            FnGetOMTaskGroup(dsFlds)
+        Catch
+            Throw
+        End Try
+    End Function
+
+#End Region
+
+#Region "Control Manipulation Functions"
+
+    Public Function FnClearParentFrmCtls()
+        Try
+
+        Catch
+            Throw
+        End Try
+    End Function
+
+    ' The entry fields; the currency, value date, branch and business date stay for the next entry.
+    Public Function FnClearCtls()
+        Try
+            GRDTranDet.ClearGrid()
+            CBOTxnType.ClearSelection()
+            TTNDrAmt.Text = ""
+            TTNCrAmt.Text = ""
+            DTXTPrdID.Text = ""
+            TXTPrdID.Text = ""
+            DTXTGlHeadID.Text = ""
+            TXTGlHeadID.Text = ""
+            DTXTAcctID.Text = ""
+            TXTAcctID.Text = ""
+            MULNarration.Text = ""
+            HDNInsGrpID.Value = ""
+            HDNTxnInsGrpSlNo.Value = ""
+            HDNTxnIDHdr.Value = ""
+            HDNOptnType.Value = ""
+            HDNOptnTypeID.Value = ""
+            HDNOptnID.Value = ""
+            HDNBOID.Value = ""
+            HDN_HDU_PK_ID.Value = ""
+            HDN_URL.Value = ""
+            HdnDynTlBrChange.Value = ""
+            HDNDisableAll.Value = ""
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnClearParentFrmKeyCtls()
+        Try
+
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnClearKeyCtls()
+        Try
+            TXTIBTNo.Text = ""
+            TXTFASTxnID.Text = ""
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnFocusToFirstCtl()
+        Try
+            If CBOTxnType.Enabled = True Then
+                SetFocus("CBOTxnType")
+            End If
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnEnableParentFrmCtls(ByVal Enabled As Boolean)
+        Try
+
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnEnableCtls(ByVal Enabled As Boolean)
+        Try
+            GRDTranDet.Enabled = Enabled
+            btnAddToGRDTranDet.Disabled = Not Enabled
+            CBOTxnType.Enabled = Enabled
+            TTNDrAmt.Enabled = Enabled
+            TTNCrAmt.Enabled = Enabled
+            CBOTxnCyID.Enabled = Enabled
+            TTDValueDt.Enabled = Enabled
+            TXTBrID.Enabled = Enabled
+            TXTPrdID.Enabled = Enabled
+            TXTGlHeadID.Enabled = Enabled
+            TXTAcctID.Enabled = Enabled
+            MULNarration.Enabled = Enabled
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnEnableBtnCtls(ByVal Enabled As Boolean)
+        Try
+
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnEnableParentFrmKeyCtls(ByVal Enabled As Boolean)
+        Try
+
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnEnableKeyCtls(ByVal Enabled As Boolean)
+        Try
+            TXTIBTNo.Enabled = Enabled
+            TXTFASTxnID.Enabled = Enabled
+            TXTBusnDt.Enabled = Enabled
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnEnableParentFrmSubKeyCtls(ByVal Enabled As Boolean)
+        Try
+
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnEnableSubKeyCtls(ByVal Enabled As Boolean)
+        Try
+            TTFTXTIBTNo.Disabled = Not Enabled
+            TTFTXTFASTxnID.Disabled = Not Enabled
+            TTFTXTIBTNo.Attributes.Remove("Class")
+            TTFTXTFASTxnID.Attributes.Remove("Class")
+            If Enabled Then
+                TTFTXTIBTNo.Attributes.Add("Class", "find")
+                TTFTXTFASTxnID.Attributes.Add("Class", "find")
+            Else
+                TTFTXTIBTNo.Attributes.Add("Class", "finddisabled")
+                TTFTXTFASTxnID.Attributes.Add("Class", "finddisabled")
+            End If
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnEnableParentFrmSubCtls(ByVal Enabled As Boolean)
+        Try
+
+        Catch
+            Throw
+        End Try
+    End Function
+
+    Public Function FnEnableSubCtls(ByVal Enabled As Boolean)
+        Try
+            TTFTXTBrID.Disabled = Not Enabled
+            TTFTXTPrdID.Disabled = Not Enabled
+            TTFTXTAcctID.Disabled = Not Enabled
+            TTFTXTGlHeadID.Disabled = Not Enabled
+            TTFTXTBrID.Attributes.Remove("Class")
+            TTFTXTPrdID.Attributes.Remove("Class")
+            TTFTXTAcctID.Attributes.Remove("Class")
+            TTFTXTGlHeadID.Attributes.Remove("Class")
+            If Enabled Then
+                TTFTXTBrID.Attributes.Add("Class", "find")
+                TTFTXTPrdID.Attributes.Add("Class", "find")
+                TTFTXTAcctID.Attributes.Add("Class", "find")
+                TTFTXTGlHeadID.Attributes.Add("Class", "find")
+            Else
+                TTFTXTBrID.Attributes.Add("Class", "finddisabled")
+                TTFTXTPrdID.Attributes.Add("Class", "finddisabled")
+                TTFTXTAcctID.Attributes.Add("Class", "finddisabled")
+                TTFTXTGlHeadID.Attributes.Add("Class", "finddisabled")
+            End If
+        Catch
+            Throw
+        End Try
+    End Function
+
+#End Region
+
+End Class
+End Namespace
