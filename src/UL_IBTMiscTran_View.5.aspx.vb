@@ -4,7 +4,6 @@ Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports System.Web.UI.HtmlControls
 Imports System.Xml
-Imports System.String
 Imports System.Math
 Imports System.Decimal
 Imports System.DateTime

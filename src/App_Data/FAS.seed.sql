@@ -63,3 +63,8 @@ INSERT INTO FRW_tResource VALUES ('FAS180_ChequeDt', 'EN', 'CAPTION', 'Cheque Da
 INSERT INTO SAM_tMenu VALUES ('FAS181', 'FAS', 'UL_IBTMiscTran_Add', 'IBT Miscellaneous Business Operation', 'FAS > IBT Miscellaneous Business Operation', '/UL_IBTMiscTran_Add.aspx', 'S', 'IBT', 'N', 181);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS181', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS181_PGCaption', 'EN', 'CAPTION', 'IBT Miscellaneous Business Operation');
+
+-- OM: UL_IBTMiscTran_View
+INSERT INTO SAM_tMenu VALUES ('FAS182', 'FAS', 'UL_IBTMiscTran_View', 'IBT Miscellaneous Business Operation View', 'FAS > IBT Miscellaneous Business Operation View', '/UL_IBTMiscTran_View.aspx', 'S', 'IBTV', 'V', 182);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS182', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS182_PGCaption', 'EN', 'CAPTION', 'IBT Miscellaneous Business Operation View');

@@ -1,0 +1,80 @@
+<%@ Page Inherits="WELNONO.UL_IBTMiscTran_View" %>
+<%@ Register TagPrefix="tt" Namespace="TTtext.FRW" Assembly="WELNONO" %>
+<%@ Register TagPrefix="td2" Namespace="TTDateWeb.TTControl" Assembly="WELNONO" %>
+<%@ Register TagPrefix="grd" Namespace="WELNONOFRW.FRW.TTTableControl" Assembly="WELNONO" %>
+<%@ Register TagPrefix="sel" Namespace="TTSelector" Assembly="WELNONO" %>
+<html>
+<head>
+  <title>IBT Miscellaneous Business Operation View</title>
+  <link rel="stylesheet" href="/Includes/FAS.css" />
+  <script type="text/javascript" src="/Includes/FAS.js"></script>
+</head>
+<body>
+<form id="form1" runat="server">
+<table class="hdr"><tr><td id="tdMenuPath" runat="server"></td><td id="tdBankName" runat="server"></td><td id="tdPrdDesc" runat="server"></td><td id="tdBusDt" runat="server"></td><td><asp:Label ID="LBLCmpName" runat="server" /></td></tr></table>
+<h2><asp:Label ID="LTXTPGCaption" runat="server" /></h2>
+<div id="divToolBar"></div>
+<input type="text" id="txtGetIt" runat="server" />
+<input type="button" id="btnGetIt" runat="server" value="GetIt" style="display:none" />
+<input type="button" id="btnChildMnu" runat="server" value="ChildMnu" />
+<input type="button" id="BtnParent" runat="server" value="Parent" />
+<input type="button" id="BtnClose" runat="server" value="Close" />
+<input type="button" id="BtnHome" runat="server" value="Home" />
+<input type="button" id="BtnLogout" runat="server" value="Logout" />
+<input type="button" id="BtnExit" runat="server" value="Exit" />
+<input type="button" id="BtnHelp" runat="server" value="Help" />
+<div id="divKeyF" runat="server"><table>
+  <tr><td><asp:Label ID="LTXTIBTNo" runat="server" /></td><td><tt:TTtext ID="TXTIBTNo" runat="server" /> <input type="button" id="TTFTXTIBTNo" runat="server" value="..." /></td><td><asp:Label ID="VTXTIBTNo" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTFASTxnID" runat="server" /></td><td><tt:TTtext ID="TXTFASTxnID" runat="server" /> <input type="button" id="TTFTXTFASTxnID" runat="server" value="..." /></td><td><asp:Label ID="VTXTFASTxnID" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTBusnDt" runat="server" /></td><td><tt:TTtext ID="TXTBusnDt" runat="server" /></td><td><asp:Label ID="VTXTBusnDt" runat="server" /></td></tr>
+</table></div>
+<div id="divDet" runat="server"><table>
+  <tr><td></td><td><grd:Grid ID="GRDTranDet" runat="server" Columns="TxnType,TxnCyID,ValueDt,BrID,PrdID,GlHeadID,AcctID,DrAmt,CrAmt,Narration" Fields="VLBTxnType,VLBTxnCyID,VLBValueDt,VLBBrID,VLBPrdID,VLBGlHeadID,VLBAcctID,VLBDrAmt,VLBCrAmt,MULNarration" /> <input type="button" id="btnAddToGRDTranDet" runat="server" value="+" /></td><td><asp:Label ID="VGRDTranDet" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LMULNarration" runat="server" /></td><td><asp:TextBox ID="MULNarration" runat="server" TextMode="MultiLine" Rows="2" /></td></tr>
+  <tr><td><asp:Label ID="LVLBAcctID" runat="server" /></td><td><asp:TextBox ID="VLBAcctID" runat="server" /> <asp:TextBox ID="DVLBAcctID" runat="server" /></td><td><asp:Label ID="VVLBAcctID" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LVLBBrID" runat="server" /></td><td><asp:TextBox ID="VLBBrID" runat="server" /> <asp:TextBox ID="DVLBBrID" runat="server" /></td><td><asp:Label ID="VVLBBrID" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LVLBCrAmt" runat="server" /></td><td><asp:TextBox ID="VLBCrAmt" runat="server" /></td><td><asp:Label ID="VVLBCrAmt" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LVLBDrAmt" runat="server" /></td><td><asp:TextBox ID="VLBDrAmt" runat="server" /></td><td><asp:Label ID="VVLBDrAmt" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LVLBGlHeadID" runat="server" /></td><td><asp:TextBox ID="VLBGlHeadID" runat="server" /> <asp:TextBox ID="DVLBGlHeadID" runat="server" /></td><td><asp:Label ID="VVLBGlHeadID" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LVLBPrdID" runat="server" /></td><td><asp:TextBox ID="VLBPrdID" runat="server" /> <asp:TextBox ID="DVLBPrdID" runat="server" /></td><td><asp:Label ID="VVLBPrdID" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LVLBTxnCyID" runat="server" /></td><td><asp:TextBox ID="VLBTxnCyID" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LVLBTxnType" runat="server" /></td><td><asp:TextBox ID="VLBTxnType" runat="server" /></td><td><asp:Label ID="VVLBTxnType" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LVLBValueDt" runat="server" /></td><td><asp:TextBox ID="VLBValueDt" runat="server" /></td><td><asp:Label ID="VVLBValueDt" runat="server" /></td></tr>
+</table>
+</div>
+<table class="status"><tr><td id="sbModifiedBy" runat="server"></td><td id="sbModifiedDate" runat="server"></td><td id="sbRecStatus" runat="server"></td><td id="sbRecModifiedStatus" runat="server"></td><td id="sbUsrPnl" runat="server"></td><td id="sbDatePnl" runat="server"></td><td id="sbOprTag" runat="server"></td></tr></table>
+<asp:Xml ID="Xml1" runat="server" />
+<asp:Xml ID="Xml2" runat="server" />
+<asp:Label ID="msgvalue" runat="server" />
+<input type="button" id="btnGHUHidden" runat="server" value="GHUHidden" style="display:none" />
+<input type="hidden" id="HDNCommon" runat="server" />
+<input type="hidden" id="HdnPageQryStrVal" runat="server" />
+<input type="hidden" id="HdnScrType" runat="server" />
+<input type="hidden" id="HdnErrMsgvalue" runat="server" />
+<input type="button" id="btnHdnErrMsg" runat="server" value="HdnErrMsg" style="display:none" />
+<input type="button" id="btnToolHidden" runat="server" value="ToolHidden" style="display:none" />
+<input type="hidden" id="ToolTxt" runat="server" />
+<input type="button" id="btnHidden" runat="server" value="Hidden" style="display:none" />
+<input type="hidden" id="PrevToolTxt" runat="server" />
+<input type="hidden" id="HdnErrMsgTxt" runat="server" />
+<input type="hidden" id="HdnMenuID" runat="server" />
+<input type="hidden" id="HdnScreenID" runat="server" />
+<input type="hidden" id="Hdnxml" runat="server" />
+<input type="hidden" id="hdndt" runat="server" />
+<asp:Label ID="sbProcess" runat="server" />
+<input type="hidden" id="HdnStrTag" runat="server" />
+<input type="hidden" id="HDN_HDU_PK_ID" runat="server" />
+<input type="hidden" id="HdnDynTlBrChange" runat="server" />
+<input type="hidden" id="HDN_URL" runat="server" />
+<input type="hidden" id="hdnGrdRecStatus" runat="server" />
+<input type="hidden" id="HDNBOID" runat="server" />
+<input type="hidden" id="HDNInsGrpID" runat="server" />
+<input type="hidden" id="HDNOprBrID" runat="server" />
+<input type="hidden" id="HDNOptnID" runat="server" />
+<input type="hidden" id="HDNOptnType" runat="server" />
+<input type="hidden" id="HDNOptnTypeID" runat="server" />
+<input type="hidden" id="HDNTxnIDHdr" runat="server" />
+<input type="hidden" id="HDNTxnInsGrpSlNo" runat="server" />
+</form>
+</body>
+</html>
