@@ -19,6 +19,7 @@ CREATE TABLE FRW_tAuditTrail (AuditId INTEGER PRIMARY KEY AUTOINCREMENT, UnqId T
 -- receipt voucher; RecStatus F draft, U unauthorised, A authorised, R rejected) and its lines (SlNo 1, 2, ...).
 CREATE TABLE INT_tMiscTxnHdr (FASTxnID TEXT PRIMARY KEY, VchType TEXT, IsRvrsl TEXT, BusnDt TEXT, InsGrpID TEXT, TTNDAcctlsas TEXT, cashamt TEXT,
     Attach TEXT, TXTtrBrID TEXT, TXTTrnACNo TEXT, TXTCHQSlNo TEXT, TXTCHQNo TEXT, TTDCHQDt TEXT, TXTInFavour TEXT,
+    IBTNo TEXT,
     RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT);
 CREATE TABLE INT_tMiscTxnDet (FASTxnID TEXT REFERENCES INT_tMiscTxnHdr(FASTxnID), SlNo INTEGER, TxnType TEXT, TxnCyID TEXT, ValueDt TEXT,
     DBrID TEXT, BrID TEXT, DPrdID TEXT, PrdID TEXT, DGlHeadID TEXT, GlHeadID TEXT, DAcctID TEXT, AcctID TEXT, DrAmt REAL, CrAmt REAL,
@@ -87,3 +88,17 @@ CREATE TABLE FAS_tGLCatgMst (CatgId TEXT PRIMARY KEY, CatgName TEXT);
 CREATE TABLE FAS_tGLHead (GLHeadId TEXT PRIMARY KEY, HeadName TEXT, HeadType TEXT, HeadCatg TEXT, TopLvlHeadId TEXT, PostedHead TEXT,
     DirectPosting TEXT, MultiCyId TEXT, CyId TEXT, HasLwLvl TEXT, CatgId TEXT, BALCATGID TEXT,
     RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT);
+-- OM: UL_BOEntry_Add
+-- Business operation entries (an instrument issued against an opposite branch/account): one row an entry (key
+-- InsGrpID, a running number; RecStatus F draft, U unauthorised, A authorised, R rejected) and the rows of its
+-- grid of transactions (SlNo 1, 2, ...).
+CREATE TABLE INT_tBOEntry (InsGrpID TEXT PRIMARY KEY, BusnDt TEXT, HeadType TEXT, OppBrId TEXT, DOppBrId TEXT, OppAcctId TEXT,
+    DOppAcctId TEXT, OppOprID TEXT, DOppOprID TEXT, OppPrdId TEXT, InstrNo TEXT, InstrDt TEXT, DrawnBr TEXT, DDrawnBr TEXT,
+    Favouring TEXT, DDAmount REAL, CommAmount REAL, ServiceTax REAL, ChequeNo TEXT, ChequeDt TEXT, Narration TEXT,
+    RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT);
+CREATE TABLE INT_tBOEntryDet (InsGrpID TEXT REFERENCES INT_tBOEntry(InsGrpID), SlNo INTEGER, HeadType TEXT, OppBrId TEXT,
+    OppAcctId TEXT, OppOprID TEXT, DDAmount REAL, CommAmount REAL, ServiceTax REAL, Narration TEXT, PRIMARY KEY (InsGrpID, SlNo));
+
+-- OM: UL_IBTMiscTran_Add, UL_IBTMiscTran_View
+-- They keep their vouchers in INT_tMiscTxnHdr/INT_tMiscTxnDet above (VchType IBT); the header's IBTNo (the IBT
+-- number) was added to its CREATE above.

@@ -233,3 +233,26 @@ INSERT INTO FRW_tResource VALUES ('FAS133_PGCaption', 'EN', 'CAPTION', 'Ledger E
 INSERT INTO FRW_tListItem VALUES ('OPT', 'GL Head', 'G', 1);
 INSERT INTO FRW_tListItem VALUES ('OPT', 'Account', 'A', 2);
 INSERT INTO FRW_tResource VALUES ('OMLED01', 'EN', 'MSG', 'Product {0} does not exist.');
+
+-- OM: UL_BOEntry_Add
+INSERT INTO SAM_tMenu VALUES ('FAS180', 'FAS', 'UL_BOEntry_Add', 'Business Operation Entry', 'FAS > Business Operation Entry', '/UL_BOEntry_Add.aspx', 'S', 'BOE', 'N', 180);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS180', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS180_PGCaption', 'EN', 'CAPTION', 'Business Operation Entry');
+INSERT INTO FRW_tResource VALUES ('OMBOE01', 'EN', 'MSG', 'Select the {0}.');
+INSERT INTO FRW_tResource VALUES ('OMBOE02', 'EN', 'MSG', 'Enter the {0} or the Account ID.');
+INSERT INTO FRW_tResource VALUES ('OMBOE03', 'EN', 'MSG', 'The {0} must be greater than zero.');
+INSERT INTO FRW_tResource VALUES ('OMBOE04', 'EN', 'MSG', 'The exchange amount and the service tax may not be below zero.');
+INSERT INTO FRW_tResource VALUES ('FAS180_HeadType', 'EN', 'CAPTION', 'Head Type');
+INSERT INTO FRW_tResource VALUES ('FAS180_BusnDt', 'EN', 'CAPTION', 'Business Date');
+INSERT INTO FRW_tResource VALUES ('FAS180_ChequeNo', 'EN', 'CAPTION', 'Cheque No');
+INSERT INTO FRW_tResource VALUES ('FAS180_ChequeDt', 'EN', 'CAPTION', 'Cheque Date');
+
+-- OM: UL_IBTMiscTran_Add
+INSERT INTO SAM_tMenu VALUES ('FAS181', 'FAS', 'UL_IBTMiscTran_Add', 'IBT Miscellaneous Business Operation', 'FAS > IBT Miscellaneous Business Operation', '/UL_IBTMiscTran_Add.aspx', 'S', 'IBT', 'N', 181);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS181', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS181_PGCaption', 'EN', 'CAPTION', 'IBT Miscellaneous Business Operation');
+
+-- OM: UL_IBTMiscTran_View
+INSERT INTO SAM_tMenu VALUES ('FAS182', 'FAS', 'UL_IBTMiscTran_View', 'IBT Miscellaneous Business Operation View', 'FAS > IBT Miscellaneous Business Operation View', '/UL_IBTMiscTran_View.aspx', 'S', 'IBTV', 'V', 182);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS182', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS182_PGCaption', 'EN', 'CAPTION', 'IBT Miscellaneous Business Operation View');
