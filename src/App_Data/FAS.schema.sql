@@ -18,7 +18,7 @@ CREATE TABLE FRW_tAuditTrail (AuditId INTEGER PRIMARY KEY AUTOINCREMENT, UnqId T
 -- Vouchers: one header row a voucher (key FASTxnID, a running number; VchType the screen that made it, CRV a cash
 -- receipt voucher; RecStatus F draft, U unauthorised, A authorised, R rejected) and its lines (SlNo 1, 2, ...).
 CREATE TABLE INT_tMiscTxnHdr (FASTxnID TEXT PRIMARY KEY, VchType TEXT, IsRvrsl TEXT, BusnDt TEXT, InsGrpID TEXT, TTNDAcctlsas TEXT, cashamt TEXT,
-    InstrTyp TEXT, InstrNo REAL, InstrAmt REAL, InstrDt TEXT, DrawnBnk TEXT, DrawnBr TEXT, ChequeNo REAL, Attach TEXT, preadvpay TEXT, EMICHG TEXT,
+    InstrTyp TEXT, InstrNo REAL, InstrAmt REAL, InstrDt TEXT, DrawnBnk TEXT, DrawnBr TEXT, ChequeNo REAL, preadvpay TEXT, EMICHG TEXT,
     Attach TEXT, TXTtrBrID TEXT, TXTTrnACNo TEXT, TXTCHQSlNo TEXT, TXTCHQNo TEXT, TTDCHQDt TEXT, TXTInFavour TEXT,
     IBTNo TEXT,
     RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT);

@@ -33,5 +33,10 @@ Public Class MiscTransAddBulkTests
         Dim renamed = Path.Combine(dir, "001_" & busnDt & "_" & id & ".pdf")
         Assert.True(File.Exists(renamed))
         File.Delete(renamed)
+        ' The View action opens the voucher on the voucher view.
+        site.Toolbar("Z")
+        site.Toolbar("V", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
+        Assert.Contains("/UL_MiscTrans_View.aspx", site.Url)
+        Assert.Equal(id, site.Field("TXTFASTxnID"))
     End Sub
 End Class

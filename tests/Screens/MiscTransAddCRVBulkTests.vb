@@ -20,5 +20,10 @@ Public Class MiscTransAddCRVBulkTests
         Assert.Equal("TENURE", site.Field("CBOEMI"))
         Assert.Contains("<TxnCyID>USD</TxnCyID>", site.Field("GRDTranDet"))
         Assert.Equal("<TOTALS><DrAmt>0.00</DrAmt><CrAmt>345.50</CrAmt></TOTALS>", site.Field("GRDTranDet_TotXml"))
+        ' The View action opens the voucher on the voucher view.
+        site.Toolbar("Z")
+        site.Toolbar("V", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        Assert.Contains("/UL_MiscTrans_View.aspx", site.Url)
+        Assert.Equal(m.Groups(1).Value, site.Field("TXTFASTxnID"))
     End Sub
 End Class
