@@ -27,7 +27,7 @@
   <tr><td><asp:Label ID="LTXTFASTxnID" runat="server" /></td><td><tt:TTtext ID="TXTFASTxnID" runat="server" /> <input type="button" id="TTFTXTFASTxnID" runat="server" value="..." /></td><td><asp:Label ID="VTXTFASTxnID" runat="server" /></td></tr>
   <tr><td><asp:Label ID="LLBLBusnDt" runat="server" /></td><td><asp:TextBox ID="LBLBusnDt" runat="server" /></td><td><asp:Label ID="VLBLBusnDt" runat="server" /></td></tr>
   <tr><td><asp:Label ID="LCBOInstrTypCd" runat="server" /></td><td><asp:DropDownList ID="CBOInstrTypCd" runat="server" /></td><td><asp:Label ID="VCBOInstrTypCd" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LCBOPreAdvpay" runat="server" /></td><td><asp:DropDownList ID="CBOPreAdvpay" runat="server"><asp:ListItem Value="">&lt;Select&gt;</asp:ListItem><asp:ListItem Value="P">Prepayment</asp:ListItem><asp:ListItem Value="A">Advance payment</asp:ListItem></asp:DropDownList></td><td><asp:Label ID="VCBOPreAdvpay" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LCBOPreAdvpay" runat="server" /></td><td><asp:DropDownList ID="CBOPreAdvpay" runat="server" /></td><td><asp:Label ID="VCBOPreAdvpay" runat="server" /></td></tr>
   <tr><td><asp:Label ID="LTTNInstrNo" runat="server" /></td><td><tt:TTtext ID="TTNInstrNo" runat="server" /></td><td><asp:Label ID="VTTNInstrNo" runat="server" /></td></tr>
   <tr><td><asp:Label ID="LTTCInstrAmt" runat="server" /></td><td><tt:TTtext ID="TTCInstrAmt" runat="server" /></td><td><asp:Label ID="VTTCInstrAmt" runat="server" /></td></tr>
   <tr><td><asp:Label ID="LTTDInstrDt_TEXT" runat="server" /></td><td><td2:TTDateWeb ID="TTDInstrDt" runat="server" /></td><td><asp:Label ID="VTTDInstrDt_TEXT" runat="server" /></td></tr>

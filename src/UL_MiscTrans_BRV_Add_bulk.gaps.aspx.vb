@@ -5,7 +5,8 @@ Imports WELNONOFRW.FRW
 ' The page events and control-binding functions that no piece of UL_MiscTrans_BRV_Add_bulk holds, written
 ' as the sibling bank receipt voucher screen (UL_MiscTrans_BRV_AddSO) has them, on this screen's own
 ' controls and dataset (see FnClearDataset in UL_MiscTrans_BRV_Add_bulk.6.aspx.vb: the header also holds
-' preadvpay, prepayment or advance payment, CBOPreAdvpay; each line EMICHG, the EMI change, CBOEMI).
+' preadvpay, prepayment or advance payment, CBOPreAdvpay, list PREADV as UL_MiscTrans_Add_bulk fills it;
+' each line EMICHG, the EMI change, CBOEMI).
 Namespace WELNONO
 Partial Public Class UL_MiscTrans_BRV_Add_bulk
     Inherits System.Web.UI.Page
@@ -111,6 +112,7 @@ Partial Public Class UL_MiscTrans_BRV_Add_bulk
                 FnFillcombo(CBOTxnType, "TXNTYP")
                 FnFillcombo(CBOTxnCyID, "CY")
                 FnFillcombo(CBOInstrTypCd, "ISTYP")
+                FnFillcombo(CBOPreAdvpay, "PREADV")
                 FnFillcombo(CBOEMI, "EMICHANGE")
 
                 Dim dtTTDValueDt As String = Format(TTDValueDt.Text, Global_asax.DateFormat)
