@@ -24,7 +24,12 @@ Public Class MiscTransAddBPVROTests
         ' With an office note the approval first gives the note its branch_date_number name.
         site.Toolbar("A")
         Assert.Equal("Record " & no & " authorised.", site.Message())
-        Assert.Equal("001_" & site.Field("LBLBusnDt") & "_" & no & ".pdf", site.Field("lblfilename"))
+        Dim renamed = "001_" & site.Field("LBLBusnDt").Replace("/", "-") & "_" & no & ".pdf"
+        Assert.Equal(renamed, site.Field("lblfilename"))
+        ' The approved voucher keeps the note's new name.
+        site.Toolbar("Z")
+        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", no}})
+        Assert.Equal(renamed, site.Field("lblfilename"))
     End Sub
 
     <Fact>

@@ -18,16 +18,9 @@ Namespace WELNONO.FAS.OM
         End Sub
 
         Public Shadows Function FnSetToDB(ByVal StrXml As String, Optional ByVal blnAllowOverride As Boolean = False) As String()
-            Try
-                Dim arrRes() As String = MyBase.FnSetToDB(StrXml, blnAllowOverride)
-                If arrRes(0) = "-1" AndAlso Left(UCase(Trim(FnEntVar("evOprtnTag"))), 1) = "A" Then
-                    Dim objHdr As OMRow = FnDsRow("INT_tMiscTxnHdr")
-                    objDb.FnExecNonQuery("UPDATE INT_tMiscTxnHdr SET Attach = @p0 WHERE FASTxnID = @p1 AND VchType = @p2", objHdr.FnText("Attach"), objHdr.FnText("FASTxnID"), "TDS")
-                End If
-                Return arrRes
-            Catch
-                Throw
-            End Try
+            Dim arrRes() As String = MyBase.FnSetToDB(StrXml, blnAllowOverride)
+            FnKeepNoteName(arrRes, FnEntVar("evOprtnTag"), FnDsRow("INT_tMiscTxnHdr"), "TDS")
+            Return arrRes
         End Function
 
     End Class
