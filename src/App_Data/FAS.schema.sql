@@ -18,6 +18,13 @@ CREATE TABLE FRW_tAuditTrail (AuditId INTEGER PRIMARY KEY AUTOINCREMENT, UnqId T
 -- Vouchers: one header row a voucher (key FASTxnID, a running number; VchType the screen that made it, CRV a cash
 -- receipt voucher; RecStatus F draft, U unauthorised, A authorised, R rejected) and its lines (SlNo 1, 2, ...).
 CREATE TABLE INT_tMiscTxnHdr (FASTxnID TEXT PRIMARY KEY, VchType TEXT, IsRvrsl TEXT, BusnDt TEXT, InsGrpID TEXT, TTNDAcctlsas TEXT, cashamt TEXT,
+    -- OM: UL_MiscTrans_Add_BPVSO, UL_MiscTrans_BRV_AddSO, UL_MiscTrans_SO_Add, UL_ServiceTaxTxn, UL_ServiceTaxTxn_AddCPV, UL_ServiceTaxTxn_SO:
+    -- the cheque/instrument, attachment and service tax/TDS fields of their headers, named as their datasets name them.
+    TXTtrBrID TEXT, TXTTrnACNo TEXT, TXTCHQSlNo TEXT, TXTCHQNo TEXT, TTDCHQDt TEXT, TXTInFavour TEXT,
+    InstrTyp TEXT, InstrNo TEXT, InstrAmt TEXT, InstrDt TEXT, DrawnBnk TEXT, DrawnBr TEXT, ChequeNo TEXT, Attach TEXT,
+    BrID1 TEXT, PrdID1 TEXT, AcctID1 TEXT, GLHeadID1 TEXT, DBrID1 TEXT, DStCode TEXT, DPrdID1 TEXT, DAcctID1 TEXT, DGLHeadID1 TEXT,
+    STApp TEXT, STRegNo TEXT, STPercent TEXT, STAmt TEXT, STEligiblePercentage TEXT, STGrossAmt TEXT, TDSApp TEXT, TDSPanNo TEXT,
+    TDSPercent TEXT, TDSAmt TEXT, Narration1 TEXT, TLimit TEXT, TCumAmt TEXT, TXTLtaxGLamt TEXT, TXTLtaxGL TEXT, StCode TEXT, GSTNo TEXT, GST TEXT,
     RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT);
 CREATE TABLE INT_tMiscTxnDet (FASTxnID TEXT REFERENCES INT_tMiscTxnHdr(FASTxnID), SlNo INTEGER, TxnType TEXT, TxnCyID TEXT, ValueDt TEXT,
     DBrID TEXT, BrID TEXT, DPrdID TEXT, PrdID TEXT, DGlHeadID TEXT, GlHeadID TEXT, DAcctID TEXT, AcctID TEXT, DrAmt REAL, CrAmt REAL,

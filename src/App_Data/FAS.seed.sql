@@ -39,3 +39,8 @@ INSERT INTO FRW_tResource VALUES ('OMCRV01', 'EN', 'MSG', 'Select the Transactio
 INSERT INTO FRW_tResource VALUES ('OMCRV02', 'EN', 'MSG', 'Select the Currency ID of line {1}.');
 INSERT INTO FRW_tResource VALUES ('OMCRV03', 'EN', 'MSG', 'Enter the GL Head ID or the Account ID of line {1}.');
 INSERT INTO FRW_tResource VALUES ('OMCRV04', 'EN', 'MSG', 'The amount of line {1} must be greater than zero.');
+
+-- OM: UL_MiscTrans_Add_BPVSO (lists TXNTYP, CY and the messages OM0nn, OMCRVnn: see UL_MiscTrans_Add_CRV)
+INSERT INTO SAM_tMenu VALUES ('FAS120', 'FAS', 'UL_MiscTrans_Add_BPVSO', 'Bank Payment Voucher (Standing Order)', 'FAS > Bank Payment Voucher (Standing Order)', '/UL_MiscTrans_Add_BPVSO.aspx', 'S', 'BPVSO', 'N', 20);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS120', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS120_PGCaption', 'EN', 'CAPTION', 'Bank Payment Voucher (Standing Order)');

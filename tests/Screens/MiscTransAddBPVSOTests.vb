@@ -1,0 +1,32 @@
+''' <summary>The bank payment voucher of a standing order (UL_MiscTrans_Add_BPVSO), driven through the site.</summary>
+Public Class MiscTransAddBPVSOTests
+    <Fact>
+    Public Sub SavesAVoucherWithItsChequeAndFetchesItBack()
+        Dim site As New Site
+        site.OpenFromMenu("Bank Payment Voucher (Standing Order)")
+        site.Toolbar("N")
+        site.Toolbar("C", New Dictionary(Of String, String) From {
+            {"CBOTxnType", "D"}, {"TXTGlHeadID", "GL200"}, {"TTNDrAmt", "500"}, {"TXTCHQNo", "123456"}, {"TXTInFavour", "Acme Ltd"}})
+        Dim m = Text.RegularExpressions.Regex.Match(site.Message(), "Record (\d+) saved")
+        Assert.True(m.Success, site.Message())
+        site.Toolbar("Z")
+        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        Assert.Equal("", site.Message())
+        Assert.Equal("123456", site.Field("TXTCHQNo"))
+        Assert.Equal("Acme Ltd", site.Field("TXTInFavour"))
+        Assert.Equal("GL200", site.Field("TXTGlHeadID"))
+        Assert.Contains("<DrAmt>500.00</DrAmt>", site.Field("GRDTranDet"))
+    End Sub
+
+    <Fact>
+    Public Sub RefusesAMissingTypeAndAnUnknownNumber()
+        Dim site As New Site
+        site.OpenFromMenu("Bank Payment Voucher (Standing Order)")
+        site.Toolbar("N")
+        site.Toolbar("C", New Dictionary(Of String, String) From {{"TXTGlHeadID", "GL1"}, {"TTNDrAmt", "5"}})
+        Assert.Equal("Select the Transaction Type of line 1.", site.Message())
+        site.Toolbar("Z")
+        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", "999999"}})
+        Assert.Equal("No record found for 999999.", site.Message())
+    End Sub
+End Class
