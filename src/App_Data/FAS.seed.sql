@@ -44,3 +44,11 @@ INSERT INTO FRW_tResource VALUES ('OMCRV04', 'EN', 'MSG', 'The amount of line {1
 INSERT INTO SAM_tMenu VALUES ('FAS120', 'FAS', 'UL_MiscTrans_Add_BPVSO', 'Bank Payment Voucher (Standing Order)', 'FAS > Bank Payment Voucher (Standing Order)', '/UL_MiscTrans_Add_BPVSO.aspx', 'S', 'BPVSO', 'N', 20);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS120', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS120_PGCaption', 'EN', 'CAPTION', 'Bank Payment Voucher (Standing Order)');
+
+-- OM: UL_MiscTrans_BRV_AddSO (lists TXNTYP, CY and the messages: see UL_MiscTrans_Add_CRV)
+INSERT INTO SAM_tMenu VALUES ('FAS121', 'FAS', 'UL_MiscTrans_BRV_AddSO', 'Bank Receipt Voucher (Standing Order)', 'FAS > Bank Receipt Voucher (Standing Order)', '/UL_MiscTrans_BRV_AddSO.aspx', 'S', 'BRVSO', 'N', 21);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS121', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS121_PGCaption', 'EN', 'CAPTION', 'Bank Receipt Voucher (Standing Order)');
+INSERT INTO FRW_tListItem VALUES ('ISTYP', 'Cheque', 'CHQ', 1);
+INSERT INTO FRW_tListItem VALUES ('ISTYP', 'Demand Draft', 'DD', 2);
+INSERT INTO FRW_tListItem VALUES ('ISTYP', 'Pay Order', 'PO', 3);
