@@ -62,7 +62,7 @@ Partial Class UL_MiscTrans_SO_Add
     Dim ActionTag As String
     Dim objErr As ErrorHandler = New ErrorHandler
     Dim objTdll As New StrManip
-    Dim objEncoder As New Encoder()
+    Dim objEncoder As New WELNONOFRW.FRW.TTDeveloper.Encoder()
 
     Dim blnHasChildPage As Boolean = False
     ''' <summary>

@@ -387,11 +387,11 @@ Partial Public Class UL_MiscTrans_SO_Add
         Dim newimagepath As String
 
         ' The new name is the branch ID, the business-date text and the transaction ID joined by
-        ' underscores, plus the original extension, e.g. "B1_<date>_T9.pdf".
-        newimagepath = Server.MapPath(path.ToString & TXTBrID.Text & "_" & LBLBusnDt.Text & "_" & TXTFASTxnID.Text & Fileextension)
+        ' underscores, plus the original extension, e.g. "B1_<date>_T9.pdf" (the date without its slashes).
+        newimagepath = Server.MapPath(path.ToString & TXTBrID.Text & "_" & Replace(LBLBusnDt.Text, "/", "") & "_" & TXTFASTxnID.Text & Fileextension)
         ' The label takes the new name before the folder checks below, so it holds the new name
         ' even when no file is moved.
-        lblfilename.Text = TXTBrID.Text & "_" & LBLBusnDt.Text & "_" & TXTFASTxnID.Text & Fileextension
+        lblfilename.Text = TXTBrID.Text & "_" & Replace(LBLBusnDt.Text, "/", "") & "_" & TXTFASTxnID.Text & Fileextension
 
         Dim attachfolder As String = Server.MapPath(path)
         ' The target name is checked as well as the source, so a rename is skipped unless both

@@ -52,3 +52,8 @@ INSERT INTO FRW_tResource VALUES ('FAS121_PGCaption', 'EN', 'CAPTION', 'Bank Rec
 INSERT INTO FRW_tListItem VALUES ('ISTYP', 'Cheque', 'CHQ', 1);
 INSERT INTO FRW_tListItem VALUES ('ISTYP', 'Demand Draft', 'DD', 2);
 INSERT INTO FRW_tListItem VALUES ('ISTYP', 'Pay Order', 'PO', 3);
+
+-- OM: UL_MiscTrans_SO_Add (lists TXNTYP, CY and the messages: see UL_MiscTrans_Add_CRV)
+INSERT INTO SAM_tMenu VALUES ('FAS122', 'FAS', 'UL_MiscTrans_SO_Add', 'Standing Order Voucher', 'FAS > Standing Order Voucher', '/UL_MiscTrans_SO_Add.aspx', 'S', 'SO', 'N', 22);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS122', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS122_PGCaption', 'EN', 'CAPTION', 'Standing Order Voucher');
