@@ -439,8 +439,8 @@ Partial Public Class UL_ServiceTaxTxn
 
     Private Function FnSetTagValue(ByVal XMLStr As String, ByVal TagName As String, ByVal value As String) As String
 
-        Dim xmlDoc As New Xml.XmlDocument
-        Dim elem As Xml.XmlElement
+        Dim xmlDoc As New XmlDocument
+        Dim elem As XmlElement
 
         Try
 
@@ -463,7 +463,7 @@ Partial Public Class UL_ServiceTaxTxn
     Private Function FnGetTagValue(ByVal Str As String, ByVal TagName As String) As String
 
         Dim xmlDocParam As xmlDocument
-        Dim nl As Xml.XmlNodeList
+        Dim nl As XmlNodeList
 
         xmlDocParam = New xmlDocument
         Try

@@ -57,3 +57,8 @@ INSERT INTO FRW_tListItem VALUES ('ISTYP', 'Pay Order', 'PO', 3);
 INSERT INTO SAM_tMenu VALUES ('FAS122', 'FAS', 'UL_MiscTrans_SO_Add', 'Standing Order Voucher', 'FAS > Standing Order Voucher', '/UL_MiscTrans_SO_Add.aspx', 'S', 'SO', 'N', 22);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS122', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS122_PGCaption', 'EN', 'CAPTION', 'Standing Order Voucher');
+
+-- OM: UL_ServiceTaxTxn (lists TXNTYP, CY and the messages: see UL_MiscTrans_Add_CRV)
+INSERT INTO SAM_tMenu VALUES ('FAS123', 'FAS', 'UL_ServiceTaxTxn', 'Service Tax Voucher', 'FAS > Service Tax Voucher', '/UL_ServiceTaxTxn.aspx', 'S', 'ST', 'N', 23);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS123', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS123_PGCaption', 'EN', 'CAPTION', 'Service Tax Voucher');
