@@ -178,7 +178,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             Throw
         End Try
     End Function
-    Private Function FnAsgnCaptn(ByRef xmlDoc As Xml.XmlDocument, ByVal strCaptn As String, ByVal StrName As String, ByVal ResValue As String) As String
+    Private Function FnAsgnCaptn(ByRef xmlDoc As System.Xml.XmlDocument, ByVal strCaptn As String, ByVal StrName As String, ByVal ResValue As String) As String
         Try
             Dim blnCaptnLoaded As Boolean = False
             ' Comparing with Nothing treats an empty resource string as missing. The caption
@@ -186,9 +186,9 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             ' the original caption is returned and the document is left unchanged.
             If ResValue <> Nothing Then
                 Dim StrPath As String = "DETAIL/Table[PageCtlName='" & StrName & "']/PageCtlName"
-                Dim VNode As Xml.XmlNode = xmlDoc.SelectSingleNode(StrPath)
+                Dim VNode As System.Xml.XmlNode = xmlDoc.SelectSingleNode(StrPath)
                 If Not IsNothing(VNode) Then
-                    Dim xmlvLst As Xml.XmlNodeList = VNode.ParentNode.SelectNodes("PageCtlCaption")
+                    Dim xmlvLst As System.Xml.XmlNodeList = VNode.ParentNode.SelectNodes("PageCtlCaption")
                     If xmlvLst.Count > 0 Then
                         xmlvLst.Item(0).InnerText = ResValue
                         blnCaptnLoaded = True

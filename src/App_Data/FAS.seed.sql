@@ -62,3 +62,8 @@ INSERT INTO FRW_tResource VALUES ('FAS122_PGCaption', 'EN', 'CAPTION', 'Standing
 INSERT INTO SAM_tMenu VALUES ('FAS123', 'FAS', 'UL_ServiceTaxTxn', 'Service Tax Voucher', 'FAS > Service Tax Voucher', '/UL_ServiceTaxTxn.aspx', 'S', 'ST', 'N', 23);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS123', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS123_PGCaption', 'EN', 'CAPTION', 'Service Tax Voucher');
+
+-- OM: UL_ServiceTaxTxn_AddCPV (lists TXNTYP, CY and the messages: see UL_MiscTrans_Add_CRV)
+INSERT INTO SAM_tMenu VALUES ('FAS124', 'FAS', 'UL_ServiceTaxTxn_AddCPV', 'Service Tax Cash Payment Voucher', 'FAS > Service Tax Cash Payment Voucher', '/UL_ServiceTaxTxn_AddCPV.aspx', 'S', 'STCPV', 'N', 24);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS124', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS124_PGCaption', 'EN', 'CAPTION', 'Service Tax Cash Payment Voucher');
