@@ -7,23 +7,6 @@ Namespace WELNONO
 Partial Public Class [UL_ServiceTaxTxn_SO]
     Inherits System.Web.UI.Page
 
-    Dim StrErrMsg As String
-    ''' <summary>
-    ''' Passed unchanged to every business-layer call on this page.
-    ''' </summary>
-    Dim blnAllowOverride As Boolean
-    Dim StrRtnErrMsg As String
-    Dim StrDetXmlSchema As String
-    Dim dsFlds As DataSet
-    Dim objXmlMsg As WELNONOFRW.FRW.TTXMLMessage.clsXMLMessage
-    ''' <summary>
-    ''' ColnEntVar and dsFlds are serialized together for each request and filled together from each
-    ''' reply.
-    ''' </summary>
-    Dim ColnEntVar() As Collection
-    Dim objOMan As FAS.OM.OM_ServiceTaxTxn_SO
-    Dim IsChildPage As Boolean
-    Protected WithEvents TXTFASTxnID As TTtext.FRW.TTtext
 
     ''' <summary>
     ''' Resets row 0 of each working table to defaults. Rows after the first are left untouched.

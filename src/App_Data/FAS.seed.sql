@@ -67,3 +67,8 @@ INSERT INTO FRW_tResource VALUES ('FAS123_PGCaption', 'EN', 'CAPTION', 'Service 
 INSERT INTO SAM_tMenu VALUES ('FAS124', 'FAS', 'UL_ServiceTaxTxn_AddCPV', 'Service Tax Cash Payment Voucher', 'FAS > Service Tax Cash Payment Voucher', '/UL_ServiceTaxTxn_AddCPV.aspx', 'S', 'STCPV', 'N', 24);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS124', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS124_PGCaption', 'EN', 'CAPTION', 'Service Tax Cash Payment Voucher');
+
+-- OM: UL_ServiceTaxTxn_SO (lists TXNTYP, CY and the messages: see UL_MiscTrans_Add_CRV)
+INSERT INTO SAM_tMenu VALUES ('FAS125', 'FAS', 'UL_ServiceTaxTxn_SO', 'Service Tax Voucher (Standing Order)', 'FAS > Service Tax Voucher (Standing Order)', '/UL_ServiceTaxTxn_SO.aspx', 'S', 'STSO', 'N', 25);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS125', 'NMDVZCAPRFHGULE');
+INSERT INTO FRW_tResource VALUES ('FAS125_PGCaption', 'EN', 'CAPTION', 'Service Tax Voucher (Standing Order)');
