@@ -72,3 +72,33 @@ INSERT INTO FRW_tResource VALUES ('FAS124_PGCaption', 'EN', 'CAPTION', 'Service 
 INSERT INTO SAM_tMenu VALUES ('FAS125', 'FAS', 'UL_ServiceTaxTxn_SO', 'Service Tax Voucher (Standing Order)', 'FAS > Service Tax Voucher (Standing Order)', '/UL_ServiceTaxTxn_SO.aspx', 'S', 'STSO', 'N', 25);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS125', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS125_PGCaption', 'EN', 'CAPTION', 'Service Tax Voucher (Standing Order)');
+-- framework messages
+-- P038 is appended to a business-rule message (BREXCEPTIONS) before the yes/no override question, hence the
+-- leading space; P039 is the question shown after an add is confirmed on a screen that has a child page.
+INSERT INTO FRW_tResource VALUES ('P038', 'EN', 'MSG', ' Do you want to continue?');
+INSERT INTO FRW_tResource VALUES ('P039', 'EN', 'MSG', 'Do you want to enter the details on the next screen?');
+-- OM: UL_EODLog_Add
+INSERT INTO SAM_tMenu VALUES ('FAS150', 'FAS', 'UL_EODLog_Add', 'EOD Log', 'FAS > EOD Log', '/UL_EODLog_Add.aspx', 'S', 'EODL', 'N', 150);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS150', 'NMDVZCAPRFHGULE');
+-- A second branch, whose business date the EOD status screen's log query names (ADY, EOD, 31-12-2005).
+INSERT INTO SAM_tBranch VALUES ('ADY', 'Adyar', 'Welnono Bank', 'Welnono Finance Ltd', '31/12/2005', 'INR', 'EN');
+-- Day end frequencies (list FREQ: the EOD log, Ready for EOD).
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'EOD', 'EOD', 1);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'EOM', 'EOM', 2);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'EOY', 'EOY', 3);
+INSERT INTO FRW_tResource VALUES ('OMEOD01', 'EN', 'MSG', 'No branch {0}.');
+INSERT INTO FRW_tResource VALUES ('OMEOD02', 'EN', 'MSG', 'Branch {0} is not ready for {1} of {2}.');
+INSERT INTO FRW_tResource VALUES ('OMEOD03', 'EN', 'MSG', '{1} of {2} has already run for branch {0}.');
+INSERT INTO FRW_tResource VALUES ('OMEOD04', 'EN', 'MSG', '{1} of {2} executed for branch {0}.');
+
+-- OM: UL_ReadyForEOD_Add
+INSERT INTO SAM_tMenu VALUES ('FAS151', 'FAS', 'UL_ReadyForEOD_Add', 'Ready for EOD', 'FAS > Ready for EOD', '/UL_ReadyForEOD_Add.aspx', 'S', 'RFEOD', 'N', 151);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS151', 'NMDVZCAPRFHGULE');
+
+-- OM: UL_ViewEODStatus_Add
+INSERT INTO SAM_tMenu VALUES ('FAS152', 'FAS', 'UL_ViewEODStatus_Add', 'View EOD Status', 'FAS > View EOD Status', '/UL_ViewEODStatus_Add.aspx', 'S', 'VEODS', 'N', 152);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS152', 'NMDVZCAPRFHGULE');
+
+-- Page: TskSchldr1 (the task schedule dialog)
+INSERT INTO SAM_tMenu VALUES ('FAS153', 'FAS', 'TskSchldr1', 'Task Scheduler', 'FAS > Task Scheduler', '/TskSchldr1.aspx', 'S', 'TSKS', 'N', 153);
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS153', 'NMDVZCAPRFHGULE');
