@@ -69,7 +69,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
     '''                      <Brief description about the Modification> 
     '''    </Modifications>
     ''' ********************************************************************************   
-    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
 
         Try
             ' Session.Timeout is in minutes and setTimeout wants milliseconds. For example, 20
@@ -257,7 +257,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
     '''                      <Brief description about the Modification> 
     '''    End Modifications
     ''' ***********************************************************************************
-    Private Sub Page_PreRender(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Page_PreRender(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.PreRender
         Try
 
 
@@ -411,7 +411,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
     '''                      <Brief description about the Modification> 
     '''    End Modifications
     ''' *********************************************************************************   
-    Private Sub BtnParent_ServerClick(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub BtnParent_ServerClick(ByVal sender As Object, ByVal e As EventArgs) Handles BtnParent.ServerClick
         Try
             ' A stored acronym is moved into the GetIt box and submitted by a client-side click.
             ' Without one, the page goes up and marks BtnParent so the next load resumes the
@@ -447,7 +447,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
     '''                      <Brief description about the Modification> 
     ''' End Modifications
     ''' *************************************************************************************
-    Private Sub BtnClose_ServerClick(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub BtnClose_ServerClick(ByVal sender As Object, ByVal e As EventArgs) Handles BtnClose.ServerClick
         Try
             ProcBtnClose()
         Catch ex As Exception
@@ -458,7 +458,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
     End Sub 'End of BtnClose_ServerClick
 #End Region  'End of BtnClose_ServerClick
 #Region " Page_Unload "
-    Private Sub Page_Unload(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Page_Unload(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Unload
 
         Try
             ActionTag = Nothing
@@ -510,7 +510,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
     '''    End Modifications
     ''' ********************************************************************************
 
-    Private Sub btnGetIt_ServerClick(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub btnGetIt_ServerClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnGetIt.ServerClick
         Try
             FnGetIt()
 

@@ -67,7 +67,7 @@ Partial Class UL_MiscTrans_Add_BPVSO
     ''' Runs when the page initializes. Any exception thrown while building the controls is logged,
     ''' and the user is sent to the error page instead of seeing a half-built form.
     ''' </summary>
-    Private Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
         Try
 
             'CODEGEN: Initialize the page
