@@ -40,6 +40,9 @@ Public Class MiscTransSOAddTests
         Assert.True(File.Exists(renamed))
         File.Delete(renamed)
         Assert.False(File.Exists(Path.Combine(folder, note)))
+        site.Toolbar("Z")
+        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        Assert.Equal(Path.GetFileName(renamed), site.Field("lblfilename"))
     End Sub
 
     <Fact>

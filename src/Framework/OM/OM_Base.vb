@@ -335,6 +335,11 @@ Namespace WELNONO.FAS.OM
             End Select
         End Function
 
+        ' Columns of the main table that an approval (A) or rejection (R) sets besides the status:
+        ' none by default.
+        Protected Overridable Sub FnAuthoriseValues(ByVal StrAct As String, ByVal objVals As OMRow)
+        End Sub
+
         ' An action the base does not do (E execute, ...): refused unless the screen's OM does it.
         Protected Overridable Function FnOtherOprtn(ByVal StrTag As String) As String
             Return FnMsg("OM012", "VALIDATIONS")
@@ -442,6 +447,7 @@ Namespace WELNONO.FAS.OM
             objVals("RecStatus") = StrAct
             objVals("AuthBy") = FnEntVar("evUsrId")
             objVals("AuthDt") = FnNow()
+            FnAuthoriseValues(StrAct, objVals)
             Using objCon As SqliteConnection = objDb.FnGetConnection()
                 Using objTxn As SqliteTransaction = objCon.BeginTransaction()
                     FnUpdate(objCon, objTxn, Tables(0), objVals, Keys)
