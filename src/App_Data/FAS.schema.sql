@@ -22,9 +22,7 @@ CREATE TABLE INT_tMiscTxnHdr (FASTxnID TEXT PRIMARY KEY, VchType TEXT, IsRvrsl T
     Attach TEXT, TXTtrBrID TEXT, TXTTrnACNo TEXT, TXTCHQSlNo TEXT, TXTCHQNo TEXT, TTDCHQDt TEXT, TXTInFavour TEXT,
     IBTNo TEXT,
     -- OM: UL_MiscTrans_Add_BPVSO, UL_MiscTrans_BRV_AddSO, UL_MiscTrans_SO_Add, UL_ServiceTaxTxn, UL_ServiceTaxTxn_AddCPV, UL_ServiceTaxTxn_SO:
-    -- the cheque/instrument, attachment and service tax/TDS fields of their headers, named as their datasets name them.
-    TXTtrBrID TEXT, TXTTrnACNo TEXT, TXTCHQSlNo TEXT, TXTCHQNo TEXT, TTDCHQDt TEXT, TXTInFavour TEXT,
-    InstrTyp TEXT, InstrNo TEXT, InstrAmt TEXT, InstrDt TEXT, DrawnBnk TEXT, DrawnBr TEXT, ChequeNo TEXT, Attach TEXT,
+    -- the service tax/TDS fields of their headers (cheque, instrument and attachment as above), named as their datasets name them.
     BrID1 TEXT, PrdID1 TEXT, AcctID1 TEXT, GLHeadID1 TEXT, DBrID1 TEXT, DStCode TEXT, DPrdID1 TEXT, DAcctID1 TEXT, DGLHeadID1 TEXT,
     STApp TEXT, STRegNo TEXT, STPercent TEXT, STAmt TEXT, STEligiblePercentage TEXT, STGrossAmt TEXT, TDSApp TEXT, TDSPanNo TEXT,
     TDSPercent TEXT, TDSAmt TEXT, Narration1 TEXT, TLimit TEXT, TCumAmt TEXT, TXTLtaxGLamt TEXT, TXTLtaxGL TEXT, StCode TEXT, GSTNo TEXT, GST TEXT,
