@@ -73,19 +73,7 @@ Namespace WELNONO.FAS.OM
                 If dtRows.Rows.Count > 0 Then FnSetCell(FnDsRow0(MainTable), "Narration", objEncoder.Encode(FnStr(dtRows.Rows(0)("Narration"))))
                 Exit Sub
             End If
-            Dim objLines As New List(Of OMRow)
-            For Each dr As DataRow In dtRows.Rows
-                objLines.Add(FnRowOf(dr))
-            Next
-            Dim objCols As New List(Of String)
-            For Each dc As DataColumn In dtRows.Columns
-                If dc.ColumnName <> "InsGrpID" AndAlso dc.ColumnName <> SlNoCol Then objCols.Add(dc.ColumnName)
-            Next
-            Dim drCtl As DataRow = FnDsRow0("TBLCONTROL")
-            FnSetCell(drCtl, "Transactions_GrdXml", FnGridXml(objLines, objCols.ToArray()))
-            FnSetCell(drCtl, "Transactions_TotXml", FnGridTotXml(objLines, arrAmtCols))
-            FnSetCell(drCtl, "Transactions_DelRows", "")
-            FnSetCell(drCtl, "Transactions_GridRecCnt", objLines.Count)
+            FnPutGrid("Transactions", dtRows, FnDetCols(dtRows, "InsGrpID"), arrAmtCols)
         End Sub
 
     End Class

@@ -885,6 +885,30 @@ Namespace WELNONO.FAS.OM
             Return objList
         End Function
 
+        ' An opened record's detail rows into the grid StrGrid of TBLCONTROL: its rows (ID = SlNo), totals over
+        ' arrTotCols (none: ""), no deleted rows, the row count. Returns the rows.
+        Protected Function FnPutGrid(ByVal StrGrid As String, ByVal dtRows As DataTable, ByVal arrCols() As String, Optional ByVal arrTotCols() As String = Nothing) As List(Of OMRow)
+            Dim objRows As New List(Of OMRow)
+            For Each dr As DataRow In dtRows.Rows
+                objRows.Add(FnRowOf(dr))
+            Next
+            Dim drCtl As DataRow = FnDsRow0("TBLCONTROL")
+            FnSetCell(drCtl, StrGrid & "_GrdXml", FnGridXml(objRows, arrCols))
+            FnSetCell(drCtl, StrGrid & "_TotXml", If(arrTotCols Is Nothing, "", FnGridTotXml(objRows, arrTotCols)))
+            FnSetCell(drCtl, StrGrid & "_DelRows", "")
+            FnSetCell(drCtl, StrGrid & "_GridRecCnt", objRows.Count)
+            Return objRows
+        End Function
+
+        ' The columns of dtRows but its key column and SlNo.
+        Protected Function FnDetCols(ByVal dtRows As DataTable, ByVal StrKeyCol As String) As String()
+            Dim objCols As New List(Of String)
+            For Each dc As DataColumn In dtRows.Columns
+                If dc.ColumnName <> StrKeyCol AndAlso dc.ColumnName <> SlNoCol Then objCols.Add(dc.ColumnName)
+            Next
+            Return objCols.ToArray()
+        End Function
+
         ' A grid's XML of rows: the columns given, ID from StrIdCol; "" when there are no rows.
         Protected Function FnGridXml(ByVal objRows As List(Of OMRow), ByVal arrCols() As String, Optional ByVal StrIdCol As String = SlNoCol) As String
             If objRows.Count = 0 Then Return ""

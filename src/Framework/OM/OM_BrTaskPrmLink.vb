@@ -96,14 +96,7 @@ Namespace WELNONO.FAS.OM
                 If dtRows.Rows.Count > 0 Then FnSetCell(drCtl, "Note", dtRows.Rows(0)("Note"))
                 Exit Sub
             End If
-            Dim objVals As New List(Of OMRow)
-            For Each dr As DataRow In dtRows.Rows
-                objVals.Add(FnRowOf(dr))
-            Next
-            FnSetCell(drCtl, "PrmDet_GrdXml", FnGridXml(objVals, arrDetCols))
-            FnSetCell(drCtl, "PrmDet_TotXml", "")
-            FnSetCell(drCtl, "PrmDet_DelRows", "")
-            FnSetCell(drCtl, "PrmDet_GridRecCnt", objVals.Count)
+            FnPutGrid("PrmDet", dtRows, arrDetCols)
             If dtRows.Rows.Count > 0 Then
                 FnCopyRow(dtRows.Rows(0), FnDsRow0(MainTable))
                 If DsFlds.Tables.Contains(PrmTable) Then FnCopyRow(dtRows.Rows(0), FnDsRow0(PrmTable))

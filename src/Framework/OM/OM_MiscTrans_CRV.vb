@@ -91,25 +91,13 @@ Namespace WELNONO.FAS.OM
                 MyBase.FnPutFetched(objTbl, dtRows)
                 Exit Sub
             End If
-            Dim objLines As New List(Of OMRow)
-            For Each dr As DataRow In dtRows.Rows
-                objLines.Add(FnRowOf(dr))
-            Next
-            Dim objCols As New List(Of String)
-            For Each dc As DataColumn In dtRows.Columns
-                If dc.ColumnName <> "FASTxnID" AndAlso dc.ColumnName <> SlNoCol Then objCols.Add(dc.ColumnName)
-            Next
-            Dim drCtl As DataRow = FnDsRow0("TBLCONTROL")
-            FnSetCell(drCtl, "TranDet_GrdXml", FnGridXml(objLines, objCols.ToArray()))
-            FnSetCell(drCtl, "TranDet_TotXml", FnGridTotXml(objLines, arrAmtCols))
-            FnSetCell(drCtl, "TranDet_DelRows", "")
-            FnSetCell(drCtl, "TranDet_GridRecCnt", objLines.Count)
+            FnPutGrid("TranDet", dtRows, FnDetCols(dtRows, "FASTxnID"), arrAmtCols)
             If dtRows.Rows.Count > 0 Then
                 Dim drEntry As DataRow = FnDsRow0(DetTable)
                 FnCopyRow(dtRows.Rows(0), drEntry)
                 FnSetCell(drEntry, "Narration", objEncoder.Encode(FnStr(dtRows.Rows(0)("Narration"))))
-                FnSetCell(drCtl, "DrAmt", dtRows.Rows(0)("DrAmt"))
-                FnSetCell(drCtl, "CrAmt", dtRows.Rows(0)("CrAmt"))
+                FnSetCell(FnDsRow0("TBLCONTROL"), "DrAmt", dtRows.Rows(0)("DrAmt"))
+                FnSetCell(FnDsRow0("TBLCONTROL"), "CrAmt", dtRows.Rows(0)("CrAmt"))
             End If
         End Sub
 

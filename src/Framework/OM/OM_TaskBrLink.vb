@@ -93,14 +93,7 @@ Namespace WELNONO.FAS.OM
                 If dtRows.Rows.Count > 0 Then FnSetCell(drCtl, "FreqDet", dtRows.Rows(0)("FreqDet"))
                 Exit Sub
             End If
-            Dim objTasks As New List(Of OMRow)
-            For Each dr As DataRow In dtRows.Rows
-                objTasks.Add(FnRowOf(dr))
-            Next
-            FnSetCell(drCtl, "TaskDetails_GrdXml", FnGridXml(objTasks, arrDetCols))
-            FnSetCell(drCtl, "TaskDetails_TotXml", "")
-            FnSetCell(drCtl, "TaskDetails_DelRows", "")
-            FnSetCell(drCtl, "TaskDetails_GridRecCnt", objTasks.Count)
+            FnPutGrid("TaskDetails", dtRows, arrDetCols)
             ' The task fields of the header row show the first task.
             If dtRows.Rows.Count > 0 Then
                 Dim drMain As DataRow = FnDsRow0(MainTable)

@@ -76,15 +76,7 @@ Namespace WELNONO.FAS.OM
                 MyBase.FnPutFetched(objTbl, dtRows)
                 Exit Sub
             End If
-            Dim objPrms As New List(Of OMRow)
-            For Each dr As DataRow In dtRows.Rows
-                objPrms.Add(FnRowOf(dr))
-            Next
-            Dim drCtl As DataRow = FnDsRow0("TBLCONTROL")
-            FnSetCell(drCtl, "ParamDet_GrdXml", FnGridXml(objPrms, arrPrmCols))
-            FnSetCell(drCtl, "ParamDet_TotXml", "")
-            FnSetCell(drCtl, "ParamDet_DelRows", "")
-            FnSetCell(drCtl, "ParamDet_GridRecCnt", objPrms.Count)
+            FnPutGrid("ParamDet", dtRows, arrPrmCols)
         End Sub
 
         ' CBOTaskType: the fields of the type chosen are enabled, those of the other type
