@@ -79,6 +79,22 @@ Public Class Site
         Return PostBack("btnToolHidden", all)
     End Function
 
+    ''' <summary>Adds a record on the open screen (Toolbar N, then C with the values) and returns the number its
+    ''' "Record N saved" message gives; the test fails with the message when there is none.</summary>
+    Public Function AddRecord(values As IDictionary(Of String, String)) As String
+        Toolbar("N")
+        Toolbar("C", values)
+        Dim m = Regex.Match(Message(), "Record (\d+) saved")
+        Assert.True(m.Success, Message())
+        Return m.Groups(1).Value
+    End Function
+
+    ''' <summary>Clears the screen (Toolbar Z), then asks for the record by its key field with the action (M, V, U, G, D).</summary>
+    Public Function OpenRecord(keyField As String, key As String, Optional action As String = "M") As String
+        Toolbar("Z")
+        Return Toolbar(action, New Dictionary(Of String, String) From {{keyField, key}})
+    End Function
+
     ''' <summary>Posts the form back as the given control's client click does (__doPostBack).</summary>
     Public Function PostBack(target As String, Optional values As IDictionary(Of String, String) = Nothing) As String
         Dim all As New Dictionary(Of String, String) From {{"__EVENTTARGET", target}, {"__EVENTARGUMENT", ""}}

@@ -12,14 +12,12 @@ Public Class BOEntryAddTests
     <Fact>
     Public Sub SavesAnEntryWithItsGridAndFetchesItBackByTransactionId()
         Dim site As New Site
-        Dim msg = NewEntry(site, New Dictionary(Of String, String) From {
+        site.OpenFromMenu("Business Operation Entry")
+        Dim id = site.AddRecord(New Dictionary(Of String, String) From {
             {"CBOHeadType", "D"}, {"TXTOppAcctId", "ACC9"}, {"TTNDDAmount", "5000"}, {"TTNCommAmount", "25"}, {"TXTFavouring", "R. Kumar"},
             {"TXTInstrNo", "DD001"}, {"MULNarration", "Draft <issued> & sent"},
             {"GRDTransactions", "<ROWS><ROW ID=""1""><HeadType>C</HeadType><OppBrId>001</OppBrId><DDAmount>100</DDAmount></ROW></ROWS>"}})
-        Dim m = Text.RegularExpressions.Regex.Match(msg, "Record (\d+) saved")
-        Assert.True(m.Success, msg)
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TTNInsGrpID", m.Groups(1).Value}})
+        site.OpenRecord("TTNInsGrpID", id)
         Assert.Equal("", site.Message())
         Assert.Equal("D", site.Field("CBOHeadType"))
         Assert.Equal("ACC9", site.Field("TXTOppAcctId"))
@@ -37,8 +35,7 @@ Public Class BOEntryAddTests
         site.Toolbar("N")
         site.Toolbar("C", New Dictionary(Of String, String) From {{"CBOHeadType", "C"}, {"TTNDDAmount", "0"}})
         Assert.Equal("The Txn Amount must be greater than zero.", site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TTNInsGrpID", "999999"}})
+        site.OpenRecord("TTNInsGrpID", "999999")
         Assert.Equal("No record found for 999999.", site.Message())
     End Sub
 End Class

@@ -21,8 +21,7 @@ Public Class GLHeadCodeAddTests
         Assert.Equal("Record " & id & " saved; it awaits authorisation.", NewHead(site, New Dictionary(Of String, String) From {
             {"TXTGLHeadId", id}, {"TXTHeadName", "Rent Paid"}, {"CBOHeadType", "D"}, {"CBOHeadCatg", "E"},
             {"TXTTopLvlHeadId", "GL000"}, {"TXTCatgId", "PL"}, {"TXTBALCATGID", "BSL"}, {"CHKPostedHead", "on"}}))
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTGLHeadId", id}})
+        site.OpenRecord("TXTGLHeadId", id)
         Assert.Equal("", site.Message())
         Assert.Equal("Rent Paid", site.Field("TXTHeadName"))
         Assert.Equal("E", site.Field("CBOHeadCatg"))
@@ -55,8 +54,7 @@ Public Class GLHeadCodeAddTests
         site.Toolbar("N")
         site.Toolbar("C", New Dictionary(Of String, String) From {{"TXTGLHeadId", "GL100"}, {"TXTHeadName", "Again"}, {"CBOHeadType", "D"}, {"CBOHeadCatg", "A"}})
         Assert.Equal("Record GL100 already exists.", site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTGLHeadId", "NOSUCH"}})
+        site.OpenRecord("TXTGLHeadId", "NOSUCH")
         Assert.Equal("No record found for NOSUCH.", site.Message())
     End Sub
 End Class

@@ -12,13 +12,12 @@ Public Class IBTMiscTranAddTests
     <Fact>
     Public Sub SavesAVoucherWithItsIBTNumberAndFetchesItBack()
         Dim site As New Site
-        Dim msg = NewVoucher(site, New Dictionary(Of String, String) From {
+        site.OpenFromMenu("IBT Miscellaneous Business Operation")
+        Dim no = site.AddRecord(New Dictionary(Of String, String) From {
             {"TXTIBTNo", "IBT-77"}, {"CBOTxnType", "D"}, {"TXTGlHeadID", "GL200"}, {"TTNDrAmt", "750"}, {"MULNarration", "To branch <002> & back"}})
-        Dim m = Text.RegularExpressions.Regex.Match(msg, "Record (\d+) saved")
-        Assert.True(m.Success, msg)
         site.Toolbar("Z")
         Assert.Equal("", site.Field("TXTIBTNo"))
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", no}})
         Assert.Equal("", site.Message())
         Assert.Equal("IBT-77", site.Field("TXTIBTNo"))
         Assert.Equal("D", site.Field("CBOTxnType"))
@@ -32,8 +31,7 @@ Public Class IBTMiscTranAddTests
     Public Sub RefusesAMissingTypeAndAnUnknownNumber()
         Dim site As New Site
         Assert.Equal("Select the Transaction Type of line 1.", NewVoucher(site, New Dictionary(Of String, String) From {{"TXTIBTNo", "IBT-1"}, {"TXTGlHeadID", "GL200"}, {"TTNDrAmt", "10"}}))
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", "999999"}})
+        site.OpenRecord("TXTFASTxnID", "999999")
         Assert.Equal("No record found for 999999.", site.Message())
     End Sub
 End Class

@@ -3,11 +3,9 @@ Imports System.Net
 ''' <summary>The IBT voucher view (UL_IBTMiscTran_View): it shows what UL_IBTMiscTran_Add saved.</summary>
 Public Class IBTMiscTranViewTests
     Private Shared Function SavedVoucher(site As Site) As String
-        Dim msg = IBTMiscTranAddTests.NewVoucher(site, New Dictionary(Of String, String) From {
+        site.OpenFromMenu("IBT Miscellaneous Business Operation")
+        Return site.AddRecord(New Dictionary(Of String, String) From {
             {"TXTIBTNo", "IBT-9"}, {"CBOTxnType", "C"}, {"TXTAcctID", "ACC42"}, {"TTNCrAmt", "320.25"}, {"MULNarration", "from branch 003"}})
-        Dim m = Text.RegularExpressions.Regex.Match(msg, "Record (\d+) saved")
-        Assert.True(m.Success, msg)
-        Return m.Groups(1).Value
     End Function
 
     <Fact>

@@ -10,12 +10,10 @@ Public Class MiscTransAddBPVROTests
     <Fact>
     Public Sub SavesAVoucherWithChequeAndNoteFetchesItBackAndApprovesIt()
         Dim site As New Site
-        Dim m = Text.RegularExpressions.Regex.Match(Save(site, New Dictionary(Of String, String) From {
-            {"CBOTxnType", "D"}, {"TXTGlHeadID", "GL300"}, {"TTNDrAmt", "45"}, {"TXTCHQNo", "000777"}, {"TXTInFavour", "Acme Ltd"}, {"lblfilename", "memo.pdf"}}), "Record (\d+) saved")
-        Assert.True(m.Success, site.Message())
-        Dim no = m.Groups(1).Value
-        site.Toolbar("Z")
-        site.Toolbar("U", New Dictionary(Of String, String) From {{"TXTFASTxnID", no}})
+        site.OpenFromMenu("Bank Payment Voucher RO")
+        Dim no = site.AddRecord(New Dictionary(Of String, String) From {
+            {"CBOTxnType", "D"}, {"TXTGlHeadID", "GL300"}, {"TTNDrAmt", "45"}, {"TXTCHQNo", "000777"}, {"TXTInFavour", "Acme Ltd"}, {"lblfilename", "memo.pdf"}})
+        site.OpenRecord("TXTFASTxnID", no, "U")
         Assert.Equal("", site.Message())
         Assert.Equal("GL300", site.Field("TXTGlHeadID"))
         Assert.Equal("000777", site.Field("TXTCHQNo"))
@@ -27,8 +25,7 @@ Public Class MiscTransAddBPVROTests
         Dim renamed = "001_" & site.Field("LBLBusnDt").Replace("/", "-") & "_" & no & ".pdf"
         Assert.Equal(renamed, site.Field("lblfilename"))
         ' The approved voucher keeps the note's new name.
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", no}})
+        site.OpenRecord("TXTFASTxnID", no)
         Assert.Equal(renamed, site.Field("lblfilename"))
     End Sub
 
@@ -38,11 +35,9 @@ Public Class MiscTransAddBPVROTests
         Assert.Equal("Enter the GL Head ID or the Account ID of line 1.", Save(site, New Dictionary(Of String, String) From {{"CBOTxnType", "D"}, {"TTNDrAmt", "5"}}))
         site.Toolbar("Z")
         Dim no = Text.RegularExpressions.Regex.Match(Save(site, New Dictionary(Of String, String) From {{"CBOTxnType", "D"}, {"TXTGlHeadID", "GL1"}, {"TTNDrAmt", "5"}}), "Record (\d+) saved").Groups(1).Value
-        site.Toolbar("Z")
-        site.Toolbar("U", New Dictionary(Of String, String) From {{"TXTFASTxnID", no}})
+        site.OpenRecord("TXTFASTxnID", no, "U")
         site.Toolbar("A")
-        site.Toolbar("Z")
-        site.Toolbar("U", New Dictionary(Of String, String) From {{"TXTFASTxnID", no}})
+        site.OpenRecord("TXTFASTxnID", no, "U")
         Assert.Equal("No unauthorised record found for " & no & ".", site.Message())
     End Sub
 End Class

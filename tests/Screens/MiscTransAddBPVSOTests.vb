@@ -4,13 +4,9 @@ Public Class MiscTransAddBPVSOTests
     Public Sub SavesAVoucherWithItsChequeAndFetchesItBack()
         Dim site As New Site
         site.OpenFromMenu("Bank Payment Voucher (Standing Order)")
-        site.Toolbar("N")
-        site.Toolbar("C", New Dictionary(Of String, String) From {
+        Dim no = site.AddRecord(New Dictionary(Of String, String) From {
             {"CBOTxnType", "D"}, {"TXTGlHeadID", "GL200"}, {"TTNDrAmt", "500"}, {"TXTCHQNo", "123456"}, {"TXTInFavour", "Acme Ltd"}})
-        Dim m = Text.RegularExpressions.Regex.Match(site.Message(), "Record (\d+) saved")
-        Assert.True(m.Success, site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.OpenRecord("TXTFASTxnID", no)
         Assert.Equal("", site.Message())
         Assert.Equal("123456", site.Field("TXTCHQNo"))
         Assert.Equal("Acme Ltd", site.Field("TXTInFavour"))
@@ -25,8 +21,7 @@ Public Class MiscTransAddBPVSOTests
         site.Toolbar("N")
         site.Toolbar("C", New Dictionary(Of String, String) From {{"TXTGlHeadID", "GL1"}, {"TTNDrAmt", "5"}})
         Assert.Equal("Select the Transaction Type of line 1.", site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", "999999"}})
+        site.OpenRecord("TXTFASTxnID", "999999")
         Assert.Equal("No record found for 999999.", site.Message())
     End Sub
 End Class

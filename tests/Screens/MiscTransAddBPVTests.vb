@@ -4,14 +4,10 @@ Public Class MiscTransAddBPVTests
     Public Sub SavesAVoucherWithItsChequeAndFetchesItBack()
         Dim site As New Site
         site.OpenFromMenu("Bank Payment Voucher")
-        site.Toolbar("N")
-        site.Toolbar("C", New Dictionary(Of String, String) From {
+        Dim no = site.AddRecord(New Dictionary(Of String, String) From {
             {"CBOTxnType", "D"}, {"TXTGlHeadID", "GL300"}, {"TTNDrAmt", "450"}, {"TXTCHQNo", "000123"}, {"TTDCHQDt", "10/12/2026"},
             {"TXTInFavour", "Acme Ltd"}, {"TXTtrBrID", "001"}, {"TTNChquehAmt", "450"}})
-        Dim m = Text.RegularExpressions.Regex.Match(site.Message(), "Record (\d+) saved")
-        Assert.True(m.Success, site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.OpenRecord("TXTFASTxnID", no)
         Assert.Equal("", site.Message())
         Assert.Equal("GL300", site.Field("TXTGlHeadID"))
         Assert.Equal(450.0, Double.Parse(site.Field("TTNDrAmt"), Globalization.CultureInfo.InvariantCulture))
@@ -31,8 +27,7 @@ Public Class MiscTransAddBPVTests
         site.Toolbar("N")
         site.Toolbar("C", New Dictionary(Of String, String) From {{"CBOTxnType", "D"}, {"TTNDrAmt", "5"}})
         Assert.Equal("Enter the GL Head ID or the Account ID of line 1.", site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", other}})
+        site.OpenRecord("TXTFASTxnID", other)
         Assert.Equal("No record found for " & other & ".", site.Message())
     End Sub
 End Class

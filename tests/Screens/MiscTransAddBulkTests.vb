@@ -18,24 +18,21 @@ Public Class MiscTransAddBulkTests
         site.Toolbar("C", New Dictionary(Of String, String) From {{"CBOPreAdvpay", "P"}, {"lblfilename", note}, {"GRDTranDet", lines.Replace("<ROW ID=""2"">", "<ROW ID=""2""><TxnType>D</TxnType>")}})
         Dim id = Text.RegularExpressions.Regex.Match(site.Message(), "Record (\d+) saved").Groups(1).Value
         Assert.NotEqual("", id)
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
+        site.OpenRecord("TXTFASTxnID", id)
         Assert.Equal("P", site.Field("CBOPreAdvpay"))
         Assert.Equal(note, site.Field("lblfilename"))
         Dim busnDt = site.Field("LBLBusnDt").Replace("/", "-")
         Assert.Contains("<AcctID>AC7</AcctID><DrAmt>300.00</DrAmt>", site.Field("GRDTranDet"))
         Assert.Contains("<EMICHG>TENURE</EMICHG>", site.Field("GRDTranDet"))
 
-        site.Toolbar("Z")
-        site.Toolbar("U", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
+        site.OpenRecord("TXTFASTxnID", id, "U")
         site.Toolbar("A")
         Assert.Equal("Record " & id & " authorised.", site.Message())
         Dim renamed = Path.Combine(dir, "001_" & busnDt & "_" & id & ".pdf")
         Assert.True(File.Exists(renamed))
         File.Delete(renamed)
         ' The View action opens the voucher on the voucher view.
-        site.Toolbar("Z")
-        site.Toolbar("V", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
+        site.OpenRecord("TXTFASTxnID", id, "V")
         Assert.Contains("/UL_MiscTrans_View.aspx", site.Url)
         Assert.Equal(id, site.Field("TXTFASTxnID"))
     End Sub

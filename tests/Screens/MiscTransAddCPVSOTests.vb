@@ -10,29 +10,25 @@ Public Class MiscTransAddCPVSOTests
     <Fact>
     Public Sub SavesAVoucherFetchesItBackAndRejectsIt()
         Dim site As New Site
-        Dim msg = NewVoucher(site, New Dictionary(Of String, String) From {
+        site.OpenFromMenu("Cash Payment Voucher (SO)")
+        Dim no = site.AddRecord(New Dictionary(Of String, String) From {
             {"CBOTxnType", "D"}, {"TXTGlHeadID", "GL300"}, {"TTNDrAmt", "42.50"}, {"MULNarration", "Paid & settled"}})
-        Dim m = Text.RegularExpressions.Regex.Match(msg, "Record (\d+) saved")
-        Assert.True(m.Success, msg)
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.OpenRecord("TXTFASTxnID", no)
         Assert.Equal("", site.Message())
         Assert.Equal("D", site.Field("CBOTxnType"))
         Assert.Equal("GL300", site.Field("TXTGlHeadID"))
         Assert.Equal(42.5, Double.Parse(site.Field("TTNDrAmt"), Globalization.CultureInfo.InvariantCulture))
         Assert.Equal("Paid & settled", site.Field("MULNarration"))
-        site.Toolbar("Z")
-        site.Toolbar("U", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.OpenRecord("TXTFASTxnID", no, "U")
         site.Toolbar("R")
-        Assert.Equal("Record " & m.Groups(1).Value & " rejected.", site.Message())
+        Assert.Equal("Record " & no & " rejected.", site.Message())
     End Sub
 
     <Fact>
     Public Sub RefusesALineWithoutGLHeadOrAccountAndAnUnknownNumber()
         Dim site As New Site
         Assert.Equal("Enter the GL Head ID or the Account ID of line 1.", NewVoucher(site, New Dictionary(Of String, String) From {{"CBOTxnType", "D"}, {"TTNDrAmt", "10"}}))
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", "999999"}})
+        site.OpenRecord("TXTFASTxnID", "999999")
         Assert.Equal("No record found for 999999.", site.Message())
     End Sub
 End Class

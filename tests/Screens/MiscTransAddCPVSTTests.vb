@@ -10,30 +10,27 @@ Public Class MiscTransAddCPVSTTests
     <Fact>
     Public Sub SavesAVoucherFetchesItBackAndDeletesIt()
         Dim site As New Site
-        Dim msg = NewVoucher(site, "Cash Payment Voucher (ST)", New Dictionary(Of String, String) From {
+        site.OpenFromMenu("Cash Payment Voucher (ST)")
+        Dim no = site.AddRecord(New Dictionary(Of String, String) From {
             {"CBOTxnType", "D"}, {"TXTGlHeadID", "GL400"}, {"TTNDrAmt", "61"}, {"MULNarration", "Stationery"}})
-        Dim m = Text.RegularExpressions.Regex.Match(msg, "Record (\d+) saved")
-        Assert.True(m.Success, msg)
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.OpenRecord("TXTFASTxnID", no)
         Assert.Equal("", site.Message())
         Assert.Equal("GL400", site.Field("TXTGlHeadID"))
         Assert.Equal(61.0, Double.Parse(site.Field("TTNDrAmt"), Globalization.CultureInfo.InvariantCulture))
         Assert.Equal("Stationery", site.Field("MULNarration"))
-        site.Toolbar("Z")
-        site.Toolbar("D", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
-        Assert.Equal("Record " & m.Groups(1).Value & " deleted.", site.Message())
+        site.OpenRecord("TXTFASTxnID", no, "D")
+        Assert.Equal("Record " & no & " deleted.", site.Message())
     End Sub
 
     <Fact>
     Public Sub OpensAVoucherOfTheCashPaymentScreen()
         Dim other As New Site
-        Dim m = Text.RegularExpressions.Regex.Match(NewVoucher(other, "Cash Payment Voucher", New Dictionary(Of String, String) From {
-            {"CBOTxnType", "D"}, {"TXTGlHeadID", "GL401"}, {"TTNDrAmt", "9"}}), "Record (\d+) saved")
-        Assert.True(m.Success)
+        other.OpenFromMenu("Cash Payment Voucher")
+        Dim no = other.AddRecord(New Dictionary(Of String, String) From {
+            {"CBOTxnType", "D"}, {"TXTGlHeadID", "GL401"}, {"TTNDrAmt", "9"}})
         Dim site As New Site
         site.OpenFromMenu("Cash Payment Voucher (ST)")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", no}})
         Assert.Equal("GL401", site.Field("TXTGlHeadID"))
     End Sub
 
@@ -42,8 +39,7 @@ Public Class MiscTransAddCPVSTTests
         Dim site As New Site
         Assert.Equal("The amount of line 1 must be greater than zero.", NewVoucher(site, "Cash Payment Voucher (ST)", New Dictionary(Of String, String) From {
             {"CBOTxnType", "D"}, {"TXTGlHeadID", "GL400"}, {"TTNCrAmt", "10"}}))
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", "999999"}})
+        site.OpenRecord("TXTFASTxnID", "999999")
         Assert.Equal("No record found for 999999.", site.Message())
     End Sub
 End Class

@@ -10,12 +10,10 @@ Public Class MiscTransAddCPVTests
     <Fact>
     Public Sub SavesAVoucherAndFetchesItBackByNumber()
         Dim site As New Site
-        Dim msg = NewVoucher(site, "C", New Dictionary(Of String, String) From {
+        site.OpenFromMenu("Cash Payment Voucher")
+        Dim no = site.AddRecord(New Dictionary(Of String, String) From {
             {"CBOTxnType", "D"}, {"TXTGlHeadID", "GL200"}, {"TXTAcctID", "ACC2"}, {"TTNDrAmt", "800.25"}, {"MULNarration", "Cash paid"}})
-        Dim m = Text.RegularExpressions.Regex.Match(msg, "Record (\d+) saved")
-        Assert.True(m.Success, msg)
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.OpenRecord("TXTFASTxnID", no)
         Assert.Equal("", site.Message())
         Assert.Equal("D", site.Field("CBOTxnType"))
         Assert.Equal("GL200", site.Field("TXTGlHeadID"))
@@ -31,8 +29,7 @@ Public Class MiscTransAddCPVTests
         Dim msg = NewVoucher(site, "F", New Dictionary(Of String, String) From {{"CBOTxnType", "D"}, {"TXTGlHeadID", "GL201"}, {"TTNDrAmt", "15"}})
         Dim m = Text.RegularExpressions.Regex.Match(msg, "Record (\d+) saved as a draft")
         Assert.True(m.Success, msg)
-        site.Toolbar("Z")
-        site.Toolbar("G", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.OpenRecord("TXTFASTxnID", m.Groups(1).Value, "G")
         Assert.Equal("GL201", site.Field("TXTGlHeadID"))
         site.Toolbar("C")
         Assert.Equal("Record " & m.Groups(1).Value & " saved; it awaits authorisation.", site.Message())
@@ -42,8 +39,7 @@ Public Class MiscTransAddCPVTests
     Public Sub RefusesAMissingTypeAnUnknownNumberAndANonPositiveAmount()
         Dim site As New Site
         Assert.Equal("Select the Transaction Type of line 1.", NewVoucher(site, "C", New Dictionary(Of String, String) From {{"TXTGlHeadID", "GL200"}, {"TTNDrAmt", "10"}}))
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", "999999"}})
+        site.OpenRecord("TXTFASTxnID", "999999")
         Assert.Equal("No record found for 999999.", site.Message())
         site.Toolbar("Z")
         site.Toolbar("N")

@@ -14,15 +14,13 @@ Public Class MiscTransAddCRVBulkTests
                                                                    {"GRDTranDet", lines.Replace("<CrAmt>0</CrAmt>", "<CrAmt>45.5</CrAmt>")}})
         Dim m = Text.RegularExpressions.Regex.Match(site.Message(), "Record (\d+) saved")
         Assert.True(m.Success, site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.OpenRecord("TXTFASTxnID", m.Groups(1).Value)
         Assert.Equal("A", site.Field("CBOPreAdvpay"))
         Assert.Equal("TENURE", site.Field("CBOEMI"))
         Assert.Contains("<TxnCyID>USD</TxnCyID>", site.Field("GRDTranDet"))
         Assert.Equal("<TOTALS><DrAmt>0.00</DrAmt><CrAmt>345.50</CrAmt></TOTALS>", site.Field("GRDTranDet_TotXml"))
         ' The View action opens the voucher on the voucher view.
-        site.Toolbar("Z")
-        site.Toolbar("V", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.OpenRecord("TXTFASTxnID", m.Groups(1).Value, "V")
         Assert.Contains("/UL_MiscTrans_View.aspx", site.Url)
         Assert.Equal(m.Groups(1).Value, site.Field("TXTFASTxnID"))
     End Sub

@@ -10,12 +10,10 @@ Public Class MiscTransAddCRVSOTests
     <Fact>
     Public Sub SavesAVoucherAndFetchesItBackByNumber()
         Dim site As New Site
-        Dim msg = NewVoucher(site, "C", New Dictionary(Of String, String) From {
+        site.OpenFromMenu("Cash Receipt Voucher (SO)")
+        Dim no = site.AddRecord(New Dictionary(Of String, String) From {
             {"CBOTxnType", "C"}, {"TXTAcctID", "AC9"}, {"TTNCrAmt", "310"}, {"MULNarration", "Received at counter"}})
-        Dim m = Text.RegularExpressions.Regex.Match(msg, "Record (\d+) saved")
-        Assert.True(m.Success, msg)
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.OpenRecord("TXTFASTxnID", no)
         Assert.Equal("", site.Message())
         Assert.Equal("C", site.Field("CBOTxnType"))
         Assert.Equal("AC9", site.Field("TXTAcctID"))
@@ -30,8 +28,7 @@ Public Class MiscTransAddCRVSOTests
         Assert.Matches("Record \d+ saved as a draft\.", msg)
         site.Toolbar("C")
         Assert.Equal("The amount of line 1 must be greater than zero.", site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", "999999"}})
+        site.OpenRecord("TXTFASTxnID", "999999")
         Assert.Equal("No record found for 999999.", site.Message())
     End Sub
 End Class

@@ -12,12 +12,10 @@ Public Class MiscTransAddCRVTests
     <Fact>
     Public Sub SavesAVoucherAndFetchesItBackByNumber()
         Dim site As New Site
-        Dim msg = NewVoucher(site, New Dictionary(Of String, String) From {
+        site.OpenFromMenu("Cash Receipt Voucher")
+        Dim no = site.AddRecord(New Dictionary(Of String, String) From {
             {"CBOTxnType", "C"}, {"TXTGlHeadID", "GL100"}, {"TXTAcctID", "ACC1"}, {"TTNCrAmt", "1250.50"}, {"MULNarration", "Cash <received> & kept"}})
-        Dim m = Text.RegularExpressions.Regex.Match(msg, "Record (\d+) saved")
-        Assert.True(m.Success, msg)
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.OpenRecord("TXTFASTxnID", no)
         Assert.Equal("", site.Message())
         Assert.Equal("C", site.Field("CBOTxnType"))
         Assert.Equal("GL100", site.Field("TXTGlHeadID"))
@@ -31,8 +29,7 @@ Public Class MiscTransAddCRVTests
     Public Sub RefusesAMissingTypeAnUnknownNumberAndANonPositiveAmount()
         Dim site As New Site
         Assert.Equal("Select the Transaction Type of line 1.", NewVoucher(site, New Dictionary(Of String, String) From {{"TXTGlHeadID", "GL100"}, {"TTNCrAmt", "10"}}))
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", "999999"}})
+        site.OpenRecord("TXTFASTxnID", "999999")
         Assert.Equal("No record found for 999999.", site.Message())
         site.Toolbar("Z")
         site.Toolbar("N")

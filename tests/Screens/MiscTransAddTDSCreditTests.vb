@@ -16,25 +16,20 @@ Public Class MiscTransAddTDSCreditTests
         site.Get("/Attachment.aspx")
         site.Submit(New Dictionary(Of String, String) From {{"btnupload", "Upload"}},
                     New Dictionary(Of String, Tuple(Of String, String, Byte())) From {{"Txt_fileupload", Tuple.Create(note, "application/pdf", Text.Encoding.ASCII.GetBytes("%PDF-1.4" & vbLf & "%%EOF" & vbLf))}})
-        Dim msg = NewVoucher(site, New Dictionary(Of String, String) From {
+        site.OpenFromMenu("TDS Credit Voucher")
+        Dim id = site.AddRecord(New Dictionary(Of String, String) From {
             {"CBOTxnType", "C"}, {"TXTGlHeadID", "GLTDS"}, {"TXTBrID", "001"}, {"TTNCrAmt", "120"}, {"MULNarration", "TDS for Q3"}, {"lblfilename", note}})
-        Dim m = Text.RegularExpressions.Regex.Match(msg, "Record (\d+) saved")
-        Assert.True(m.Success, msg)
-        Dim id = m.Groups(1).Value
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
+        site.OpenRecord("TXTFASTxnID", id)
         Assert.Equal("GLTDS", site.Field("TXTGlHeadID"))
         Assert.Equal(120.0, Double.Parse(site.Field("TTNCrAmt"), Globalization.CultureInfo.InvariantCulture))
         Assert.Equal("TDS for Q3", site.Field("MULNarration"))
         Assert.Equal(note, site.Field("lblfilename"))
 
         Dim renamed = "001_" & site.Field("LBLBusnDt").Replace("/", "-") & "_" & id & ".pdf"
-        site.Toolbar("Z")
-        site.Toolbar("U", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
+        site.OpenRecord("TXTFASTxnID", id, "U")
         site.Toolbar("A")
         Assert.Equal("Record " & id & " authorised.", site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
+        site.OpenRecord("TXTFASTxnID", id)
         Assert.Equal(renamed, site.Field("lblfilename"))
         Dim folder = Path.Combine(Environment.GetEnvironmentVariable("FAS_ROOT"), "Attachments")
         Assert.True(File.Exists(Path.Combine(folder, renamed)))
@@ -47,8 +42,7 @@ Public Class MiscTransAddTDSCreditTests
         Dim site As New Site
         Assert.Equal("Select the Currency ID of line 1.", NewVoucher(site, New Dictionary(Of String, String) From {
             {"CBOTxnType", "C"}, {"CBOTxnCyID", ""}, {"TXTGlHeadID", "GLTDS"}, {"TTNCrAmt", "5"}}))
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", "999999"}})
+        site.OpenRecord("TXTFASTxnID", "999999")
         Assert.Equal("No record found for 999999.", site.Message())
     End Sub
 End Class

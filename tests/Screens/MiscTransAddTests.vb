@@ -4,13 +4,9 @@ Public Class MiscTransAddTests
     Public Sub SavesAVoucherWithItsOfficeNoteAndFetchesItBack()
         Dim site As New Site
         site.OpenFromMenu("Miscellaneous Business Operation")
-        site.Toolbar("N")
-        site.Toolbar("C", New Dictionary(Of String, String) From {
+        Dim no = site.AddRecord(New Dictionary(Of String, String) From {
             {"CBOTxnType", "D"}, {"TXTGlHeadID", "GL200"}, {"TXTAcctID", "AC9"}, {"TTNDrAmt", "300"}, {"MULNarration", "misc paid"}, {"lblfilename", "note.pdf"}})
-        Dim m = Text.RegularExpressions.Regex.Match(site.Message(), "Record (\d+) saved")
-        Assert.True(m.Success, site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.OpenRecord("TXTFASTxnID", no)
         Assert.Equal("", site.Message())
         Assert.Equal("D", site.Field("CBOTxnType"))
         Assert.Equal("GL200", site.Field("TXTGlHeadID"))
@@ -26,8 +22,7 @@ Public Class MiscTransAddTests
         site.Toolbar("N")
         site.Toolbar("C", New Dictionary(Of String, String) From {{"TXTGlHeadID", "GL200"}, {"TTNDrAmt", "5"}})
         Assert.Equal("Select the Transaction Type of line 1.", site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", "999999"}})
+        site.OpenRecord("TXTFASTxnID", "999999")
         Assert.Equal("No record found for 999999.", site.Message())
     End Sub
 End Class

@@ -16,23 +16,20 @@ Public Class MiscTransBRVAddROTests
             {"CBOInstrTypCd", "CHQ"}, {"TTNChequeNo", "4455"}, {"CBOTxnType", "D"}, {"TXTAcctID", "AC9"}, {"TTNDrAmt", "75"}, {"lblfilename", note}})
         Dim id = Text.RegularExpressions.Regex.Match(site.Message(), "Record (\d+) saved").Groups(1).Value
         Assert.NotEqual("", id)
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
+        site.OpenRecord("TXTFASTxnID", id)
         Assert.Equal(note, site.Field("lblfilename"))
         Dim busnDt = site.Field("LBLBusnDt").Replace("/", "-")
         Assert.Equal("4455", site.Field("TTNChequeNo"))
         Assert.Equal("AC9", site.Field("TXTAcctID"))
 
-        site.Toolbar("Z")
-        site.Toolbar("U", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
+        site.OpenRecord("TXTFASTxnID", id, "U")
         site.Toolbar("A")
         Assert.Equal("Record " & id & " authorised.", site.Message())
         Dim renamed = "001_" & busnDt & "_" & id & ".pdf"
         Assert.True(File.Exists(Path.Combine(dir, renamed)))
         Assert.False(File.Exists(Path.Combine(dir, note)))
         File.Delete(Path.Combine(dir, renamed))
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
+        site.OpenRecord("TXTFASTxnID", id)
         Assert.Equal(renamed, site.Field("lblfilename"))
     End Sub
 End Class

@@ -4,13 +4,9 @@ Public Class MiscTransBRVAddSOTests
     Public Sub SavesAVoucherWithItsInstrumentAndFetchesItBack()
         Dim site As New Site
         site.OpenFromMenu("Bank Receipt Voucher (Standing Order)")
-        site.Toolbar("N")
-        site.Toolbar("C", New Dictionary(Of String, String) From {
+        Dim no = site.AddRecord(New Dictionary(Of String, String) From {
             {"CBOTxnType", "C"}, {"TXTGlHeadID", "GL300"}, {"TTNCrAmt", "750"}, {"CBOInstrTypCd", "DD"}, {"TTNInstrNo", "4455"}, {"TXTDrawnBnk", "SBI"}})
-        Dim m = Text.RegularExpressions.Regex.Match(site.Message(), "Record (\d+) saved")
-        Assert.True(m.Success, site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.OpenRecord("TXTFASTxnID", no)
         Assert.Equal("", site.Message())
         Assert.Equal("DD", site.Field("CBOInstrTypCd"))
         Assert.Equal("4455", site.Field("TTNInstrNo"))
@@ -25,8 +21,7 @@ Public Class MiscTransBRVAddSOTests
         site.Toolbar("N")
         site.Toolbar("C", New Dictionary(Of String, String) From {{"CBOTxnType", "C"}, {"TXTGlHeadID", "GL1"}, {"TTNCrAmt", "0"}})
         Assert.Equal("The amount of line 1 must be greater than zero.", site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", "999999"}})
+        site.OpenRecord("TXTFASTxnID", "999999")
         Assert.Equal("No record found for 999999.", site.Message())
     End Sub
 End Class

@@ -4,14 +4,10 @@ Public Class MiscTransBRVAddTests
     Public Sub SavesAVoucherWithItsInstrumentAndRefusesMistakes()
         Dim site As New Site
         site.OpenFromMenu("Bank Receipt Voucher")
-        site.Toolbar("N")
-        site.Toolbar("C", New Dictionary(Of String, String) From {
+        Dim no = site.AddRecord(New Dictionary(Of String, String) From {
             {"CBOInstrTypCd", "DD"}, {"TTNChequeNo", "778899"}, {"TXTDrawnBnk", "State Bank"}, {"TTCInstrAmt", "900"}, {"TTDInstrDt", "12/12/2026"},
             {"CBOTxnType", "C"}, {"TXTGlHeadID", "GL300"}, {"TTNCrAmt", "900"}, {"MULNarration", "DD received"}})
-        Dim m = Text.RegularExpressions.Regex.Match(site.Message(), "Record (\d+) saved")
-        Assert.True(m.Success, site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.OpenRecord("TXTFASTxnID", no)
         Assert.Equal("", site.Message())
         Assert.Equal("DD", site.Field("CBOInstrTypCd"))
         Assert.Equal("778899", site.Field("TTNChequeNo"))
@@ -24,8 +20,7 @@ Public Class MiscTransBRVAddTests
         site.Toolbar("N")
         site.Toolbar("C", New Dictionary(Of String, String) From {{"CBOTxnType", "C"}, {"TXTGlHeadID", "GL300"}, {"TTNCrAmt", "10"}})
         Assert.Equal("Select the Instrument Type.", site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", "999999"}})
+        site.OpenRecord("TXTFASTxnID", "999999")
         Assert.Equal("No record found for 999999.", site.Message())
     End Sub
 End Class

@@ -12,12 +12,10 @@ Public Class MiscTransSOAddTests
     <Fact>
     Public Sub SavesAVoucherWithItsOfficeNoteAndFetchesItBack()
         Dim site As New Site
-        Dim msg = NewVoucher(site, New Dictionary(Of String, String) From {
+        site.OpenFromMenu("Standing Order Voucher")
+        Dim no = site.AddRecord(New Dictionary(Of String, String) From {
             {"CBOTxnType", "D"}, {"TXTGlHeadID", "GL400"}, {"TTNDrAmt", "99.5"}, {"MULNarration", "Monthly SO"}, {"lblfilename", "so.pdf"}})
-        Dim m = Text.RegularExpressions.Regex.Match(msg, "Record (\d+) saved")
-        Assert.True(m.Success, msg)
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.OpenRecord("TXTFASTxnID", no)
         Assert.Equal("", site.Message())
         Assert.Equal("so.pdf", site.Field("lblfilename"))
         Assert.Equal("Monthly SO", site.Field("MULNarration"))
@@ -32,16 +30,14 @@ Public Class MiscTransSOAddTests
         Dim site As New Site
         Dim m = Text.RegularExpressions.Regex.Match(NewVoucher(site, New Dictionary(Of String, String) From {
             {"CBOTxnType", "D"}, {"TXTGlHeadID", "GL400"}, {"TTNDrAmt", "10"}, {"lblfilename", note}}), "Record (\d+) saved")
-        site.Toolbar("Z")
-        site.Toolbar("U", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.OpenRecord("TXTFASTxnID", m.Groups(1).Value, "U")
         site.Toolbar("A")
         Assert.Equal("Record " & m.Groups(1).Value & " authorised.", site.Message())
         Dim renamed = Path.Combine(folder, "001_14122026_" & m.Groups(1).Value & ".pdf")
         Assert.True(File.Exists(renamed))
         File.Delete(renamed)
         Assert.False(File.Exists(Path.Combine(folder, note)))
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.OpenRecord("TXTFASTxnID", m.Groups(1).Value)
         Assert.Equal(Path.GetFileName(renamed), site.Field("lblfilename"))
     End Sub
 

@@ -2,11 +2,7 @@
 Public Class MiscTransViewTests
     Private Shared Function SaveCashReceipt(site As Site, glHead As String, amount As String) As String
         site.OpenFromMenu("Cash Receipt Voucher")
-        site.Toolbar("N")
-        site.Toolbar("C", New Dictionary(Of String, String) From {{"CBOTxnType", "C"}, {"TXTGlHeadID", glHead}, {"TTNCrAmt", amount}, {"MULNarration", "for the view"}})
-        Dim m = Text.RegularExpressions.Regex.Match(site.Message(), "Record (\d+) saved")
-        Assert.True(m.Success, site.Message())
-        Return m.Groups(1).Value
+        Return site.AddRecord(New Dictionary(Of String, String) From {{"CBOTxnType", "C"}, {"TXTGlHeadID", glHead}, {"TTNCrAmt", amount}, {"MULNarration", "for the view"}})
     End Function
 
     <Fact>
@@ -34,8 +30,7 @@ Public Class MiscTransViewTests
     Public Sub AVoucherScreensViewActionOpensItWithTheRecord()
         Dim site As New Site
         Dim no = SaveCashReceipt(site, "GL411", "7")
-        site.Toolbar("Z")
-        site.Toolbar("V", New Dictionary(Of String, String) From {{"TXTFASTxnID", no}})
+        site.OpenRecord("TXTFASTxnID", no, "V")
         Assert.Contains("/UL_MiscTrans_View.aspx", site.Url)
         Assert.Equal(no, site.Field("TXTFASTxnID"))
         Assert.Equal("GL411", site.Field("VLBGlHeadID"))

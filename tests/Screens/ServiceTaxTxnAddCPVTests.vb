@@ -4,14 +4,10 @@ Public Class ServiceTaxTxnAddCPVTests
     Public Sub SavesAVoucherWithItsTdsFieldsAndFetchesItBack()
         Dim site As New Site
         site.OpenFromMenu("Service Tax Cash Payment Voucher")
-        site.Toolbar("N")
-        site.Toolbar("C", New Dictionary(Of String, String) From {
+        Dim no = site.AddRecord(New Dictionary(Of String, String) From {
             {"CBOTxnType", "D"}, {"TXTAcctID", "AC600"}, {"TTNDrAmt", "236"}, {"TXTTDSApp", "Y"}, {"TTNTDSPercent", "2"},
             {"TTNTDSAmt", "4.72"}, {"TXTStCode", "KA"}, {"MULNarration1", "TDS at 2%"}})
-        Dim m = Text.RegularExpressions.Regex.Match(site.Message(), "Record (\d+) saved")
-        Assert.True(m.Success, site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.OpenRecord("TXTFASTxnID", no)
         Assert.Equal("", site.Message())
         Assert.Equal("4.72", site.Field("TTNTDSAmt"))
         Assert.Equal("KA", site.Field("TXTStCode"))
@@ -26,8 +22,7 @@ Public Class ServiceTaxTxnAddCPVTests
         site.Toolbar("N")
         site.Toolbar("C", New Dictionary(Of String, String) From {{"CBOTxnType", "D"}, {"TXTAcctID", "A"}, {"TTNDrAmt", "-3"}})
         Assert.Equal("The amount of line 1 must be greater than zero.", site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", "999999"}})
+        site.OpenRecord("TXTFASTxnID", "999999")
         Assert.Equal("No record found for 999999.", site.Message())
     End Sub
 End Class

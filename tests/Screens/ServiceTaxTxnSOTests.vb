@@ -4,14 +4,10 @@ Public Class ServiceTaxTxnSOTests
     Public Sub SavesAVoucherWithItsTaxGlAndFetchesItBack()
         Dim site As New Site
         site.OpenFromMenu("Service Tax Voucher (Standing Order)")
-        site.Toolbar("N")
-        site.Toolbar("C", New Dictionary(Of String, String) From {
+        Dim no = site.AddRecord(New Dictionary(Of String, String) From {
             {"CBOTxnType", "C"}, {"TXTGlHeadID", "GL700"}, {"TTNCrAmt", "590"}, {"TTNSTAmt", "90"},
             {"TXTLtaxGL", "GL901"}, {"TXTLtaxGLamt", "12"}, {"MULNarration1", "Rent & GST"}})
-        Dim m = Text.RegularExpressions.Regex.Match(site.Message(), "Record (\d+) saved")
-        Assert.True(m.Success, site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.OpenRecord("TXTFASTxnID", no)
         Assert.Equal("", site.Message())
         Assert.Equal("90", site.Field("TTNSTAmt"))
         Assert.Equal("GL901", site.Field("TXTLtaxGL"))
@@ -26,8 +22,7 @@ Public Class ServiceTaxTxnSOTests
         site.Toolbar("N")
         site.Toolbar("C", New Dictionary(Of String, String) From {{"CBOTxnType", "C"}, {"TTNCrAmt", "3"}})
         Assert.Equal("Enter the GL Head ID or the Account ID of line 1.", site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", "999999"}})
+        site.OpenRecord("TXTFASTxnID", "999999")
         Assert.Equal("No record found for 999999.", site.Message())
     End Sub
 End Class

@@ -4,14 +4,10 @@ Public Class ServiceTaxTxnTests
     Public Sub SavesAVoucherWithItsTaxFieldsAndFetchesItBack()
         Dim site As New Site
         site.OpenFromMenu("Service Tax Voucher")
-        site.Toolbar("N")
-        site.Toolbar("C", New Dictionary(Of String, String) From {
+        Dim no = site.AddRecord(New Dictionary(Of String, String) From {
             {"CBOTxnType", "D"}, {"TXTGlHeadID", "GL500"}, {"TTNDrAmt", "1180"}, {"TXTSTApp", "Y"}, {"TTNSTPercent", "18"},
             {"TTNSTAmt", "180"}, {"TXTGSTNo", "29ABCDE1234F1Z5"}, {"MULNarration1", "GST <18%> & TDS"}})
-        Dim m = Text.RegularExpressions.Regex.Match(site.Message(), "Record (\d+) saved")
-        Assert.True(m.Success, site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", m.Groups(1).Value}})
+        site.OpenRecord("TXTFASTxnID", no)
         Assert.Equal("", site.Message())
         Assert.Equal("18", site.Field("TTNSTPercent"))
         Assert.Equal("180", site.Field("TTNSTAmt"))
@@ -27,8 +23,7 @@ Public Class ServiceTaxTxnTests
         site.Toolbar("N")
         site.Toolbar("C", New Dictionary(Of String, String) From {{"TXTGlHeadID", "GL1"}, {"TTNDrAmt", "5"}})
         Assert.Equal("Select the Transaction Type of line 1.", site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTFASTxnID", "999999"}})
+        site.OpenRecord("TXTFASTxnID", "999999")
         Assert.Equal("No record found for 999999.", site.Message())
     End Sub
 End Class

@@ -16,8 +16,7 @@ Public Class TaskEntityAddTests
         Assert.Equal("Record " & id & " saved; it awaits authorisation.", NewTask(site, New Dictionary(Of String, String) From {
             {"TXTTaskId", id}, {"TXTTaskName", "Post interest"}, {"CBOTaskType", "SP"}, {"CBOBasedOn", "BR"}, {"TXTQryTxt", "usp_PostInterest"},
             {"GRDParamDet", grid}, {"GRDParamDet_RecCnt", "2"}}))
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTTaskId", id}})
+        site.OpenRecord("TXTTaskId", id)
         Assert.Equal("", site.Message())
         Assert.Equal("Post interest", site.Field("TXTTaskName"))
         Assert.Equal("SP", site.Field("CBOTaskType"))
@@ -33,8 +32,7 @@ Public Class TaskEntityAddTests
         Assert.Equal("Enter the Class Name: task type CM needs it.", site.Message())
         site.Toolbar("C", New Dictionary(Of String, String) From {{"TXTTaskId", "TX1"}, {"TXTTaskName", "n"}, {"CBOTaskType", "SP"}, {"TXTQryTxt", "usp_X"}, {"TXTPrmName", "p1"}})
         Assert.Equal("Enter the Parameter Type of parameter 1.", site.Message())
-        site.Toolbar("Z")
-        site.Toolbar("M", New Dictionary(Of String, String) From {{"TXTTaskId", "NOSUCHTASK"}})
+        site.OpenRecord("TXTTaskId", "NOSUCHTASK")
         Assert.Equal("No record found for NOSUCHTASK.", site.Message())
     End Sub
 
