@@ -12,7 +12,7 @@
 <body>
 <form id="form1" runat="server">
 <table class="hdr"><tr><td id="tdMenuPath" runat="server"></td><td id="tdBankName" runat="server"></td><td id="tdPrdDesc" runat="server"></td><td id="tdBusDt" runat="server"></td><td><asp:Label ID="LBLCmpName" runat="server" /></td></tr></table>
-<h2><asp:Label ID="LTXTPGCaption" runat="server" /></h2>
+<h2><asp:Label ID="LTXTPGCaption" runat="server" Text="Business Operation" /></h2>
 <div id="divToolBar"></div>
 <input type="text" id="txtGetIt" runat="server" />
 <input type="button" id="btnGetIt" runat="server" value="GetIt" style="display:none" />
@@ -24,26 +24,26 @@
 <input type="button" id="BtnExit" runat="server" value="Exit" />
 <input type="button" id="BtnHelp" runat="server" value="Help" />
 <div id="divKeyF" runat="server"><table>
-  <tr><td><asp:Label ID="LTTNInsGrpID" runat="server" /></td><td><tt:TTtext ID="TTNInsGrpID" runat="server" /> <input type="button" id="TTFTTNInsGrpID" runat="server" value="..." /></td></tr>
-  <tr><td><asp:Label ID="LTTDBusnDt_TEXT" runat="server" /></td><td><td2:TTDateWeb ID="TTDBusnDt" runat="server" /></td><td><asp:Label ID="VTTDBusnDt_TEXT" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTTNInsGrpID" runat="server" Text="Transaction ID" /></td><td><tt:TTtext ID="TTNInsGrpID" runat="server" /> <input type="button" id="TTFTTNInsGrpID" runat="server" value="..." /></td></tr>
+  <tr><td><asp:Label ID="LTTDBusnDt_TEXT" runat="server" Text="BusnDt" /></td><td><td2:TTDateWeb ID="TTDBusnDt" runat="server" /></td><td><asp:Label ID="VTTDBusnDt_TEXT" runat="server" /></td></tr>
 </table></div>
 <div id="divDet" runat="server"><table>
-  <tr><td><asp:Label ID="LCBOHeadType" runat="server" /></td><td><asp:DropDownList ID="CBOHeadType" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LCBOHeadType" runat="server" Text="HeadType" /></td><td><asp:DropDownList ID="CBOHeadType" runat="server" /></td></tr>
   <tr><td></td><td><grd:Grid ID="GRDTransactions" runat="server" Columns="HeadType,OppBrId,OppAcctId,OppOprID,DDAmount,CommAmount,ServiceTax,Narration" Fields="CBOHeadType,TXTOppBrId,TXTOppAcctId,TXTOppOprID,TTNDDAmount,TTNCommAmount,TTNServiceTax,MULNarration" /> <input type="button" id="btnAddToGRDTransactions" runat="server" value="+" /></td><td><asp:Label ID="VGRDTransactions" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LLBLOppPrdId" runat="server" /></td><td><asp:TextBox ID="LBLOppPrdId" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LMULNarration" runat="server" /></td><td><asp:TextBox ID="MULNarration" runat="server" TextMode="MultiLine" Rows="2" /></td></tr>
-  <tr><td><asp:Label ID="LTTDInstrDt_TEXT" runat="server" /></td><td><td2:TTDateWeb ID="TTDInstrDt" runat="server" /></td><td><asp:Label ID="VTTDInstrDt_TEXT" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTTNCommAmount" runat="server" /></td><td><tt:TTtext ID="TTNCommAmount" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTTNDDAmount" runat="server" /></td><td><tt:TTtext ID="TTNDDAmount" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTTNServiceTax" runat="server" /></td><td><tt:TTtext ID="TTNServiceTax" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTChequeDt" runat="server" /></td><td><tt:TTtext ID="TXTChequeDt" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTChequeNo" runat="server" /></td><td><tt:TTtext ID="TXTChequeNo" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTDrawnBr" runat="server" /></td><td><tt:TTtext ID="TXTDrawnBr" runat="server" /> <input type="button" id="TTFTXTDrawnBr" runat="server" value="..." /> <asp:TextBox ID="DTXTDrawnBr" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTFavouring" runat="server" /></td><td><tt:TTtext ID="TXTFavouring" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTInstrNo" runat="server" /></td><td><tt:TTtext ID="TXTInstrNo" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTOppAcctId" runat="server" /></td><td><tt:TTtext ID="TXTOppAcctId" runat="server" /> <input type="button" id="TTFTXTOppAcctId" runat="server" value="..." /> <asp:TextBox ID="DTXTOppAcctId" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTOppBrId" runat="server" /></td><td><tt:TTtext ID="TXTOppBrId" runat="server" /> <input type="button" id="TTFTXTOppBrId" runat="server" value="..." /> <asp:TextBox ID="DTXTOppBrId" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTOppOprID" runat="server" /></td><td><tt:TTtext ID="TXTOppOprID" runat="server" /> <input type="button" id="TTFTXTOppOprID" runat="server" value="..." /> <asp:TextBox ID="DTXTOppOprID" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LLBLOppPrdId" runat="server" Text="Product ID" /></td><td><asp:TextBox ID="LBLOppPrdId" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LMULNarration" runat="server" Text="Narration" /></td><td><asp:TextBox ID="MULNarration" runat="server" TextMode="MultiLine" Rows="2" /></td></tr>
+  <tr><td><asp:Label ID="LTTDInstrDt_TEXT" runat="server" Text="Instrument Date" /></td><td><td2:TTDateWeb ID="TTDInstrDt" runat="server" /></td><td><asp:Label ID="VTTDInstrDt_TEXT" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTTNCommAmount" runat="server" Text="Exchange Amount" /></td><td><tt:TTtext ID="TTNCommAmount" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTTNDDAmount" runat="server" Text="Txn Amount" /></td><td><tt:TTtext ID="TTNDDAmount" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTTNServiceTax" runat="server" Text="Service Tax" /></td><td><tt:TTtext ID="TTNServiceTax" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTChequeDt" runat="server" Text="ChequeDt" /></td><td><tt:TTtext ID="TXTChequeDt" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTChequeNo" runat="server" Text="ChequeNo" /></td><td><tt:TTtext ID="TXTChequeNo" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTDrawnBr" runat="server" Text="Payable Branch" /></td><td><tt:TTtext ID="TXTDrawnBr" runat="server" /> <input type="button" id="TTFTXTDrawnBr" runat="server" value="..." /> <asp:TextBox ID="DTXTDrawnBr" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTFavouring" runat="server" Text="Favouring" /></td><td><tt:TTtext ID="TXTFavouring" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTInstrNo" runat="server" Text="Instrument No" /></td><td><tt:TTtext ID="TXTInstrNo" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTOppAcctId" runat="server" Text="Account ID" /></td><td><tt:TTtext ID="TXTOppAcctId" runat="server" /> <input type="button" id="TTFTXTOppAcctId" runat="server" value="..." /> <asp:TextBox ID="DTXTOppAcctId" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTOppBrId" runat="server" Text="Branch ID" /></td><td><tt:TTtext ID="TXTOppBrId" runat="server" /> <input type="button" id="TTFTXTOppBrId" runat="server" value="..." /> <asp:TextBox ID="DTXTOppBrId" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTOppOprID" runat="server" Text="BO ID" /></td><td><tt:TTtext ID="TXTOppOprID" runat="server" /> <input type="button" id="TTFTXTOppOprID" runat="server" value="..." /> <asp:TextBox ID="DTXTOppOprID" runat="server" /></td></tr>
 </table>
 </div>
 <table class="status"><tr><td id="sbModifiedBy" runat="server"></td><td id="sbModifiedDate" runat="server"></td><td id="sbRecStatus" runat="server"></td><td id="sbRecModifiedStatus" runat="server"></td><td id="sbUsrPnl" runat="server"></td><td id="sbDatePnl" runat="server"></td><td id="sbOprTag" runat="server"></td></tr></table>

@@ -12,7 +12,7 @@
 <body>
 <form id="form1" runat="server">
 <table class="hdr"><tr><td id="tdMenuPath" runat="server"></td><td id="tdBankName" runat="server"></td><td id="tdPrdDesc" runat="server"></td><td id="tdBusDt" runat="server"></td><td><asp:Label ID="LBLCmpName" runat="server" /></td></tr></table>
-<h2><asp:Label ID="LTXTPGCaption" runat="server" /></h2>
+<h2><asp:Label ID="LTXTPGCaption" runat="server" Text="Branch Task Parameter Link" /></h2>
 <div id="divToolBar"></div>
 <input type="text" id="txtGetIt" runat="server" />
 <input type="button" id="btnGetIt" runat="server" value="GetIt" style="display:none" />
@@ -24,18 +24,18 @@
 <input type="button" id="BtnExit" runat="server" value="Exit" />
 <input type="button" id="BtnHelp" runat="server" value="Help" />
 <div id="divKeyF" runat="server"><table>
-  <tr><td><asp:Label ID="LTXTBrId" runat="server" /></td><td><tt:TTtext ID="TXTBrId" runat="server" /> <input type="button" id="TTFTXTBrId" runat="server" value="..." /> <asp:TextBox ID="DTXTBrId" runat="server" /></td><td><asp:Label ID="VTXTBrId" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LCBOExecTime" runat="server" /></td><td><asp:DropDownList ID="CBOExecTime" runat="server" /></td><td><asp:Label ID="VCBOExecTime" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTTaskId" runat="server" /></td><td><tt:TTtext ID="TXTTaskId" runat="server" /> <input type="button" id="TTFTXTTaskId" runat="server" value="..." /> <asp:TextBox ID="DTXTTaskId" runat="server" /></td><td><asp:Label ID="VTXTTaskId" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTBrId" runat="server" Text="Branch Id" /></td><td><tt:TTtext ID="TXTBrId" runat="server" /> <input type="button" id="TTFTXTBrId" runat="server" value="..." /> <asp:TextBox ID="DTXTBrId" runat="server" /></td><td><asp:Label ID="VTXTBrId" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LCBOExecTime" runat="server" Text="Execute Time" /></td><td><asp:DropDownList ID="CBOExecTime" runat="server" /></td><td><asp:Label ID="VCBOExecTime" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTTaskId" runat="server" Text="Task Id" /></td><td><tt:TTtext ID="TXTTaskId" runat="server" /> <input type="button" id="TTFTXTTaskId" runat="server" value="..." /> <asp:TextBox ID="DTXTTaskId" runat="server" /></td><td><asp:Label ID="VTXTTaskId" runat="server" /></td></tr>
 </table></div>
 <div id="divDet" runat="server"><table>
-  <tr><td><asp:Label ID="LLBLPrmId" runat="server" /></td><td><asp:TextBox ID="LBLPrmId" runat="server" /></td><td><asp:Label ID="VLBLPrmId" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LLBLPrmName" runat="server" /></td><td><asp:TextBox ID="LBLPrmName" runat="server" /></td><td><asp:Label ID="VLBLPrmName" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTPrmvalue" runat="server" /></td><td><tt:TTtext ID="TXTPrmvalue" runat="server" /></td><td><asp:Label ID="VTXTPrmvalue" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LLBLOptionalPrm" runat="server" /></td><td><asp:TextBox ID="LBLOptionalPrm" runat="server" /></td><td><asp:Label ID="VLBLOptionalPrm" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LLBLOutputPrm" runat="server" /></td><td><asp:TextBox ID="LBLOutputPrm" runat="server" /></td><td><asp:Label ID="VLBLOutputPrm" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LLBLPrmId" runat="server" Text="Parameter Id" /></td><td><asp:TextBox ID="LBLPrmId" runat="server" /></td><td><asp:Label ID="VLBLPrmId" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LLBLPrmName" runat="server" Text="Parameter Name" /></td><td><asp:TextBox ID="LBLPrmName" runat="server" /></td><td><asp:Label ID="VLBLPrmName" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTPrmvalue" runat="server" Text="Parameter Value" /></td><td><tt:TTtext ID="TXTPrmvalue" runat="server" /></td><td><asp:Label ID="VTXTPrmvalue" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LLBLOptionalPrm" runat="server" Text="Optional Parameter" /></td><td><asp:TextBox ID="LBLOptionalPrm" runat="server" /></td><td><asp:Label ID="VLBLOptionalPrm" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LLBLOutputPrm" runat="server" Text="Output Parameter" /></td><td><asp:TextBox ID="LBLOutputPrm" runat="server" /></td><td><asp:Label ID="VLBLOutputPrm" runat="server" /></td></tr>
   <tr><td></td><td><grd:Grid ID="GRDPrmDet" runat="server" Columns="PrmId,PrmName,Prmvalue,OptionalPrm,OutputPrm" Fields="LBLPrmId,LBLPrmName,TXTPrmvalue,LBLOptionalPrm,LBLOutputPrm" TotalColumns="" Captions="Parameter Id,Parameter Name,Parameter Value,Optional,Output" /> <input type="button" id="btnAddToGRDPrmDet" runat="server" value="+" /></td><td><asp:Label ID="VGRDPrmDet" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LLBLNote" runat="server" /></td><td><asp:TextBox ID="LBLNote" runat="server" TextMode="MultiLine" Rows="2" /></td></tr>
+  <tr><td><asp:Label ID="LLBLNote" runat="server" Text="Note :" /></td><td><asp:TextBox ID="LBLNote" runat="server" TextMode="MultiLine" Rows="2" /></td></tr>
 </table>
 </div>
 <table class="status"><tr><td id="sbModifiedBy" runat="server"></td><td id="sbModifiedDate" runat="server"></td><td id="sbRecStatus" runat="server"></td><td id="sbRecModifiedStatus" runat="server"></td><td id="sbOprTag" runat="server"></td><td id="sbUsrPnl" runat="server"></td><td id="sbDatePnl" runat="server"></td></tr></table>

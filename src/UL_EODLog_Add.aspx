@@ -12,7 +12,7 @@
 <body>
 <form id="form1" runat="server">
 <table class="hdr"><tr><td id="tdMenuPath" runat="server"></td><td id="tdBankName" runat="server"></td><td id="tdPrdDesc" runat="server"></td><td id="tdBusDt" runat="server"></td><td><asp:Label ID="LBLCmpName" runat="server" /></td></tr></table>
-<h2><asp:Label ID="LTXTPGCaption" runat="server" /></h2>
+<h2><asp:Label ID="LTXTPGCaption" runat="server" Text="EOD Log" /></h2>
 <div id="divToolBar"></div>
 <input type="text" id="txtGetIt" runat="server" />
 <input type="button" id="btnGetIt" runat="server" value="GetIt" style="display:none" />
@@ -24,9 +24,9 @@
 <input type="button" id="BtnExit" runat="server" value="Exit" />
 <input type="button" id="BtnHelp" runat="server" value="Help" />
 <div id="divKeyF" runat="server"><table>
-  <tr><td><asp:Label ID="LTXTBrId" runat="server" /></td><td><tt:TTtext ID="TXTBrId" runat="server" /> <input type="button" id="TTFTXTBrId" runat="server" value="..." /></td><td><asp:Label ID="VTXTBrId" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LCBOExecTime" runat="server" /></td><td><asp:DropDownList ID="CBOExecTime" runat="server" /></td><td><asp:Label ID="VCBOExecTime" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTTDBusnsDt_TEXT" runat="server" /></td><td><td2:TTDateWeb ID="TTDBusnsDt" runat="server" /></td><td><asp:Label ID="VTTDBusnsDt_TEXT" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTBrId" runat="server" Text="Branch ID" /></td><td><tt:TTtext ID="TXTBrId" runat="server" /> <input type="button" id="TTFTXTBrId" runat="server" value="..." /></td><td><asp:Label ID="VTXTBrId" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LCBOExecTime" runat="server" Text="Frequency" /></td><td><asp:DropDownList ID="CBOExecTime" runat="server" /></td><td><asp:Label ID="VCBOExecTime" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTTDBusnsDt_TEXT" runat="server" Text="Business Date" /></td><td><td2:TTDateWeb ID="TTDBusnsDt" runat="server" /></td><td><asp:Label ID="VTTDBusnsDt_TEXT" runat="server" /></td></tr>
 </table></div>
 <div id="divDet" runat="server"><table>
   <tr><td></td><td><grd:Grid ID="GRDFailedTsk" runat="server" Columns="TaskName,Status" /> <input type="button" id="btnAddToGRDFailedTsk" runat="server" value="+" /></td></tr>

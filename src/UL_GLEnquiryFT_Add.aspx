@@ -12,7 +12,7 @@
 <body>
 <form id="form1" runat="server">
 <table class="hdr"><tr><td id="tdMenuPath" runat="server"></td><td id="tdBankName" runat="server"></td><td id="tdPrdDesc" runat="server"></td><td id="tdBusDt" runat="server"></td><td><asp:Label ID="LBLCmpName" runat="server" /></td></tr></table>
-<h2><asp:Label ID="LTXTPGCaption" runat="server" /></h2>
+<h2><asp:Label ID="LTXTPGCaption" runat="server" Text="GLEnquiry" /></h2>
 <div id="divToolBar"></div>
 <input type="text" id="txtGetIt" runat="server" />
 <input type="button" id="btnGetIt" runat="server" value="GetIt" style="display:none" />
@@ -24,16 +24,16 @@
 <input type="button" id="BtnExit" runat="server" value="Exit" />
 <input type="button" id="BtnHelp" runat="server" value="Help" />
 <div id="divKeyF" runat="server"><table>
-  <tr><td><asp:Label ID="LTXTGLHeadID" runat="server" /></td><td><tt:TTtext ID="TXTGLHeadID" runat="server" /> <input type="button" id="TTFTXTGLHeadID" runat="server" value="..." /></td><td><asp:Label ID="VTXTGLHeadID" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTGLHeadID" runat="server" Text="GLHeadID From" /></td><td><tt:TTtext ID="TXTGLHeadID" runat="server" /> <input type="button" id="TTFTXTGLHeadID" runat="server" value="..." /></td><td><asp:Label ID="VTXTGLHeadID" runat="server" /></td></tr>
   <tr><td></td><td><asp:TextBox ID="DTXTGLHeadID" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTGLHeadTo" runat="server" /></td><td><tt:TTtext ID="TXTGLHeadTo" runat="server" /> <input type="button" id="TTFTXTGLHeadTo" runat="server" value="..." /></td><td><asp:Label ID="VTXTGLHeadTo" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTGLHeadTo" runat="server" Text="GLHeadID To" /></td><td><tt:TTtext ID="TXTGLHeadTo" runat="server" /> <input type="button" id="TTFTXTGLHeadTo" runat="server" value="..." /></td><td><asp:Label ID="VTXTGLHeadTo" runat="server" /></td></tr>
   <tr><td></td><td><asp:TextBox ID="DTXTGLHeadTo" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTBrID" runat="server" /></td><td><tt:TTtext ID="TXTBrID" runat="server" /> <input type="button" id="TTFTXTBrID" runat="server" value="..." /></td><td><asp:Label ID="VTXTBrID" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTBrID" runat="server" Text="BranchID" /></td><td><tt:TTtext ID="TXTBrID" runat="server" /> <input type="button" id="TTFTXTBrID" runat="server" value="..." /></td><td><asp:Label ID="VTXTBrID" runat="server" /></td></tr>
   <tr><td></td><td><asp:TextBox ID="DTXTBrID" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LCBOCboDate" runat="server" /></td><td><asp:DropDownList ID="CBOCboDate" runat="server" /></td><td><asp:Label ID="VCBOCboDate" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTTDBusnsDt_TEXT" runat="server" /></td><td><td2:TTDateWeb ID="TTDBusnsDt" runat="server" /></td><td><asp:Label ID="VTTDBusnsDt_TEXT" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTTDFromDate_TEXT" runat="server" /></td><td><td2:TTDateWeb ID="TTDFromDate" runat="server" /></td><td><asp:Label ID="VTTDFromDate_TEXT" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTTDToDate_TEXT" runat="server" /></td><td><td2:TTDateWeb ID="TTDToDate" runat="server" /></td><td><asp:Label ID="VTTDToDate_TEXT" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LCBOCboDate" runat="server" Text="Date" /></td><td><asp:DropDownList ID="CBOCboDate" runat="server" /></td><td><asp:Label ID="VCBOCboDate" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTTDBusnsDt_TEXT" runat="server" Text="As On Date" /></td><td><td2:TTDateWeb ID="TTDBusnsDt" runat="server" /></td><td><asp:Label ID="VTTDBusnsDt_TEXT" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTTDFromDate_TEXT" runat="server" Text="From Date" /></td><td><td2:TTDateWeb ID="TTDFromDate" runat="server" /></td><td><asp:Label ID="VTTDFromDate_TEXT" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTTDToDate_TEXT" runat="server" Text="To Date" /></td><td><td2:TTDateWeb ID="TTDToDate" runat="server" /></td><td><asp:Label ID="VTTDToDate_TEXT" runat="server" /></td></tr>
 </table></div>
 <div id="divDet" runat="server"><table>
   <tr><td colspan="2"><asp:Label ID="lblQryResHead" runat="server" /></td></tr>

@@ -12,7 +12,7 @@
 <body>
 <form id="form1" runat="server">
 <table class="hdr"><tr><td id="tdMenuPath" runat="server"></td><td id="tdBankName" runat="server"></td><td id="tdPrdDesc" runat="server"></td><td id="tdBusDt" runat="server"></td><td><asp:Label ID="LBLCmpName" runat="server" /></td></tr></table>
-<h2><asp:Label ID="LTXTPGCaption" runat="server" /></h2>
+<h2><asp:Label ID="LTXTPGCaption" runat="server" Text="Head Code Creation" /></h2>
 <div id="divToolBar"></div>
 <input type="text" id="txtGetIt" runat="server" />
 <input type="button" id="btnGetIt" runat="server" value="GetIt" style="display:none" />
@@ -25,7 +25,7 @@
 <input type="button" id="BtnHelp" runat="server" value="Help" />
 <div id="divKeyF" runat="server"><table>
   <tr><td></td><td><sel:TTTreeView ID="TREGLHeadDet" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTGLHeadId" runat="server" /></td><td><tt:TTtext ID="TXTGLHeadId" runat="server" /> <input type="button" id="TTFTXTGLHeadId" runat="server" value="..." /></td></tr>
+  <tr><td><asp:Label ID="LTXTGLHeadId" runat="server" Text="GL Head ID" /></td><td><tt:TTtext ID="TXTGLHeadId" runat="server" /> <input type="button" id="TTFTXTGLHeadId" runat="server" value="..." /></td></tr>
 </table></div>
 <div id="divDet" runat="server"><table>
   <tr><td><asp:Label ID="LVLBHeadName" runat="server" /></td><td><asp:TextBox ID="VLBHeadName" runat="server" /></td></tr>
@@ -33,13 +33,13 @@
   <tr><td><asp:Label ID="LVLBHeadCatg" runat="server" /></td><td><asp:TextBox ID="VLBHeadCatg" runat="server" /></td></tr>
   <tr><td><asp:Label ID="LVLBTopLvlHeadId" runat="server" /></td><td><asp:TextBox ID="VLBTopLvlHeadId" runat="server" /></td><td><asp:Label ID="VVLBTopLvlHeadId" runat="server" /></td></tr>
   <tr><td></td><td><asp:TextBox ID="DVLBTopLvlHeadId" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTCatgId" runat="server" /></td><td><tt:TTtext ID="TXTCatgId" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTCatgName" runat="server" /></td><td><tt:TTtext ID="TXTCatgName" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LCHKPostedHead" runat="server" /></td><td><asp:CheckBox ID="CHKPostedHead" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LCHKDirectPosting" runat="server" /></td><td><asp:CheckBox ID="CHKDirectPosting" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTHasLwLvl" runat="server" /></td><td><tt:TTtext ID="TXTHasLwLvl" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LCHKMultiCyId" runat="server" /></td><td><asp:CheckBox ID="CHKMultiCyId" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LCBOCyId" runat="server" /></td><td><asp:DropDownList ID="CBOCyId" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTCatgId" runat="server" Text="CatgId" /></td><td><tt:TTtext ID="TXTCatgId" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTCatgName" runat="server" Text="CatgName" /></td><td><tt:TTtext ID="TXTCatgName" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LCHKPostedHead" runat="server" Text="Posted Head" /></td><td><asp:CheckBox ID="CHKPostedHead" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LCHKDirectPosting" runat="server" Text="Direct Posting" /></td><td><asp:CheckBox ID="CHKDirectPosting" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTHasLwLvl" runat="server" Text="HasLwLvl" /></td><td><tt:TTtext ID="TXTHasLwLvl" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LCHKMultiCyId" runat="server" Text="Multi Currency(Y/N)" /></td><td><asp:CheckBox ID="CHKMultiCyId" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LCBOCyId" runat="server" Text="Currency Id" /></td><td><asp:DropDownList ID="CBOCyId" runat="server" /></td></tr>
 </table>
 </div>
 <table class="status"><tr><td id="sbModifiedBy" runat="server"></td><td id="sbModifiedDate" runat="server"></td><td id="sbRecStatus" runat="server"></td><td id="sbRecModifiedStatus" runat="server"></td><td id="sbUsrPnl" runat="server"></td><td id="sbDatePnl" runat="server"></td><td id="sbOprTag" runat="server"></td></tr></table>

@@ -20,7 +20,7 @@ function TskACEnqHide() { FnShowRows('acenq', false); }
 <body>
 <form id="form1" runat="server">
 <table class="hdr"><tr><td id="tdMenuPath" runat="server"></td><td id="tdBankName" runat="server"></td><td id="tdPrdDesc" runat="server"></td><td id="tdBusDt" runat="server"></td><td><asp:Label ID="LBLCmpName" runat="server" /></td></tr></table>
-<h2><asp:Label ID="LTXTPGCaption" runat="server" /></h2>
+<h2><asp:Label ID="LTXTPGCaption" runat="server" Text="LedgerEnquiry" /></h2>
 <div id="divToolBar"></div>
 <input type="text" id="txtGetIt" runat="server" />
 <input type="button" id="btnGetIt" runat="server" value="GetIt" style="display:none" />
@@ -32,19 +32,19 @@ function TskACEnqHide() { FnShowRows('acenq', false); }
 <input type="button" id="BtnExit" runat="server" value="Exit" />
 <input type="button" id="BtnHelp" runat="server" value="Help" />
 <div id="divKeyF" runat="server"><table>
-  <tr><td><asp:Label ID="LCBOOption" runat="server" /></td><td><asp:DropDownList ID="CBOOption" runat="server" /></td><td><asp:Label ID="VCBOOption" runat="server" /></td></tr>
-  <tr class="glenq"><td><asp:Label ID="LTXTGLHeadID" runat="server" /></td><td><tt:TTtext ID="TXTGLHeadID" runat="server" /> <input type="button" id="TTFTXTGLHeadID" runat="server" value="..." /></td><td><asp:Label ID="VTXTGLHeadID" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LCBOOption" runat="server" Text="Option" /></td><td><asp:DropDownList ID="CBOOption" runat="server" /></td><td><asp:Label ID="VCBOOption" runat="server" /></td></tr>
+  <tr class="glenq"><td><asp:Label ID="LTXTGLHeadID" runat="server" Text="GLHeadID" /></td><td><tt:TTtext ID="TXTGLHeadID" runat="server" /> <input type="button" id="TTFTXTGLHeadID" runat="server" value="..." /></td><td><asp:Label ID="VTXTGLHeadID" runat="server" /></td></tr>
   <tr class="glenq"><td></td><td><asp:TextBox ID="DTXTGLHeadID" runat="server" /></td></tr>
-  <tr class="acenq"><td><asp:Label ID="LTXTAcctID" runat="server" /></td><td><tt:TTtext ID="TXTAcctID" runat="server" /> <input type="button" id="TTFTXTAcctID" runat="server" value="..." /></td><td><asp:Label ID="VTXTAcctID" runat="server" /></td></tr>
+  <tr class="acenq"><td><asp:Label ID="LTXTAcctID" runat="server" Text="AccountID" /></td><td><tt:TTtext ID="TXTAcctID" runat="server" /> <input type="button" id="TTFTXTAcctID" runat="server" value="..." /></td><td><asp:Label ID="VTXTAcctID" runat="server" /></td></tr>
   <tr class="acenq"><td></td><td><asp:TextBox ID="DTXTAcctID" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTBrID" runat="server" /></td><td><tt:TTtext ID="TXTBrID" runat="server" /> <input type="button" id="TTFTXTBrID" runat="server" value="..." /></td><td><asp:Label ID="VTXTBrID" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTBrID" runat="server" Text="BranchID" /></td><td><tt:TTtext ID="TXTBrID" runat="server" /> <input type="button" id="TTFTXTBrID" runat="server" value="..." /></td><td><asp:Label ID="VTXTBrID" runat="server" /></td></tr>
   <tr><td></td><td><asp:TextBox ID="DTXTBrID" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTOprtngBrID" runat="server" /></td><td><tt:TTtext ID="TXTOprtngBrID" runat="server" /> <input type="button" id="TTFTXTOprtngBrID" runat="server" value="..." /></td><td><asp:Label ID="VTXTOprtngBrID" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTOprtngBrID" runat="server" Text="OprBranchID" /></td><td><tt:TTtext ID="TXTOprtngBrID" runat="server" /> <input type="button" id="TTFTXTOprtngBrID" runat="server" value="..." /></td><td><asp:Label ID="VTXTOprtngBrID" runat="server" /></td></tr>
   <tr><td></td><td><asp:TextBox ID="DTXTOprtngBrID" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTPrdID" runat="server" /></td><td><tt:TTtext ID="TXTPrdID" runat="server" /> <input type="button" id="TTFTXTPrdID" runat="server" value="..." /></td><td><asp:Label ID="VTXTPrdID" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTPrdID" runat="server" Text="ProductID" /></td><td><tt:TTtext ID="TXTPrdID" runat="server" /> <input type="button" id="TTFTXTPrdID" runat="server" value="..." /></td><td><asp:Label ID="VTXTPrdID" runat="server" /></td></tr>
   <tr><td></td><td><asp:TextBox ID="DTXTPrdID" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTTDValDt_TEXT" runat="server" /></td><td><td2:TTDateWeb ID="TTDValDt" runat="server" /></td><td><asp:Label ID="VTTDValDt_TEXT" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTTDAvalDt_TEXT" runat="server" /></td><td><td2:TTDateWeb ID="TTDAvalDt" runat="server" /></td><td><asp:Label ID="VTTDAvalDt_TEXT" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTTDValDt_TEXT" runat="server" Text="From Date" /></td><td><td2:TTDateWeb ID="TTDValDt" runat="server" /></td><td><asp:Label ID="VTTDValDt_TEXT" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTTDAvalDt_TEXT" runat="server" Text="To Date" /></td><td><td2:TTDateWeb ID="TTDAvalDt" runat="server" /></td><td><asp:Label ID="VTTDAvalDt_TEXT" runat="server" /></td></tr>
 </table></div>
 <div id="divDet" runat="server"><table>
   <tr><td colspan="2"><asp:Label ID="lblQryResHead" runat="server" /></td></tr>

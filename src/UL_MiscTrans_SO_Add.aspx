@@ -12,7 +12,7 @@
 <body>
 <form id="form1" runat="server">
 <table class="hdr"><tr><td id="tdMenuPath" runat="server"></td><td id="tdBankName" runat="server"></td><td id="tdPrdDesc" runat="server"></td><td id="tdBusDt" runat="server"></td><td><asp:Label ID="LBLCmpName" runat="server" /></td></tr></table>
-<h2><asp:Label ID="LTXTPGCaption" runat="server" /></h2>
+<h2><asp:Label ID="LTXTPGCaption" runat="server" Text="Miscellaneous Business Operation" /></h2>
 <div id="divToolBar"></div>
 <input type="text" id="txtGetIt" runat="server" />
 <input type="button" id="btnGetIt" runat="server" value="GetIt" style="display:none" />
@@ -24,27 +24,27 @@
 <input type="button" id="BtnExit" runat="server" value="Exit" />
 <input type="button" id="BtnHelp" runat="server" value="Help" />
 <div id="divKeyF" runat="server"><table>
-  <tr><td><asp:Label ID="LTXTFASTxnID" runat="server" /></td><td><tt:TTtext ID="TXTFASTxnID" runat="server" /> <input type="button" id="TTFTXTFASTxnID" runat="server" value="..." /></td><td><asp:Label ID="VTXTFASTxnID" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LLBLBusnDt" runat="server" /></td><td><asp:TextBox ID="LBLBusnDt" runat="server" /></td><td><asp:Label ID="VLBLBusnDt" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTFASTxnID" runat="server" Text="Transaction ID" /></td><td><tt:TTtext ID="TXTFASTxnID" runat="server" /> <input type="button" id="TTFTXTFASTxnID" runat="server" value="..." /></td><td><asp:Label ID="VTXTFASTxnID" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LLBLBusnDt" runat="server" Text="Business Date" /></td><td><asp:TextBox ID="LBLBusnDt" runat="server" /></td><td><asp:Label ID="VLBLBusnDt" runat="server" /></td></tr>
 </table></div>
 <div id="divDet" runat="server"><table>
-  <tr><td><asp:Label ID="LTXTPrdID" runat="server" /></td><td><tt:TTtext ID="TXTPrdID" runat="server" /> <input type="button" id="TTFTXTPrdID" runat="server" value="..." /></td><td><asp:Label ID="VTXTPrdID" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LCBOTxnCyID" runat="server" /></td><td><asp:DropDownList ID="CBOTxnCyID" runat="server" /></td><td><asp:Label ID="VCBOTxnCyID" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LCBOTxnType" runat="server" /></td><td><asp:DropDownList ID="CBOTxnType" runat="server" /></td><td><asp:Label ID="VCBOTxnType" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LCHKIsRvrsl" runat="server" /></td><td><asp:CheckBox ID="CHKIsRvrsl" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTPrdID" runat="server" Text="Product ID" /></td><td><tt:TTtext ID="TXTPrdID" runat="server" /> <input type="button" id="TTFTXTPrdID" runat="server" value="..." /></td><td><asp:Label ID="VTXTPrdID" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LCBOTxnCyID" runat="server" Text="Currency ID" /></td><td><asp:DropDownList ID="CBOTxnCyID" runat="server" /></td><td><asp:Label ID="VCBOTxnCyID" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LCBOTxnType" runat="server" Text="Transaction Type" /></td><td><asp:DropDownList ID="CBOTxnType" runat="server" /></td><td><asp:Label ID="VCBOTxnType" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LCHKIsRvrsl" runat="server" Text="Reversal" /></td><td><asp:CheckBox ID="CHKIsRvrsl" runat="server" /></td></tr>
   <tr><td></td><td><asp:TextBox ID="DTXTAcctID" runat="server" /></td></tr>
   <tr><td></td><td><asp:TextBox ID="DTXTBrID" runat="server" /></td></tr>
   <tr><td></td><td><tt:TTtext ID="TTNDAcctlsas" runat="server" /></td></tr>
   <tr><td></td><td><asp:TextBox ID="DTXTGlHeadID" runat="server" /></td></tr>
   <tr><td></td><td><asp:TextBox ID="DTXTPrdID" runat="server" /></td></tr>
   <tr><td></td><td><grd:Grid ID="GRDTranDet" runat="server" Columns="TxnType,TxnCyID,ValueDt,BrID,PrdID,GlHeadID,AcctID,DrAmt,CrAmt,Narration" Fields="CBOTxnType,CBOTxnCyID,TTDValueDt,TXTBrID,TXTPrdID,TXTGlHeadID,TXTAcctID,TTNDrAmt,TTNCrAmt,MULNarration" /> <input type="button" id="btnAddToGRDTranDet" runat="server" value="+" /></td><td><asp:Label ID="VGRDTranDet" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LMULNarration" runat="server" /></td><td><asp:TextBox ID="MULNarration" runat="server" TextMode="MultiLine" Rows="2" /></td></tr>
-  <tr><td><asp:Label ID="LTTDValueDt_TEXT" runat="server" /></td><td><td2:TTDateWeb ID="TTDValueDt" runat="server" /></td><td><asp:Label ID="VTTDValueDt_TEXT" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTTNCrAmt" runat="server" /></td><td><tt:TTtext ID="TTNCrAmt" runat="server" /></td><td><asp:Label ID="VTTNCrAmt" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTTNDrAmt" runat="server" /></td><td><tt:TTtext ID="TTNDrAmt" runat="server" /></td><td><asp:Label ID="VTTNDrAmt" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTAcctID" runat="server" /></td><td><tt:TTtext ID="TXTAcctID" runat="server" /> <input type="button" id="TTFTXTAcctID" runat="server" value="..." /></td><td><asp:Label ID="VTXTAcctID" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTBrID" runat="server" /></td><td><tt:TTtext ID="TXTBrID" runat="server" /> <input type="button" id="TTFTXTBrID" runat="server" value="..." /></td><td><asp:Label ID="VTXTBrID" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTGlHeadID" runat="server" /></td><td><tt:TTtext ID="TXTGlHeadID" runat="server" /> <input type="button" id="TTFTXTGlHeadID" runat="server" value="..." /></td><td><asp:Label ID="VTXTGlHeadID" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LMULNarration" runat="server" Text="Narration" /></td><td><asp:TextBox ID="MULNarration" runat="server" TextMode="MultiLine" Rows="2" /></td></tr>
+  <tr><td><asp:Label ID="LTTDValueDt_TEXT" runat="server" Text="Value Date" /></td><td><td2:TTDateWeb ID="TTDValueDt" runat="server" /></td><td><asp:Label ID="VTTDValueDt_TEXT" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTTNCrAmt" runat="server" Text="Credit Txn. Amount" /></td><td><tt:TTtext ID="TTNCrAmt" runat="server" /></td><td><asp:Label ID="VTTNCrAmt" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTTNDrAmt" runat="server" Text="Debit Txn. Amount" /></td><td><tt:TTtext ID="TTNDrAmt" runat="server" /></td><td><asp:Label ID="VTTNDrAmt" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTAcctID" runat="server" Text="Account ID" /></td><td><tt:TTtext ID="TXTAcctID" runat="server" /> <input type="button" id="TTFTXTAcctID" runat="server" value="..." /></td><td><asp:Label ID="VTXTAcctID" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTBrID" runat="server" Text="Branch ID" /></td><td><tt:TTtext ID="TXTBrID" runat="server" /> <input type="button" id="TTFTXTBrID" runat="server" value="..." /></td><td><asp:Label ID="VTXTBrID" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTGlHeadID" runat="server" Text="GL Head ID" /></td><td><tt:TTtext ID="TXTGlHeadID" runat="server" /> <input type="button" id="TTFTXTGlHeadID" runat="server" value="..." /></td><td><asp:Label ID="VTXTGlHeadID" runat="server" /></td></tr>
 </table>
 </div>
 <div id="attach_div" runat="server"><table><tr id="attachment_tr" runat="server"><td><asp:Label ID="lblattach" runat="server" Text="Office note" /></td><td><asp:TextBox ID="lblfilename" runat="server" /> <input type="button" id="attach" runat="server" value="Attach" onclick="window.open('/Attachment.aspx')" /></td></tr></table></div>

@@ -12,7 +12,7 @@
 <body>
 <form id="form1" runat="server">
 <table class="hdr"><tr><td id="tdMenuPath" runat="server"></td><td id="tdBankName" runat="server"></td><td id="tdPrdDesc" runat="server"></td><td id="tdBusDt" runat="server"></td><td><asp:Label ID="LBLCmpName" runat="server" /></td></tr></table>
-<h2><asp:Label ID="LTXTPGCaption" runat="server" /></h2>
+<h2><asp:Label ID="LTXTPGCaption" runat="server" Text="Miscellaneous Business Operation" /></h2>
 <div id="divToolBar"></div>
 <input type="text" id="txtGetIt" runat="server" />
 <input type="button" id="btnGetIt" runat="server" value="GetIt" style="display:none" />
@@ -24,12 +24,12 @@
 <input type="button" id="BtnExit" runat="server" value="Exit" />
 <input type="button" id="BtnHelp" runat="server" value="Help" />
 <div id="divKeyF" runat="server"><table>
-  <tr><td><asp:Label ID="LTXTFASTxnID" runat="server" /></td><td><tt:TTtext ID="TXTFASTxnID" runat="server" /> <input type="button" id="TTFTXTFASTxnID" runat="server" value="..." /></td><td><asp:Label ID="VTXTFASTxnID" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTTDBusnDt_TEXT" runat="server" /></td><td><td2:TTDateWeb ID="TTDBusnDt" runat="server" /></td><td><asp:Label ID="VTTDBusnDt_TEXT" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTFASTxnID" runat="server" Text="Transaction ID" /></td><td><tt:TTtext ID="TXTFASTxnID" runat="server" /> <input type="button" id="TTFTXTFASTxnID" runat="server" value="..." /></td><td><asp:Label ID="VTXTFASTxnID" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTTDBusnDt_TEXT" runat="server" Text="Business Date" /></td><td><td2:TTDateWeb ID="TTDBusnDt" runat="server" /></td><td><asp:Label ID="VTTDBusnDt_TEXT" runat="server" /></td></tr>
 </table></div>
 <div id="divDet" runat="server"><table>
   <tr><td></td><td><grd:Grid ID="GRDTranDet" runat="server" Columns="TxnType,TxnCyID,ValueDt,BrID,PrdID,GlHeadID,AcctID,DrAmt,CrAmt,Narration" Fields="VLBTxnType,VLBTxnCyID,VLBValueDt,VLBBrID,VLBPrdID,VLBGlHeadID,VLBAcctID,VLBDrAmt,VLBCrAmt,MULNarration" /> <input type="button" id="btnAddToGRDTranDet" runat="server" value="+" /></td><td><asp:Label ID="VGRDTranDet" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LMULNarration" runat="server" /></td><td><asp:TextBox ID="MULNarration" runat="server" TextMode="MultiLine" Rows="2" /></td></tr>
+  <tr><td><asp:Label ID="LMULNarration" runat="server" Text="Narration" /></td><td><asp:TextBox ID="MULNarration" runat="server" TextMode="MultiLine" Rows="2" /></td></tr>
   <tr><td><asp:Label ID="LVLBAcctID" runat="server" /></td><td><asp:TextBox ID="VLBAcctID" runat="server" /> <asp:TextBox ID="DVLBAcctID" runat="server" /></td></tr>
   <tr><td><asp:Label ID="LVLBBrID" runat="server" /></td><td><asp:TextBox ID="VLBBrID" runat="server" /> <asp:TextBox ID="DVLBBrID" runat="server" /></td><td><asp:Label ID="VVLBBrID" runat="server" /></td></tr>
   <tr><td><asp:Label ID="LVLBCrAmt" runat="server" /></td><td><asp:TextBox ID="VLBCrAmt" runat="server" /></td></tr>

@@ -12,7 +12,7 @@
 <body>
 <form id="form1" runat="server">
 <table class="hdr"><tr><td id="tdMenuPath" runat="server"></td><td id="tdBankName" runat="server"></td><td id="tdPrdDesc" runat="server"></td><td id="tdBusDt" runat="server"></td><td><asp:Label ID="LBLCmpName" runat="server" /></td></tr></table>
-<h2><asp:Label ID="LTXTPGCaption" runat="server" /></h2>
+<h2><asp:Label ID="LTXTPGCaption" runat="server" Text="Ready for EOD" /></h2>
 <div id="divToolBar"></div>
 <input type="text" id="txtGetIt" runat="server" />
 <input type="button" id="btnGetIt" runat="server" value="GetIt" style="display:none" />
@@ -24,9 +24,9 @@
 <input type="button" id="BtnExit" runat="server" value="Exit" />
 <input type="button" id="BtnHelp" runat="server" value="Help" />
 <div id="divKeyF" runat="server"><table>
-  <tr><td><asp:Label ID="LTXTBrID" runat="server" /></td><td><tt:TTtext ID="TXTBrID" runat="server" /> <input type="button" id="TTFTXTBrID" runat="server" value="..." /></td><td><asp:Label ID="VTXTBrID" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LLBLBusnsDt" runat="server" /></td><td><asp:TextBox ID="LBLBusnsDt" runat="server" /></td><td><asp:Label ID="VLBLBusnsDt" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LCBOFreq" runat="server" /></td><td><asp:DropDownList ID="CBOFreq" runat="server" /></td><td><asp:Label ID="VCBOFreq" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTBrID" runat="server" Text="Branch ID" /></td><td><tt:TTtext ID="TXTBrID" runat="server" /> <input type="button" id="TTFTXTBrID" runat="server" value="..." /></td><td><asp:Label ID="VTXTBrID" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LLBLBusnsDt" runat="server" Text="Business Date" /></td><td><asp:TextBox ID="LBLBusnsDt" runat="server" /></td><td><asp:Label ID="VLBLBusnsDt" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LCBOFreq" runat="server" Text="Frequency" /></td><td><asp:DropDownList ID="CBOFreq" runat="server" /></td><td><asp:Label ID="VCBOFreq" runat="server" /></td></tr>
 </table></div>
 <div id="divDet" runat="server"><table>
   <tr><td></td><td><asp:TextBox ID="DTXTBrID" runat="server" /></td></tr>

@@ -12,7 +12,7 @@
 <body>
 <form id="form1" runat="server">
 <table class="hdr"><tr><td id="tdMenuPath" runat="server"></td><td id="tdBankName" runat="server"></td><td id="tdPrdDesc" runat="server"></td><td id="tdBusDt" runat="server"></td><td><asp:Label ID="LBLCmpName" runat="server" /></td></tr></table>
-<h2><asp:Label ID="LTXTPGCaption" runat="server" /></h2>
+<h2><asp:Label ID="LTXTPGCaption" runat="server" Text="Task Branch Link" /></h2>
 <div id="divToolBar"></div>
 <input type="text" id="txtGetIt" runat="server" />
 <input type="button" id="btnGetIt" runat="server" value="GetIt" style="display:none" />
@@ -24,18 +24,18 @@
 <input type="button" id="BtnExit" runat="server" value="Exit" />
 <input type="button" id="BtnHelp" runat="server" value="Help" />
 <div id="divKeyF" runat="server"><table>
-  <tr><td><asp:Label ID="LTXTBrId" runat="server" /></td><td><tt:TTtext ID="TXTBrId" runat="server" /> <input type="button" id="TTFTXTBrId" runat="server" value="..." /> <asp:TextBox ID="DTXTBrId" runat="server" /></td><td><asp:Label ID="VTXTBrId" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LCBOExecTime" runat="server" /></td><td><asp:DropDownList ID="CBOExecTime" runat="server" /></td><td><asp:Label ID="VCBOExecTime" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTBrId" runat="server" Text="Branch Id" /></td><td><tt:TTtext ID="TXTBrId" runat="server" /> <input type="button" id="TTFTXTBrId" runat="server" value="..." /> <asp:TextBox ID="DTXTBrId" runat="server" /></td><td><asp:Label ID="VTXTBrId" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LCBOExecTime" runat="server" Text="Execute Time" /></td><td><asp:DropDownList ID="CBOExecTime" runat="server" /></td><td><asp:Label ID="VCBOExecTime" runat="server" /></td></tr>
 </table></div>
 <div id="divDet" runat="server"><table>
   <tr><td><asp:Label ID="LBTNFrequency" runat="server" /></td><td><input type="button" id="BTNFrequency" runat="server" value="Frequency" /></td><td><asp:Label ID="VBTNFrequency" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTTaskId" runat="server" /></td><td><tt:TTtext ID="TXTTaskId" runat="server" /> <input type="button" id="TTFTXTTaskId" runat="server" value="..." /> <asp:TextBox ID="DTXTTaskId" runat="server" /></td><td><asp:Label ID="VTXTTaskId" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTXTPurpose" runat="server" /></td><td><tt:TTtext ID="TXTPurpose" runat="server" /></td><td><asp:Label ID="VTXTPurpose" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTTDStartDt_TEXT" runat="server" /></td><td><td2:TTDateWeb ID="TTDStartDt" runat="server" /></td><td><asp:Label ID="VTTDStartDt_TEXT" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTTDEndDt_TEXT" runat="server" /></td><td><td2:TTDateWeb ID="TTDEndDt" runat="server" /></td><td><asp:Label ID="VTTDEndDt_TEXT" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTTNSeqNo" runat="server" /></td><td><tt:TTtext ID="TTNSeqNo" runat="server" /></td><td><asp:Label ID="VTTNSeqNo" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTTNPredec" runat="server" /></td><td><tt:TTtext ID="TTNPredec" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LTTNSuccess" runat="server" /></td><td><tt:TTtext ID="TTNSuccess" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTTaskId" runat="server" Text="Task Id" /></td><td><tt:TTtext ID="TXTTaskId" runat="server" /> <input type="button" id="TTFTXTTaskId" runat="server" value="..." /> <asp:TextBox ID="DTXTTaskId" runat="server" /></td><td><asp:Label ID="VTXTTaskId" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTPurpose" runat="server" Text="Purpose" /></td><td><tt:TTtext ID="TXTPurpose" runat="server" /></td><td><asp:Label ID="VTXTPurpose" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTTDStartDt_TEXT" runat="server" Text="Start Date" /></td><td><td2:TTDateWeb ID="TTDStartDt" runat="server" /></td><td><asp:Label ID="VTTDStartDt_TEXT" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTTDEndDt_TEXT" runat="server" Text="End Date" /></td><td><td2:TTDateWeb ID="TTDEndDt" runat="server" /></td><td><asp:Label ID="VTTDEndDt_TEXT" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTTNSeqNo" runat="server" Text="Seq.No" /></td><td><tt:TTtext ID="TTNSeqNo" runat="server" /></td><td><asp:Label ID="VTTNSeqNo" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTTNPredec" runat="server" Text="Predecessor" /></td><td><tt:TTtext ID="TTNPredec" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTTNSuccess" runat="server" Text="Successor" /></td><td><tt:TTtext ID="TTNSuccess" runat="server" /></td></tr>
   <tr><td></td><td><grd:Grid ID="GRDTaskDetails" runat="server" Columns="TaskId,DTaskId,Purpose,StartDt,EndDt,SeqNo,Predec,Success" Fields="TXTTaskId,DTXTTaskId,TXTPurpose,TTDStartDt,TTDEndDt,TTNSeqNo,TTNPredec,TTNSuccess" TotalColumns="" Captions="Task Id,Task Name,Purpose,Start Date,End Date,Seq.No,Predecessor,Successor" /> <input type="button" id="btnAddToGRDTaskDetails" runat="server" value="+" /></td><td><asp:Label ID="VGRDTaskDetails" runat="server" /></td></tr>
 </table>
 </div>

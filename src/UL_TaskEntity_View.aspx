@@ -12,7 +12,7 @@
 <body>
 <form id="form1" runat="server">
 <table class="hdr"><tr><td id="tdMenuPath" runat="server"></td><td id="tdBankName" runat="server"></td><td id="tdPrdDesc" runat="server"></td><td id="tdBusDt" runat="server"></td><td><asp:Label ID="LBLCmpName" runat="server" /></td></tr></table>
-<h2><asp:Label ID="LTXTPGCaption" runat="server" /></h2>
+<h2><asp:Label ID="LTXTPGCaption" runat="server" Text="Task Entity Details" /></h2>
 <div id="divToolBar"></div>
 <input type="text" id="txtGetIt" runat="server" />
 <input type="button" id="btnGetIt" runat="server" value="GetIt" style="display:none" />
@@ -24,7 +24,7 @@
 <input type="button" id="BtnExit" runat="server" value="Exit" />
 <input type="button" id="BtnHelp" runat="server" value="Help" />
 <div id="divKeyF" runat="server"><table>
-  <tr><td><asp:Label ID="LTXTTaskId" runat="server" /></td><td><tt:TTtext ID="TXTTaskId" runat="server" /> <input type="button" id="TTFTXTTaskId" runat="server" value="..." /></td><td><asp:Label ID="VTXTTaskId" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LTXTTaskId" runat="server" Text="Task Id" /></td><td><tt:TTtext ID="TXTTaskId" runat="server" /> <input type="button" id="TTFTXTTaskId" runat="server" value="..." /></td><td><asp:Label ID="VTXTTaskId" runat="server" /></td></tr>
 </table></div>
 <div id="divDet" runat="server"><table>
   <tr><td><asp:Label ID="LVLBTaskName" runat="server" /></td><td><asp:TextBox ID="VLBTaskName" runat="server" /></td><td><asp:Label ID="VVLBTaskName" runat="server" /></td></tr>
@@ -38,8 +38,8 @@
   <tr><td><asp:Label ID="LVLBCompFnRtnType" runat="server" /></td><td><asp:TextBox ID="VLBCompFnRtnType" runat="server" /></td><td><asp:Label ID="VVLBCompFnRtnType" runat="server" /></td></tr>
   <tr><td><asp:Label ID="LVLBPrmName" runat="server" /></td><td><asp:TextBox ID="VLBPrmName" runat="server" /></td><td><asp:Label ID="VVLBPrmName" runat="server" /></td></tr>
   <tr><td><asp:Label ID="LVLBPrmType" runat="server" /></td><td><asp:TextBox ID="VLBPrmType" runat="server" /></td><td><asp:Label ID="VVLBPrmType" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LCHKOptionalPrm" runat="server" /></td><td><asp:CheckBox ID="CHKOptionalPrm" runat="server" /></td></tr>
-  <tr><td><asp:Label ID="LCHKOutputPrm" runat="server" /></td><td><asp:CheckBox ID="CHKOutputPrm" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LCHKOptionalPrm" runat="server" Text="Optional Parameter" /></td><td><asp:CheckBox ID="CHKOptionalPrm" runat="server" /></td></tr>
+  <tr><td><asp:Label ID="LCHKOutputPrm" runat="server" Text="Output Parameter" /></td><td><asp:CheckBox ID="CHKOutputPrm" runat="server" /></td></tr>
   <tr><td></td><td><grd:Grid ID="GRDParamDet" runat="server" Columns="PrmName,PrmType,OptionalPrm,OutputPrm,PrmId" Captions="Parameter Name,Parameter Type,Optional,Output,Id" /> <input type="button" id="btnAddToGRDParamDet" runat="server" value="+" /></td><td><asp:Label ID="VGRDParamDet" runat="server" /></td></tr>
 </table>
 </div>
