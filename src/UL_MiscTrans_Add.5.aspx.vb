@@ -494,11 +494,11 @@ Namespace WELNONO
             pth = Server.MapPath(strAttachPath + lblfilename.Text)
 
 
-            pathlogfile = Server.MapPath(strAttachPath + TXTBrID.Text & "_" + LBLBusnDt.Text & "_" & TXTFASTxnID.Text & exte)
+            pathlogfile = Server.MapPath(strAttachPath + TXTBrID.Text & "_" + LBLBusnDt.Text.Replace("/", "-") & "_" & TXTFASTxnID.Text & exte)
 
             ' The label gets the new name before the existence and folder checks. It therefore
             ' holds the new name whether or not the move happens.
-            lblfilename.Text = TXTBrID.Text & "_" & LBLBusnDt.Text & "_" & TXTFASTxnID.Text & exte
+            lblfilename.Text = TXTBrID.Text & "_" & LBLBusnDt.Text.Replace("/", "-") & "_" & TXTFASTxnID.Text & exte
 
 
             ' Both source and target must stay inside the attach root, because both are built from

@@ -6,7 +6,8 @@ Namespace WELNONO.FAS.OM
     '                 the voucher view (UL_MiscTrans_View). Its vouchers are those of the cash
     '                 receipt voucher (same tables, lines, checks; see OM_MiscTrans_CRV), but it
     '                 opens a voucher of any type, so that the view shows what every voucher
-    '                 screen saved. A voucher it adds is of type MTV.
+    '                 screen saved. A voucher it adds is of type MTV. An approval keeps the name
+    '                 the screen renamed the voucher's office note to (see OM_AttachNote).
     '---------------------------------------------------------------------------
     Public Class OM_MiscTrans
         Inherits OM_MiscTrans_CRV
@@ -22,6 +23,13 @@ Namespace WELNONO.FAS.OM
                 If objRows(0).FnText("VchType") = "" Then objRows(0)("VchType") = "MTV"
             End If
             Return objRows
+        End Function
+
+        Public Shadows Function FnSetToDB(ByVal StrXml As String, Optional ByVal blnAllowOverride As Boolean = False) As String()
+            Dim arrRes() As String = MyBase.FnSetToDB(StrXml, blnAllowOverride)
+            Dim objHdr As OMRow = FnDsRow("INT_tMiscTxnHdr")
+            FnKeepNoteName(arrRes, FnEntVar("evOprtnTag"), objHdr, FnStr(objDb.FnExecScalar("SELECT VchType FROM INT_tMiscTxnHdr WHERE FASTxnID = @p0", objHdr.FnText("FASTxnID"))))
+            Return arrRes
         End Function
 
     End Class
