@@ -45,7 +45,7 @@
   <tr><td><asp:Label ID="LTXTBrID" runat="server" Text="Branch ID" /></td><td><tt:TTtext ID="TXTBrID" runat="server" /> <input type="button" id="TTFTXTBrID" runat="server" value="..." /></td><td><asp:Label ID="VTXTBrID" runat="server" /></td></tr>
   <tr><td><asp:Label ID="LTXTGlHeadID" runat="server" Text="GL Head ID" /></td><td><tt:TTtext ID="TXTGlHeadID" runat="server" /> <input type="button" id="TTFTXTGlHeadID" runat="server" value="..." /></td><td><asp:Label ID="VTXTGlHeadID" runat="server" /></td></tr>
   <tr><td><asp:Label ID="LTXTPrdID" runat="server" Text="Product ID" /></td><td><tt:TTtext ID="TXTPrdID" runat="server" /> <input type="button" id="TTFTXTPrdID" runat="server" value="..." /></td><td><asp:Label ID="VTXTPrdID" runat="server" /></td></tr>
-  <tr id="attachment_tr" runat="server"><td><asp:Label ID="lblattach" runat="server" Text="Office note" /></td><td><div id="attach_div" runat="server"><asp:TextBox ID="lblfilename" runat="server" /> <input type="button" id="attach" runat="server" value="Attach" /></div></td></tr>
+  <tr id="attachment_tr" runat="server"><td><asp:Label ID="lblattach" runat="server" Text="Office Note" /></td><td><div id="attach_div" runat="server"><input type="button" id="attach" runat="server" value="Attach" onclick="openWindow('/Attachment.aspx')" /> <span id="filename"></span></div><asp:TextBox ID="lblfilename" runat="server" /></td></tr>
 </table>
 </div>
 <table class="status"><tr><td id="sbModifiedBy" runat="server"></td><td id="sbModifiedDate" runat="server"></td><td id="sbRecStatus" runat="server"></td><td id="sbRecModifiedStatus" runat="server"></td><td id="sbUsrPnl" runat="server"></td><td id="sbDatePnl" runat="server"></td><td id="sbOprTag" runat="server"></td></tr></table>

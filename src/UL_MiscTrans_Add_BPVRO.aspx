@@ -48,7 +48,7 @@
   <tr><td><asp:Label ID="LTTDChqDt" runat="server" Text="Cheque Date" /></td><td><td2:TTDateWeb ID="TTDCHQDt" runat="server" /></td><td><asp:Label ID="VTTDCHQDt_TEXT" runat="server" /></td></tr>
   <tr><td><asp:Label ID="LTXTInFavour" runat="server" Text="In Favour Of" /></td><td><asp:TextBox ID="TXTInFavour" runat="server" /></td><td><asp:Label ID="VTXTInFavour" runat="server" /></td></tr>
   <tr><td></td><td><tt:TTtext ID="TTNChquehAmt" runat="server" /></td></tr>
-  <tr><td>Office note</td><td><asp:TextBox ID="lblfilename" runat="server" /></td></tr>
+  <tr id="attachment_tr" runat="server"><td><asp:Label ID="lblattach" runat="server" Text="Office Note" /></td><td><div id="attach_div" runat="server"><input type="button" id="attach" runat="server" value="Attach" onclick="openWindow('/Attachment.aspx')" /> <span id="filename"></span></div><asp:TextBox ID="lblfilename" runat="server" /></td></tr>
   <tr><td><asp:Label ID="LTXTAcctID" runat="server" Text="Account ID" /></td><td><tt:TTtext ID="TXTAcctID" runat="server" /> <input type="button" id="TTFTXTAcctID" runat="server" value="..." /></td><td><asp:Label ID="VTXTAcctID" runat="server" /></td></tr>
   <tr><td><asp:Label ID="LTXTBrID" runat="server" Text="Branch ID" /></td><td><tt:TTtext ID="TXTBrID" runat="server" /> <input type="button" id="TTFTXTBrID" runat="server" value="..." /></td><td><asp:Label ID="VTXTBrID" runat="server" /></td></tr>
   <tr><td><asp:Label ID="LTXTGlHeadID" runat="server" Text="GL Head ID" /></td><td><tt:TTtext ID="TXTGlHeadID" runat="server" /> <input type="button" id="TTFTXTGlHeadID" runat="server" value="..." /></td><td><asp:Label ID="VTXTGlHeadID" runat="server" /></td></tr>

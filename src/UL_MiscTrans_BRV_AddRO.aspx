@@ -46,7 +46,7 @@
   <tr><td></td><td><asp:TextBox ID="DTXTDrawnBr" runat="server" /></td></tr>
   <tr><td><asp:Label ID="LTXTtrBrID" runat="server" /></td><td><asp:TextBox ID="TXTtrBrID" runat="server" /></td><td><asp:Label ID="VTXTtrBrID" runat="server" /></td></tr>
   <tr><td></td><td><asp:TextBox ID="DLTXTtrBrID" runat="server" /></td></tr>
-  <tr><td></td><td><asp:TextBox ID="lblfilename" runat="server" /></td></tr>
+  <tr id="attachment_tr" runat="server"><td><asp:Label ID="lblattach" runat="server" Text="Office Note" /></td><td><div id="attach_div" runat="server"><input type="button" id="attach" runat="server" value="Attach" onclick="openWindow('/Attachment.aspx')" /> <span id="filename"></span></div><asp:TextBox ID="lblfilename" runat="server" /></td></tr>
   <tr><td><asp:Label ID="LCBOTxnCyID" runat="server" Text="Currency ID" /></td><td><asp:DropDownList ID="CBOTxnCyID" runat="server" /></td><td><asp:Label ID="VCBOTxnCyID" runat="server" /></td></tr>
   <tr><td><asp:Label ID="LCBOTxnType" runat="server" Text="Transaction Type" /></td><td><asp:DropDownList ID="CBOTxnType" runat="server" /></td><td><asp:Label ID="VCBOTxnType" runat="server" /></td></tr>
   <tr><td><asp:Label ID="LCHKIsRvrsl" runat="server" Text="Reversal" /></td><td><asp:CheckBox ID="CHKIsRvrsl" runat="server" /></td></tr>
