@@ -28,10 +28,12 @@ Public Class IBTMiscTranAddTests
     End Sub
 
     <Fact>
-    Public Sub RefusesAMissingTypeAndAnUnknownNumber()
+    Public Sub RefusesAMissingTypeAnUnknownNumberAndACashVouchersNumber()
         Dim site As New Site
         Assert.Equal("Select the Transaction Type of line 1.", NewVoucher(site, New Dictionary(Of String, String) From {{"TXTIBTNo", "IBT-1"}, {"TXTGlHeadID", "GL200"}, {"TTNDrAmt", "10"}}))
         site.OpenRecord("TXTFASTxnID", "999999")
         Assert.Equal("No record found for 999999.", site.Message())
+        site.OpenRecord("TXTFASTxnID", "GLSEED3")
+        Assert.Equal("No record found for GLSEED3.", site.Message())
     End Sub
 End Class

@@ -30,10 +30,12 @@ Public Class IBTMiscTranViewTests
     End Sub
 
     <Fact>
-    Public Sub RefusesAnUnknownNumber()
+    Public Sub RefusesAnUnknownNumberAndACashVouchersNumber()
         Dim site As New Site
         site.OpenFromMenu("IBT Miscellaneous Business Operation View")
         site.Toolbar("V", New Dictionary(Of String, String) From {{"TXTFASTxnID", "999999"}})
         Assert.Equal("No record found for 999999.", site.Message())
+        site.Toolbar("V", New Dictionary(Of String, String) From {{"TXTFASTxnID", "GLSEED1"}})
+        Assert.Equal("No record found for GLSEED1.", site.Message())
     End Sub
 End Class

@@ -16,6 +16,14 @@ Namespace WELNONO.FAS.OM
             FnTable("INT_tMiscTxnHdr").FixedValues.Remove("VchType")
         End Sub
 
+        ' A screen that sends its voucher type (the IBT screens: IBT) opens, changes and deletes
+        ' vouchers of that type only.
+        Protected Overrides Function FnDoOprtn() As String
+            Dim StrVchType As String = FnDsRow("INT_tMiscTxnHdr").FnText("VchType")
+            If StrVchType <> "" Then FnFixValue("INT_tMiscTxnHdr", "VchType", StrVchType)
+            Return MyBase.FnDoOprtn()
+        End Function
+
         Protected Overrides Function FnRowsToSave(ByVal objTbl As OMTable) As List(Of OMRow)
             Dim objRows As List(Of OMRow) = MyBase.FnRowsToSave(objTbl)
             If objTbl.DsTable = "INT_tMiscTxnHdr" AndAlso objRows.Count > 0 AndAlso UCase(Left(FnEntVar("evOprtnTag"), 1)) = "N" Then
