@@ -465,8 +465,8 @@ Partial Public Class UL_IBTMiscTran_View
                 .Item("TranDet_TotXml") = GRDTranDet.GetTotXml
                 .Item("TranDet_DelRows") = GRDTranDet.GetDelRows
                 .Item("TranDet_GridRecCnt") = GRDTranDet.GetRecCnt
-                .Item("DrAmt") = VLBDrAmt.Text
-                .Item("CrAmt") = VLBCrAmt.Text
+                .Item("DrAmt") = Val(VLBDrAmt.Text)
+                .Item("CrAmt") = Val(VLBCrAmt.Text)
                 .Item("OprBrID") = HDNOprBrID.Value.ToString
                 .Item("BOID") = HDNBOID.Value.ToString
             End With

@@ -22,6 +22,8 @@ Public Class IBTMiscTranViewTests
         Assert.Equal(320.25, Double.Parse(site.Field("VLBCrAmt"), Globalization.CultureInfo.InvariantCulture))
         Assert.Equal("from branch 003", site.Field("MULNarration"))
         Assert.Contains("<CrAmt>320.25</CrAmt>", site.Field("GRDTranDet"))
+        site.OpenRecord("TXTFASTxnID", id, "V")
+        Assert.Equal(320.25, Double.Parse(site.Field("VLBCrAmt"), Globalization.CultureInfo.InvariantCulture))
 
         site.OpenFromMenu("IBT Miscellaneous Business Operation")
         site.Toolbar("V", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
