@@ -24,4 +24,22 @@ Public Class GLHeadCodeViewTests
         site.Toolbar("V", New Dictionary(Of String, String) From {{"TXTGLHeadId", "NOSUCH"}})
         Assert.Equal("No record found for NOSUCH.", site.Message())
     End Sub
+
+    <Fact>
+    Public Sub ConfirmsADraftKeepingItsBalanceSheetCategory()
+        Dim site As New Site
+        Dim id = "W" & DateTime.Now.ToString("HHmmssfff") & New Random().Next(100, 999)
+        site.OpenFromMenu("GL Head Code")
+        site.Toolbar("N")
+        site.Toolbar("F", New Dictionary(Of String, String) From {
+            {"TXTGLHeadId", id}, {"TXTHeadName", "Loans"}, {"CBOHeadType", "C"}, {"CBOHeadCatg", "L"}, {"TXTCatgId", "PL"}, {"TXTBALCATGID", "BSL"}})
+        site.OpenFromMenu("GL Head Code View")
+        site.Toolbar("G", New Dictionary(Of String, String) From {{"TXTGLHeadId", id}})
+        site.Toolbar("C")
+        Assert.Equal("Record " & id & " saved; it awaits authorisation.", site.Message())
+        site.OpenFromMenu("GL Head Code")
+        site.OpenRecord("TXTGLHeadId", id)
+        Assert.Equal("Profit and Loss", site.Field("TXTCatgName"))
+        Assert.Equal("Balance Sheet - Liabilities", site.Field("TXTBALCatgName"))
+    End Sub
 End Class

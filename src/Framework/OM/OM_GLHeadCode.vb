@@ -35,13 +35,14 @@ Namespace WELNONO.FAS.OM
             FnServeList("CY")
         End Sub
 
-        ' The head's row: FAS_tGLHead with HasLwLvl and the category ids of the other two tables.
+        ' The head's row: FAS_tGLHead with HasLwLvl and the category ids of the other two tables
+        ' (those the screen's dataset has; the others keep their stored values).
         Protected Overrides Function FnRowsToSave(ByVal objTbl As OMTable) As List(Of OMRow)
             Dim objList As List(Of OMRow) = MyBase.FnRowsToSave(objTbl)
             If objList.Count = 0 Then objList.Add(New OMRow)
-            objList(0)("HasLwLvl") = FnDsRow(LwLvlTable).FnText("HasLwLvl")
-            objList(0)("CatgId") = FnDsRow(CatgTable).FnText("CatgId")
-            objList(0)("BALCATGID") = FnDsRow(CatgTable).FnText("BALCATGID")
+            If FnDsRow(LwLvlTable).ContainsKey("HasLwLvl") Then objList(0)("HasLwLvl") = FnDsRow(LwLvlTable).FnText("HasLwLvl")
+            If FnDsRow(CatgTable).ContainsKey("CatgId") Then objList(0)("CatgId") = FnDsRow(CatgTable).FnText("CatgId")
+            If FnDsRow(CatgTable).ContainsKey("BALCATGID") Then objList(0)("BALCATGID") = FnDsRow(CatgTable).FnText("BALCATGID")
             Return objList
         End Function
 
