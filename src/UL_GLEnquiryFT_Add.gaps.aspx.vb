@@ -11,7 +11,8 @@ Partial Public Class UL_GLEnquiryFT_Add
     '                 dates go to the OM (FnFetchFrmDB, evOprtnTag V), whose reply lists the postings
     '                 in its table GLENQUIRY. They are shown in TTSFieldDtls and kept in
     '                 Session("GrdValue") (Session("flg") 3), which Page_Load binds again on the
-    '                 postbacks, as the selector screens do. A refused enquiry shows the OM's message.
+    '                 postbacks, as the selector screens do. A refused enquiry shows the OM's message
+    '                 and no rows.
     '---------------------------------------------------------------------------
     Private Function FnTTSelView()
         Try
@@ -22,6 +23,9 @@ Partial Public Class UL_GLEnquiryFT_Add
             objXmlMsg.FuncGetXMLString(ArrString(1), ColnEntVar, dsRtn, StrRtnErrMsg)
             objXmlMsg.FuncGetXMLString(ArrString(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
             If ArrString(0) <> "-1" Then
+                Session.Remove("GrdValue")
+                TTSFieldDtls.DataSource = Nothing
+                lblQryResHead.Text = ""
                 FnShowMsgPage(ToolTxt.Value.Trim, False)
                 Exit Function
             End If
@@ -36,6 +40,12 @@ Partial Public Class UL_GLEnquiryFT_Add
             Throw
         End Try
     End Function
+
+    ' A screen opened anew shows no rows of an enquiry made before (Session("GrdValue") is shared
+    ' by the enquiry screens).
+    Private Sub FnClearGrdValue(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
+        If Not IsPostBack Then Session.Remove("GrdValue")
+    End Sub
 
 End Class
 End Namespace

@@ -69,5 +69,9 @@ Public Class GLEnquiryFTAddTests
         Assert.Equal("Branch 009 does not exist.", Enquire(site, New Dictionary(Of String, String) From {{"TXTGLHeadID", "GL100"}, {"TXTGLHeadTo", ""}, {"TXTBrID", "009"}}))
         site.PostBack("CBOCboDate", New Dictionary(Of String, String) From {{"CBOCboDate", "P"}, {"TXTBrID", "001"}})
         Assert.Equal("From Date 30/11/2026 is after To Date 01/11/2026.", Enquire(site, New Dictionary(Of String, String) From {{"TTDFromDate", "30/11/2026"}, {"TTDToDate", "01/11/2026"}}))
+        Assert.Equal("", Enquire(site, New Dictionary(Of String, String) From {{"TXTGLHeadID", "GL300"}, {"TTDFromDate", "01/11/2026"}, {"TTDToDate", "30/11/2026"}}))
+        Assert.NotEmpty(Rows(site))
+        Assert.Equal("Branch 002 does not exist.", Enquire(site, New Dictionary(Of String, String) From {{"TXTBrID", "002"}}))
+        Assert.Empty(Rows(site))
     End Sub
 End Class

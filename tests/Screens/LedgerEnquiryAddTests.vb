@@ -47,4 +47,16 @@ Public Class LedgerEnquiryAddTests
         site.PostBack("CBOOption", New Dictionary(Of String, String) From {{"CBOOption", "A"}})
         Assert.Equal("No record found for NOACC.", Enquire(site, New Dictionary(Of String, String) From {{"TXTAcctID", "NOACC"}, {"TTDValDt", ""}}))
     End Sub
+
+    <Fact>
+    Public Sub ShowsNoRowsOfAnEarlierGLEnquiry()
+        Dim site As New Site
+        site.OpenFromMenu("GL Enquiry")
+        site.PostBack("CBOCboDate", New Dictionary(Of String, String) From {{"CBOCboDate", "P"}})
+        Assert.Equal("", Enquire(site, New Dictionary(Of String, String) From {{"TXTGLHeadID", "GL300"}, {"TTDFromDate", "01/11/2026"}, {"TTDToDate", "30/11/2026"}}))
+        Assert.NotEmpty(GLEnquiryFTAddTests.Rows(site))
+        site.OpenFromMenu("Ledger Enquiry")
+        site.PostBack("CBOOption", New Dictionary(Of String, String) From {{"CBOOption", "A"}})
+        Assert.Empty(GLEnquiryFTAddTests.Rows(site))
+    End Sub
 End Class
