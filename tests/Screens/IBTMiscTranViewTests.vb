@@ -13,6 +13,10 @@ Public Class IBTMiscTranViewTests
         Dim site As New Site
         Dim id = SavedVoucher(site)
         site.OpenFromMenu("IBT Miscellaneous Business Operation View")
+        site.Toolbar("H", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
+        site.OpenRecord("TXTFASTxnID", id, "V")
+        Assert.Equal(320.25, Double.Parse(site.Field("VLBCrAmt"), Globalization.CultureInfo.InvariantCulture))
+        site.OpenFromMenu("IBT Miscellaneous Business Operation View")
         site.Toolbar("V", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
         Assert.Equal("", site.Message())
         Assert.Contains("/UL_IBTMiscTran_View.aspx", site.Url)
@@ -22,8 +26,6 @@ Public Class IBTMiscTranViewTests
         Assert.Equal(320.25, Double.Parse(site.Field("VLBCrAmt"), Globalization.CultureInfo.InvariantCulture))
         Assert.Equal("from branch 003", site.Field("MULNarration"))
         Assert.Contains("<CrAmt>320.25</CrAmt>", site.Field("GRDTranDet"))
-        site.OpenRecord("TXTFASTxnID", id, "V")
-        Assert.Equal(320.25, Double.Parse(site.Field("VLBCrAmt"), Globalization.CultureInfo.InvariantCulture))
 
         site.OpenFromMenu("IBT Miscellaneous Business Operation")
         site.Toolbar("V", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
