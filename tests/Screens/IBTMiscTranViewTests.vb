@@ -13,6 +13,10 @@ Public Class IBTMiscTranViewTests
         Dim site As New Site
         Dim id = SavedVoucher(site)
         site.OpenFromMenu("IBT Miscellaneous Business Operation View")
+        site.Toolbar("H", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
+        site.OpenRecord("TXTFASTxnID", id, "V")
+        Assert.Equal(320.25, Double.Parse(site.Field("VLBCrAmt"), Globalization.CultureInfo.InvariantCulture))
+        site.OpenFromMenu("IBT Miscellaneous Business Operation View")
         site.Toolbar("V", New Dictionary(Of String, String) From {{"TXTFASTxnID", id}})
         Assert.Equal("", site.Message())
         Assert.Contains("/UL_IBTMiscTran_View.aspx", site.Url)
@@ -30,10 +34,12 @@ Public Class IBTMiscTranViewTests
     End Sub
 
     <Fact>
-    Public Sub RefusesAnUnknownNumber()
+    Public Sub RefusesAnUnknownNumberAndACashVouchersNumber()
         Dim site As New Site
         site.OpenFromMenu("IBT Miscellaneous Business Operation View")
         site.Toolbar("V", New Dictionary(Of String, String) From {{"TXTFASTxnID", "999999"}})
         Assert.Equal("No record found for 999999.", site.Message())
+        site.Toolbar("V", New Dictionary(Of String, String) From {{"TXTFASTxnID", "GLSEED1"}})
+        Assert.Equal("No record found for GLSEED1.", site.Message())
     End Sub
 End Class
