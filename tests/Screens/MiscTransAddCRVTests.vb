@@ -1,4 +1,5 @@
 Imports System.Net
+Imports System.Text.RegularExpressions
 
 ''' <summary>The cash receipt voucher (UL_MiscTrans_Add_CRV), driven through the site as a user does.</summary>
 Public Class MiscTransAddCRVTests
@@ -35,6 +36,26 @@ Public Class MiscTransAddCRVTests
         site.Toolbar("N")
         site.Toolbar("C", New Dictionary(Of String, String) From {{"CBOTxnType", "C"}, {"TXTGlHeadID", "GL100"}, {"TTNCrAmt", "0"}})
         Assert.Equal("The amount of line 1 must be greater than zero.", site.Message())
+    End Sub
+
+    <Fact>
+    Public Sub PrintOpensTheReportOfTheOpenVoucherWithItsLines()
+        Dim site As New Site
+        site.OpenFromMenu("Cash Receipt Voucher")
+        site.Toolbar("P")
+        Assert.Equal("Transaction ID is required.", site.Message())
+        Dim no = site.AddRecord(New Dictionary(Of String, String) From {{"GRDTranDet",
+            "<ROWS><ROW><TxnType>D</TxnType><TxnCyID>INR</TxnCyID><GlHeadID>GL100</GlHeadID><DrAmt>640.75</DrAmt><Narration>Fee in cash</Narration></ROW>" &
+            "<ROW><TxnType>C</TxnType><TxnCyID>INR</TxnCyID><GlHeadID>GL300</GlHeadID><CrAmt>640.75</CrAmt><Narration>Fee booked</Narration></ROW></ROWS>"}})
+        site.OpenRecord("TXTFASTxnID", no, "V")
+        site.Toolbar("P")
+        Dim report = site.Get(Regex.Match(site.Html, "window\.open\('([^']*)','OpenReport'").Groups(1).Value)
+        Assert.Contains("<h3 id=""LBLCaption"">Cash Receipt Voucher</h3>", report)
+        Assert.Contains("<td>" & no & "</td><td>CRV</td>", report)
+        Assert.Contains("<td>" & no & "</td><td>1</td><td>D</td>", report)
+        Assert.Contains("<td>640.75</td><td>0</td><td>Fee in cash</td>", report)
+        Assert.Contains("<td>" & no & "</td><td>2</td><td>C</td>", report)
+        Assert.Contains("<td>Fee booked</td>", report)
     End Sub
 
     <Fact>

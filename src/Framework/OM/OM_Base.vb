@@ -342,8 +342,36 @@ Namespace WELNONO.FAS.OM
         End Sub
 
         ' An action the base does not do (E execute, ...): refused unless the screen's OM does it.
+        ' P (print) answers in TBLCONTROLDEF.URL the report of the record on the screen: the stand-in
+        ' report page /Includes/Report.aspx with the screen's id (evScrId) and the record's key.
         Protected Overridable Function FnOtherOprtn(ByVal StrTag As String) As String
-            Return FnMsg("OM012", "VALIDATIONS")
+            If Left(StrTag, 1) <> "P" OrElse Tables.Count = 0 Then Return FnMsg("OM012", "VALIDATIONS")
+            Dim Keys() As String = FnKeyValues()
+            If FnIsBlank(Keys) Then Return FnMsg("OM001", "VALIDATIONS", FnKeyCaption())
+            If FnFindRecord(Keys, "") Is Nothing Then Return FnMsg("OM002", "VALIDATIONS", Join(Keys, "/"))
+            Dim StrUrl As String = "/Includes/Report.aspx?SCR=" & Uri.EscapeDataString(FnEntVar("evScrId"))
+            For Each StrKey As String In Keys
+                StrUrl &= "&KEY=" & Uri.EscapeDataString(StrKey)
+            Next
+            If DsFlds.Tables.Contains("TBLCONTROLDEF") Then FnSetCell(FnDsRow0("TBLCONTROLDEF"), "URL", StrUrl)
+            Return "-1"
+        End Function
+
+        ' The rows that the OM reads for the record of the key (the main table first, then the other
+        ' tables it declares), for the stand-in report page; Nothing when there is no such record.
+        Public Function FnReadRecord(ByVal Keys() As String) As DataSet
+            If Tables.Count = 0 OrElse Keys Is Nothing OrElse Keys.Length <> Tables(0).KeyCols.Length Then Return Nothing
+            If FnFindRecord(Keys, "") Is Nothing Then Return Nothing
+            Dim dsRec As New DataSet
+            For Each objTbl As OMTable In Tables
+                Dim objParams As New List(Of Object)
+                Dim StrSql As String = "SELECT * FROM " & objTbl.DbTable & FnKeyWhere(Keys, objParams)
+                If objTbl.IsDetail Then StrSql &= " ORDER BY " & SlNoCol
+                Dim dt As DataTable = objDb.FnGetDataSet(StrSql, objParams.ToArray()).Tables(0).Copy()
+                dt.TableName = objTbl.DsTable
+                dsRec.Tables.Add(dt)
+            Next
+            Return dsRec
         End Function
 
         ' N: a new record. A running-number key is made when it is saved; a key typed by the user
