@@ -72,6 +72,13 @@ function FnLinkUp(url) {
     window.location.href = url;
 }
 
+// Home opens the main menu and Logout signs out (UI_MainMenu.aspx?SignOut=Y), as BtnClose's FnLinkUp does.
+document.addEventListener('click', function (e) {
+    var id = e.target ? e.target.id : '';
+    if (id === 'BtnHome') FnLinkUp('/UI_MainMenu.aspx');
+    else if (id === 'BtnLogout') FnLinkUp('/UI_MainMenu.aspx?SignOut=Y');
+});
+
 function openWindow(url) {
     return window.open(url, '_blank', 'width=800,height=600,resizable=yes,scrollbars=yes');
 }
