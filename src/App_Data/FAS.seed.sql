@@ -5,7 +5,7 @@ INSERT INTO SAM_tUser VALUES ('clerk', 'Counter Clerk', 'clerk123', 'CLERK', '00
 INSERT INTO SAM_tProduct VALUES ('FAS', 'Finance Accounting System');
 
 INSERT INTO SAM_tMenu VALUES ('FAS', '', 'UI_MainMenu', 'Main Menu', 'FAS', '/UI_MainMenu.aspx', 'M', 'MM', 'N', 0);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS', 'V');
 INSERT INTO SAM_tRoleMenu VALUES ('CLERK', 'FAS', 'V');
 
 INSERT INTO FRW_tListItem VALUES ('CY', 'Indian Rupee', 'INR', 1);
@@ -17,7 +17,7 @@ INSERT INTO FRW_tResource VALUES ('SAM_MnuNotAllowed', 'EN', 'MSG', 'You are not
 
 -- OM: UL_MiscTrans_Add_CRV
 INSERT INTO SAM_tMenu VALUES ('FAS101', 'FAS', 'UL_MiscTrans_Add_CRV', 'Cash Receipt Voucher', 'FAS > Cash Receipt Voucher', '/UL_MiscTrans_Add_CRV.aspx', 'S', 'CRV', 'N', 10);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS101', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS101', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS101_PGCaption', 'EN', 'CAPTION', 'Cash Receipt Voucher');
 INSERT INTO FRW_tListItem VALUES ('TXNTYP', 'Credit', 'C', 1);
 INSERT INTO FRW_tListItem VALUES ('TXNTYP', 'Debit', 'D', 2);
@@ -42,7 +42,7 @@ INSERT INTO FRW_tResource VALUES ('OMCRV04', 'EN', 'MSG', 'The amount of line {1
 
 -- OM: UL_MiscTrans_BRV_Add
 INSERT INTO SAM_tMenu VALUES ('FAS170', 'FAS', 'UL_MiscTrans_BRV_Add', 'Bank Receipt Voucher', 'FAS > Bank Receipt Voucher', '/UL_MiscTrans_BRV_Add.aspx', 'S', 'BRV', 'N', 170);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS170', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS170', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS170_PGCaption', 'EN', 'CAPTION', 'Bank Receipt Voucher');
 INSERT INTO FRW_tListItem VALUES ('ISTYP', 'Cheque', 'CHQ', 1);
 INSERT INTO FRW_tListItem VALUES ('ISTYP', 'Demand Draft', 'DD', 2);
@@ -51,35 +51,35 @@ INSERT INTO FRW_tResource VALUES ('OMBRV01', 'EN', 'MSG', 'Select the Instrument
 
 -- OM: UL_MiscTrans_BRV_AddRO
 INSERT INTO SAM_tMenu VALUES ('FAS171', 'FAS', 'UL_MiscTrans_BRV_AddRO', 'Bank Receipt Voucher with Office Note', 'FAS > Bank Receipt Voucher with Office Note', '/UL_MiscTrans_BRV_AddRO.aspx', 'S', 'BRVRO', 'N', 171);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS171', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS171', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS171_PGCaption', 'EN', 'CAPTION', 'Bank Receipt Voucher with Office Note');
 
 -- OM: UL_MiscTrans_BRV_Add_bulk
 INSERT INTO SAM_tMenu VALUES ('FAS172', 'FAS', 'UL_MiscTrans_BRV_Add_bulk', 'Bank Receipt Voucher (Bulk)', 'FAS > Bank Receipt Voucher (Bulk)', '/UL_MiscTrans_BRV_Add_bulk.aspx', 'S', 'BRVB', 'N', 172);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS172', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS172', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS172_PGCaption', 'EN', 'CAPTION', 'Bank Receipt Voucher (Bulk)');
 INSERT INTO FRW_tListItem VALUES ('EMICHANGE', 'Reduce the EMI', 'EMI', 1);
 INSERT INTO FRW_tListItem VALUES ('EMICHANGE', 'Reduce the tenure', 'TENURE', 2);
 
 -- OM: UL_MiscTrans_Add_bulk
 INSERT INTO SAM_tMenu VALUES ('FAS173', 'FAS', 'UL_MiscTrans_Add_bulk', 'Miscellaneous Transaction (Bulk)', 'FAS > Miscellaneous Transaction (Bulk)', '/UL_MiscTrans_Add_bulk.aspx', 'S', 'MTB', 'N', 173);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS173', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS173', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS173_PGCaption', 'EN', 'CAPTION', 'Miscellaneous Transaction (Bulk)');
 INSERT INTO FRW_tListItem VALUES ('PREADV', 'Prepayment', 'P', 1);
 INSERT INTO FRW_tListItem VALUES ('PREADV', 'Advance payment', 'A', 2);
 
 -- OM: UL_MiscTrans_Add_CRV_bulk
 INSERT INTO SAM_tMenu VALUES ('FAS174', 'FAS', 'UL_MiscTrans_Add_CRV_bulk', 'Cash Receipt Voucher (Bulk)', 'FAS > Cash Receipt Voucher (Bulk)', '/UL_MiscTrans_Add_CRV_bulk.aspx', 'S', 'CRVB', 'N', 174);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS174', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS174', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS174_PGCaption', 'EN', 'CAPTION', 'Cash Receipt Voucher (Bulk)');
 -- OM: UL_MiscTrans_Add_BPVSO (lists TXNTYP, CY and the messages OM0nn, OMCRVnn: see UL_MiscTrans_Add_CRV)
 INSERT INTO SAM_tMenu VALUES ('FAS120', 'FAS', 'UL_MiscTrans_Add_BPVSO', 'Bank Payment Voucher (Standing Order)', 'FAS > Bank Payment Voucher (Standing Order)', '/UL_MiscTrans_Add_BPVSO.aspx', 'S', 'BPVSO', 'N', 20);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS120', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS120', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS120_PGCaption', 'EN', 'CAPTION', 'Bank Payment Voucher (Standing Order)');
 
 -- OM: UL_MiscTrans_BRV_AddSO (lists TXNTYP, CY and the messages: see UL_MiscTrans_Add_CRV)
 INSERT INTO SAM_tMenu VALUES ('FAS121', 'FAS', 'UL_MiscTrans_BRV_AddSO', 'Bank Receipt Voucher (Standing Order)', 'FAS > Bank Receipt Voucher (Standing Order)', '/UL_MiscTrans_BRV_AddSO.aspx', 'S', 'BRVSO', 'N', 21);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS121', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS121', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS121_PGCaption', 'EN', 'CAPTION', 'Bank Receipt Voucher (Standing Order)');
 INSERT INTO FRW_tListItem VALUES ('ISTYP', 'Cheque', 'CHQ', 1);
 INSERT INTO FRW_tListItem VALUES ('ISTYP', 'Demand Draft', 'DD', 2);
@@ -87,22 +87,22 @@ INSERT INTO FRW_tListItem VALUES ('ISTYP', 'Pay Order', 'PO', 3);
 
 -- OM: UL_MiscTrans_SO_Add (lists TXNTYP, CY and the messages: see UL_MiscTrans_Add_CRV)
 INSERT INTO SAM_tMenu VALUES ('FAS122', 'FAS', 'UL_MiscTrans_SO_Add', 'Standing Order Voucher', 'FAS > Standing Order Voucher', '/UL_MiscTrans_SO_Add.aspx', 'S', 'SO', 'N', 22);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS122', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS122', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS122_PGCaption', 'EN', 'CAPTION', 'Standing Order Voucher');
 
 -- OM: UL_ServiceTaxTxn (lists TXNTYP, CY and the messages: see UL_MiscTrans_Add_CRV)
 INSERT INTO SAM_tMenu VALUES ('FAS123', 'FAS', 'UL_ServiceTaxTxn', 'Service Tax Voucher', 'FAS > Service Tax Voucher', '/UL_ServiceTaxTxn.aspx', 'S', 'ST', 'N', 23);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS123', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS123', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS123_PGCaption', 'EN', 'CAPTION', 'Service Tax Voucher');
 
 -- OM: UL_ServiceTaxTxn_AddCPV (lists TXNTYP, CY and the messages: see UL_MiscTrans_Add_CRV)
 INSERT INTO SAM_tMenu VALUES ('FAS124', 'FAS', 'UL_ServiceTaxTxn_AddCPV', 'Service Tax Cash Payment Voucher', 'FAS > Service Tax Cash Payment Voucher', '/UL_ServiceTaxTxn_AddCPV.aspx', 'S', 'STCPV', 'N', 24);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS124', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS124', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS124_PGCaption', 'EN', 'CAPTION', 'Service Tax Cash Payment Voucher');
 
 -- OM: UL_ServiceTaxTxn_SO (lists TXNTYP, CY and the messages: see UL_MiscTrans_Add_CRV)
 INSERT INTO SAM_tMenu VALUES ('FAS125', 'FAS', 'UL_ServiceTaxTxn_SO', 'Service Tax Voucher (Standing Order)', 'FAS > Service Tax Voucher (Standing Order)', '/UL_ServiceTaxTxn_SO.aspx', 'S', 'STSO', 'N', 25);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS125', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS125', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS125_PGCaption', 'EN', 'CAPTION', 'Service Tax Voucher (Standing Order)');
 -- framework messages
 -- P038 is appended to a business-rule message (BREXCEPTIONS) before the yes/no override question, hence the
@@ -111,7 +111,7 @@ INSERT INTO FRW_tResource VALUES ('P038', 'EN', 'MSG', ' Do you want to continue
 INSERT INTO FRW_tResource VALUES ('P039', 'EN', 'MSG', 'Do you want to enter the details on the next screen?');
 -- OM: UL_EODLog_Add
 INSERT INTO SAM_tMenu VALUES ('FAS150', 'FAS', 'UL_EODLog_Add', 'EOD Log', 'FAS > EOD Log', '/UL_EODLog_Add.aspx', 'S', 'EODL', 'N', 150);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS150', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS150', 'VZLE');
 -- A second branch, whose business date the EOD status screen's log query names (ADY, EOD, 31-12-2005).
 INSERT INTO SAM_tBranch VALUES ('ADY', 'Adyar', 'Welnono Bank', 'Welnono Finance Ltd', '31/12/2005', 'INR', 'EN');
 -- Day end frequencies (list FREQ: the EOD log, Ready for EOD).
@@ -125,18 +125,18 @@ INSERT INTO FRW_tResource VALUES ('OMEOD04', 'EN', 'MSG', '{1} of {2} executed f
 
 -- OM: UL_ReadyForEOD_Add
 INSERT INTO SAM_tMenu VALUES ('FAS151', 'FAS', 'UL_ReadyForEOD_Add', 'Ready for EOD', 'FAS > Ready for EOD', '/UL_ReadyForEOD_Add.aspx', 'S', 'RFEOD', 'N', 151);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS151', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS151', 'NMDVZCAPRFHGUL');
 
 -- OM: UL_ViewEODStatus_Add
 INSERT INTO SAM_tMenu VALUES ('FAS152', 'FAS', 'UL_ViewEODStatus_Add', 'View EOD Status', 'FAS > View EOD Status', '/UL_ViewEODStatus_Add.aspx', 'S', 'VEODS', 'N', 152);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS152', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS152', 'VZL');
 
 -- Page: TskSchldr1 (the task schedule dialog)
 INSERT INTO SAM_tMenu VALUES ('FAS153', 'FAS', 'TskSchldr1', 'Task Scheduler', 'FAS > Task Scheduler', '/TskSchldr1.aspx', 'S', 'TSKS', 'N', 153);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS153', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS153', '');
 -- OM: UL_TaskEntity_Add
 INSERT INTO SAM_tMenu VALUES ('FAS140', 'FAS', 'UL_TaskEntity_Add', 'Task Entity', 'FAS > Task Entity', '/UL_TaskEntity_Add.aspx', 'S', 'TSK', 'N', 140);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS140', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS140', 'NMDVZCARFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS140_PGCaption', 'EN', 'CAPTION', 'Task Entity Details');
 INSERT INTO FRW_tListItem VALUES ('TSKTY', 'Stored Procedure', 'SP', 1);
 INSERT INTO FRW_tListItem VALUES ('TSKTY', 'Component', 'CM', 2);
@@ -153,12 +153,12 @@ INSERT INTO FRW_tResource VALUES ('OMTSK02', 'EN', 'MSG', 'Enter the {0}: task t
 
 -- OM: UL_TaskEntity_View
 INSERT INTO SAM_tMenu VALUES ('FAS141', 'FAS', 'UL_TaskEntity_View', 'Task Entity View', 'FAS > Task Entity View', '/UL_TaskEntity_View.aspx', 'S', 'TSK', 'N', 141);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS141', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS141', 'NMDVZCARFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS141_PGCaption', 'EN', 'CAPTION', 'Task Entity View');
 
 -- OM: UL_TaskBrLink_Add
 INSERT INTO SAM_tMenu VALUES ('FAS142', 'FAS', 'UL_TaskBrLink_Add', 'Task Branch Link', 'FAS > Task Branch Link', '/UL_TaskBrLink_Add.aspx', 'S', 'TBL', 'N', 142);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS142', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS142', 'NMDVZCARFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS142_PGCaption', 'EN', 'CAPTION', 'Task Branch Link');
 INSERT INTO FRW_tListItem VALUES ('FREQ', 'Beginning of Day', 'BOD', 1);
 INSERT INTO FRW_tListItem VALUES ('FREQ', 'End of Day', 'EOD', 2);
@@ -177,12 +177,12 @@ INSERT INTO FRW_tResource VALUES ('OMTBL07', 'EN', 'MSG', 'The End Date of task 
 
 -- OM: UL_TaskBrLink_View
 INSERT INTO SAM_tMenu VALUES ('FAS143', 'FAS', 'UL_TaskBrLink_View', 'Task Branch Link View', 'FAS > Task Branch Link View', '/UL_TaskBrLink_View.aspx', 'S', 'TBL', 'N', 143);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS143', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS143', 'NMDVZCARFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS143_PGCaption', 'EN', 'CAPTION', 'Task Branch Link View');
 
 -- OM: UL_BrTaskPrmLink_Add
 INSERT INTO SAM_tMenu VALUES ('FAS144', 'FAS', 'UL_BrTaskPrmLink_Add', 'Branch Task Parameter Link', 'FAS > Branch Task Parameter Link', '/UL_BrTaskPrmLink_Add.aspx', 'S', 'BTP', 'N', 144);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS144', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS144', 'NMDVZCARFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS144_PGCaption', 'EN', 'CAPTION', 'Branch Task Parameter Link');
 -- Messages of the branch task parameter OM (OMBTPnn).
 INSERT INTO FRW_tResource VALUES ('OMBTP01', 'EN', 'MSG', 'Task {0} is not linked to branch {1} at {2}.');
@@ -193,54 +193,54 @@ INSERT INTO FRW_tResource VALUES ('OMBTP05', 'EN', 'MSG', 'Enter the value of pa
 
 -- OM: UL_BrTaskPrmLink_View
 INSERT INTO SAM_tMenu VALUES ('FAS145', 'FAS', 'UL_BrTaskPrmLink_View', 'Branch Task Parameter Link View', 'FAS > Branch Task Parameter Link View', '/UL_BrTaskPrmLink_View.aspx', 'S', 'BTP', 'N', 145);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS145', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS145', 'NMDVZCARFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS145_PGCaption', 'EN', 'CAPTION', 'Branch Task Parameter Link View');
 -- OM: UL_MiscTrans_Add_CPV
 INSERT INTO SAM_tMenu VALUES ('FAS110', 'FAS', 'UL_MiscTrans_Add_CPV', 'Cash Payment Voucher', 'FAS > Cash Payment Voucher', '/UL_MiscTrans_Add_CPV.aspx', 'S', 'CPV', 'N', 11);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS110', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS110', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS110_PGCaption', 'EN', 'CAPTION', 'Cash Payment Voucher');
 
 -- OM: UL_MiscTrans_Add_CPVSO
 INSERT INTO SAM_tMenu VALUES ('FAS111', 'FAS', 'UL_MiscTrans_Add_CPVSO', 'Cash Payment Voucher (SO)', 'FAS > Cash Payment Voucher (SO)', '/UL_MiscTrans_Add_CPVSO.aspx', 'S', 'CPVSO', 'N', 12);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS111', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS111', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS111_PGCaption', 'EN', 'CAPTION', 'Cash Payment Voucher (SO)');
 
 -- OM: UL_MiscTrans_Add_CPVST (its OM is the cash payment voucher's, OM_MiscTrans_CPV)
 INSERT INTO SAM_tMenu VALUES ('FAS112', 'FAS', 'UL_MiscTrans_Add_CPVST', 'Cash Payment Voucher (ST)', 'FAS > Cash Payment Voucher (ST)', '/UL_MiscTrans_Add_CPVST.aspx', 'S', 'CPVST', 'N', 13);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS112', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS112', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS112_PGCaption', 'EN', 'CAPTION', 'Cash Payment Voucher (ST)');
 
 -- OM: UL_MiscTrans_Add_CRVSO
 INSERT INTO SAM_tMenu VALUES ('FAS113', 'FAS', 'UL_MiscTrans_Add_CRVSO', 'Cash Receipt Voucher (SO)', 'FAS > Cash Receipt Voucher (SO)', '/UL_MiscTrans_Add_CRVSO.aspx', 'S', 'CRVSO', 'N', 14);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS113', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS113', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS113_PGCaption', 'EN', 'CAPTION', 'Cash Receipt Voucher (SO)');
 
 -- OM: UL_MiscTrans_Add_TDSCredit
 INSERT INTO SAM_tMenu VALUES ('FAS114', 'FAS', 'UL_MiscTrans_Add_TDSCredit', 'TDS Credit Voucher', 'FAS > TDS Credit Voucher', '/UL_MiscTrans_Add_TDSCredit.aspx', 'S', 'TDS', 'N', 15);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS114', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS114', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS114_PGCaption', 'EN', 'CAPTION', 'TDS Credit Voucher');
 -- OM: UL_MiscTrans_Add
 INSERT INTO SAM_tMenu VALUES ('FAS160', 'FAS', 'UL_MiscTrans_Add', 'Miscellaneous Business Operation', 'FAS > Miscellaneous Business Operation', '/UL_MiscTrans_Add.aspx', 'S', 'MTV', 'N', 160);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS160', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS160', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS160_PGCaption', 'EN', 'CAPTION', 'Miscellaneous Business Operation');
 
 -- OM: UL_MiscTrans_Add_BPV
 INSERT INTO SAM_tMenu VALUES ('FAS161', 'FAS', 'UL_MiscTrans_Add_BPV', 'Bank Payment Voucher', 'FAS > Bank Payment Voucher', '/UL_MiscTrans_Add_BPV.aspx', 'S', 'BPV', 'N', 161);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS161', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS161', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS161_PGCaption', 'EN', 'CAPTION', 'Bank Payment Voucher');
 
 -- OM: UL_MiscTrans_Add_BPVRO
 INSERT INTO SAM_tMenu VALUES ('FAS162', 'FAS', 'UL_MiscTrans_Add_BPVRO', 'Bank Payment Voucher RO', 'FAS > Bank Payment Voucher RO', '/UL_MiscTrans_Add_BPVRO.aspx', 'S', 'BPVRO', 'N', 162);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS162', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS162', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS162_PGCaption', 'EN', 'CAPTION', 'Bank Payment Voucher RO');
 
 -- OM: UL_MiscTrans_View (the vouchers of every voucher screen, opened by number)
 INSERT INTO SAM_tMenu VALUES ('FAS163', 'FAS', 'UL_MiscTrans_View', 'Voucher View', 'FAS > Voucher View', '/UL_MiscTrans_View.aspx', 'S', 'MTVW', 'N', 163);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS163', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS163', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS163_PGCaption', 'EN', 'CAPTION', 'Voucher View');
 -- OM: UL_GLHeadCode_Add
 INSERT INTO SAM_tMenu VALUES ('FAS130', 'FAS', 'UL_GLHeadCode_Add', 'GL Head Code', 'FAS > GL Head Code', '/UL_GLHeadCode_Add.aspx', 'S', 'GLH', 'N', 30);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS130', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS130', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS130_PGCaption', 'EN', 'CAPTION', 'Head Code Creation');
 INSERT INTO FRW_tListItem VALUES ('HDCTG', 'Asset', 'A', 1);
 INSERT INTO FRW_tListItem VALUES ('HDCTG', 'Liability', 'L', 2);
@@ -262,12 +262,12 @@ INSERT INTO FRW_tResource VALUES ('OMGLH04', 'EN', 'MSG', 'Category {0} does not
 
 -- OM: UL_GLHeadCode_View (the GL head code OM, OM_GLHeadCode)
 INSERT INTO SAM_tMenu VALUES ('FAS131', 'FAS', 'UL_GLHeadCode_View', 'GL Head Code View', 'FAS > GL Head Code View', '/UL_GLHeadCode_View.aspx', 'S', 'GLHV', 'N', 31);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS131', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS131', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS131_PGCaption', 'EN', 'CAPTION', 'Head Code View');
 
 -- OM: UL_GLEnquiryFT_Add
 INSERT INTO SAM_tMenu VALUES ('FAS132', 'FAS', 'UL_GLEnquiryFT_Add', 'GL Enquiry', 'FAS > GL Enquiry', '/UL_GLEnquiryFT_Add.aspx', 'S', 'GLE', 'N', 32);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS132', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS132', 'VZL');
 INSERT INTO FRW_tResource VALUES ('FAS132_PGCaption', 'EN', 'CAPTION', 'GL Enquiry');
 INSERT INTO FRW_tListItem VALUES ('GLRep', 'As On Date', 'A', 1);
 INSERT INTO FRW_tListItem VALUES ('GLRep', 'Period', 'P', 2);
@@ -292,7 +292,7 @@ INSERT INTO INT_tMiscTxnDet (FASTxnID, SlNo, TxnType, TxnCyID, ValueDt, BrID, Pr
 -- OM: UL_LedgerEnquiry_Add (it reads the postings seeded for UL_GLEnquiryFT_Add; account SB1001 in November 2026:
 -- credits 5000.00 + 750.25, debit 1200.00)
 INSERT INTO SAM_tMenu VALUES ('FAS133', 'FAS', 'UL_LedgerEnquiry_Add', 'Ledger Enquiry', 'FAS > Ledger Enquiry', '/UL_LedgerEnquiry_Add.aspx', 'S', 'LEQ', 'N', 33);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS133', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS133', 'VZL');
 INSERT INTO FRW_tResource VALUES ('FAS133_PGCaption', 'EN', 'CAPTION', 'Ledger Enquiry');
 INSERT INTO FRW_tListItem VALUES ('OPT', 'GL Head', 'G', 1);
 INSERT INTO FRW_tListItem VALUES ('OPT', 'Account', 'A', 2);
@@ -300,7 +300,7 @@ INSERT INTO FRW_tResource VALUES ('OMLED01', 'EN', 'MSG', 'Product {0} does not 
 
 -- OM: UL_BOEntry_Add
 INSERT INTO SAM_tMenu VALUES ('FAS180', 'FAS', 'UL_BOEntry_Add', 'Business Operation Entry', 'FAS > Business Operation Entry', '/UL_BOEntry_Add.aspx', 'S', 'BOE', 'N', 180);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS180', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS180', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS180_PGCaption', 'EN', 'CAPTION', 'Business Operation Entry');
 INSERT INTO FRW_tResource VALUES ('OMBOE01', 'EN', 'MSG', 'Select the {0}.');
 INSERT INTO FRW_tResource VALUES ('OMBOE02', 'EN', 'MSG', 'Enter the {0} or the Account ID.');
@@ -313,10 +313,10 @@ INSERT INTO FRW_tResource VALUES ('FAS180_ChequeDt', 'EN', 'CAPTION', 'Cheque Da
 
 -- OM: UL_IBTMiscTran_Add
 INSERT INTO SAM_tMenu VALUES ('FAS181', 'FAS', 'UL_IBTMiscTran_Add', 'IBT Miscellaneous Business Operation', 'FAS > IBT Miscellaneous Business Operation', '/UL_IBTMiscTran_Add.aspx', 'S', 'IBT', 'N', 181);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS181', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS181', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS181_PGCaption', 'EN', 'CAPTION', 'IBT Miscellaneous Business Operation');
 
 -- OM: UL_IBTMiscTran_View
 INSERT INTO SAM_tMenu VALUES ('FAS182', 'FAS', 'UL_IBTMiscTran_View', 'IBT Miscellaneous Business Operation View', 'FAS > IBT Miscellaneous Business Operation View', '/UL_IBTMiscTran_View.aspx', 'S', 'IBTV', 'V', 182);
-INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS182', 'NMDVZCAPRFHGULE');
+INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS182', 'NMDVZCAPRFHGUL');
 INSERT INTO FRW_tResource VALUES ('FAS182_PGCaption', 'EN', 'CAPTION', 'IBT Miscellaneous Business Operation View');

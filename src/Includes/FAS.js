@@ -228,7 +228,8 @@ function FnTaskGroupsProp(ctlId, enable, visible, readonly, rowhide, clear) {
 // ---------------------------------------------------------------------------
 // Toolbar. objTB.Build(scrType) draws the buttons of the current mode into divToolBar;
 // a button puts its action code in ToolTxt (and the mode it was pressed in in PrevToolTxt)
-// and clicks btnToolHidden. objTB.fnChangeTBBtn(scrType) applies the server's
+// and clicks btnToolHidden; only the actions of the menu row's rights (HdnStrTag, where the page
+// has one) are drawn. objTB.fnChangeTBBtn(scrType) applies the server's
 // HdnDynTlBrChange ("<action>#<code>|Y:<code>|N:...#..."): for the current action, Y shows
 // and N hides a button. Buttons have the ids tb_<code>. divToolBar may carry
 // data-buttons="N,M,..." to keep only those codes.
@@ -266,15 +267,17 @@ var objTB = {
     },
 
     Build: function (scrType) {
-        var div = FnGetEl('divToolBar'), codes, allow, html = '', i, c;
+        var div = FnGetEl('divToolBar'), codes, allow, rights, html = '', i, c;
         if (scrType !== undefined && scrType !== null) this.scrType = scrType;
         this.mode = this.fnMode();
         if (!div) return;
         codes = this.modes[this.mode];
         allow = div.getAttribute('data-buttons');
+        rights = FnGetEl('HdnStrTag') ? FnGetEl('HdnStrTag').value : '';
         for (i = 0; i < this.order.length; i++) {
             c = this.order.charAt(i);
             if (allow && FnSplitList(allow).indexOf(c) < 0) continue;
+            if (rights && rights.indexOf(c) < 0) continue;
             html += '<input type="button" id="tb_' + c + '" class="tbBtn" value="' + this.labels[c] +
                     '" onclick="objTB.fnClick(\'' + c + '\')"' + (codes.indexOf(c) < 0 ? ' style="display:none"' : '') + '>';
         }
