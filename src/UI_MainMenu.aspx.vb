@@ -38,6 +38,9 @@ Namespace WELNONO
                     "JOIN SAM_tRoleMenu r ON r.MId = m.MId AND r.JobRole = @p0 WHERE m.MnuType = 'S' ORDER BY m.SortOrder, m.MId", _
                     CStr(Session("evJobRole")))
                 For Each drMnu As DataRow In dsMnu.Tables(0).Rows
+                    ' A screen opened from here starts fresh: the values kept for it (see the screens' AsgnEntColintoStorage) go.
+                    Session(drMnu("ScrId") & "EntColl") = Nothing
+                    Session(drMnu("ScrId") & "Dsflds") = Nothing
                     Dim lnkScr As New HtmlAnchor
                     lnkScr.HRef = drMnu("Link") & "?MID=" & HttpUtility.UrlEncode(drMnu("MId")) & "&SCR=" & HttpUtility.UrlEncode(drMnu("ScrId")) & _
                         "&MPT=" & HttpUtility.UrlEncode(drMnu("MenuPath")) & "&ACR=" & HttpUtility.UrlEncode(drMnu("AccessRights"))
