@@ -254,6 +254,19 @@ Partial Public Class UL_BrTaskPrmLink_Add
                         End If
                         '--------------------End-----------------------------------------------------
                         ViewState("DefaultOMTask") = ViewState("OMTaskGroup")
+                        ' An action chosen on the view page (UL_BrTaskPrmLink_View) is left under this screen's CALLED key with the
+                        ' record in the session: the record's key is taken and the action run.
+                        Dim strCalled As String = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "CALLED")
+                        Dim dsCalled As DataSet = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                        If Len(strCalled) = 1 AndAlso Not dsCalled Is Nothing AndAlso dsCalled.Tables.Contains("FAS_tTaskPrmLink") Then
+                            With dsCalled.Tables("FAS_tTaskPrmLink").Rows(0)
+                                TXTBrId.Text = FnChkDBNull(.Item("BrId"), "String")
+                                TXTTaskId.Text = FnChkDBNull(.Item("TaskId"), "String")
+                                CBOExecTime.SelectedValue = FnChkDBNull(.Item("ExecTime"), "String")
+                            End With
+                            ToolTxt.Value = strCalled
+                            FnToolbarActions(strCalled, True)
+                        End If
 
 
                     End If

@@ -194,6 +194,14 @@ Partial Public Class UL_GLHeadCode_Add
                         ' The OM task group set during init is kept as the default for later
                         ' tasks.
                         ViewState("DefaultOMTask") = ViewState("OMTaskGroup")
+                        ' An action chosen on the view page (UL_GLHeadCode_View) is left under this screen's CALLED
+                        ' key with the head in the session: the head's id is taken and the action run.
+                        Dim dsCalled As DataSet = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "Dsflds")
+                        If Len(Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "CALLED")) = 1 AndAlso Not dsCalled Is Nothing AndAlso dsCalled.Tables.Contains("FAS_tGLHead") Then
+                            TXTGLHeadId.Text = FnChkDBNull(dsCalled.Tables("FAS_tGLHead").Rows(0).Item("GLHeadId"), "String")
+                            ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "CALLED")
+                            FnToolbarActions(ToolTxt.Value, True)
+                        End If
                     End If
                 End If
 

@@ -32,6 +32,8 @@ Partial Public Class UL_IBTMiscTran_Add
         Dim xmlDoc As XmlDocument
         Dim strPrntAxn As String
         Dim objRtn As Object
+        Dim strCalled As String
+        Dim dsCalled As DataSet
         Try
             strScript = "<script language=javascript> window.setTimeout('FnSessionEnded()'," & CStr(Session.Timeout * 60 * 1000) & ")</script>"
             RegisterStartupScript("SessionExp", strScript)
@@ -145,6 +147,15 @@ Partial Public Class UL_IBTMiscTran_Add
                     FnRetriveFromDs()
                     HdnDynTlBrChange.Value = ToolTxt.Value & "#P|Y:" & HdnDynTlBrChange.Value
                     Me.ViewState("DefaultOMTask") = Me.ViewState("OMTaskGroup")
+                    ' An action chosen on the view page (UL_IBTMiscTran_View) is left under this screen's CALLED key
+                    ' with the voucher in the session: the voucher's number is taken and the action run.
+                    strCalled = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "CALLED")
+                    dsCalled = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                    If Len(strCalled) = 1 AndAlso Not dsCalled Is Nothing AndAlso dsCalled.Tables.Contains("INT_tMiscTxnHdr") Then
+                        TXTFASTxnID.Text = FnChkDBNull(dsCalled.Tables("INT_tMiscTxnHdr").Rows(0).Item("FASTxnID"), "String")
+                        ToolTxt.Value = strCalled
+                        FnToolbarActions(strCalled, True)
+                    End If
                 End If
             Else
                 StrDetXmlSchema = Me.ViewState("StrDetXmlSchema")

@@ -180,6 +180,17 @@ Partial Public Class UL_TaskEntity_Add
                     End If
                     FnRetriveFromDs()
                     ViewState("DefaultOMTask") = ViewState("OMTaskGroup")
+                    ' An action chosen on the view page (UL_TaskEntity_View) is left under this screen's CALLED key with the
+                    ' record in the session: the record's key is taken and the action run.
+                    Dim strCalled As String = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "CALLED")
+                    Dim dsCalled As DataSet = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                    If Len(strCalled) = 1 AndAlso Not dsCalled Is Nothing AndAlso dsCalled.Tables.Contains("FAS_tTaskEntity") Then
+                        With dsCalled.Tables("FAS_tTaskEntity").Rows(0)
+                            TXTTaskId.Text = FnChkDBNull(.Item("TaskId"), "String")
+                        End With
+                        ToolTxt.Value = strCalled
+                        FnToolbarActions(strCalled, True)
+                    End If
                 End If
 
             Else
