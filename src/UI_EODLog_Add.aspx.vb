@@ -54,6 +54,7 @@ Partial Public Class UL_EODLog_Add
                     Case 4
                         ' FindByValue returns Nothing when the value is not in the list, so the
                         ' value passed must be one of the list's items or this line throws.
+                        CBOExecTime.ClearSelection()
                         CBOExecTime.Items.FindByValue(KeyVals(4).ToString()).Selected = True
                     Case 5
                         TTDBusnsDt.Text = KeyVals(5).ToString()

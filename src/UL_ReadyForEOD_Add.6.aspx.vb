@@ -336,6 +336,7 @@ Partial Public Class UL_ReadyForEOD_Add
                     Case 4
                         LBLBusnsDt.Text = arrList(4).ToString
                     Case 5
+                        CBOFreq.ClearSelection()
                         CBOFreq.Items.FindByValue(arrList(5).ToString).Selected = True
                 End Select
             Next

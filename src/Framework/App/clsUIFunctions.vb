@@ -78,6 +78,8 @@ Namespace WELNONO
                 ColnGetIt.Add(StrKeyFields, "KeyFields")
                 ColnGetIt.Add(StrParts.Length, "SplitLength")
                 ColnGetIt.Add(StrPageType, "PageType")
+                ' The key goes on to the screens that open the record it names (their ProcRetKeyFldValFrmSes reads it).
+                HttpContext.Current.Session("PRIMARYKEY") = If(Replace(StrKeyFields, StrSep, "") <> "", StrKeyFields, Nothing)
                 Return ColnGetIt
             Catch
                 Throw
