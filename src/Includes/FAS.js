@@ -169,6 +169,15 @@ function FnMsgAnswer(answer) {
     }
 }
 
+// The GetIt box: Enter sends what was typed (ACRONYM~MODE~KEY...) by clicking btnGetIt.
+document.addEventListener('keydown', function (e) {
+    if (e.target && e.target.id === 'txtGetIt' && e.keyCode === 13) {
+        e.preventDefault();
+        fnOnProcessStart();
+        FnClick('btnGetIt');
+    }
+});
+
 // Called after a toolbar action's message: the toolbar is drawn again for the screen type.
 function FnAfterTBaction(scrType) {
     objTB.Build(scrType);
