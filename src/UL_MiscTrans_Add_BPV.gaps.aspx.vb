@@ -201,6 +201,15 @@ Partial Public Class UL_MiscTrans_Add_BPV
                         ' example, "A" and "X" give "A#P|Y:X".
                         HdnDynTlBrChange.Value = ToolTxt.Value & "#P|Y:" & HdnDynTlBrChange.Value
                         ViewState("DefaultOMTask") = ViewState("OMTaskGroup")
+                        ' A toolbar action chosen here in view mode is left under this screen's CALLED key with the
+                        ' voucher in the session (see FnToolbarActions): the voucher's number is taken and the action run.
+                        Dim strCalled As String = CType(Session(FnRetPageHdnVal(CType(HdnPageQryStrVal.Value, String), 2) & "CALLED"), String)
+                        Dim dsCalled As DataSet = CType(Session(FnRetPageHdnVal(CType(HdnPageQryStrVal.Value, String), 2) & "Dsflds"), DataSet)
+                        If Len(strCalled) = 1 AndAlso Not dsCalled Is Nothing AndAlso dsCalled.Tables.Contains("INT_tMiscTxnHdr") Then
+                            DirectCast(TXTFASTxnID, TextBox).Text = FnChkDBNull(dsCalled.Tables("INT_tMiscTxnHdr").Rows(0).Item("FASTxnID"), "String")
+                            ToolTxt.Value = strCalled
+                            FnToolbarActions(strCalled, True)
+                        End If
                     End If
                 End If
             Else
