@@ -20,6 +20,19 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub AScreenOpenedAgainFromTheMenuStartsFresh()
+        Dim site As New Site
+        site.OpenFromMenu("GL Head Code View")
+        Dim screen = site.Url
+        site.Toolbar("V", New Dictionary(Of String, String) From {{"TXTGLHeadId", "GL100"}})
+        Assert.Equal("Cash in Hand", site.Field("VLBHeadName"))
+        site.Get("/UI_MainMenu.aspx")
+        site.Get(screen)
+        Assert.Equal("", site.Field("TXTGLHeadId"))
+        Assert.Equal("", site.Field("VLBHeadName"))
+    End Sub
+
+    <Fact>
     Public Sub WrongPasswordIsRefused()
         Dim site As New Site
         Dim page = SignIn(site, "admin", "admin124")

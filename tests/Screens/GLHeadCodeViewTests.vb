@@ -24,4 +24,26 @@ Public Class GLHeadCodeViewTests
         site.Toolbar("V", New Dictionary(Of String, String) From {{"TXTGLHeadId", "NOSUCH"}})
         Assert.Equal("No record found for NOSUCH.", site.Message())
     End Sub
+
+    <Fact>
+    Public Sub ModifyOnAViewedHeadOpensItInTheAddScreenAndSavesTheChange()
+        Dim site As New Site
+        Dim id = "M" & DateTime.Now.ToString("HHmmssfff") & New Random().Next(100, 999)
+        site.OpenFromMenu("GL Head Code")
+        site.Toolbar("N")
+        site.Toolbar("C", New Dictionary(Of String, String) From {
+            {"TXTGLHeadId", id}, {"TXTHeadName", "Bank Charges"}, {"CBOHeadType", "D"}, {"CBOHeadCatg", "E"}, {"TXTTopLvlHeadId", "GL000"}, {"TXTCatgId", "PL"}})
+        site.OpenFromMenu("GL Head Code View")
+        site.Toolbar("V", New Dictionary(Of String, String) From {{"TXTGLHeadId", id}})
+        site.Toolbar("M")
+        Assert.Contains("/UL_GLHeadCode_Add.aspx", site.Url)
+        Assert.Equal("M", site.Field("ToolTxt"))
+        Assert.Equal(id, site.Field("TXTGLHeadId"))
+        Assert.Equal("Bank Charges", site.Field("TXTHeadName"))
+        site.Toolbar("C", New Dictionary(Of String, String) From {{"TXTHeadName", "Bank Fees"}})
+        Assert.Equal("Record " & id & " saved; it awaits authorisation.", site.Message())
+        site.OpenFromMenu("GL Head Code View")
+        site.Toolbar("V", New Dictionary(Of String, String) From {{"TXTGLHeadId", id}})
+        Assert.Equal("Bank Fees", site.Field("VLBHeadName"))
+    End Sub
 End Class

@@ -25,7 +25,6 @@ Public Class LedgerEnquiryAddTests
         site.Toolbar("C", New Dictionary(Of String, String) From {{"CBOTxnType", "C"}, {"TXTGlHeadID", "GL200"}, {"TXTAcctID", acct}, {"TTNCrAmt", "88.40"}})
         Dim voucher = Regex.Match(site.Message(), "Record (\d+) saved").Groups(1).Value
         site.OpenFromMenu("Ledger Enquiry")
-        site.Toolbar("Z")
         site.PostBack("CBOOption", New Dictionary(Of String, String) From {{"CBOOption", "A"}})
         Assert.Contains("FnExecuteTasks('TskACEnqVisible')", site.Html)
         Assert.Equal("", Enquire(site, New Dictionary(Of String, String) From {{"TXTAcctID", acct}}))
