@@ -64,7 +64,8 @@ Namespace WELNONO
                     "&ACR=" & HttpUtility.UrlEncode(FnStr(drMnu("AccessRights")))
                 Dim StrPageType As String = StrUrl
                 If StrParts.Length > 1 AndAlso (UCase(StrScrType) = "EV" OrElse UCase(StrScrType) = "N") Then
-                    StrPageType = "<script type='text/javascript'>openWindow('" & HttpUtility.JavaScriptStringEncode(StrUrl) & "');</script>"
+                    ' A browser that blocks the new window (script opens it, not a click) gets the screen in this one.
+                    StrPageType = "<script type='text/javascript'>if (!openWindow('" & HttpUtility.JavaScriptStringEncode(StrUrl) & "')) location.href = '" & HttpUtility.JavaScriptStringEncode(StrUrl) & "';</script>"
                 End If
 
                 ColnGetIt.Add(-1, "HasValues")
