@@ -185,9 +185,7 @@ Partial Public Class UL_TaskEntity_Add
                     Dim strCalled As String = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "CALLED")
                     Dim dsCalled As DataSet = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
                     If Len(strCalled) = 1 AndAlso Not dsCalled Is Nothing AndAlso dsCalled.Tables.Contains("FAS_tTaskEntity") Then
-                        With dsCalled.Tables("FAS_tTaskEntity").Rows(0)
-                            TXTTaskId.Text = FnChkDBNull(.Item("TaskId"), "String")
-                        End With
+                        TXTTaskId.Text = FnChkDBNull(dsCalled.Tables("FAS_tTaskEntity").Rows(0).Item("TaskId"), "String")
                         ToolTxt.Value = strCalled
                         FnToolbarActions(strCalled, True)
                     End If
