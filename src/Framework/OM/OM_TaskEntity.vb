@@ -7,7 +7,7 @@ Namespace WELNONO.FAS.OM
     '                 (FAS_tTaskPrmEntity, SlNo 1, 2, ...), the rows of the grid
     '                 (TBLCONTROL.ParamDet_GrdXml); with no grid rows the entry fields are the one
     '                 parameter when a parameter name is given, else the task has none. A parameter
-    '                 without a PrmId takes its SlNo. Task type SP (stored procedure) needs the SP
+    '                 without a PrmId takes the next id after the highest of the task's rows. Task type SP (stored procedure) needs the SP
     '                 name (QryTxt), CM (component) the component, class and function names; the
     '                 screen's CBOTaskType event enables the fields of the type chosen (TBLOMTASK).
     '---------------------------------------------------------------------------
@@ -50,8 +50,16 @@ Namespace WELNONO.FAS.OM
             Next
             Dim objEntry As OMRow = FnDsRow(PrmTable)
             If objPrms.Count = 0 AndAlso objEntry.FnText("PrmName") <> "" Then objPrms.Add(objEntry)
-            For i As Integer = 0 To objPrms.Count - 1
-                If objPrms(i).FnText("PrmId") = "" Then objPrms(i)("PrmId") = CStr(i + 1)
+            ' A new parameter takes the next id after the highest the task's rows hold.
+            Dim intLast As Integer = 0
+            For Each objPrm As OMRow In objPrms
+                intLast = Math.Max(intLast, CInt(objPrm.FnNum("PrmId")))
+            Next
+            For Each objPrm As OMRow In objPrms
+                If objPrm.FnText("PrmId") = "" Then
+                    intLast += 1
+                    objPrm("PrmId") = CStr(intLast)
+                End If
             Next
             Return objPrms
         End Function
