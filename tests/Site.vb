@@ -30,19 +30,21 @@ Public Class Site
         Return Send(target, "POST", fields, files)
     End Function
 
-    ''' <summary>The form's inputs (name and value) and each select's chosen option, as a browser would post them.</summary>
-    Public Function FormFields() As Dictionary(Of String, String)
+    ''' <summary>The form's inputs (name and value) and each select's chosen option, as a browser would post them
+    ''' (with the disabled ones too when asked).</summary>
+    Public Function FormFields(Optional withDisabled As Boolean = False) As Dictionary(Of String, String)
         Dim fields As New Dictionary(Of String, String)
         For Each m As Match In Regex.Matches(Html, "<input\b(?:[^>""]|""[^""]*"")*>", RegexOptions.IgnoreCase)
             Dim tag = m.Value
             Dim type = Attr(tag, "type").ToLower()
             Dim name = Attr(tag, "name")
-            If name = "" OrElse type = "submit" OrElse type = "button" OrElse type = "file" OrElse type = "image" Then Continue For
+            If name = "" OrElse type = "submit" OrElse type = "button" OrElse type = "file" OrElse type = "image" OrElse (Disabled(tag) AndAlso Not withDisabled) Then Continue For
             If (type = "checkbox" OrElse type = "radio") AndAlso Not Regex.IsMatch(tag, "\bchecked\b", RegexOptions.IgnoreCase) Then Continue For
             fields(name) = WebUtility.HtmlDecode(Attr(tag, "value"))
         Next
         For Each m As Match In Regex.Matches(Html, "<select\b[^>]*>(.*?)</select>", RegexOptions.IgnoreCase Or RegexOptions.Singleline)
             Dim name = Attr(Regex.Match(m.Value, "<select\b[^>]*>").Value, "name")
+            If Disabled(Regex.Match(m.Value, "<select\b[^>]*>").Value) AndAlso Not withDisabled Then Continue For
             Dim sel = Regex.Match(m.Groups(1).Value, "<option[^>]*selected[^>]*>", RegexOptions.IgnoreCase)
             If Not sel.Success Then sel = Regex.Match(m.Groups(1).Value, "<option[^>]*>", RegexOptions.IgnoreCase)
             If name <> "" AndAlso sel.Success Then fields(name) = WebUtility.HtmlDecode(Attr(sel.Value, "value"))
@@ -117,8 +119,13 @@ Public Class Site
 
     ''' <summary>The value a field of the page holds now.</summary>
     Public Function Field(name As String) As String
-        Dim fields = FormFields()
+        Dim fields = FormFields(True)
         Return If(fields.ContainsKey(name), fields(name), Nothing)
+    End Function
+
+    ''' <summary>Whether a tag has the disabled attribute (a browser posts no disabled control).</summary>
+    Private Shared Function Disabled(tag As String) As Boolean
+        Return Regex.IsMatch(Regex.Replace(tag, """[^""]*""", ""), "\sdisabled\b", RegexOptions.IgnoreCase)
     End Function
 
     Public Shared Function Attr(tag As String, name As String) As String

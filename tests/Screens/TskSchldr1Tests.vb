@@ -15,9 +15,9 @@ Public Class TskSchldr1Tests
         Assert.Equal(Enumerable.Range(1, 12).Select(Function(i) CStr(i)).ToArray(), Options(site.Html, "CBOExevMT"))
         Assert.Equal(Enumerable.Range(1, 31).Select(Function(i) CStr(i)).Concat({"Last"}).ToArray(), Options(site.Html, "CBODtMT"))
         Assert.Matches("<input[^>]*id=""Opt1""[^>]*checked", site.Html)
-        Assert.Matches("<select name=""CBOCntMT""[^>]*aspNetDisabled", site.Html)
-        Assert.Matches("<select name=""CBODysMT""[^>]*aspNetDisabled", site.Html)
-        Assert.DoesNotMatch("<select name=""CBODtMT""[^>]*aspNetDisabled", site.Html)
+        Assert.Matches("<select name=""CBOCntMT""[^>]*disabled", site.Html)
+        Assert.Matches("<select name=""CBODysMT""[^>]*disabled", site.Html)
+        Assert.DoesNotMatch("<select name=""CBODtMT""[^>]*disabled", site.Html)
         Assert.Contains("FnOnLoad();closing=true;", site.Html)
         ' A postback keeps the lists as they were and does not run FnOnLoad again.
         site.PostBack("")
