@@ -76,6 +76,29 @@ function openWindow(url) {
     return window.open(url, '_blank', 'width=800,height=600,resizable=yes,scrollbars=yes');
 }
 
+// A modal dialog page (once showModalDialog) opened as a window: it reads window.dialogArguments
+// (args) and sets window.returnValue before it closes; fnDone(returnValue) is called then. A
+// pop-up blocker stops a window that no click opened: then a click on a button here opens it.
+function FnShowDialog(url, args, fnDone) {
+    var win = openWindow(url), timer, div;
+    if (!win) {
+        div = document.createElement('div');
+        div.className = 'fasMsg';
+        div.innerHTML = '<input type="button" id="btnFASDialog" value="Open ' + FnHtmlEsc(url) + '">';
+        div.firstChild.onclick = function () { div.parentNode.removeChild(div); FnShowDialog(url, args, fnDone); };
+        document.body.appendChild(div);
+        return;
+    }
+    win.dialogArguments = args;
+    timer = setInterval(function () {
+        if (win.closed) clearInterval(timer);
+        else if (win.document.URL !== 'about:blank' && !win.fasDone) {
+            win.fasDone = true;
+            win.addEventListener('pagehide', function () { if (win.returnValue !== undefined) fnDone(win.returnValue); });
+        }
+    }, 100);
+}
+
 function FnSessionEnded() {
     FnLinkUp('/UI_login.aspx');
 }

@@ -12,7 +12,8 @@ Namespace WELNONO.FAS.OM
     '                 fields when a task id is given. A link needs at least one task; each task
     '                 must be a saved task entity, once in the link, with a sequence number and a
     '                 start date, and an end date not before its start. An opened link shows its
-    '                 tasks in the grid and the first one in the task fields.
+    '                 tasks in the grid and the first one in the task fields. Its Frequency button opens the
+    '                 schedule dialog (FnUIEvent).
     '---------------------------------------------------------------------------
     Public Class OM_TaskBrLink
         Inherits OM_Base
@@ -102,6 +103,13 @@ Namespace WELNONO.FAS.OM
                 Next
             End If
         End Sub
+
+        ' BTNFrequency: the answer (evOMSplValue, run by the page) opens the schedule dialog
+        ' TskSchldr1 with the link's schedule (HDNFreqDet) and puts the one it returns there.
+        Protected Overrides Function FnUIEvent(ByVal CtlName As String, ByVal EventName As String) As String
+            FnSetEntVar("evOMSplValue", If(CtlName = "BTNFrequency", "<script type='text/javascript'>FnShowDialog('/TskSchldr1.aspx', FnGetEl('HDNFreqDet').value, function (v) { FnSetVal('HDNFreqDet', v); });</script>", ""))
+            Return "-1"
+        End Function
 
         Private Function FnBranchName(ByVal StrBrId As String) As String
             Return FnStr(objDb.FnExecScalar("SELECT BrName FROM SAM_tBranch WHERE BrId = @p0", StrBrId))
