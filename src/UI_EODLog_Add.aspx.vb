@@ -244,6 +244,7 @@ Partial Public Class UL_EODLog_Add
 
             With objCol
                 .Add("BusnsDt", System.Type.GetType("System.String"))
+                .Add("FailedTsk_GrdXml", System.Type.GetType("System.String"))
             End With
 
             dsFlds.Tables.Add("TBLCONTROLDEF")
@@ -365,6 +366,7 @@ Partial Public Class UL_EODLog_Add
 
             objRow = dsFlds.Tables("TBLCONTROL").Rows(0)
             TTDBusnsDt.Text = FnChkDBNull(objRow("BusnsDt"), "String")
+            GRDFailedTsk.GetGridXml = FnChkDBNull(objRow("FailedTsk_GrdXml"), "String")
 
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
                 TblCntrlDefRow = dsFlds.Tables("TBLCONTROLDEF").NewRow()

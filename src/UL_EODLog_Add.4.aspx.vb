@@ -432,6 +432,7 @@ Partial Public Class UL_EODLog_Add
             If StrErrMsg <> "-1" Then
                 FnShowMsgPage(ToolTxt.Value.Trim, False)
             Else
+                FnRetriveFromDs()
                 HdnErrMsgTxt.Value = "-1"
                 FnShowMsgPage("E", True)
             End If
