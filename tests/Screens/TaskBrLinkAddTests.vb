@@ -12,13 +12,13 @@ Public Class TaskBrLinkAddTests
         Return id
     End Function
 
-    ' Opens the screen with no link for branch 001 at the execution time, and adds one.
-    Friend Shared Function NewLink(site As Site, execTime As String, values As Dictionary(Of String, String)) As String
+    ' Opens the screen with no link for the branch (001 unless given) at the execution time, and adds one.
+    Friend Shared Function NewLink(site As Site, execTime As String, values As Dictionary(Of String, String), Optional brId As String = "001") As String
         site.OpenFromMenu("Task Branch Link")
-        site.Toolbar("D", New Dictionary(Of String, String) From {{"TXTBrId", "001"}, {"CBOExecTime", execTime}})
+        site.Toolbar("D", New Dictionary(Of String, String) From {{"TXTBrId", brId}, {"CBOExecTime", execTime}})
         site.Toolbar("Z")
         site.Toolbar("N")
-        Dim all As New Dictionary(Of String, String) From {{"TXTBrId", "001"}, {"CBOExecTime", execTime}}
+        Dim all As New Dictionary(Of String, String) From {{"TXTBrId", brId}, {"CBOExecTime", execTime}}
         For Each kv In values
             all(kv.Key) = kv.Value
         Next
@@ -40,6 +40,26 @@ Public Class TaskBrLinkAddTests
         Dim rows = site.Field("GRDTaskDetails")
         Assert.Contains("<TaskId>" & t1 & "</TaskId><DTaskId>Task " & t1 & "</DTaskId><Purpose>interest</Purpose><StartDt>01/01/2027</StartDt><EndDt>31/12/2027</EndDt><SeqNo>1</SeqNo>", rows)
         Assert.Contains("<TaskId>" & t2 & "</TaskId>", rows)
+    End Sub
+
+    <Fact>
+    Public Sub FrequencyOpensTheSchedulerAndTheScheduleItGivesIsSavedWithTheLink()
+        Dim site As New Site
+        Dim key As New Dictionary(Of String, String) From {{"TXTBrId", "001"}, {"CBOExecTime", "BOM"}}
+        Assert.Equal("Record 001/BOM saved; it awaits authorisation.", NewLink(site, "BOM", New Dictionary(Of String, String) From {
+            {"TXTTaskId", SavedTask("BS")}, {"TTDStartDt", "01/01/2027"}, {"TTNSeqNo", "1"}}))
+        site.Toolbar("Z")
+        site.Toolbar("M", key)
+        Assert.Matches("<select name=""CBOExecTime""[^>]*disabled", site.Html)
+        site.PostBack("BTNFrequency")
+        Assert.Contains("FnShowDialog('/TskSchldr1.aspx', FnGetEl('HDNFreqDet').value, function (v) { FnSetVal('HDNFreqDet', v); });", site.Html)
+        ' What the dialog returns for every second week on Monday and Friday at 22:00.
+        Dim weekly = "<NewDataSet><Table><ExecWhen>Weekly</ExecWhen><ExecuteTime>22:00</ExecuteTime><ExevWK>2</ExevWK><WK>Monday,Friday</WK><ExecOn>Monday,Friday</ExecOn></Table></NewDataSet>"
+        site.Toolbar("C", New Dictionary(Of String, String) From {{"HDNFreqDet", weekly}})
+        Assert.Equal("Record 001/BOM saved; it awaits authorisation.", site.Message())
+        site.Toolbar("Z")
+        site.Toolbar("M", key)
+        Assert.Equal(weekly, site.Field("HDNFreqDet"))
     End Sub
 
     <Fact>

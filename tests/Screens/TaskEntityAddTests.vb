@@ -25,6 +25,22 @@ Public Class TaskEntityAddTests
     End Sub
 
     <Fact>
+    Public Sub GivesAParameterAddedAfterADeleteAnIdNoOtherParameterHas()
+        Dim site As New Site
+        Dim id = "TI" & DateTime.Now.Ticks.ToString()
+        NewTask(site, New Dictionary(Of String, String) From {{"TXTTaskId", id}, {"TXTTaskName", "Close day"}, {"CBOTaskType", "SP"}, {"TXTQryTxt", "usp_Close"},
+            {"GRDParamDet", "<ROWS><ROW><PrmName>BrId</PrmName><PrmType>STRING</PrmType></ROW><ROW><PrmName>Rate</PrmName><PrmType>DECIMAL</PrmType></ROW></ROWS>"}})
+        site.OpenRecord("TXTTaskId", id)
+        ' Parameter 1 deleted and one added on the page, as the grid posts them.
+        site.Toolbar("C", New Dictionary(Of String, String) From {{"GRDParamDet_DelRows", "1"},
+            {"GRDParamDet", "<ROWS><ROW ID=""2""><PrmId>2</PrmId><PrmName>Rate</PrmName><PrmType>DECIMAL</PrmType></ROW><ROW><PrmName>Days</PrmName><PrmType>INTEGER</PrmType><PrmId></PrmId></ROW></ROWS>"}})
+        Assert.Equal("Record " & id & " saved; it awaits authorisation.", site.Message())
+        site.OpenRecord("TXTTaskId", id)
+        Assert.Contains("<PrmId>2</PrmId><PrmName>Rate</PrmName>", site.Field("GRDParamDet"))
+        Assert.Contains("<PrmId>3</PrmId><PrmName>Days</PrmName>", site.Field("GRDParamDet"))
+    End Sub
+
+    <Fact>
     Public Sub RefusesMissingFieldsOfTheTaskAndItsTypeAndAnUnknownId()
         Dim site As New Site
         Assert.Equal("Task Name is required.", NewTask(site, New Dictionary(Of String, String) From {{"TXTTaskId", "TX1"}, {"CBOTaskType", "SP"}, {"TXTQryTxt", "usp_X"}}))
