@@ -28,7 +28,7 @@ CREATE TABLE INT_tMiscTxnHdr (FASTxnID TEXT PRIMARY KEY, VchType TEXT, IsRvrsl T
     TDSPercent TEXT, TDSAmt TEXT, Narration1 TEXT, TLimit TEXT, TCumAmt TEXT, TXTLtaxGLamt TEXT, TXTLtaxGL TEXT, StCode TEXT, GSTNo TEXT, GST TEXT,
     RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT);
 CREATE TABLE INT_tMiscTxnDet (FASTxnID TEXT REFERENCES INT_tMiscTxnHdr(FASTxnID), SlNo INTEGER, TxnType TEXT, TxnCyID TEXT, ValueDt TEXT,
-    DBrID TEXT, BrID TEXT, DPrdID TEXT, PrdID TEXT, DGlHeadID TEXT, GlHeadID TEXT, DAcctID TEXT, AcctID TEXT, DrAmt REAL, CrAmt REAL,
+    DBrID TEXT, BrID TEXT, DPrdID TEXT, PrdID TEXT, DGlHeadID TEXT, GlHeadID TEXT, DAcctID TEXT, AcctID TEXT, DrAmt DOUBLE, CrAmt DOUBLE,
     Narration TEXT, TxnInsGrpSlNo TEXT, TxnIDHdr TEXT, OptnType TEXT, OptnTypeID TEXT, OptnID TEXT, TTNDAcctlsas TEXT, EMICHG TEXT,
     PRIMARY KEY (FASTxnID, SlNo));
 
@@ -117,10 +117,10 @@ CREATE TABLE FAS_tGLHead (GLHeadId TEXT PRIMARY KEY, HeadName TEXT, HeadType TEX
 -- grid of transactions (SlNo 1, 2, ...).
 CREATE TABLE INT_tBOEntry (InsGrpID TEXT PRIMARY KEY, BusnDt TEXT, HeadType TEXT, OppBrId TEXT, DOppBrId TEXT, OppAcctId TEXT,
     DOppAcctId TEXT, OppOprID TEXT, DOppOprID TEXT, OppPrdId TEXT, InstrNo TEXT, InstrDt TEXT, DrawnBr TEXT, DDrawnBr TEXT,
-    Favouring TEXT, DDAmount REAL, CommAmount REAL, ServiceTax REAL, ChequeNo TEXT, ChequeDt TEXT, Narration TEXT,
+    Favouring TEXT, DDAmount DOUBLE, CommAmount DOUBLE, ServiceTax DOUBLE, ChequeNo TEXT, ChequeDt TEXT, Narration TEXT,
     RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT);
 CREATE TABLE INT_tBOEntryDet (InsGrpID TEXT REFERENCES INT_tBOEntry(InsGrpID), SlNo INTEGER, HeadType TEXT, OppBrId TEXT,
-    OppAcctId TEXT, OppOprID TEXT, DDAmount REAL, CommAmount REAL, ServiceTax REAL, Narration TEXT, PRIMARY KEY (InsGrpID, SlNo));
+    OppAcctId TEXT, OppOprID TEXT, DDAmount DOUBLE, CommAmount DOUBLE, ServiceTax DOUBLE, Narration TEXT, PRIMARY KEY (InsGrpID, SlNo));
 
 -- OM: UL_IBTMiscTran_Add, UL_IBTMiscTran_View
 -- They keep their vouchers in INT_tMiscTxnHdr/INT_tMiscTxnDet above (VchType IBT); the header's IBTNo (the IBT
