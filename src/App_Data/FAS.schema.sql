@@ -12,13 +12,15 @@ CREATE TABLE SAM_tRoleMenu (JobRole TEXT, MId TEXT REFERENCES SAM_tMenu(MId), Ac
 -- Combo items by purpose (TXNTYP, CY, ...), captions and messages by key, language and type, the audit trail.
 CREATE TABLE FRW_tListItem (Purpose TEXT, ItemText TEXT, ItemValue TEXT, SortOrder INTEGER);
 CREATE TABLE FRW_tResource (ResKey TEXT, LangId TEXT, ResType TEXT, ResValue TEXT, PRIMARY KEY (ResKey, LangId, ResType));
+-- The last running number OM_Base gave in a table (DbTable): a number once given is not given again.
+CREATE TABLE FRW_tRunNo (DbTable TEXT PRIMARY KEY, LastNo INTEGER);
 CREATE TABLE FRW_tAuditTrail (AuditId INTEGER PRIMARY KEY AUTOINCREMENT, UnqId TEXT, AuditType TEXT, UsrId TEXT, ScrId TEXT, AuditDt TEXT, Action TEXT, LoggedAt TEXT);
 
 -- OM: UL_MiscTrans_Add_CRV
 -- Vouchers: one header row a voucher (key FASTxnID, a running number; VchType the screen that made it, CRV a cash
 -- receipt voucher; RecStatus F draft, U unauthorised, A authorised, R rejected) and its lines (SlNo 1, 2, ...).
 CREATE TABLE INT_tMiscTxnHdr (FASTxnID TEXT PRIMARY KEY, VchType TEXT, IsRvrsl TEXT, BusnDt TEXT, InsGrpID TEXT, TTNDAcctlsas TEXT, cashamt TEXT,
-    InstrTyp TEXT, InstrNo REAL, InstrAmt REAL, InstrDt TEXT, DrawnBnk TEXT, DrawnBr TEXT, ChequeNo REAL, preadvpay TEXT, EMICHG TEXT,
+    InstrTyp TEXT, InstrNo DOUBLE, InstrAmt DOUBLE, InstrDt TEXT, DrawnBnk TEXT, DrawnBr TEXT, ChequeNo DOUBLE, preadvpay TEXT, EMICHG TEXT,
     Attach TEXT, TXTtrBrID TEXT, TXTTrnACNo TEXT, TXTCHQSlNo TEXT, TXTCHQNo TEXT, TTDCHQDt TEXT, TXTInFavour TEXT,
     IBTNo TEXT,
     -- OM: UL_MiscTrans_Add_BPVSO, UL_MiscTrans_BRV_AddSO, UL_MiscTrans_SO_Add, UL_ServiceTaxTxn, UL_ServiceTaxTxn_AddCPV, UL_ServiceTaxTxn_SO:

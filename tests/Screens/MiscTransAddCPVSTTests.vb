@@ -20,6 +20,8 @@ Public Class MiscTransAddCPVSTTests
         Assert.Equal("Stationery", site.Field("MULNarration"))
         site.OpenRecord("TXTFASTxnID", no, "D")
         Assert.Equal("Record " & no & " deleted.", site.Message())
+        site.Toolbar("Z")
+        Assert.True(CLng(site.AddRecord(New Dictionary(Of String, String) From {{"CBOTxnType", "D"}, {"TXTGlHeadID", "GL400"}, {"TTNDrAmt", "62"}})) > CLng(no))
     End Sub
 
     <Fact>

@@ -582,7 +582,9 @@ Namespace WELNONO.FAS.OM
                     If blnInsert AndAlso objMain.RunNoCol <> "" Then
                         Dim intIdx As Integer = Array.FindIndex(objMain.KeyCols, Function(s) String.Compare(s, objMain.RunNoCol, True) = 0)
                         If Keys(intIdx) = "" Then
-                            Using objCmd As SqliteCommand = FnCmd(objCon, objTxn, "SELECT IFNULL(MAX(CAST(" & objMain.RunNoCol & " AS INTEGER)), 0) + 1 FROM " & objMain.DbTable, New Object() {})
+                            ' The last number given is kept in FRW_tRunNo: a number once given (its row since deleted) is not given again.
+                            FnExec(objCon, objTxn, "INSERT INTO FRW_tRunNo VALUES (@p0, (SELECT IFNULL(MAX(CAST(" & objMain.RunNoCol & " AS INTEGER)), 0) + 1 FROM " & objMain.DbTable & ")) ON CONFLICT (DbTable) DO UPDATE SET LastNo = MAX(LastNo + 1, excluded.LastNo)", New Object() {objMain.DbTable})
+                            Using objCmd As SqliteCommand = FnCmd(objCon, objTxn, "SELECT LastNo FROM FRW_tRunNo WHERE DbTable = @p0", New Object() {objMain.DbTable})
                                 Keys(intIdx) = Convert.ToString(objCmd.ExecuteScalar(), CultureInfo.InvariantCulture)
                             End Using
                         End If
