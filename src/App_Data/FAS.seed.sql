@@ -81,9 +81,6 @@ INSERT INTO FRW_tResource VALUES ('FAS120_PGCaption', 'EN', 'CAPTION', 'Bank Pay
 INSERT INTO SAM_tMenu VALUES ('FAS121', 'FAS', 'UL_MiscTrans_BRV_AddSO', 'Bank Receipt Voucher (Standing Order)', 'FAS > Bank Receipt Voucher (Standing Order)', '/UL_MiscTrans_BRV_AddSO.aspx', 'S', 'BRVSO', 'N', 21);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS121', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS121_PGCaption', 'EN', 'CAPTION', 'Bank Receipt Voucher (Standing Order)');
-INSERT INTO FRW_tListItem VALUES ('ISTYP', 'Cheque', 'CHQ', 1);
-INSERT INTO FRW_tListItem VALUES ('ISTYP', 'Demand Draft', 'DD', 2);
-INSERT INTO FRW_tListItem VALUES ('ISTYP', 'Pay Order', 'PO', 3);
 
 -- OM: UL_MiscTrans_SO_Add (lists TXNTYP, CY and the messages: see UL_MiscTrans_Add_CRV)
 INSERT INTO SAM_tMenu VALUES ('FAS122', 'FAS', 'UL_MiscTrans_SO_Add', 'Standing Order Voucher', 'FAS > Standing Order Voucher', '/UL_MiscTrans_SO_Add.aspx', 'S', 'SO', 'N', 22);
@@ -115,9 +112,12 @@ INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS150', 'NMDVZCAPRFHGULE');
 -- A second branch, whose business date the EOD status screen's log query names (ADY, EOD, 31-12-2005).
 INSERT INTO SAM_tBranch VALUES ('ADY', 'Adyar', 'Welnono Bank', 'Welnono Finance Ltd', '31/12/2005', 'INR', 'EN');
 -- Day end frequencies (list FREQ: the EOD log, Ready for EOD).
-INSERT INTO FRW_tListItem VALUES ('FREQ', 'EOD', 'EOD', 1);
-INSERT INTO FRW_tListItem VALUES ('FREQ', 'EOM', 'EOM', 2);
-INSERT INTO FRW_tListItem VALUES ('FREQ', 'EOY', 'EOY', 3);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'BOD', 'BOD', 1);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'EOD', 'EOD', 2);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'BOM', 'BOM', 3);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'EOM', 'EOM', 4);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'BOY', 'BOY', 5);
+INSERT INTO FRW_tListItem VALUES ('FREQ', 'EOY', 'EOY', 6);
 INSERT INTO FRW_tResource VALUES ('OMEOD01', 'EN', 'MSG', 'No branch {0}.');
 INSERT INTO FRW_tResource VALUES ('OMEOD02', 'EN', 'MSG', 'Branch {0} is not ready for {1} of {2}.');
 INSERT INTO FRW_tResource VALUES ('OMEOD03', 'EN', 'MSG', '{1} of {2} has already run for branch {0}.');
@@ -160,12 +160,6 @@ INSERT INTO FRW_tResource VALUES ('FAS141_PGCaption', 'EN', 'CAPTION', 'Task Ent
 INSERT INTO SAM_tMenu VALUES ('FAS142', 'FAS', 'UL_TaskBrLink_Add', 'Task Branch Link', 'FAS > Task Branch Link', '/UL_TaskBrLink_Add.aspx', 'S', 'TBL', 'N', 142);
 INSERT INTO SAM_tRoleMenu VALUES ('ADMIN', 'FAS142', 'NMDVZCAPRFHGULE');
 INSERT INTO FRW_tResource VALUES ('FAS142_PGCaption', 'EN', 'CAPTION', 'Task Branch Link');
-INSERT INTO FRW_tListItem VALUES ('FREQ', 'Beginning of Day', 'BOD', 1);
-INSERT INTO FRW_tListItem VALUES ('FREQ', 'End of Day', 'EOD', 2);
-INSERT INTO FRW_tListItem VALUES ('FREQ', 'Beginning of Month', 'BOM', 3);
-INSERT INTO FRW_tListItem VALUES ('FREQ', 'End of Month', 'EOM', 4);
-INSERT INTO FRW_tListItem VALUES ('FREQ', 'Beginning of Year', 'BOY', 5);
-INSERT INTO FRW_tListItem VALUES ('FREQ', 'End of Year', 'EOY', 6);
 -- Messages of the task branch link OM (OMTBLnn). {0} a branch, task or caption, {1} a task's line.
 INSERT INTO FRW_tResource VALUES ('OMTBL01', 'EN', 'MSG', 'Branch {0} does not exist.');
 INSERT INTO FRW_tResource VALUES ('OMTBL02', 'EN', 'MSG', 'Enter the {0} of task line {1}.');

@@ -9,12 +9,12 @@ Public Class EODLogAddTests
     Public Sub ExecutesTheDayEndOfAReadyBranchAndShowsItsLog()
         Dim site As New Site
         Dim dt = ReadyForEODAddTests.NewBusnsDt()
-        ReadyForEODAddTests.MakeReady(site, "001", "EOD", dt)
+        ReadyForEODAddTests.MakeReady(site, "001", "BOD", dt)
         site.OpenFromMenu("EOD Log")
-        Assert.Equal("EOD of " & dt & " executed for branch 001.", Execute(site, "001", "EOD", dt))
+        Assert.Equal("BOD of " & dt & " executed for branch 001.", Execute(site, "001", "BOD", dt))
         site.PostBack("btnHidden")
-        Assert.Contains("data-values=""001|EOD|" & dt & "|Completed|admin|", site.Html)
-        Assert.Equal("EOD of " & dt & " has already run for branch 001.", Execute(site, "001", "EOD", dt))
+        Assert.Contains("data-values=""001|BOD|" & dt & "|Completed|admin|", site.Html)
+        Assert.Equal("BOD of " & dt & " has already run for branch 001.", Execute(site, "001", "BOD", dt))
     End Sub
 
     <Fact>
