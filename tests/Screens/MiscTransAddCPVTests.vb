@@ -12,15 +12,15 @@ Public Class MiscTransAddCPVTests
         Dim site As New Site
         site.OpenFromMenu("Cash Payment Voucher")
         Dim no = site.AddRecord(New Dictionary(Of String, String) From {
-            {"CBOTxnType", "D"}, {"TXTGlHeadID", "GL200"}, {"TXTAcctID", "ACC2"}, {"TTNDrAmt", "800.25"}, {"MULNarration", "Cash paid"}})
+            {"CBOTxnType", "D"}, {"TXTGlHeadID", "GL200"}, {"TXTAcctID", "ACC2"}, {"TTNDrAmt", "1234567.89"}, {"MULNarration", "Cash paid"}})
         site.OpenRecord("TXTFASTxnID", no)
         Assert.Equal("", site.Message())
         Assert.Equal("D", site.Field("CBOTxnType"))
         Assert.Equal("GL200", site.Field("TXTGlHeadID"))
         Assert.Equal("ACC2", site.Field("TXTAcctID"))
-        Assert.Equal(800.25, Double.Parse(site.Field("TTNDrAmt"), Globalization.CultureInfo.InvariantCulture))
+        Assert.Equal("1234567.89", site.Field("TTNDrAmt"))
         Assert.Equal("Cash paid", site.Field("MULNarration"))
-        Assert.Contains("<DrAmt>800.25</DrAmt>", site.Field("GRDTranDet"))
+        Assert.Contains("<DrAmt>1234567.89</DrAmt>", site.Field("GRDTranDet"))
     End Sub
 
     <Fact>

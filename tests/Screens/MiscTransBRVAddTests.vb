@@ -5,12 +5,12 @@ Public Class MiscTransBRVAddTests
         Dim site As New Site
         site.OpenFromMenu("Bank Receipt Voucher")
         Dim no = site.AddRecord(New Dictionary(Of String, String) From {
-            {"CBOInstrTypCd", "DD"}, {"TTNChequeNo", "778899"}, {"TXTDrawnBnk", "State Bank"}, {"TTCInstrAmt", "900"}, {"TTDInstrDt", "12/12/2026"},
+            {"CBOInstrTypCd", "DD"}, {"TTNChequeNo", "44559885"}, {"TXTDrawnBnk", "State Bank"}, {"TTCInstrAmt", "900"}, {"TTDInstrDt", "12/12/2026"},
             {"CBOTxnType", "C"}, {"TXTGlHeadID", "GL300"}, {"TTNCrAmt", "900"}, {"MULNarration", "DD received"}})
         site.OpenRecord("TXTFASTxnID", no)
         Assert.Equal("", site.Message())
         Assert.Equal("DD", site.Field("CBOInstrTypCd"))
-        Assert.Equal("778899", site.Field("TTNChequeNo"))
+        Assert.Equal("44559885", site.Field("TTNChequeNo"))
         Assert.Equal("State Bank", site.Field("TXTDrawnBnk"))
         Assert.Equal("12/12/2026", site.Field("TTDInstrDt"))
         Assert.Equal("GL300", site.Field("TXTGlHeadID"))
