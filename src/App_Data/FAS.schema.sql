@@ -12,13 +12,15 @@ CREATE TABLE SAM_tRoleMenu (JobRole TEXT, MId TEXT REFERENCES SAM_tMenu(MId), Ac
 -- Combo items by purpose (TXNTYP, CY, ...), captions and messages by key, language and type, the audit trail.
 CREATE TABLE FRW_tListItem (Purpose TEXT, ItemText TEXT, ItemValue TEXT, SortOrder INTEGER);
 CREATE TABLE FRW_tResource (ResKey TEXT, LangId TEXT, ResType TEXT, ResValue TEXT, PRIMARY KEY (ResKey, LangId, ResType));
+-- The last running number OM_Base gave in a table (DbTable): a number once given is not given again.
+CREATE TABLE FRW_tRunNo (DbTable TEXT PRIMARY KEY, LastNo INTEGER);
 CREATE TABLE FRW_tAuditTrail (AuditId INTEGER PRIMARY KEY AUTOINCREMENT, UnqId TEXT, AuditType TEXT, UsrId TEXT, ScrId TEXT, AuditDt TEXT, Action TEXT, LoggedAt TEXT);
 
 -- OM: UL_MiscTrans_Add_CRV
 -- Vouchers: one header row a voucher (key FASTxnID, a running number; VchType the screen that made it, CRV a cash
 -- receipt voucher; RecStatus F draft, U unauthorised, A authorised, R rejected) and its lines (SlNo 1, 2, ...).
 CREATE TABLE INT_tMiscTxnHdr (FASTxnID TEXT PRIMARY KEY, VchType TEXT, IsRvrsl TEXT, BusnDt TEXT, InsGrpID TEXT, TTNDAcctlsas TEXT, cashamt TEXT,
-    InstrTyp TEXT, InstrNo REAL, InstrAmt REAL, InstrDt TEXT, DrawnBnk TEXT, DrawnBr TEXT, ChequeNo REAL, preadvpay TEXT, EMICHG TEXT,
+    InstrTyp TEXT, InstrNo DOUBLE, InstrAmt DOUBLE, InstrDt TEXT, DrawnBnk TEXT, DrawnBr TEXT, ChequeNo DOUBLE, preadvpay TEXT, EMICHG TEXT,
     Attach TEXT, TXTtrBrID TEXT, TXTTrnACNo TEXT, TXTCHQSlNo TEXT, TXTCHQNo TEXT, TTDCHQDt TEXT, TXTInFavour TEXT,
     IBTNo TEXT,
     -- OM: UL_MiscTrans_Add_BPVSO, UL_MiscTrans_BRV_AddSO, UL_MiscTrans_SO_Add, UL_ServiceTaxTxn, UL_ServiceTaxTxn_AddCPV, UL_ServiceTaxTxn_SO:
@@ -28,7 +30,7 @@ CREATE TABLE INT_tMiscTxnHdr (FASTxnID TEXT PRIMARY KEY, VchType TEXT, IsRvrsl T
     TDSPercent TEXT, TDSAmt TEXT, Narration1 TEXT, TLimit TEXT, TCumAmt TEXT, TXTLtaxGLamt TEXT, TXTLtaxGL TEXT, StCode TEXT, GSTNo TEXT, GST TEXT,
     RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT);
 CREATE TABLE INT_tMiscTxnDet (FASTxnID TEXT REFERENCES INT_tMiscTxnHdr(FASTxnID), SlNo INTEGER, TxnType TEXT, TxnCyID TEXT, ValueDt TEXT,
-    DBrID TEXT, BrID TEXT, DPrdID TEXT, PrdID TEXT, DGlHeadID TEXT, GlHeadID TEXT, DAcctID TEXT, AcctID TEXT, DrAmt REAL, CrAmt REAL,
+    DBrID TEXT, BrID TEXT, DPrdID TEXT, PrdID TEXT, DGlHeadID TEXT, GlHeadID TEXT, DAcctID TEXT, AcctID TEXT, DrAmt DOUBLE, CrAmt DOUBLE,
     Narration TEXT, TxnInsGrpSlNo TEXT, TxnIDHdr TEXT, OptnType TEXT, OptnTypeID TEXT, OptnID TEXT, TTNDAcctlsas TEXT, EMICHG TEXT,
     PRIMARY KEY (FASTxnID, SlNo));
 
@@ -117,10 +119,10 @@ CREATE TABLE FAS_tGLHead (GLHeadId TEXT PRIMARY KEY, HeadName TEXT, HeadType TEX
 -- grid of transactions (SlNo 1, 2, ...).
 CREATE TABLE INT_tBOEntry (InsGrpID TEXT PRIMARY KEY, BusnDt TEXT, HeadType TEXT, OppBrId TEXT, DOppBrId TEXT, OppAcctId TEXT,
     DOppAcctId TEXT, OppOprID TEXT, DOppOprID TEXT, OppPrdId TEXT, InstrNo TEXT, InstrDt TEXT, DrawnBr TEXT, DDrawnBr TEXT,
-    Favouring TEXT, DDAmount REAL, CommAmount REAL, ServiceTax REAL, ChequeNo TEXT, ChequeDt TEXT, Narration TEXT,
+    Favouring TEXT, DDAmount DOUBLE, CommAmount DOUBLE, ServiceTax DOUBLE, ChequeNo TEXT, ChequeDt TEXT, Narration TEXT,
     RecStatus TEXT, CreatedBy TEXT, CreatedDt TEXT, ModifiedBy TEXT, ModifiedDt TEXT, AuthBy TEXT, AuthDt TEXT);
 CREATE TABLE INT_tBOEntryDet (InsGrpID TEXT REFERENCES INT_tBOEntry(InsGrpID), SlNo INTEGER, HeadType TEXT, OppBrId TEXT,
-    OppAcctId TEXT, OppOprID TEXT, DDAmount REAL, CommAmount REAL, ServiceTax REAL, Narration TEXT, PRIMARY KEY (InsGrpID, SlNo));
+    OppAcctId TEXT, OppOprID TEXT, DDAmount DOUBLE, CommAmount DOUBLE, ServiceTax DOUBLE, Narration TEXT, PRIMARY KEY (InsGrpID, SlNo));
 
 -- OM: UL_IBTMiscTran_Add, UL_IBTMiscTran_View
 -- They keep their vouchers in INT_tMiscTxnHdr/INT_tMiscTxnDet above (VchType IBT); the header's IBTNo (the IBT
