@@ -364,10 +364,7 @@ Namespace WELNONO.FAS.OM
             If FnFindRecord(Keys, "") Is Nothing Then Return Nothing
             Dim dsRec As New DataSet
             For Each objTbl As OMTable In Tables
-                Dim objParams As New List(Of Object)
-                Dim StrSql As String = "SELECT * FROM " & objTbl.DbTable & FnKeyWhere(Keys, objParams)
-                If objTbl.IsDetail Then StrSql &= " ORDER BY " & SlNoCol
-                Dim dt As DataTable = objDb.FnGetDataSet(StrSql, objParams.ToArray()).Tables(0).Copy()
+                Dim dt As DataTable = FnReadTable(objTbl, Keys).Copy()
                 dt.TableName = objTbl.DsTable
                 dsRec.Tables.Add(dt)
             Next
@@ -594,12 +591,17 @@ Namespace WELNONO.FAS.OM
         ' Reads the record of the key from every table into the dataset.
         Private Sub FnLoad(ByVal Keys() As String)
             For Each objTbl As OMTable In Tables
-                Dim objParams As New List(Of Object)
-                Dim StrSql As String = "SELECT * FROM " & objTbl.DbTable & FnKeyWhere(Keys, objParams)
-                If objTbl.IsDetail Then StrSql &= " ORDER BY " & SlNoCol
-                FnPutFetched(objTbl, objDb.FnGetDataSet(StrSql, objParams.ToArray()).Tables(0))
+                FnPutFetched(objTbl, FnReadTable(objTbl, Keys))
             Next
         End Sub
+
+        ' One table's rows of the key (detail lines in their order).
+        Private Function FnReadTable(ByVal objTbl As OMTable, ByVal Keys() As String) As DataTable
+            Dim objParams As New List(Of Object)
+            Dim StrSql As String = "SELECT * FROM " & objTbl.DbTable & FnKeyWhere(Keys, objParams)
+            If objTbl.IsDetail Then StrSql &= " ORDER BY " & SlNoCol
+            Return objDb.FnGetDataSet(StrSql, objParams.ToArray()).Tables(0)
+        End Function
 
         ' Saves the record in one transaction: the main table inserted or updated, the other tables'
         ' rows of the key replaced. A running-number key left blank is made here.
