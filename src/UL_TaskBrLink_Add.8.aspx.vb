@@ -129,6 +129,7 @@ Partial Public Class UL_TaskBrLink_Add
                         TXTBrId.Text = strKeyWords(3).ToString
                     Case 4
                         ' The execution time passed in must be a value already in CBOExecTime.
+                        CBOExecTime.ClearSelection()
                         CBOExecTime.Items.FindByValue(strKeyWords(4).ToString).Selected = True
                 End Select
             Next
