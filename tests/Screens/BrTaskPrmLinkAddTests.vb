@@ -1,15 +1,15 @@
 ''' <summary>The branch task parameter screen (UL_BrTaskPrmLink_Add): the values of a linked task's parameters.</summary>
 Public Class BrTaskPrmLinkAddTests
-    ' A task with the parameters BrId (1) and Rate (2), both required, linked to branch 001 at the execution time.
-    Friend Shared Function LinkedTask(prefix As String, execTime As String) As String
+    ' A task with the parameters BrId (1) and Rate (2), both required, linked to the branch (001 unless given) at the execution time.
+    Friend Shared Function LinkedTask(prefix As String, execTime As String, Optional brId As String = "001") As String
         Dim id = TaskBrLinkAddTests.SavedTask(prefix)
-        Assert.Equal("Record 001/" & execTime & " saved; it awaits authorisation.", TaskBrLinkAddTests.NewLink(New Site, execTime, New Dictionary(Of String, String) From {
-            {"TXTTaskId", id}, {"TTDStartDt", "01/01/2027"}, {"TTNSeqNo", "1"}}))
+        Assert.Equal("Record " & brId & "/" & execTime & " saved; it awaits authorisation.", TaskBrLinkAddTests.NewLink(New Site, execTime, New Dictionary(Of String, String) From {
+            {"TXTTaskId", id}, {"TTDStartDt", "01/01/2027"}, {"TTNSeqNo", "1"}}, brId))
         Return id
     End Function
 
-    Private Shared Function SaveValues(site As Site, execTime As String, taskId As String, values As Dictionary(Of String, String)) As String
-        Dim all As New Dictionary(Of String, String) From {{"TXTBrId", "001"}, {"CBOExecTime", execTime}, {"TXTTaskId", taskId}, {"LBLPrmId", ""}, {"TXTPrmvalue", ""}, {"GRDPrmDet", ""}}
+    Private Shared Function SaveValues(site As Site, execTime As String, taskId As String, values As Dictionary(Of String, String), Optional brId As String = "001") As String
+        Dim all As New Dictionary(Of String, String) From {{"TXTBrId", brId}, {"CBOExecTime", execTime}, {"TXTTaskId", taskId}, {"LBLPrmId", ""}, {"TXTPrmvalue", ""}, {"GRDPrmDet", ""}}
         For Each kv In values
             all(kv.Key) = kv.Value
         Next
@@ -32,6 +32,30 @@ Public Class BrTaskPrmLinkAddTests
         Assert.Equal("rates of the year", site.Field("LBLNote"))
         Assert.Equal("1", site.Field("HDNTskBrLnk_FK"))
         Assert.Contains("<PrmId>2</PrmId><PrmName>Rate</PrmName><Prmvalue>4.5</Prmvalue>", site.Field("GRDPrmDet"))
+    End Sub
+
+    <Fact>
+    Public Sub GetItOpensTheValuesOfALinkInModify()
+        Dim id = LinkedTask("PG", "BOM", "ADY")
+        Dim site As New Site
+        site.OpenFromMenu("Branch Task Parameter Link")
+        site.Toolbar("N")
+        Dim grid = "<ROWS><ROW><PrmId>1</PrmId><Prmvalue>ADY</Prmvalue></ROW><ROW><PrmId>2</PrmId><Prmvalue>6.5</Prmvalue></ROW></ROWS>"
+        Assert.Equal("Record ADY/BOM/" & id & " saved; it awaits authorisation.", SaveValues(site, "BOM", id, New Dictionary(Of String, String) From {{"GRDPrmDet", grid}}, "ADY"))
+        Dim getIt As New Site
+        getIt.OpenFromMenu("Branch Task Parameter Link")
+        ' The GetIt box opens the screen in a new window (menu ScrType N): the address its script gives.
+        Dim openKey = Sub(key As String)
+                          getIt.PostBack("btnGetIt", New Dictionary(Of String, String) From {{"txtGetIt", key}})
+                          getIt.Get(Text.RegularExpressions.Regex.Unescape(Text.RegularExpressions.Regex.Match(getIt.Html, "openWindow\('([^']*)'\)").Groups(1).Value))
+                      End Sub
+        openKey("BTP~M~ADY~" & id & "~BOM")
+        Assert.Equal("", getIt.Message())
+        Assert.Contains("<PrmId>2</PrmId><PrmName>Rate</PrmName><Prmvalue>6.5</Prmvalue>", getIt.Field("GRDPrmDet"))
+        getIt.Toolbar("C")
+        Assert.Equal("Record ADY/BOM/" & id & " saved; it awaits authorisation.", getIt.Message())
+        openKey("BTP~M~ADY~NOSUCHTASK~BOM")
+        Assert.Equal("No record found for ADY/BOM/NOSUCHTASK.", getIt.Message())
     End Sub
 
     <Fact>
