@@ -44,8 +44,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
 
                     Case 5
                         ' The sixth field must equal an item value in CBOExecTime. FindByValue
-                        ' returns Nothing otherwise and this line throws. Setting Selected does not
-                        ' unselect the item FnFillcombo chose, so that choice is cleared first.
+                        ' returns Nothing otherwise and this line throws.
                         CBOExecTime.ClearSelection()
                         CBOExecTime.Items.FindByValue(arrKeyWords(5).ToString()).Selected = True
 

@@ -97,6 +97,14 @@ Public Class Site
         Return Toolbar(action, New Dictionary(Of String, String) From {{keyField, key}})
     End Function
 
+    ''' <summary>Types the key into the GetIt box and presses Enter (btnGetIt); where the answer is the script that opens
+    ''' the screen in a window of its own (menu ScrType N), opens that address as the window does.</summary>
+    Public Function GetIt(key As String) As String
+        PostBack("btnGetIt", New Dictionary(Of String, String) From {{"txtGetIt", key}})
+        Dim m = Regex.Match(Html, "openWindow\('([^']*)'\)")
+        Return If(m.Success, [Get](Regex.Unescape(m.Groups(1).Value)), Html)
+    End Function
+
     ''' <summary>Posts the form back as the given control's client click does (__doPostBack).</summary>
     Public Function PostBack(target As String, Optional values As IDictionary(Of String, String) = Nothing) As String
         Dim all As New Dictionary(Of String, String) From {{"__EVENTTARGET", target}, {"__EVENTARGUMENT", ""}}

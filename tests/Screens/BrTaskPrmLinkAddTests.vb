@@ -44,17 +44,12 @@ Public Class BrTaskPrmLinkAddTests
         Assert.Equal("Record ADY/BOM/" & id & " saved; it awaits authorisation.", SaveValues(site, "BOM", id, New Dictionary(Of String, String) From {{"GRDPrmDet", grid}}, "ADY"))
         Dim getIt As New Site
         getIt.OpenFromMenu("Branch Task Parameter Link")
-        ' The GetIt box opens the screen in a new window (menu ScrType N): the address its script gives.
-        Dim openKey = Sub(key As String)
-                          getIt.PostBack("btnGetIt", New Dictionary(Of String, String) From {{"txtGetIt", key}})
-                          getIt.Get(Text.RegularExpressions.Regex.Unescape(Text.RegularExpressions.Regex.Match(getIt.Html, "openWindow\('([^']*)'\)").Groups(1).Value))
-                      End Sub
-        openKey("BTP~M~ADY~" & id & "~BOM")
+        getIt.GetIt("BTP~M~ADY~" & id & "~BOM")
         Assert.Equal("", getIt.Message())
         Assert.Contains("<PrmId>2</PrmId><PrmName>Rate</PrmName><Prmvalue>6.5</Prmvalue>", getIt.Field("GRDPrmDet"))
         getIt.Toolbar("C")
         Assert.Equal("Record ADY/BOM/" & id & " saved; it awaits authorisation.", getIt.Message())
-        openKey("BTP~M~ADY~NOSUCHTASK~BOM")
+        getIt.GetIt("BTP~M~ADY~NOSUCHTASK~BOM")
         Assert.Equal("No record found for ADY/BOM/NOSUCHTASK.", getIt.Message())
     End Sub
 

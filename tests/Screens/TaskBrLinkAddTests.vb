@@ -47,20 +47,15 @@ Public Class TaskBrLinkAddTests
         Dim site As New Site
         Assert.Equal("Record 001/EOD saved; it awaits authorisation.", NewLink(site, "EOD", New Dictionary(Of String, String) From {
             {"TXTTaskId", SavedTask("BG")}, {"TTDStartDt", "01/01/2027"}, {"TTNSeqNo", "1"}}))
-        ' GetIt answers with the script that opens the screen (type N) in a window of its own; the test opens it as that window.
-        Dim getIt = Sub(key As String)
-                        site.PostBack("btnGetIt", New Dictionary(Of String, String) From {{"txtGetIt", key}})
-                        site.Get(Text.RegularExpressions.Regex.Match(site.Html, "openWindow\('([^']*)'\)").Groups(1).Value)
-                    End Sub
-        getIt("TBL~M~001~EOD")
+        site.GetIt("TBL~M~001~EOD")
         Assert.Equal("", site.Message())
         Assert.Equal("001", site.Field("TXTBrId"))
         Assert.Equal("EOD", site.Field("CBOExecTime"))
         Assert.Contains("<SeqNo>1</SeqNo>", site.Field("GRDTaskDetails"))
         site.Toolbar("C")
         Assert.Equal("Record 001/EOD saved; it awaits authorisation.", site.Message())
-        getIt("TBL~M~001~EOY")
-        Assert.Equal("No record found for 001/EOY.", site.Message())
+        site.GetIt("TBL~M~999~EOD")
+        Assert.Equal("No record found for 999/EOD.", site.Message())
     End Sub
 
     <Fact>
