@@ -313,7 +313,7 @@ Partial Public Class UL_ReadyForEOD_Add
                 FnRetriveFromDs() '1. call from the server instead of writing manual script
             Else ' if the message is coming from other functions
                 Dim msg As String
-                msg = "<SCRIPT language='javascript'>" & "FnDispMsg('" & StrRtnErrMsg & "','','','" & _
+                msg = "<SCRIPT language='javascript'>" & "FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & _
                         StrButns & "', 'Alert',true,'" & StrFocus & "','" & StrEvent & "');"
 
                 ' Only after a toolbar action does a Process message trigger FnAfterTBaction. A
