@@ -367,7 +367,7 @@ Partial Public Class UL_GLHeadCode_View
             End If
             ' With no earlier selection StrValue is "", which matches the placeholder item;
             ' otherwise the old value is looked up in the refilled list.
-            ctrlName.Items.FindByValue(FnChkDBNull(StrValue, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(StrValue, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(StrValue, "String")).Selected = True
 
         Catch
             Throw
@@ -393,7 +393,7 @@ Partial Public Class UL_GLHeadCode_View
                         CType(TXTGLHeadId, TextBox).Text = arrList(4).ToString
                 End Select
             Next
-            If arrList.Length > 1 Then
+            If arrList.Length > 2 Then
                 StrTag = arrList(2)
                 Select Case StrTag
                     ' A tag of C stays in ToolTxt but the toolbar runs as M; an empty tag becomes
