@@ -149,7 +149,7 @@ Partial Public Class UL_TaskEntity_View
                 Exit Function
             End If
 
-            StrRtnScr = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & _
+            StrRtnScr = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & _
                 strBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "');"
 
             ''If proccess has,then handles firing of pre query and post query actions using FnAfterTBaction javascript function
@@ -644,7 +644,7 @@ Partial Public Class UL_TaskEntity_View
             Next
 
             'Auth or Unauth records
-            If VarArr.Length > 1 Then
+            If VarArr.Length > 2 Then
                 FunCode = VarArr(2)
                 Select Case FunCode
                     ' Code "C" runs the "M" action while ToolTxt keeps "C".
@@ -662,7 +662,7 @@ Partial Public Class UL_TaskEntity_View
                         FnToolbarActions(ToolTxt.Value, True)
                 End Select
             Else
-                ' With fewer than two parts only ToolTxt is set; no toolbar action runs.
+                ' With fewer than three parts only ToolTxt is set; no toolbar action runs.
                 ToolTxt.Value = "Z" ''Default add Page
             End If
         Catch ex As Exception
