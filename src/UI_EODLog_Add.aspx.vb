@@ -52,15 +52,13 @@ Partial Public Class UL_EODLog_Add
                     Case 3
                         TXTBrId.Text = KeyVals(3).ToString()
                     Case 4
-                        ' FindByValue returns Nothing when the value is not in the list, so the
-                        ' value passed must be one of the list's items or this line throws.
                         CBOExecTime.ClearSelection()
-                        CBOExecTime.Items.FindByValue(KeyVals(4).ToString()).Selected = True
+                        If Not IsNothing(CBOExecTime.Items.FindByValue(KeyVals(4).ToString())) Then CBOExecTime.Items.FindByValue(KeyVals(4).ToString()).Selected = True
                     Case 5
                         TTDBusnsDt.Text = KeyVals(5).ToString()
                 End Select
             Next
-            If KeyVals.Length > 1 Then
+            If KeyVals.Length > 2 Then
                 Select Case KeyVals(2)
                     ' Mode "C" in the key string is stored as is, but the toolbar is set to "M";
                     ' an empty mode becomes "Z".
