@@ -142,18 +142,18 @@ Partial Public Class UL_MiscTrans_View
         Try
             dsmenuinfo = New DataSet
             dsmenuinfo = ObjOmMgr.FnGetUpMenuDetl((FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If (dsmenuinfo.Tables.Count > 0) Then
+            If (dsmenuinfo.Tables.Count > 0) AndAlso (dsmenuinfo.Tables(0).Rows.Count > 0) Then
                 With dsmenuinfo.Tables(0).Rows(0)
 
                     strHoldPageQryStrVal = HdnPageQryStrVal.Value
                     'Build the next or previous page call string with page qry string values
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim(), "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim(), "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim(), "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim(), "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim() + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim() + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim() + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim()
 
-                    strlinktxt = FnChkDBNull(.Item("link").Trim(), "String")
-                    strMnuType = FnChkDBNull(.Item("MnuType").Trim(), "String")
+                    strlinktxt = FnChkDBNull(.Item("link"), "String").Trim()
+                    strMnuType = FnChkDBNull(.Item("MnuType"), "String").Trim()
 
                     If (strMnuType = "M") Then
                         'If Menu Type is Menu then no need to append the menu id, screen id etc
@@ -192,18 +192,18 @@ Partial Public Class UL_MiscTrans_View
         Try
             dsmenuinfo = New DataSet
             dsmenuinfo = ObjOmMgr.FnGetTopMenuDetl((FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If (dsmenuinfo.Tables.Count > 0) Then
+            If (dsmenuinfo.Tables.Count > 0) AndAlso (dsmenuinfo.Tables(0).Rows.Count > 0) Then
                 With dsmenuinfo.Tables(0).Rows(0)
 
                     strHoldPageQryStrVal = HdnPageQryStrVal.Value
                     'Build the next or previous page call string with page qry string values
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim(), "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim(), "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim(), "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim(), "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim() + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim() + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim() + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim()
 
-                    strlinktxt = FnChkDBNull(.Item("link").Trim(), "String")
-                    strMnuType = FnChkDBNull(.Item("MnuType").Trim(), "String")
+                    strlinktxt = FnChkDBNull(.Item("link"), "String").Trim()
+                    strMnuType = FnChkDBNull(.Item("MnuType"), "String").Trim()
 
                     If (strMnuType = "M") Then
                         'If Menu Type is Menu then no need to append the menu id, screen id etc
