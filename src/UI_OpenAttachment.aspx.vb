@@ -21,7 +21,6 @@ Partial Class UI_OpenAttachment
             Dim File As String = ""
             Dim DataFile As Byte() = Nothing
 
-            Dim client As New WebClient
             ' The first value of the OfficeNoteAttach app setting is the folder that attachments
             ' are resolved under.
             Dim ApplicationUrl = System.Configuration.ConfigurationSettings.AppSettings.GetValues("OfficeNoteAttach")(0)
@@ -40,7 +39,9 @@ Partial Class UI_OpenAttachment
 
             ' Reads the whole file into memory. A failure here is caught and its message is
             ' written out.
-            DataFile = client.DownloadData(File)
+            Using client As New WebClient
+                DataFile = client.DownloadData(File)
+            End Using
             Dim DataInfo As New FileInfo(File)
             Dim Ext = DataInfo.Extension
             If System.IO.File.Exists(File) Then
