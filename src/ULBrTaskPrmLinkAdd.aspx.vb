@@ -225,16 +225,16 @@ Namespace WELNONO
             Try
                 dsUp = New DataSet
                 dsUp = ObjOmMgr.FnGetUpMenuDetl(CStr(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-                If dsUp.Tables.Count > 0 Then
+                If dsUp.Tables.Count > 0 AndAlso dsUp.Tables(0).Rows.Count > 0 Then
                     RowUp = dsUp.Tables(0).Rows(0)
                     strRestore = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(RowUp("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(RowUp("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(RowUp("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(RowUp("AccessRights").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(RowUp("MId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(RowUp("ScrId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(RowUp("MenuPath"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(RowUp("AccessRights"), "String").Trim
 
-                    StrUpPth = FnChkDBNull(RowUp("link").Trim, "String")
-                    StrMnuTyp = FnChkDBNull(RowUp("MnuType").Trim, "String")
+                    StrUpPth = FnChkDBNull(RowUp("link"), "String").Trim
+                    StrMnuTyp = FnChkDBNull(RowUp("MnuType"), "String").Trim
 
                     If StrMnuTyp = "M" Then
                         StrRedrTo = StrUpPth
@@ -274,13 +274,13 @@ Namespace WELNONO
                 If dsClose.Tables.Count > 0 Then
                     RowUp = dsClose.Tables(0).Rows(0)
                     strRestore = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(RowUp("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(RowUp("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(RowUp("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(RowUp("AccessRights").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(RowUp("MId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(RowUp("ScrId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(RowUp("MenuPath"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(RowUp("AccessRights"), "String").Trim
 
-                    StrUpPth = FnChkDBNull(RowUp("link").Trim, "String")
-                    StrMnuTyp = FnChkDBNull(RowUp("MnuType").Trim, "String")
+                    StrUpPth = FnChkDBNull(RowUp("link"), "String").Trim
+                    StrMnuTyp = FnChkDBNull(RowUp("MnuType"), "String").Trim
 
                     If StrMnuTyp = "M" Then
                         StrRedrTo = StrUpPth
