@@ -153,12 +153,12 @@ Partial Public Class UL_BOEntry_Add
             If dsFlds.Tables.Count > 0 Then
                 With dsFlds.Tables(0).Rows(0)
                     strPageQryStrVal = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
-                    LinkUrl = FnChkDBNull(.Item("link").Trim, "String")
-                    MnuType = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim
+                    LinkUrl = FnChkDBNull(.Item("link"), "String").Trim
+                    MnuType = FnChkDBNull(.Item("MnuType"), "String").Trim
                     If MnuType = "M" Then
                         strCntSynCmbLnkUrl = LinkUrl
                     Else
@@ -186,12 +186,12 @@ Partial Public Class UL_BOEntry_Add
             If dsFlds.Tables.Count > 0 Then
                 With dsFlds.Tables(0).Rows(0)
                     strPageQryStrVal = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
-                    LinkUrl = FnChkDBNull(.Item("link").Trim, "String")
-                    MnuType = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim
+                    LinkUrl = FnChkDBNull(.Item("link"), "String").Trim
+                    MnuType = FnChkDBNull(.Item("MnuType"), "String").Trim
                     If MnuType = "M" Then
                         strLnkUrl = LinkUrl
                     Else
