@@ -296,7 +296,7 @@ Partial Public Class UL_BOEntry_Add
             Dim xNodes As XmlNodeList
             Dim xnode As XmlNode
             Dim xpath As String
-            Dim strPrefix As String
+            Dim strPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId)
 
             For cntr = 0 To DView.Count - 1
                 xpath = "DETAIL/Table[PageCtlName='" & Mid(DView(cntr).Item("Name"), strPrefix.Length + 2) & "']/PageCtlName"
