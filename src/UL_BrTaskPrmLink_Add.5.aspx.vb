@@ -249,7 +249,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
 
     End Sub
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim TbNm As String
+        Dim TbNm As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
             Dim xmlnodelist As System.Xml.XmlNodeList
             Dim xmlnode As System.Xml.XmlNode
