@@ -557,7 +557,9 @@ Partial Public Class UL_BrTaskPrmLink_Add
                 dtbls = Nothing
             End If
 
-            ctrlName.Items.FindByValue(CType(FnChkDBNull(StrValue, "String"), String)).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(CType(FnChkDBNull(StrValue, "String"), String))) Then
+                ctrlName.Items.FindByValue(CType(FnChkDBNull(StrValue, "String"), String)).Selected = True
+            End If
 
         Catch
             Throw
