@@ -43,14 +43,12 @@ Partial Public Class UL_BrTaskPrmLink_Add
 
 
                     Case 5
-                        ' The sixth field must equal an item value in CBOExecTime. FindByValue
-                        ' returns Nothing otherwise and this line throws.
                         CBOExecTime.ClearSelection()
-                        CBOExecTime.Items.FindByValue(arrKeyWords(5).ToString()).Selected = True
+                        If Not IsNothing(CBOExecTime.Items.FindByValue(arrKeyWords(5).ToString())) Then CBOExecTime.Items.FindByValue(arrKeyWords(5).ToString()).Selected = True
 
                 End Select
             Next
-            If arrKeyWords.Length > 1 Then
+            If arrKeyWords.Length > 2 Then
                 Select Case arrKeyWords(2)
 
                     ' ToolTxt keeps "C", but the toolbar is driven with "M". An empty mode field
@@ -66,7 +64,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
                         FnToolbarActions(ToolTxt.Value, True)
                 End Select
             Else
-                ' With fewer than two fields, ToolTxt is set to "Z" but no toolbar action is run.
+                ' With fewer than three fields, ToolTxt is set to "Z" but no toolbar action is run.
                 ToolTxt.Value = "Z"
             End If
 
