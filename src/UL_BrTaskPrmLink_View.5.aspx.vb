@@ -188,15 +188,15 @@ Partial Public Class UL_BrTaskPrmLink_View
         Try
             StrUpMenu = New DataSet
             StrUpMenu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2) + Session.Item("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Session.Item("evUsrId"), Session.Item("evJobRole"))
-            If StrUpMenu.Tables.Count > 0 Then
+            If StrUpMenu.Tables.Count > 0 AndAlso StrUpMenu.Tables(0).Rows.Count > 0 Then
                 With StrUpMenu.Tables(0).Rows(0)
                     strUpPageHdnValues = Me.HdnPageQryStrVal.Value
-                    Me.HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").trim(), "String") + "|"
-                    Me.HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").trim(), "String") + "|"
-                    Me.HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").trim(), "String") + "|"
-                    Me.HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").trim(), "String")
-                    strUpScrId = FnChkDBNull(.Item("link").trim(), "String")
-                    strMnuType = FnChkDBNull(.Item("MnuType").trim(), "String")
+                    Me.HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").ToString().Trim() + "|"
+                    Me.HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").ToString().Trim() + "|"
+                    Me.HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").ToString().Trim() + "|"
+                    Me.HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").ToString().Trim()
+                    strUpScrId = FnChkDBNull(.Item("link"), "String").ToString().Trim()
+                    strMnuType = FnChkDBNull(.Item("MnuType"), "String").ToString().Trim()
                     If strMnuType = "M" Then
                         StrPgURL = strUpScrId
                     Else
@@ -218,15 +218,15 @@ Partial Public Class UL_BrTaskPrmLink_View
         Try
             StrTopMenu = New DataSet
             StrTopMenu = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2) + Session.Item("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Session.Item("evUsrId"), Session.Item("evJobRole"))
-            If StrTopMenu.Tables.Count > 0 Then
+            If StrTopMenu.Tables.Count > 0 AndAlso StrTopMenu.Tables(0).Rows.Count > 0 Then
                 With StrTopMenu.Tables(0).Rows(0)
                     strTopPageHdnValues = Me.HdnPageQryStrVal.Value
-                    Me.HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").trim(), "String") + "|"
-                    Me.HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").trim(), "String") + "|"
-                    Me.HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").trim(), "String") + "|"
-                    Me.HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").trim(), "String")
-                    strTopScrId = FnChkDBNull(.Item("link").trim(), "String")
-                    strMnuType = FnChkDBNull(.Item("MnuType").trim(), "String")
+                    Me.HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").ToString().Trim() + "|"
+                    Me.HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").ToString().Trim() + "|"
+                    Me.HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").ToString().Trim() + "|"
+                    Me.HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").ToString().Trim()
+                    strTopScrId = FnChkDBNull(.Item("link"), "String").ToString().Trim()
+                    strMnuType = FnChkDBNull(.Item("MnuType"), "String").ToString().Trim()
                     If strMnuType = "M" Then
                         StrPgURL = strTopScrId
                     Else
