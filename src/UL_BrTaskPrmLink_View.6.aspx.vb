@@ -268,7 +268,7 @@ Partial Public Class UL_BrTaskPrmLink_View
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
         Try
             Dim i As Integer
-            Dim strTemp As String
+            Dim strTemp As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Dim selNodes As XmlNodeList
             Dim selNode As XmlNode
             Dim xPath As String
