@@ -508,7 +508,8 @@ Namespace WELNONO
                     End If
                     DTbl = Nothing
                 End If
-                ctrlName.Items.FindByValue(FnChkDBNull(TmpSelectValue, "String")).Selected = True
+                Dim TmpFoundItem As ListItem = ctrlName.Items.FindByValue(FnChkDBNull(TmpSelectValue, "String"))
+                If Not TmpFoundItem Is Nothing Then TmpFoundItem.Selected = True
             Catch ex As Exception
                 Throw
             End Try
