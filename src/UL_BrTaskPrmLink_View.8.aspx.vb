@@ -29,10 +29,14 @@ Partial Public Class UL_BrTaskPrmLink_View
                     Case 4
                         TXTTaskId.Text = StrRtnKeyFldVals(4).ToString()
                     Case 5
-                        CBOExecTime.Items.FindByValue(StrRtnKeyFldVals(5).ToString()).Selected = True
+                        Dim ItmExecTime As ListItem = CBOExecTime.Items.FindByValue(StrRtnKeyFldVals(5).ToString())
+                        If ItmExecTime IsNot Nothing Then
+                            CBOExecTime.ClearSelection()
+                            ItmExecTime.Selected = True
+                        End If
                 End Select
             Next
-            If StrRtnKeyFldVals.Length > 1 Then
+            If StrRtnKeyFldVals.Length > 2 Then
                 Select Case StrRtnKeyFldVals(2)
                     ' "C" is stored in ToolTxt unchanged, but the toolbar is driven with "M".
                     Case "C"
@@ -46,7 +50,7 @@ Partial Public Class UL_BrTaskPrmLink_View
                         FnToolbarActions(ToolTxt.Value, True)
                 End Select
             Else
-                ' With no separator in the string, ToolTxt becomes Z but FnToolbarActions is not
+                ' With fewer than two separators in the string, ToolTxt becomes Z but FnToolbarActions is not
                 ' called.
                 ToolTxt.Value = "Z"
             End If
