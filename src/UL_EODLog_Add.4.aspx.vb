@@ -148,14 +148,14 @@ Partial Public Class UL_EODLog_Add
         Try
             ObjDs = New DataSet
             ObjDs = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If ObjDs.Tables.Count > 0 Then
+            If ObjDs.Tables.Count > 0 AndAlso ObjDs.Tables(0).Rows.Count > 0 Then
                 DrUpDet = ObjDs.Tables(0).Rows(0)
-                HdnPageQryStrVal.Value = FnChkDBNull(DrUpDet("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrUpDet("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrUpDet("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrUpDet("AccessRights").Trim, "String")
-                strnavLink = FnChkDBNull(DrUpDet("link").Trim, "String")
-                strType = FnChkDBNull(DrUpDet("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(DrUpDet("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrUpDet("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrUpDet("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrUpDet("AccessRights"), "String").Trim
+                strnavLink = FnChkDBNull(DrUpDet("link"), "String").Trim
+                strType = FnChkDBNull(DrUpDet("MnuType"), "String").Trim
                 If strType = "M" Then
                     strUpLnk = strnavLink
                 Else
@@ -179,14 +179,14 @@ Partial Public Class UL_EODLog_Add
         Try
             ObjDs = New DataSet
             ObjDs = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If ObjDs.Tables.Count > 0 Then
+            If ObjDs.Tables.Count > 0 AndAlso ObjDs.Tables(0).Rows.Count > 0 Then
                 DrUpDet = ObjDs.Tables(0).Rows(0)
-                HdnPageQryStrVal.Value = FnChkDBNull(DrUpDet("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrUpDet("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrUpDet("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrUpDet("AccessRights").Trim, "String")
-                strnavLink = FnChkDBNull(DrUpDet("link").Trim, "String")
-                strType = FnChkDBNull(DrUpDet("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(DrUpDet("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrUpDet("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrUpDet("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrUpDet("AccessRights"), "String").Trim
+                strnavLink = FnChkDBNull(DrUpDet("link"), "String").Trim
+                strType = FnChkDBNull(DrUpDet("MnuType"), "String").Trim
                 If strType = "M" Then
                     strUpLnk = strnavLink
                 Else
