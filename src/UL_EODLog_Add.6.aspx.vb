@@ -94,7 +94,7 @@ Partial Public Class UL_EODLog_Add
             End If
 
             'msgbox function call
-            StrScript = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & Icons & "', 'Alert',true,'" & StrDefEvent & "','" & StrDefFocus & "');"
+            StrScript = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & Icons & "', 'Alert',true,'" & StrDefEvent & "','" & StrDefFocus & "');"
             ' After a toolbar action that returned a Process message, the screen type comes from
             ' ViewState first. If ViewState has none, it is "Y" for pages with a child page and
             ' "N" otherwise. HdnScrType carries the same value back on the next postback.
@@ -550,7 +550,8 @@ Partial Public Class UL_EODLog_Add
                 dt = Nothing
             End If
             ' To select In drop down list Box
-            ctrlName.Items.FindByValue(FnChkDBNull(SelValue, "String")).Selected = True
+            Dim SelItem As ListItem = ctrlName.Items.FindByValue(FnChkDBNull(SelValue, "String"))
+            If Not IsNothing(SelItem) Then SelItem.Selected = True
         Catch ex As Exception
             Throw
         End Try
