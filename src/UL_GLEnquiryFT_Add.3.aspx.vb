@@ -141,17 +141,17 @@ Partial Public Class UL_GLEnquiryFT_Add
             ds = New DataSet
             ds = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
 
-            If ds.Tables.Count > 0 Then
+            If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
                 With ds.Tables(0).Rows(0)
                     ' We get the table
                     sPageQryStrVal1 = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim
 
-                    strPath = FnChkDBNull(.Item("link").Trim, "String")
-                    TmpMnuType = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    strPath = FnChkDBNull(.Item("link"), "String").Trim
+                    TmpMnuType = FnChkDBNull(.Item("MnuType"), "String").Trim
 
                     If TmpMnuType = "M" Then
                         TempPath = strPath
@@ -183,17 +183,17 @@ Partial Public Class UL_GLEnquiryFT_Add
             Ds = New DataSet
             Ds = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
 
-            If Ds.Tables.Count > 0 Then
+            If Ds.Tables.Count > 0 AndAlso Ds.Tables(0).Rows.Count > 0 Then
                 With Ds.Tables(0).Rows(0)
                     ' We get the table
                     sPageQryStrVal1 = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim
 
-                    strPath = FnChkDBNull(.Item("link").Trim, "String")
-                    TmpMnuType = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    strPath = FnChkDBNull(.Item("link"), "String").Trim
+                    TmpMnuType = FnChkDBNull(.Item("MnuType"), "String").Trim
 
                     If TmpMnuType = "M" Then
                         TempPath = strPath
