@@ -308,10 +308,12 @@ Partial Public Class UL_GLEnquiryFT_Add
                     End If
                 End With
             End If
-            ' The key saved before the clear is selected again in the rebuilt list, so it must be
+            ' The key saved before the clear is selected again in the rebuilt list when it is
             ' one of the new values. When nothing was selected, it matches the placeholder item
             ' added first.
-            ctrlName.Items.FindByValue(FnChkDBNull(StrKey, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(StrKey, "String"))) Then
+                ctrlName.Items.FindByValue(FnChkDBNull(StrKey, "String")).Selected = True
+            End If
         Catch
             Throw
         End Try
@@ -346,7 +348,7 @@ Partial Public Class UL_GLEnquiryFT_Add
                         TTDToDate.Text = StrArr(9).ToString
                 End Select
             Next
-            If StrArr.Length > 1 Then
+            If StrArr.Length > 2 Then
                 ' Action "C" is shown in the toolbar field as "C" but runs the "M" toolbar action.
                 ' An empty action becomes "Z".
                 Select Case StrArr(2)
