@@ -106,18 +106,18 @@ Partial Class UL_GLHeadCode_Add
         Try
             Dim dsScrNav As New DataSet
             dsScrNav = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session.Item("evUsrId") + System.DateTime.Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session.Item("evUsrId"), Session.Item("evJobRole"))
-            If (dsScrNav.Tables.Count > 0) Then
+            If (dsScrNav.Tables.Count > 0) AndAlso dsScrNav.Tables(0).Rows.Count > 0 Then
                 Dim drScrNav As DataRow = dsScrNav.Tables(0).Rows(0)
                 Dim StrQryVal, StrLnkFullPath As String
                 Dim StrMnuType As String
                 Dim sPath As String
                 StrQryVal = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drScrNav("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drScrNav("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drScrNav("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drScrNav("AccessRights").Trim, "String")
-                StrLnkFullPath = FnChkDBNull(drScrNav("link").Trim, "String")
-                StrMnuType = FnChkDBNull(drScrNav("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drScrNav("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drScrNav("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drScrNav("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drScrNav("AccessRights"), "String").Trim
+                StrLnkFullPath = FnChkDBNull(drScrNav("link"), "String").Trim
+                StrMnuType = FnChkDBNull(drScrNav("MnuType"), "String").Trim
                 If StrMnuType = "M" Then
                     sPath = StrLnkFullPath
                 Else
@@ -137,18 +137,18 @@ Partial Class UL_GLHeadCode_Add
         Try
             Dim dsScrNav As New DataSet
             dsScrNav = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session.Item("evUsrId") + System.DateTime.Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session.Item("evUsrId"), Session.Item("evJobRole"))
-            If (dsScrNav.Tables.Count > 0) Then
+            If (dsScrNav.Tables.Count > 0) AndAlso dsScrNav.Tables(0).Rows.Count > 0 Then
                 Dim drScrNav As DataRow = dsScrNav.Tables(0).Rows(0)
                 Dim StrQryVal, StrLnkFullPath As String
                 Dim StrMnuType As String
                 Dim sPath As String
                 StrQryVal = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drScrNav("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drScrNav("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drScrNav("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drScrNav("AccessRights").Trim, "String")
-                StrLnkFullPath = FnChkDBNull(drScrNav("link").Trim, "String")
-                StrMnuType = FnChkDBNull(drScrNav("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drScrNav("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drScrNav("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drScrNav("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drScrNav("AccessRights"), "String").Trim
+                StrLnkFullPath = FnChkDBNull(drScrNav("link"), "String").Trim
+                StrMnuType = FnChkDBNull(drScrNav("MnuType"), "String").Trim
                 If StrMnuType = "M" Then
                     sPath = StrLnkFullPath
                 Else
