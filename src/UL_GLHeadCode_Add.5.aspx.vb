@@ -274,7 +274,7 @@ Partial Public Class UL_GLHeadCode_Add
     End Sub
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As System.Xml.XmlDocument, ByVal DView As DataView)
-        Dim strErr As String
+        Dim strErr As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
             Dim XmlNavigator As System.Xml.XmlNode
             Dim XmlNodeList As System.Xml.XmlNodeList
