@@ -311,7 +311,8 @@ Partial Public Class UL_GLHeadCode_Add
                 End If
                 tblLoc = Nothing
             End If
-            ctrlName.Items.FindByValue(CStr(FnChkDBNull(StrHdnVal, "String"))).Selected = True
+            Dim liSel As ListItem = ctrlName.Items.FindByValue(CStr(FnChkDBNull(StrHdnVal, "String")))
+            If Not IsNothing(liSel) Then liSel.Selected = True
         Catch
             Throw
         End Try
@@ -336,9 +337,9 @@ Partial Public Class UL_GLHeadCode_Add
             Next
             ' Field 2 holds the toolbar mode and field 4 the head id. With parts "a", "b", "M",
             ' "x", "GL01" the id becomes "GL01" and the mode "M". Mode "C" is kept in ToolTxt but
-            ' runs the "M" toolbar actions. An empty mode runs as "Z". A key with a single part
-            ' sets "Z" without running any toolbar actions.
-            If strArray.Length > 1 Then
+            ' runs the "M" toolbar actions. An empty mode runs as "Z". A key with fewer than three
+            ' parts sets "Z" without running any toolbar actions.
+            If strArray.Length > 2 Then
                 Select Case strArray(2)
                     Case "C"
                         ToolTxt.Value = strArray(2)
