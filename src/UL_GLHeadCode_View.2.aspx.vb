@@ -149,7 +149,7 @@ Partial Public Class UL_GLHeadCode_View
             Dim blnCancelXnAction As Boolean = False
             Dim strXmlString As String
             strXmlString = HdnErrMsgvalue.Value
-            If strXmlString = "Y" And FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions")) = True Then
+            If strXmlString = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) = True Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
 
@@ -181,7 +181,7 @@ Partial Public Class UL_GLHeadCode_View
                 End If
                 If ViewState("IsFromEvent") <> "True" Then
                     If ToolTxt.Value = "C" Then
-                        If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                        If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                             ' If ExceptionsAllow- No Is Option Selected in THe Error Message then Return to Actual Page
                             If strXmlString = "N" Then
                                 blnCancelXnAction = True
@@ -358,15 +358,15 @@ Partial Public Class UL_GLHeadCode_View
             Dim strMType As String = ""
 
             dsPgUpMenus = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If dsPgUpMenus.Tables.Count > 0 Then
+            If dsPgUpMenus.Tables.Count > 0 AndAlso dsPgUpMenus.Tables(0).Rows.Count > 0 Then
                 drPgUpMenus = dsPgUpMenus.Tables(0).Rows(0)
                 Dim strHOldPageQryStrVal As String = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drPgUpMenus("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drPgUpMenus("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drPgUpMenus("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drPgUpMenus("AccessRights").Trim(), "String")
-                StrLinkURL = FnChkDBNull(drPgUpMenus("link").Trim(), "String")
-                strMType = FnChkDBNull(drPgUpMenus("MnuType").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drPgUpMenus("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drPgUpMenus("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drPgUpMenus("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drPgUpMenus("AccessRights"), "String").Trim()
+                StrLinkURL = FnChkDBNull(drPgUpMenus("link"), "String").Trim()
+                strMType = FnChkDBNull(drPgUpMenus("MnuType"), "String").Trim()
 
                 If strMType = "M" Then
                     StrButtonClick = StrLinkURL
