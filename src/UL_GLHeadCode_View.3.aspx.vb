@@ -44,12 +44,12 @@ Partial Public Class UL_GLHeadCode_View
                 ' The field always holds four pipe-separated parts: 1 = MID, 2 = screen id, 3 =
                 ' menu path, 4 = access rights. For example, "M1|S9|GL > Heads|RW" gives "S9" for
                 ' part 2.
-                HdnPageQryStrVal.Value = FnChkDBNull(DR("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DR("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DR("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DR("AccessRights").Trim, "String")
-                LStrPath = FnChkDBNull(DR("link").Trim(), "String")
-                StrAllAcr = FnChkDBNull(DR("MnuType").Trim(), "String")
+                HdnPageQryStrVal.Value = Trim(FnChkDBNull(DR("MId"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(DR("ScrId"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(DR("MenuPath"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(DR("AccessRights"), "String"))
+                LStrPath = Trim(FnChkDBNull(DR("link"), "String"))
+                StrAllAcr = Trim(FnChkDBNull(DR("MnuType"), "String"))
 
                 ' When MnuType is "M" the link is used as it stands. Any other type gets the ACR,
                 ' MID, SCR and MPT query string built from the target row.
@@ -628,7 +628,7 @@ Partial Public Class UL_GLHeadCode_View
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
         Dim Ctr As Integer
         Dim TagName As String
-        Dim Prefix As String
+        Dim Prefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Dim CtlCaption As System.Xml.XmlNodeList
         Dim CtlName As System.Xml.XmlNode
         Try
