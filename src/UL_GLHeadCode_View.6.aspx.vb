@@ -248,7 +248,7 @@ Partial Public Class UL_GLHeadCode_View
                         StrDefaultFocus = "ok"
                         StrDefaultEvent = "ok"
                     Case "C", "A", "E" 'Special Exception Report Message pops here
-                        If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) = True Then
+                        If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) = True Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             StrBtnSet = "yesno"
                             StrDefaultFocus = "yes"
@@ -279,9 +279,9 @@ Partial Public Class UL_GLHeadCode_View
                 FnRetriveFromDs()
                 Exit Function
             End If
-            strScr = "<SCRIPT language='javascript'>FnDispMsg(" + "'" + StrRtnErrMsg + "'" + "," + "''" + "," + "''" + "," + "'" + StrBtnSet + "'" + ", 'Alert',true,'" + StrDefaultFocus + "','" + StrDefaultEvent + "','" + AddMsgTxt + "');"
+            strScr = "<SCRIPT language='javascript'>FnDispMsg(" + "'" + HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) + "'" + "," + "''" + "," + "''" + "," + "'" + StrBtnSet + "'" + ", 'Alert',true,'" + StrDefaultFocus + "','" + StrDefaultEvent + "','" + HttpUtility.JavaScriptStringEncode(AddMsgTxt) + "');"
 
-            If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
+            If AfterTbAction = True And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) = True Then
                 Dim strCurScrType As String
                 If ViewState("ScrType") <> Nothing Then
                     strCurScrType = ViewState("ScrType")
@@ -294,7 +294,7 @@ Partial Public Class UL_GLHeadCode_View
                 End If
                 HdnScrType.Value = Trim(strCurScrType)
                 strScr = strScr + ("FnAfterTBaction(" + "'" + Trim(strCurScrType) + "');")
-            ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) = True Then
+            ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) = True Then
                 ToolTxt.Value = ViewState("PreTBAction")
                 Dim strCurScrType As String
                 If ViewState("ScrType") <> Nothing Then
