@@ -16,7 +16,7 @@ Partial Class UL_IBTMiscTran_Add
             blnProcExit = False
             StrImgCaption = HdnErrMsgvalue.Value
 
-            If StrImgCaption = "Y" And FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions")) Then
+            If StrImgCaption = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) Then
                 '----Do operations for an Exception Override Request
 
                 blnAllowOverride = True
@@ -55,7 +55,7 @@ Partial Class UL_IBTMiscTran_Add
                 End If
 
                 If ViewState("IsFromEvent") <> "True" Then
-                    If ToolTxt.Value = "C" AndAlso FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then ' Cancel the record or not
+                    If ToolTxt.Value = "C" AndAlso FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then ' Cancel the record or not
 
                         If StrImgCaption = "N" Then
                             blnProcExit = True
@@ -155,13 +155,13 @@ Partial Class UL_IBTMiscTran_Add
             If DsUpMenu.Tables.Count > 0 Then
                 rowUp = DsUpMenu.Tables(0).Rows(0)
                 StrHdnVal = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(rowUp("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(rowUp("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(rowUp("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(rowUp("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(rowUp("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(rowUp("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(rowUp("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(rowUp("AccessRights"), "String").Trim
 
-                StrLink = FnChkDBNull(rowUp("link").Trim, "String")
-                StrMnutype = FnChkDBNull(rowUp("MnuType").Trim, "String")
+                StrLink = FnChkDBNull(rowUp("link"), "String").Trim
+                StrMnutype = FnChkDBNull(rowUp("MnuType"), "String").Trim
                 If StrMnutype = "M" Then
                     StrMnuLink = StrLink
                 Else
@@ -186,13 +186,13 @@ Partial Class UL_IBTMiscTran_Add
             If DsCloseMenu.Tables.Count > 0 Then
                 row = DsCloseMenu.Tables(0).Rows(0)
                 StrHdnVal = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(row("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(row("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(row("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(row("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(row("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(row("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(row("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(row("AccessRights"), "String").Trim
 
-                StrLink = FnChkDBNull(row("link").Trim, "String")
-                StrMnutype = FnChkDBNull(row("MnuType").Trim, "String")
+                StrLink = FnChkDBNull(row("link"), "String").Trim
+                StrMnutype = FnChkDBNull(row("MnuType"), "String").Trim
                 If StrMnutype = "M" Then
                     StrMnuLink = StrLink
                 Else
