@@ -487,7 +487,7 @@ Partial Public Class UL_IBTMiscTran_Add
     End Sub
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim ControlNameLength As String
+        Dim ControlNameLength As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
             Dim intlpcnt As Integer
             Dim xmlNodeList As XmlNodeList
