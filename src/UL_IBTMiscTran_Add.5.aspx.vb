@@ -247,7 +247,7 @@ Partial Public Class UL_IBTMiscTran_Add
                         StrDefFocus = "ok"
                         StrDefEvent = "ok"
                     Case "C", "A", "E"
-                        If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) Then
+                        If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             StrBtnType = "yesno"
                             StrDefFocus = "yes"
@@ -274,8 +274,8 @@ Partial Public Class UL_IBTMiscTran_Add
                 FnRetriveFromDs()
             Else
                 StrScript = "<SCRIPT language='javascript'>" & _
-                       "FnDispMsg('" & StrRtnErrMsg & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & strJSAddMsg & "');"
-                If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+                       "FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & HttpUtility.JavaScriptStringEncode(strJSAddMsg) & "');"
+                If AfterTbAction = True And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                     If Not Me.ViewState("ScrType") = Nothing Then
                         strJSScrType = Me.ViewState("ScrType")
                     ElseIf blnHasChildPage = True Then
@@ -285,7 +285,7 @@ Partial Public Class UL_IBTMiscTran_Add
                     End If
                     HdnScrType.Value = Trim(strJSScrType)
                     StrScript = StrScript & "FnAfterTBaction('" & Trim(strJSScrType) & "');"
-                ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+                ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                     ToolTxt.Value = Me.ViewState("PreTBAction")
                     If Not Me.ViewState("ScrType") = Nothing Then
                         strJSScrType = Me.ViewState("ScrType")
