@@ -162,12 +162,12 @@ Partial Public Class UL_IBTMiscTran_View
             If dsUpMnu.Tables.Count > 0 Then
                 With dsUpMnu.Tables(0).Rows(0)
                     StrOldQryStr = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
-                    sLnk = FnChkDBNull(.Item("link").Trim, "String")
-                    StrMnuTyp = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = CStr(FnChkDBNull(.Item("MId"), "String")).Trim + "|"
+                    HdnPageQryStrVal.Value += CStr(FnChkDBNull(.Item("ScrId"), "String")).Trim + "|"
+                    HdnPageQryStrVal.Value += CStr(FnChkDBNull(.Item("MenuPath"), "String")).Trim + "|"
+                    HdnPageQryStrVal.Value += CStr(FnChkDBNull(.Item("AccessRights"), "String")).Trim
+                    sLnk = CStr(FnChkDBNull(.Item("link"), "String")).Trim
+                    StrMnuTyp = CStr(FnChkDBNull(.Item("MnuType"), "String")).Trim
                     If StrMnuTyp = "M" Then
                         StrUpLnk = sLnk
                     Else
@@ -198,12 +198,12 @@ Partial Public Class UL_IBTMiscTran_View
             If dsUpMnu.Tables.Count > 0 Then
                 With dsUpMnu.Tables(0).Rows(0)
                     StrOldQryStr = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
-                    sLnk = FnChkDBNull(.Item("link").Trim, "String")
-                    StrMnuTyp = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = CStr(FnChkDBNull(.Item("MId"), "String")).Trim + "|"
+                    HdnPageQryStrVal.Value += CStr(FnChkDBNull(.Item("ScrId"), "String")).Trim + "|"
+                    HdnPageQryStrVal.Value += CStr(FnChkDBNull(.Item("MenuPath"), "String")).Trim + "|"
+                    HdnPageQryStrVal.Value += CStr(FnChkDBNull(.Item("AccessRights"), "String")).Trim
+                    sLnk = CStr(FnChkDBNull(.Item("link"), "String")).Trim
+                    StrMnuTyp = CStr(FnChkDBNull(.Item("MnuType"), "String")).Trim
                     If StrMnuTyp = "M" Then
                         StrUpLnk = sLnk
                     Else
