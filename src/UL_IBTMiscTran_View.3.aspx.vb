@@ -243,7 +243,7 @@ Partial Public Class UL_IBTMiscTran_View
     End Sub
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim LENPREFIX As String
+        Dim LENPREFIX As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ModuleId)
         Try
             Dim intCnt As Integer
             Dim XMLNodelist As XmlNodeList
