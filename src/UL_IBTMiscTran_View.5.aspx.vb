@@ -336,7 +336,7 @@ Partial Public Class UL_IBTMiscTran_View
                         TXTBusnDt.Text = StrSesVal(5).ToString
                 End Select
             Next
-            If StrSesVal.Length > 1 Then
+            If StrSesVal.Length > 2 Then
                 ' Mode "C" is kept in ToolTxt, but the toolbar is set up as "M". An empty mode
                 ' becomes "Z". For parts a, b, C, IB7, T9, D1, the IBT no is "IB7", the txn id
                 ' "T9", the business date "D1" and the mode "C".
@@ -352,7 +352,7 @@ Partial Public Class UL_IBTMiscTran_View
                         FnToolbarActions(ToolTxt.Value, True)
                 End Select
             Else
-                ' A value with no separator gives mode "Z" but, unlike the empty-mode case, does
+                ' A value with fewer than two separators gives mode "Z" but, unlike the empty-mode case, does
                 ' not call FnToolbarActions.
                 ToolTxt.Value = "Z"
             End If
