@@ -290,7 +290,7 @@ Namespace WELNONO
         End Sub
 
         Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-            Dim StrPrefix As String
+            Dim StrPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Try
 
                 Dim intLp As Integer
