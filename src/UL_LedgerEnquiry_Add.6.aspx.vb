@@ -296,7 +296,7 @@ Partial Public Class UL_LedgerEnquiry_Add : Inherits System.Web.UI.Page
                         Dim blnMsgTypeExist As Boolean
                         ' -------------------------
 
-                        blnMsgTypeExist = FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions"))
+                        blnMsgTypeExist = FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions"))
 
                         If blnMsgTypeExist = True Then
                             'When BRExceptions in Messages
@@ -320,8 +320,8 @@ Partial Public Class UL_LedgerEnquiry_Add : Inherits System.Web.UI.Page
                 Exit Function
             Else
 
-                StrMsgFunCall = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & strBtnType & "', 'Alert',true,'" & strDefFocus & "','" & strDefEvent & "');"
-                If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+                StrMsgFunCall = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & strBtnType & "', 'Alert',true,'" & strDefFocus & "','" & strDefEvent & "');"
+                If AfterTbAction = True And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
 
                     'If ChangeTBAction is enabled and Successfull DB got in Storage and
                     'after message in clicked then only we call this function - FnAfterTBaction
@@ -342,7 +342,7 @@ Partial Public Class UL_LedgerEnquiry_Add : Inherits System.Web.UI.Page
                     StrMsgFunCall = StrMsgFunCall & "FnAfterTBaction('" & Trim(strScrTyp) & "');"
 
 
-                ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+                ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                     'If ChangeTBAction is Disabled then ChnageTBstrtup added in toolbar
                     'When Validation Msg comes from Storage then Tbaction was ToolTxt and
                     'When that validation resolved then TbAction shouldbe PreTbAction
