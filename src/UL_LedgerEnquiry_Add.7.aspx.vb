@@ -382,7 +382,7 @@ Partial Public Class UL_LedgerEnquiry_Add
             End If
             ' The previous selection is restored by value. With no earlier selection the value is
             ' "", which selects the "<Select>" entry added above.
-            ctrlName.Items.FindByValue(FnChkDBNull(StrSelectedVal, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(StrSelectedVal, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(StrSelectedVal, "String")).Selected = True
 
         Catch ex As Exception
             Throw
@@ -425,7 +425,7 @@ Partial Public Class UL_LedgerEnquiry_Add
             Next
 
 
-            If KeyWordVal.Length > 1 Then
+            If KeyWordVal.Length > 2 Then
                 chk = KeyWordVal(2)
                 Select Case chk
                     ' A "C" action is kept in ToolTxt as "C", but the toolbar is drawn in "M"
@@ -441,7 +441,7 @@ Partial Public Class UL_LedgerEnquiry_Add
                         FnToolbarActions(ToolTxt.Value, True)
                 End Select
             Else
-                ' With a single segment the action is set to "Z" without calling FnToolbarActions.
+                ' With fewer than three segments the action is set to "Z" without calling FnToolbarActions.
                 ToolTxt.Value = "Z"
             End If
 
