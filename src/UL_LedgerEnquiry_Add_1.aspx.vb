@@ -162,13 +162,13 @@ Partial Public Class UL_LedgerEnquiry_Add
             If dsMenuPath.Tables.Count > 0 Then
                 With dsMenuPath.Tables(0).Rows(0)
                     strOldPath = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").ToString.Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").ToString.Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").ToString.Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").ToString.Trim
 
-                    strLinkPath = FnChkDBNull(.Item("link").Trim, "String")
-                    strMnuType = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    strLinkPath = FnChkDBNull(.Item("link"), "String").ToString.Trim
+                    strMnuType = FnChkDBNull(.Item("MnuType"), "String").ToString.Trim
 
                     If strMnuType = "M" Then
                         strMnuDetl = strLinkPath
@@ -204,13 +204,13 @@ Partial Public Class UL_LedgerEnquiry_Add
             If dsMenuPath.Tables.Count > 0 Then
                 With dsMenuPath.Tables(0).Rows(0)
                     strOldPath = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").ToString.Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").ToString.Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").ToString.Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").ToString.Trim
 
-                    strLinkPath = FnChkDBNull(.Item("link").Trim, "String")
-                    strMnuType = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    strLinkPath = FnChkDBNull(.Item("link"), "String").ToString.Trim
+                    strMnuType = FnChkDBNull(.Item("MnuType"), "String").ToString.Trim
 
                     If strMnuType = "M" Then
                         strMnuDetl = strLinkPath
