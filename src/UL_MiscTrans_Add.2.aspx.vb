@@ -25,7 +25,7 @@ Partial Public Class UL_MiscTrans_Add
 
             strBtnClick = HdnErrMsgvalue.Value
 
-            If (strBtnClick = "Y") And (FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions"))) Then
+            If (strBtnClick = "Y") And (FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions"))) Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", CType(ViewState("PreTBAction"), String), False)
                 FnToolbarActions(ToolTxt.Value.Trim, True)
@@ -59,7 +59,7 @@ Partial Public Class UL_MiscTrans_Add
                 If ViewState("IsFromEvent") <> "True" Then   ' When Yes is clicked the BLane for Add Transaction will be hit. So, Record should not get Locked
                     If ToolTxt.Value = "C" Then
                         'bln Txns has to be checked before operation
-                        If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                        If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                             If strBtnClick = "N" Then
                                 blnNewBlankPage = True
                             ElseIf blnHasChildPage Then
@@ -239,17 +239,17 @@ Partial Public Class UL_MiscTrans_Add
         Try
             dsMenuDet = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
 
-            If dsMenuDet.Tables.Count > 0 Then
+            If dsMenuDet.Tables.Count > 0 AndAlso dsMenuDet.Tables(0).Rows.Count > 0 Then
                 drMenuDet = dsMenuDet.Tables(0).Rows(0)
 
                 strHddnVar = Me.HdnPageQryStrVal.Value
-                Me.HdnPageQryStrVal.Value = FnChkDBNull(drMenuDet.Item("MId").Trim(), "String") + "|"
-                Me.HdnPageQryStrVal.Value += FnChkDBNull(drMenuDet.Item("ScrId").Trim(), "String") + "|"
-                Me.HdnPageQryStrVal.Value += FnChkDBNull(drMenuDet.Item("MenuPath").Trim(), "String") + "|"
-                Me.HdnPageQryStrVal.Value += FnChkDBNull(drMenuDet.Item("AccessRights").Trim(), "String")
+                Me.HdnPageQryStrVal.Value = Trim(FnChkDBNull(drMenuDet.Item("MId"), "String")) + "|"
+                Me.HdnPageQryStrVal.Value += Trim(FnChkDBNull(drMenuDet.Item("ScrId"), "String")) + "|"
+                Me.HdnPageQryStrVal.Value += Trim(FnChkDBNull(drMenuDet.Item("MenuPath"), "String")) + "|"
+                Me.HdnPageQryStrVal.Value += Trim(FnChkDBNull(drMenuDet.Item("AccessRights"), "String"))
 
-                strHLink = FnChkDBNull(drMenuDet.Item("link").Trim(), "String")
-                strMnuType = FnChkDBNull(drMenuDet.Item("MnuType").Trim(), "String")
+                strHLink = Trim(FnChkDBNull(drMenuDet.Item("link"), "String"))
+                strMnuType = Trim(FnChkDBNull(drMenuDet.Item("MnuType"), "String"))
 
                 If strMnuType = "M" Then
                     strPath = strHLink
@@ -280,13 +280,13 @@ Partial Public Class UL_MiscTrans_Add
                 drMenuDet = dsMenuDet.Tables(0).Rows(0)
 
                 strHddnVar = Me.HdnPageQryStrVal.Value
-                Me.HdnPageQryStrVal.Value = FnChkDBNull(drMenuDet.Item("MId").Trim(), "String") + "|"
-                Me.HdnPageQryStrVal.Value += FnChkDBNull(drMenuDet.Item("ScrId").Trim(), "String") + "|"
-                Me.HdnPageQryStrVal.Value += FnChkDBNull(drMenuDet.Item("MenuPath").Trim(), "String") + "|"
-                Me.HdnPageQryStrVal.Value += FnChkDBNull(drMenuDet.Item("AccessRights").Trim(), "String")
+                Me.HdnPageQryStrVal.Value = Trim(FnChkDBNull(drMenuDet.Item("MId"), "String")) + "|"
+                Me.HdnPageQryStrVal.Value += Trim(FnChkDBNull(drMenuDet.Item("ScrId"), "String")) + "|"
+                Me.HdnPageQryStrVal.Value += Trim(FnChkDBNull(drMenuDet.Item("MenuPath"), "String")) + "|"
+                Me.HdnPageQryStrVal.Value += Trim(FnChkDBNull(drMenuDet.Item("AccessRights"), "String"))
 
-                strHLink = FnChkDBNull(drMenuDet.Item("link").Trim(), "String")
-                strMnuType = FnChkDBNull(drMenuDet.Item("MnuType").Trim(), "String")
+                strHLink = Trim(FnChkDBNull(drMenuDet.Item("link"), "String"))
+                strMnuType = Trim(FnChkDBNull(drMenuDet.Item("MnuType"), "String"))
 
                 If strMnuType = "M" Then
                     strPath = strHLink
