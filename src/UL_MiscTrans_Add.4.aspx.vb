@@ -255,7 +255,9 @@ Namespace WELNONO
                 Dim IsNode As Integer
                 XD.LoadXml(StrXML)
                 Xn = XD.SelectSingleNode("ERRMSG")
-                IsNode = Xn.SelectNodes(MsgType).Count
+                For Each XChild As XmlNode In Xn.ChildNodes
+                    If UCase(XChild.Name) = UCase(MsgType) Then IsNode += 1
+                Next
                 If IsNode > 0 Then
                     FnIsMsgTypeExist = True
                 End If
@@ -307,9 +309,9 @@ Namespace WELNONO
                         Case "F", "V", "D", "N", "M", "R", "H", "G", "U", "PB", "Z", "AP", "P" 'NPS_F_MSG,NPS_S_MSG,NPS_D_MSG,New,NPS_M_MSG
                             StrBtnType = "ok" : StrDefFocus = "ok" : StrDefEvent = "ok"
                         Case "C", "A", "E" 'Cancel,Approve,Reject
-                            ' Both sides are uppercased because XPath name matching is case
-                            ' sensitive. FnSetTagValue still gets the original message.
-                            If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) Then
+                            ' Names are compared without regard to case. FnSetTagValue still
+                            ' gets the original message.
+                            If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) Then
                                 ' Appends the resource text to the existing MSGVALUE and asks
                                 ' yes/no, with "no" as the default event.
                                 StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
@@ -336,13 +338,13 @@ Namespace WELNONO
                     FnRetriveFromDs()
                     Exit Function
                 Else
-                    StrScr = "<SCRIPT language='javascript'>FnDispMsg('" + StrRtnErrMsg + "','','','" + StrBtnType + "', 'Alert',true,'" + StrDefFocus + "','" + StrDefEvent + "','" + PreBtnEvent + "');"
+                    StrScr = "<SCRIPT language='javascript'>FnDispMsg('" + System.Web.HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) + "','','','" + StrBtnType + "', 'Alert',true,'" + StrDefFocus + "','" + StrDefEvent + "','" + System.Web.HttpUtility.JavaScriptStringEncode(PreBtnEvent) + "');"
                 End If
 
                 ' Process and Validations are exclusive. Process is only checked after a toolbar
                 ' action. Screen type comes from ViewState first, else "Y" with a child page, else
                 ' "N".
-                If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+                If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                     If Not ViewState.Item("ScrType") = Nothing Then
                         StrTBAction = ViewState.Item("ScrType")
                     ElseIf blnHasChildPage = True Then
@@ -352,7 +354,7 @@ Namespace WELNONO
                     End If
                     HdnScrType.Value = Trim(StrTBAction)
                     StrScr = StrScr & "FnAfterTBaction('" & Trim(StrTBAction) & "');"
-                ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+                ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                     ' On a validation message the toolbar action goes back to the one before this
                     ' request.
                     ToolTxt.Value = ViewState.Item("PreTBAction")
