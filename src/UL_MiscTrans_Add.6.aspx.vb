@@ -144,12 +144,12 @@ Namespace WELNONO
                     _drLnkUrl = _objDataSet.Tables(0).Rows(0)
 
                     _strPageHdnTxt = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(_drLnkUrl("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(_drLnkUrl("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(_drLnkUrl("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(_drLnkUrl("AccessRights").Trim, "String")
-                    _strLnkUrl = FnChkDBNull(_drLnkUrl("link").Trim, "String")
-                    _srtMnuType = FnChkDBNull(_drLnkUrl("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = Trim(FnChkDBNull(_drLnkUrl("MId"), "String")) + "|"
+                    HdnPageQryStrVal.Value += Trim(FnChkDBNull(_drLnkUrl("ScrId"), "String")) + "|"
+                    HdnPageQryStrVal.Value += Trim(FnChkDBNull(_drLnkUrl("MenuPath"), "String")) + "|"
+                    HdnPageQryStrVal.Value += Trim(FnChkDBNull(_drLnkUrl("AccessRights"), "String"))
+                    _strLnkUrl = Trim(FnChkDBNull(_drLnkUrl("link"), "String"))
+                    _srtMnuType = Trim(FnChkDBNull(_drLnkUrl("MnuType"), "String"))
                     If _srtMnuType = "M" Then
                         _strBtnFunction = _strLnkUrl
                     Else
@@ -213,12 +213,12 @@ Namespace WELNONO
                     _drLnkUrl = _objDataSet.Tables(0).Rows(0)
 
                     _strPageHdnTxt = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(_drLnkUrl("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(_drLnkUrl("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(_drLnkUrl("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(_drLnkUrl("AccessRights").Trim, "String")
-                    _strLnkUrl = FnChkDBNull(_drLnkUrl("link").Trim, "String")
-                    _srtMnuType = FnChkDBNull(_drLnkUrl("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = Trim(FnChkDBNull(_drLnkUrl("MId"), "String")) + "|"
+                    HdnPageQryStrVal.Value += Trim(FnChkDBNull(_drLnkUrl("ScrId"), "String")) + "|"
+                    HdnPageQryStrVal.Value += Trim(FnChkDBNull(_drLnkUrl("MenuPath"), "String")) + "|"
+                    HdnPageQryStrVal.Value += Trim(FnChkDBNull(_drLnkUrl("AccessRights"), "String"))
+                    _strLnkUrl = Trim(FnChkDBNull(_drLnkUrl("link"), "String"))
+                    _srtMnuType = Trim(FnChkDBNull(_drLnkUrl("MnuType"), "String"))
                     If _srtMnuType = "M" Then
                         _strBtnFunction = _strLnkUrl
                     Else
