@@ -345,9 +345,10 @@ Partial Public Class UL_MiscTrans_Add_BPV
                 End If
                 dtLstItems = Nothing
             End If
-            ' The earlier value must exist in the new list, or FindByValue returns Nothing and
-            ' this line throws.
-            ctrlName.Items.FindByValue(CStr(FnChkDBNull(deptVal1, "String"))).Selected = True
+            ' An earlier value that is not in the new list leaves the first item selected.
+            If Not IsNothing(ctrlName.Items.FindByValue(CStr(FnChkDBNull(deptVal1, "String")))) Then
+                ctrlName.Items.FindByValue(CStr(FnChkDBNull(deptVal1, "String"))).Selected = True
+            End If
         Catch
             Throw
         End Try
@@ -375,7 +376,7 @@ Partial Public Class UL_MiscTrans_Add_BPV
                         LBLBusnDt.Text = arrSplRtn(5).ToString()
                 End Select
             Next
-            If arrSplRtn.Length > 1 Then
+            If arrSplRtn.Length > 2 Then
                 BtnStat = arrSplRtn(2)
                 ' A "C" status opens the record as "M", and an empty status falls back to "Z".
                 If BtnStat = "C" Then
