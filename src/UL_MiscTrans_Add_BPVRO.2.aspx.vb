@@ -150,19 +150,19 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
         Try
             Dim dsUpMenuDetl As New DataSet
             dsUpMenuDetl = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If dsUpMenuDetl.Tables.Count > 0 Then
+            If dsUpMenuDetl.Tables.Count > 0 AndAlso dsUpMenuDetl.Tables(0).Rows.Count > 0 Then
                 Dim dr As DataRow
                 dr = dsUpMenuDetl.Tables(0).Rows(0)
 
                 Dim strMenuPath, strHref, strMenuType, strFunction, strTmpPath As String
 
                 strTmpPath = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights").Trim, "String")
-                strHref = FnChkDBNull(dr("link").Trim, "String")
-                strMenuType = FnChkDBNull(dr("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights"), "String").Trim
+                strHref = FnChkDBNull(dr("link"), "String").Trim
+                strMenuType = FnChkDBNull(dr("MnuType"), "String").Trim
                 If strMenuType = "M" Then
                     strMenuPath = strHref
                 Else
@@ -184,7 +184,7 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
         Try
             Dim dsTopMenuDetl As New DataSet
             dsTopMenuDetl = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If dsTopMenuDetl.Tables.Count > 0 Then
+            If dsTopMenuDetl.Tables.Count > 0 AndAlso dsTopMenuDetl.Tables(0).Rows.Count > 0 Then
 
                 Dim dr As DataRow
                 dr = dsTopMenuDetl.Tables(0).Rows(0)
@@ -192,12 +192,12 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                 Dim strMenuPath, strHref, strMenuType, strFunction, strTmpPath As String
 
                 strTmpPath = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights").Trim, "String")
-                strHref = FnChkDBNull(dr("link").Trim, "String")
-                strMenuType = FnChkDBNull(dr("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights"), "String").Trim
+                strHref = FnChkDBNull(dr("link"), "String").Trim
+                strMenuType = FnChkDBNull(dr("MnuType"), "String").Trim
                 If strMenuType = "M" Then
                     strMenuPath = strHref
                 Else
