@@ -246,8 +246,6 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                             ProcApprovalAction()
                         End If
 
-                        ProcApprovalAction()
-
                     End If
 
 
