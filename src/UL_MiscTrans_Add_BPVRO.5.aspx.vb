@@ -245,7 +245,7 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                 FnRetriveFromDs()
             Else
                 Dim StrErrMsg As String = "<SCRIPT language='javascript'>" & _
-                         "FnDispMsg('" & StrRtnErrMsg & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & OsStrMsg & "');"
+                         "FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & HttpUtility.JavaScriptStringEncode(OsStrMsg) & "');"
                 If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
                     If Me.ViewState("ScrType") <> Nothing Then
                         StrTBAction = Me.ViewState("ScrType")
