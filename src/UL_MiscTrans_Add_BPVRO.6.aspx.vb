@@ -331,7 +331,9 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
             End If
 
             ' When nothing was selected before, the empty value selects the "<Select>" entry.
-            ctrlName.Items.FindByValue(FnChkDBNull(SelValueItem, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(SelValueItem, "String"))) Then
+                ctrlName.Items.FindByValue(FnChkDBNull(SelValueItem, "String")).Selected = True
+            End If
         Catch
             Throw
         End Try
@@ -357,7 +359,7 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                 End Select
             Next
             Dim tmpStrTag As String
-            If StrArr.Length > 1 Then
+            If StrArr.Length > 2 Then
                 tmpStrTag = StrArr(2)
                 Select Case tmpStrTag
                     ' Tag "C" opens the page in mode "M", and an empty tag falls back to "Z".
