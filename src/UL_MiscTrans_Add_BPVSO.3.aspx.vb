@@ -127,15 +127,15 @@ Partial Class UL_MiscTrans_Add_BPVSO
             Dim DSUPMenu As New DataSet
             Dim STRLink, strMenuType, StrFunMenuUrl, StrRedirectJs, strMid As String
             DSUPMenu = ObjOmMgr.FnGetUpMenuDetl((FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If DSUPMenu.Tables.Count > 0 Then
+            If DSUPMenu.Tables.Count > 0 AndAlso DSUPMenu.Tables(0).Rows.Count > 0 Then
                 With DSUPMenu.Tables(0).Rows(0)
                     strMid = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
-                    STRLink = FnChkDBNull(.Item("link").Trim, "String")
-                    strMenuType = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim
+                    STRLink = FnChkDBNull(.Item("link"), "String").Trim
+                    strMenuType = FnChkDBNull(.Item("MnuType"), "String").Trim
 
                     If strMenuType = "M" Then
                         StrFunMenuUrl = STRLink
@@ -160,15 +160,15 @@ Partial Class UL_MiscTrans_Add_BPVSO
             Dim DSUPMenu As New DataSet
             Dim STRLink, strMenuType, StrFunMenuUrl, StrRedirectJs, strMid As String
             DSUPMenu = ObjOmMgr.FnGetTopMenuDetl((FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If DSUPMenu.Tables.Count > 0 Then
+            If DSUPMenu.Tables.Count > 0 AndAlso DSUPMenu.Tables(0).Rows.Count > 0 Then
                 With DSUPMenu.Tables(0).Rows(0)
                     strMid = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
-                    STRLink = FnChkDBNull(.Item("link").Trim, "String")
-                    strMenuType = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim
+                    STRLink = FnChkDBNull(.Item("link"), "String").Trim
+                    strMenuType = FnChkDBNull(.Item("MnuType"), "String").Trim
 
                     If strMenuType = "M" Then
                         StrFunMenuUrl = STRLink
