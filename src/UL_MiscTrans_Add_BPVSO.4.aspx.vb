@@ -278,7 +278,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
         Dim xmlNode As XmlNode
         Dim strSrch As String
         Dim IntLoop As Integer
-        Dim HitIndex As String
+        Dim HitIndex As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
 
         Try
             For IntLoop = 0 To DView.Count - 1
