@@ -440,7 +440,9 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                 End If
                 dtselobj = Nothing
             End If
-            ctrlName.Items.FindByValue(FnChkDBNull(Strvalue, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(Strvalue, "String"))) Then
+                ctrlName.Items.FindByValue(FnChkDBNull(Strvalue, "String")).Selected = True
+            End If
         Catch
             Throw
         End Try
@@ -474,7 +476,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
 
             Next
 
-            If strKeywds.Length > 1 Then
+            If strKeywds.Length > 2 Then
                 Select Case strKeywds(2)
                     ' Mode "C" is shown as "M", and an empty mode becomes "Z".
                     Case "C"
