@@ -254,13 +254,13 @@ Partial Public Class UL_MiscTrans_Add_CPV
                 Dim ChildScr() As String
                 drUpMenu = dsUpMenu.Tables(0).Rows(0)
                 StrTempQryStr = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drUpMenu.Item("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drUpMenu.Item("ScrId").Trim, "String") + "|"
+                HdnPageQryStrVal.Value = Trim(FnChkDBNull(drUpMenu.Item("MId"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(drUpMenu.Item("ScrId"), "String")) + "|"
 
-                HdnPageQryStrVal.Value += FnChkDBNull(drUpMenu.Item("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drUpMenu.Item("AccessRights").Trim, "String")
-                StrScrName = FnChkDBNull(drUpMenu.Item("link").Trim, "String")
-                StrMnuType = FnChkDBNull(drUpMenu.Item("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(drUpMenu.Item("MenuPath"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(drUpMenu.Item("AccessRights"), "String"))
+                StrScrName = Trim(FnChkDBNull(drUpMenu.Item("link"), "String"))
+                StrMnuType = Trim(FnChkDBNull(drUpMenu.Item("MnuType"), "String"))
                 If StrMnuType = "M" Then
                     StrURL = StrScrName
                 Else
@@ -312,13 +312,13 @@ Partial Public Class UL_MiscTrans_Add_CPV
                 Dim ChildScr() As String
                 drTopMenu = dsTopMenu.Tables(0).Rows(0)
                 StrTempQryStr = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drTopMenu.Item("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTopMenu.Item("ScrId").Trim, "String") + "|"
+                HdnPageQryStrVal.Value = Trim(FnChkDBNull(drTopMenu.Item("MId"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(drTopMenu.Item("ScrId"), "String")) + "|"
 
-                HdnPageQryStrVal.Value += FnChkDBNull(drTopMenu.Item("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTopMenu.Item("AccessRights").Trim, "String")
-                StrScrName = FnChkDBNull(drTopMenu.Item("link").Trim, "String")
-                StrMnuType = FnChkDBNull(drTopMenu.Item("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(drTopMenu.Item("MenuPath"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(drTopMenu.Item("AccessRights"), "String"))
+                StrScrName = Trim(FnChkDBNull(drTopMenu.Item("link"), "String"))
+                StrMnuType = Trim(FnChkDBNull(drTopMenu.Item("MnuType"), "String"))
                 If StrMnuType = "M" Then
                     StrURL = StrScrName
                 Else
