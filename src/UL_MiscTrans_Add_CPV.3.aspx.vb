@@ -500,6 +500,7 @@ Partial Public Class UL_MiscTrans_Add_CPV
             Dim childNodes As XmlNodeList
             Dim TargetNode As XmlNode
             Dim lenreplace, pgId As String
+            lenreplace = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             For indx = 0 To DView.Count - 1
                 pgId = "DETAIL/Table[PageCtlName='" & Mid(CStr(DView.Item(indx).Item("Name")), lenreplace.Length + 2) & "']/PageCtlName"
                 TargetNode = xmlDoc.SelectSingleNode(pgId)
