@@ -260,7 +260,7 @@ Partial Public Class UL_MiscTrans_Add_CPV
                 Exit Function
             Else
                 strScript = "<SCRIPT language='javascript'>" & _
-                               "FnDispMsg('" & StrRtnErrMsg & "','','','" & StrBtnType & "', 'Alert',true,'" & StrCancelDefault & "','" & StrDefFocus & "','" & strTemp & "');"
+                               "FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrCancelDefault & "','" & StrDefFocus & "','" & HttpUtility.JavaScriptStringEncode(strTemp) & "');"
             End If
             Dim ScrType As String
             If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
