@@ -359,7 +359,9 @@ Partial Public Class UL_MiscTrans_Add_CPV
             End If
             ' Restores the earlier selection by value. With nothing selected before, "" picks the
             ' "<Select>" entry added above.
-            ctrlName.Items.FindByValue(FnChkDBNull(strDefValue, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strDefValue, "String"))) Then
+                ctrlName.Items.FindByValue(FnChkDBNull(strDefValue, "String")).Selected = True
+            End If
         Catch ex As Exception
             Throw
         End Try
@@ -384,7 +386,7 @@ Partial Public Class UL_MiscTrans_Add_CPV
                 End Select
             Next
             Dim StrValueType As String
-            If StrArr.Length > 1 Then
+            If StrArr.Length > 2 Then
 
                 StrValueType = StrArr(2)
 
