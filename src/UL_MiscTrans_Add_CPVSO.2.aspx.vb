@@ -116,6 +116,7 @@ Partial Public Class UL_MiscTrans_Add_CPVSO
 
             GetEntColFrmStorage()
             ProcRefreshSessions()
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
 
             If Not IsPostBack Then
                 If IsChildPage = False Then
@@ -304,7 +305,6 @@ Partial Public Class UL_MiscTrans_Add_CPVSO
 
     Private Sub btnHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
             Dim varOMRef = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             ' Any return other than "-1" shows the message page and reloads the task group in
             ' place of the normal flow.
