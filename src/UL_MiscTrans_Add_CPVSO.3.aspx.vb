@@ -260,16 +260,16 @@ Partial Class UL_MiscTrans_Add_CPVSO
             Dim strrowScrname, strrowMnuType, lnk, strjavascript, strhdnvalue As String
             ds = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
 
-            If ds.Tables.Count > 0 Then
+            If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
                 Dim dr As DataRow
                 dr = ds.Tables(0).Rows(0)
                 strhdnvalue = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights").Trim, "String")
-                strrowScrname = FnChkDBNull(dr("link").Trim, "String")
-                strrowMnuType = FnChkDBNull(dr("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights"), "String").Trim
+                strrowScrname = FnChkDBNull(dr("link"), "String").Trim
+                strrowMnuType = FnChkDBNull(dr("MnuType"), "String").Trim
                 If strrowMnuType = "M" Then
                     lnk = strrowScrname
                 Else
@@ -295,12 +295,12 @@ Partial Class UL_MiscTrans_Add_CPVSO
                 Dim dr As DataRow
                 dr = ds.Tables(0).Rows(0)
                 strhdnvalue = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights").Trim, "String")
-                strrowScrname = FnChkDBNull(dr("link").Trim, "String")
-                strrowMnuType = FnChkDBNull(dr("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights"), "String").Trim
+                strrowScrname = FnChkDBNull(dr("link"), "String").Trim
+                strrowMnuType = FnChkDBNull(dr("MnuType"), "String").Trim
                 If strrowMnuType = "M" Then
                     lnk = strrowScrname
                 Else
