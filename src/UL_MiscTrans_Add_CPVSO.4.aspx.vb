@@ -483,7 +483,7 @@ Partial Public Class UL_MiscTrans_Add_CPVSO
         End Try
     End Sub
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim L_StrLen As String
+        Dim L_StrLen As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
             Dim lnode As XmlNodeList
             Dim TNode As XmlNode
