@@ -285,7 +285,7 @@ Partial Public Class UL_MiscTrans_Add_CPVSO
             If Action = "E" And FnGetTagValue(StrRtnErrMsg, "MSGVALUE") = "" Then
                 FnRetriveFromDs()
             Else
-                ScrTag = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" + StrCallBackTrxId + "');"
+                ScrTag = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" + HttpUtility.JavaScriptStringEncode(StrCallBackTrxId) + "');"
                 If (AfterTbAction) And (FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process"))) Then
                     If Not Me.ViewState("ScrType") = Nothing Then
                         ScrType = CStr(Me.ViewState("ScrType"))
