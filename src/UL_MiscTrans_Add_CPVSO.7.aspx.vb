@@ -341,10 +341,11 @@ Partial Public Class UL_MiscTrans_Add_CPVSO
                 End If
                 objDt = Nothing
             End If
-            ' If the earlier value is missing from the refilled list, FindByValue returns Nothing
-            ' and setting Selected throws. With no earlier selection the value is "" and the
-            ' <Select> item is chosen again.
-            ctrlName.Items.FindByValue(FnChkDBNull(CboValue, "String")).Selected = True
+            ' If the earlier value is missing from the refilled list, nothing is selected. With no
+            ' earlier selection the value is "" and the <Select> item is chosen again.
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(CboValue, "String"))) Then
+                ctrlName.Items.FindByValue(FnChkDBNull(CboValue, "String")).Selected = True
+            End If
         Catch
             Throw
         End Try
@@ -371,9 +372,9 @@ Partial Public Class UL_MiscTrans_Add_CPVSO
                 End Select
             Next
             ' Segment 2 holds the toolbar action. "C" becomes "M", an empty value becomes "Z", and
-            ' anything else is kept. A string with exactly two segments has no strArr(2) and
-            ' throws here.
-            If strArr.Length > 1 Then
+            ' anything else is kept. A string with fewer than three segments has no strArr(2)
+            ' and also gives "Z".
+            If strArr.Length > 2 Then
                 ToolBarTxt = strArr(2)
                 Select Case ToolBarTxt
                     Case "C"
