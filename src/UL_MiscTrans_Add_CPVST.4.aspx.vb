@@ -511,7 +511,7 @@ Partial Public Class UL_MiscTrans_Add_CPVST
         Dim node As XmlNode
         Dim LoopCntr As Integer
         Dim CtlName As String
-        Dim len As String
+        Dim len As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
             For LoopCntr = 0 To DView.Count - 1
                 CtlName = "DETAIL/Table[PageCtlName='" & Mid(DView.Item(LoopCntr).Item("Name"), len.Length + 2) & "']/PageCtlName"
