@@ -307,7 +307,7 @@ Partial Public Class UL_MiscTrans_Add_CPVST
             If Action = "E" And (FnGetTagValue(StrRtnErrMsg, "MSGVALUE") = "") Then
                 FnRetriveFromDs()
             Else
-                StrMsgBox = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & StrErrTyp & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & StrPH & "');"
+                StrMsgBox = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrErrTyp & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & HttpUtility.JavaScriptStringEncode(StrPH) & "');"
 
                 Dim strTB As String
                 ' After a toolbar action that returns a Process message, the client hook gets the
