@@ -408,9 +408,9 @@ Partial Public Class UL_MiscTrans_Add_CPVST
                 End If
                 dtmp = Nothing
             End If
-            ' FindByValue returns Nothing when the earlier value is not in the reloaded list, so
-            ' that value must still be offered by FnRtnListItem.
-            ctrlName.Items.FindByValue(FnChkDBNull(StrValue, "String")).Selected = True
+            ' FindByValue returns Nothing when the earlier value is not in the reloaded list, and
+            ' then no item is marked as selected.
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(StrValue, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(StrValue, "String")).Selected = True
 
         Catch
             Throw
@@ -445,7 +445,7 @@ Partial Public Class UL_MiscTrans_Add_CPVST
                 End Select
             Next
 
-            If StrKeyWrdArr.Length > 1 Then
+            If StrKeyWrdArr.Length > 2 Then
                 Dim StrTmp As String = StrKeyWrdArr(2)
                 ' Index 2 holds the toolbar mode: "C" is shown as "M", an empty part as "Z", and
                 ' any other value is used unchanged.
