@@ -198,15 +198,15 @@ Partial Public Class UL_MiscTrans_Add_CRV
                 DrUpMnu = DsUpMnu.Tables(0).Rows(0)
                 Dim tmphdnvalue As String
                 tmphdnvalue = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(DrUpMnu("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrUpMnu("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrUpMnu("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrUpMnu("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(DrUpMnu("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrUpMnu("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrUpMnu("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrUpMnu("AccessRights"), "String").Trim
 
                 Dim UpMenuLink As String
-                UpMenuLink = FnChkDBNull(DrUpMnu("link").Trim, "String")
+                UpMenuLink = FnChkDBNull(DrUpMnu("link"), "String").Trim
                 Dim UpMenuType As String
-                UpMenuType = FnChkDBNull(DrUpMnu("MnuType").Trim, "String")
+                UpMenuType = FnChkDBNull(DrUpMnu("MnuType"), "String").Trim
                 Dim uppagelink As String
                 If UpMenuType = "M" Then
                     uppagelink = UpMenuLink
@@ -232,15 +232,15 @@ Partial Public Class UL_MiscTrans_Add_CRV
                 DrTopMnu = DsTopMnu.Tables(0).Rows(0)
                 Dim tmphdnvalue As String
                 tmphdnvalue = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(DrTopMnu("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrTopMnu("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrTopMnu("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrTopMnu("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(DrTopMnu("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrTopMnu("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrTopMnu("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrTopMnu("AccessRights"), "String").Trim
 
                 Dim TopMenuLink As String
-                TopMenuLink = FnChkDBNull(DrTopMnu("link").Trim, "String")
+                TopMenuLink = FnChkDBNull(DrTopMnu("link"), "String").Trim
                 Dim TopMenuType As String
-                TopMenuType = FnChkDBNull(DrTopMnu("MnuType").Trim, "String")
+                TopMenuType = FnChkDBNull(DrTopMnu("MnuType"), "String").Trim
                 Dim toppagelink As String
                 If TopMenuType = "M" Then
                     toppagelink = TopMenuLink
