@@ -703,7 +703,7 @@ Partial Public Class UL_MiscTrans_Add_CRV
     '************************************************************************************************
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
 
-        Dim cPrefix As String
+        Dim cPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Dim xmlNDList As XmlNodeList
         Dim xmlNode As XmlNode
         Dim StrCapXpath As String
