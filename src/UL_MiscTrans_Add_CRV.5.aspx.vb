@@ -333,7 +333,8 @@ Partial Public Class UL_MiscTrans_Add_CRV
             End If
             ' On a first fill nothing is selected, so the value is empty and the "<Select>" entry
             ' added above is chosen.
-            ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String")).Selected = True
+            Dim selItem As ListItem = ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String"))
+            If Not IsNothing(selItem) Then selItem.Selected = True
 
         Catch
             Throw
@@ -359,7 +360,7 @@ Partial Public Class UL_MiscTrans_Add_CRV
                         LBLBusnDt.Text = whereArray(5).ToString
                 End Select
             Next
-            If whereArray.Length > 1 Then
+            If whereArray.Length > 2 Then
                 ' Position 2 holds the mode. "C" becomes "M", an empty value becomes "Z", and
                 ' anything else is used as it stands.
                 Select Case whereArray(2)
