@@ -206,12 +206,12 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
             If dsResult.Tables.Count > 0 Then
                 Dim drw As DataRow = dsResult.Tables(0).Rows(0)
                 Dim strPageQryStrVal As String = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull((drw.Item("MId").Trim), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull((drw.Item("ScrId").Trim), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull((drw.Item("MenuPath").Trim), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull((drw.Item("AccessRights").Trim), "String")
-                Dim strlink As String = FnChkDBNull((drw.Item("link").Trim), "String")
-                Dim strMnuType As String = FnChkDBNull((drw.Item("MnuType").Trim), "String")
+                HdnPageQryStrVal.Value = Trim(FnChkDBNull(drw.Item("MId"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(drw.Item("ScrId"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(drw.Item("MenuPath"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(drw.Item("AccessRights"), "String"))
+                Dim strlink As String = Trim(FnChkDBNull(drw.Item("link"), "String"))
+                Dim strMnuType As String = Trim(FnChkDBNull(drw.Item("MnuType"), "String"))
                 If strMnuType = "M" Then 'Main Menu
                     strlink = strlink
                 Else
@@ -237,12 +237,12 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
             If dsResult.Tables.Count > 0 Then
                 Dim drw As DataRow = dsResult.Tables(0).Rows(0)
                 Dim strPageQryStrVal As String = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull((drw.Item("MId").Trim), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull((drw.Item("ScrId").Trim), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull((drw.Item("MenuPath").Trim), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull((drw.Item("AccessRights").Trim), "String")
-                Dim strlink As String = FnChkDBNull((drw.Item("link").Trim), "String")
-                Dim strMnuType As String = FnChkDBNull((drw.Item("MnuType").Trim), "String")
+                HdnPageQryStrVal.Value = Trim(FnChkDBNull(drw.Item("MId"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(drw.Item("ScrId"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(drw.Item("MenuPath"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(drw.Item("AccessRights"), "String"))
+                Dim strlink As String = Trim(FnChkDBNull(drw.Item("link"), "String"))
+                Dim strMnuType As String = Trim(FnChkDBNull(drw.Item("MnuType"), "String"))
                 If strMnuType = "M" Then 'Main Menu
                     strlink = strlink
                 Else
