@@ -361,7 +361,10 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
             End If
             ' Reselects by value. When there was no earlier selection, the empty value selects
             ' "<Select>".
-            ctrlName.Items.FindByValue(FnChkDBNull(strSetSelVal, "String")).Selected = True
+            Dim liSetSel As ListItem = ctrlName.Items.FindByValue(FnChkDBNull(strSetSelVal, "String"))
+            If Not IsNothing(liSetSel) Then
+                liSetSel.Selected = True
+            End If
 
         Catch
             Throw
@@ -387,7 +390,7 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
                         LBLBusnDt.Text = strValuePair(5).ToString
                 End Select
             Next
-            If strValuePair.Length > 1 Then
+            If strValuePair.Length > 2 Then
                 ' Element 2 is the action: "C" becomes "M", an empty action becomes "Z", and
                 ' anything else is used as is.
                 Select Case strValuePair(2)
@@ -406,7 +409,7 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
                 End If
                 Session("PRIMARYKEY") = Nothing
             Else
-                ' Fewer than two parts means no action was passed, so the mode falls back to "Z".
+                ' Fewer than three parts means no action was passed, so the mode falls back to "Z".
                 ToolTxt.Value = "Z"
             End If
 
