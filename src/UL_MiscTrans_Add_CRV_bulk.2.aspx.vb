@@ -235,15 +235,15 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
         Dim TmpStr As String
         Try
             dsBtnDet = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If dsBtnDet.Tables.Count > 0 Then
+            If dsBtnDet.Tables.Count > 0 AndAlso dsBtnDet.Tables(0).Rows.Count > 0 Then
                 With dsBtnDet.Tables(0).Rows(0)
                     TmpStr = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
-                    StrMnuLink = FnChkDBNull(.Item("link").Trim, "String")
-                    StrMnuTyp = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = Trim(FnChkDBNull(.Item("MId"), "String")) + "|"
+                    HdnPageQryStrVal.Value += Trim(FnChkDBNull(.Item("ScrId"), "String")) + "|"
+                    HdnPageQryStrVal.Value += Trim(FnChkDBNull(.Item("MenuPath"), "String")) + "|"
+                    HdnPageQryStrVal.Value += Trim(FnChkDBNull(.Item("AccessRights"), "String"))
+                    StrMnuLink = Trim(FnChkDBNull(.Item("link"), "String"))
+                    StrMnuTyp = Trim(FnChkDBNull(.Item("MnuType"), "String"))
                     If StrMnuTyp = "M" Then
                         StrBtnScr = StrMnuLink
                     Else
@@ -267,15 +267,15 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
         Dim TmpStr As String
         Try
             dsBtnDet = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString(), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If dsBtnDet.Tables.Count > 0 Then
+            If dsBtnDet.Tables.Count > 0 AndAlso dsBtnDet.Tables(0).Rows.Count > 0 Then
                 With dsBtnDet.Tables(0).Rows(0)
                     TmpStr = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
-                    StrMnuLink = FnChkDBNull(.Item("link").Trim, "String")
-                    StrMnuTyp = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = Trim(FnChkDBNull(.Item("MId"), "String")) + "|"
+                    HdnPageQryStrVal.Value += Trim(FnChkDBNull(.Item("ScrId"), "String")) + "|"
+                    HdnPageQryStrVal.Value += Trim(FnChkDBNull(.Item("MenuPath"), "String")) + "|"
+                    HdnPageQryStrVal.Value += Trim(FnChkDBNull(.Item("AccessRights"), "String"))
+                    StrMnuLink = Trim(FnChkDBNull(.Item("link"), "String"))
+                    StrMnuTyp = Trim(FnChkDBNull(.Item("MnuType"), "String"))
                     If StrMnuTyp = "M" Then
                         StrBtnScr = StrMnuLink
                     Else
