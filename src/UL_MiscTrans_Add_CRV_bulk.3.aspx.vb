@@ -700,7 +700,7 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
     ''' <param name="xmlDoc"></param>
     ''' <remarks></remarks>
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As System.Xml.XmlDocument, ByVal DView As DataView)
-        Dim TableId As String
+        Dim TableId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
 
             Dim intIndex As Integer
