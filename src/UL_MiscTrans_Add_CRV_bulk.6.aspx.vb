@@ -388,7 +388,10 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
 
             ' The "<Select>" entry with value "" is always added first, so the lookup still finds
             ' an item when nothing was selected before the refill.
-            ctrlName.Items.FindByValue(FnChkDBNull(strStartCtlValue, "String")).Selected = True
+            Dim selItem As ListItem = ctrlName.Items.FindByValue(FnChkDBNull(strStartCtlValue, "String"))
+            If IsNothing(selItem) = False Then
+                selItem.Selected = True
+            End If
 
         Catch
             Throw
@@ -420,7 +423,7 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                 End Select
             Next
 
-            If StrSplit.Length > 1 Then
+            If StrSplit.Length > 2 Then
 
 
                 ' Field 2 is the toolbar action. "C" is shown as "M", an empty action becomes "Z",
@@ -443,7 +446,7 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                 ' session is applied at most once.
                 Session("PRIMARYKEY") = Nothing
             Else
-                ' Fewer than two fields falls back to action "Z".
+                ' Fewer than three fields falls back to action "Z".
                 ToolTxt.Value = "Z"
             End If
         Catch
