@@ -315,13 +315,13 @@ Partial Class UL_MiscTrans_Add_TDSCredit
             If WDsMenu.Tables.Count > 0 Then
                 With WDsMenu.Tables(0).Rows(0)
                     StrLinkvalue = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
-                    StrUpLinkActual = FnChkDBNull(.Item("link").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim
+                    StrUpLinkActual = FnChkDBNull(.Item("link"), "String").Trim
 
-                    MnuType = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    MnuType = FnChkDBNull(.Item("MnuType"), "String").Trim
                     If MnuType = "M" Then
                         StrLinkName = StrUpLinkActual
                     Else
@@ -355,12 +355,12 @@ Partial Class UL_MiscTrans_Add_TDSCredit
             If WDsMenu.Tables.Count > 0 Then
                 With WDsMenu.Tables(0).Rows(0)
                     StrLinkvalue = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
-                    StrTopLinkActual = FnChkDBNull(.Item("link").Trim, "String")
-                    MnuType = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim
+                    StrTopLinkActual = FnChkDBNull(.Item("link"), "String").Trim
+                    MnuType = FnChkDBNull(.Item("MnuType"), "String").Trim
                     If MnuType = "M" Then
                         StrLinkName = StrTopLinkActual
                     Else
