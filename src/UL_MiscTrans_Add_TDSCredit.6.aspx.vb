@@ -485,10 +485,9 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                 TBLTX = Nothing
             End If
             ' Reselects the value chosen before the reload. The "<Select>" item with value "" is
-            ' always present, so an empty previous value always matches. Any other previous value
-            ' must still be in the new list, because FindByValue returns Nothing when it is
-            ' missing and setting Selected then throws.
-            ctrlName.Items.FindByValue(FnChkDBNull(StrCmbVal, "String")).Selected = True
+            ' always present, so an empty previous value always matches. A previous value that is
+            ' missing from the new list leaves no item selected.
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(StrCmbVal, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(StrCmbVal, "String")).Selected = True
         Catch
             Throw
         End Try
@@ -529,7 +528,7 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                 End Select
             Next
             'Change the Toolbar Functionality according to the UI Mode recieved from the child page
-            If strsplit.Length > 1 Then
+            If strsplit.Length > 2 Then
                 StrTransId = strsplit(2)
                 ' Mode "C" from the child opens the parent in "M", an empty mode gives "Z", and
                 ' any other letter is used as is.
@@ -550,7 +549,7 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                 ' not pick up a stale key.
                 Session("PRIMARYKEY") = Nothing
             Else
-                ' A single-part value, including an empty one, leaves the toolbar in mode "Z".
+                ' Fewer than three parts, including an empty value, leave the toolbar in mode "Z".
                 ToolTxt.Value = "Z"
             End If
 
