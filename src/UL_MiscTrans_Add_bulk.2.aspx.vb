@@ -289,12 +289,12 @@ Partial Class UL_MiscTrans_Add_bulk
             If PrevMnuDtls.Tables.Count > 0 Then
                 With PrevMnuDtls.Tables(0).Rows(0)
                     StrHdnPageQryStrVal = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
-                    PrevUrl = FnChkDBNull(.Item("link").Trim, "String")
-                    PrevMnuTyp = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim
+                    PrevUrl = FnChkDBNull(.Item("link"), "String").Trim
+                    PrevMnuTyp = FnChkDBNull(.Item("MnuType"), "String").Trim
                     If PrevMnuTyp = "M" Then
                         LinkUrl = PrevUrl
                     Else
@@ -322,12 +322,12 @@ Partial Class UL_MiscTrans_Add_bulk
             If TopMnuDtls.Tables.Count > 0 Then
                 With TopMnuDtls.Tables(0).Rows(0)
                     StrHdnPageQryStrVal = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
-                    PrevUrl = FnChkDBNull(.Item("link").Trim, "String")
-                    PrevMnuTyp = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim
+                    PrevUrl = FnChkDBNull(.Item("link"), "String").Trim
+                    PrevMnuTyp = FnChkDBNull(.Item("MnuType"), "String").Trim
                     If PrevMnuTyp = "M" Then
                         LinkUrl = PrevUrl
                     Else
