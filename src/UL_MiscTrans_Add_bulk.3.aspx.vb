@@ -543,7 +543,7 @@ Partial Public Class UL_MiscTrans_Add_bulk
             Dim strPath As String
             Dim objNodeList As System.Xml.XmlNodeList
             Dim objNode As System.Xml.XmlNode
-            Dim strSuffixCaption As String
+            Dim strSuffixCaption As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
 
 
             For intCnt = 0 To DView.Count - 1
