@@ -277,7 +277,7 @@ Partial Public Class UL_MiscTrans_Add_bulk
                     If strSessVals(intCnt) <> "" Then
                         ReDim strSessPair(2)
                         strSessPair = FnSplit(strSessVals(intCnt), "|")
-                        If strSessPair(0) <> "" Then
+                        If strSessPair.Length > 1 AndAlso strSessPair(0) <> "" Then
                             ' Anything after a second pipe is ignored, so "A|1|2" stores "1".
                             Session(strSessPair(0)) = strSessPair(1)
                         End If
@@ -399,7 +399,10 @@ Partial Public Class UL_MiscTrans_Add_bulk
                 End If
                 dtCombo = Nothing
             End If
-            ctrlName.Items.FindByValue(FnChkDBNull(strSelValue, "String")).Selected = True
+            Dim itmSel As ListItem = ctrlName.Items.FindByValue(FnChkDBNull(strSelValue, "String"))
+            If Not IsNothing(itmSel) Then
+                itmSel.Selected = True
+            End If
         Catch ex As Exception
             Throw
         End Try
@@ -427,7 +430,7 @@ Partial Public Class UL_MiscTrans_Add_bulk
                         LBLBusnDt.Text = strKeyVals(5).ToString()
                 End Select
             Next
-            If strKeyVals.Length > 1 Then
+            If strKeyVals.Length > 2 Then
                 ' Position 2 sets the toolbar mode: "C" becomes "M", an empty value becomes "Z",
                 ' and any other value is used as it stands.
                 Select Case strKeyVals(2)
@@ -448,7 +451,7 @@ Partial Public Class UL_MiscTrans_Add_bulk
                 ' key.
                 Session("PRIMARYKEY") = Nothing
             Else
-                ' Input with no separator falls back to mode "Z".
+                ' Input with fewer than two separators falls back to mode "Z".
                 ToolTxt.Value = "Z"
             End If
         Catch ex As Exception
