@@ -138,21 +138,21 @@ Partial Class UL_MiscTrans_BRV_Add
             dsMnu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + (Now.TimeOfDay.ToString()),
             FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CType(Session("evUsrId"), String),
             CType(Session("evJobRole"), String))
-            If dsMnu.Tables.Count > 0 Then
+            If dsMnu.Tables.Count > 0 AndAlso dsMnu.Tables(0).Rows.Count > 0 Then
                 Dim drMnu As DataRow
                 Dim valMnu As String
                 drMnu = dsMnu.Tables(0).Rows(0)
                 Dim tmpHdn As String
                 tmpHdn = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drMnu("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMnu("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMnu("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMnu("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = CStr(FnChkDBNull(drMnu("MId"), "String")).Trim + "|"
+                HdnPageQryStrVal.Value += CStr(FnChkDBNull(drMnu("ScrId"), "String")).Trim + "|"
+                HdnPageQryStrVal.Value += CStr(FnChkDBNull(drMnu("MenuPath"), "String")).Trim + "|"
+                HdnPageQryStrVal.Value += CStr(FnChkDBNull(drMnu("AccessRights"), "String")).Trim
 
                 Dim MenuLink As String
-                MenuLink = CType(FnChkDBNull(drMnu("link").Trim, "String"), String)
+                MenuLink = CStr(FnChkDBNull(drMnu("link"), "String")).Trim
                 Dim MenuLinkType As String
-                MenuLinkType = CType(FnChkDBNull(drMnu("MnuType").Trim, "String"), String)
+                MenuLinkType = CStr(FnChkDBNull(drMnu("MnuType"), "String")).Trim
                 Dim strlink As String
                 If MenuLinkType = "M" Then
                     strlink = MenuLink
@@ -180,21 +180,21 @@ Partial Class UL_MiscTrans_BRV_Add
             dsMnu = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + (Now.TimeOfDay.ToString()),
             FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CType(Session("evUsrId"), String),
             CType(Session("evJobRole"), String))
-            If dsMnu.Tables.Count > 0 Then
+            If dsMnu.Tables.Count > 0 AndAlso dsMnu.Tables(0).Rows.Count > 0 Then
                 Dim drMnu As DataRow
                 Dim valMnu As String
                 drMnu = dsMnu.Tables(0).Rows(0)
                 Dim tmpHdn As String
                 tmpHdn = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drMnu("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMnu("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMnu("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drMnu("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = CStr(FnChkDBNull(drMnu("MId"), "String")).Trim + "|"
+                HdnPageQryStrVal.Value += CStr(FnChkDBNull(drMnu("ScrId"), "String")).Trim + "|"
+                HdnPageQryStrVal.Value += CStr(FnChkDBNull(drMnu("MenuPath"), "String")).Trim + "|"
+                HdnPageQryStrVal.Value += CStr(FnChkDBNull(drMnu("AccessRights"), "String")).Trim
 
                 Dim MenuLink As String
-                MenuLink = CType(FnChkDBNull(drMnu("link").Trim, "String"), String)
+                MenuLink = CStr(FnChkDBNull(drMnu("link"), "String")).Trim
                 Dim MenuLinkType As String
-                MenuLinkType = CType(FnChkDBNull(drMnu("MnuType").Trim, "String"), String)
+                MenuLinkType = CStr(FnChkDBNull(drMnu("MnuType"), "String")).Trim
                 Dim strlink As String
                 If MenuLinkType = "M" Then
                     strlink = MenuLink
