@@ -466,6 +466,7 @@ Partial Public Class UL_MiscTrans_BRV_Add
             Dim objNodeList As System.Xml.XmlNodeList
             Dim objNode As System.Xml.XmlNode
             Dim strXPath As String
+            StrModuleId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
 
             For i = 0 To DView.Count - 1
                 strXPath = "DETAIL/Table[PageCtlName='" & Mid(DView(i)("Name"), StrModuleId.Length + 2) & "']/PageCtlName"
