@@ -238,7 +238,7 @@ Partial Public Class UL_MiscTrans_BRV_Add
                         ' The ReDim is overwritten by the Split result on the next line.
                         ReDim StrArOupt(2)
                         StrArOupt = FnSplit(StrArSess(i), "|")
-                        If StrArOupt(0) <> "" Then
+                        If StrArOupt.Length > 1 AndAlso StrArOupt(0) <> "" Then
                             Session(StrArOupt(0)) = StrArOupt(1)
                         End If
                     End If
@@ -333,7 +333,10 @@ Partial Public Class UL_MiscTrans_BRV_Add
                 End If
                 DtTbl = Nothing
             End If
-            ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String")).Selected = True
+            Dim selItem As ListItem = ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String"))
+            If selItem IsNot Nothing Then
+                selItem.Selected = True
+            End If
         Catch
             Throw
         End Try
@@ -361,7 +364,7 @@ Partial Public Class UL_MiscTrans_BRV_Add
                         LBLBusnDt.text = strArKey(5).ToString()
                 End Select
             Next
-            If strArKey.Length > 1 Then
+            If strArKey.Length > 2 Then
                 ' Position 2 holds the toolbar mode. "C" becomes "M", an empty value becomes "Z",
                 ' and anything else is used as is.
                 Select Case strArKey(2)
