@@ -199,13 +199,13 @@ Partial Class UL_MiscTrans_BRV_AddRO
             If odataset.Tables.Count > 0 Then
                 objRow = odataset.Tables(0).Rows(0)
                 HdnPageQryStrValTemp = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(objRow("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objRow("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objRow("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objRow("AccessRights").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(objRow("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objRow("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objRow("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objRow("AccessRights"), "String").Trim()
 
-                strMenuPath = FnChkDBNull(objRow("link").Trim(), "String")
-                strMnuType = FnChkDBNull(objRow("MnuType").Trim(), "String")
+                strMenuPath = FnChkDBNull(objRow("link"), "String").Trim()
+                strMnuType = FnChkDBNull(objRow("MnuType"), "String").Trim()
 
                 If strMnuType = "M" Then
                     strMnuTlName = strMenuPath
@@ -246,13 +246,13 @@ Partial Class UL_MiscTrans_BRV_AddRO
             If odataset.Tables.Count > 0 Then
                 objRow = odataset.Tables(0).Rows(0)
                 HdnPageQryStrValTemp = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(objRow("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objRow("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objRow("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objRow("AccessRights").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(objRow("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objRow("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objRow("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objRow("AccessRights"), "String").Trim()
 
-                strMenuPath = FnChkDBNull(objRow("link").Trim(), "String")
-                strMnuType = FnChkDBNull(objRow("MnuType").Trim(), "String")
+                strMenuPath = FnChkDBNull(objRow("link"), "String").Trim()
+                strMnuType = FnChkDBNull(objRow("MnuType"), "String").Trim()
 
                 If strMnuType = "M" Then
                     strMnuTlName = strMenuPath
