@@ -247,8 +247,6 @@ Partial Public Class UL_MiscTrans_BRV_AddRO
 
                             ProcApprovalAction()
                         End If
-
-                        ProcApprovalAction()
                     End If
                 Case "R"
                     If blnFrmShowMsg = False Then
