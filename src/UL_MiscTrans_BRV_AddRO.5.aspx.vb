@@ -386,7 +386,7 @@ ExitProc:
 
                         strHash = FnSplit(strSesBuilder(IntCntr), "|")
 
-                        If strHash(0) <> "" Then
+                        If strHash.Length > 1 AndAlso strHash(0) <> "" Then
 
                             Session(strHash(0)) = strHash(1)
 
@@ -556,7 +556,9 @@ ExitProc:
 
             ' If the earlier selection's value is in the refilled list it is selected again; an
             ' empty earlier value selects the "<Select>" entry.
-            ctrlName.Items.FindByValue(FnChkDBNull(StrSelcValue, "String")).Selected = True
+            Dim itmSelc As ListItem = ctrlName.Items.FindByValue(FnChkDBNull(StrSelcValue, "String"))
+
+            If Not IsNothing(itmSelc) Then itmSelc.Selected = True
 
         Catch
 
@@ -598,7 +600,7 @@ ExitProc:
 
             ' Segment 2 carries the toolbar mode: "C" becomes "M" and empty becomes "Z"; any other
             ' value is used as it stands.
-            If MyStrHash.Length > 1 Then
+            If MyStrHash.Length > 2 Then
 
                 Select Case MyStrHash(2)
 
