@@ -338,6 +338,7 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
             Dim xmlNodeLst As XmlNodeList
             Dim xmlNode As XmlNode
 
+            strCtlName = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             For i = 0 To DView.Count - 1
                 strColName = Mid(DView(i)("Name"), strCtlName.Length + 2)
                 strXmlPath = "DETAIL/Table[PageCtlName='" & strColName & "']/PageCtlName"
