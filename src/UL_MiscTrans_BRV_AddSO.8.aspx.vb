@@ -276,7 +276,7 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
                     If strNewNObjArray(iCntr) <> "" Then
                         Dim strSessions(2) As String
                         strSessions = FnSplit(strNewNObjArray(iCntr), "|")
-                        If strSessions(0) <> "" Then
+                        If strSessions.Length > 1 AndAlso strSessions(0) <> "" Then
                             Session(strSessions(0)) = strSessions(1)
                         End If
                     End If
@@ -385,9 +385,10 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
                 dtComboItems = Nothing
             End If
 
-            ' The earlier value must still be in the reloaded list. An empty value always matches
-            ' the "<Select>" item added above.
-            ctrlName.Items.FindByValue(CType(FnChkDBNull(DefaultValue, "String"), String)).Selected = True
+            ' The earlier value is selected again where it is still in the reloaded list. An empty
+            ' value always matches the "<Select>" item added above.
+            Dim selItem As ListItem = ctrlName.Items.FindByValue(CType(FnChkDBNull(DefaultValue, "String"), String))
+            If Not IsNothing(selItem) Then selItem.Selected = True
 
         Catch
             Throw
@@ -419,7 +420,7 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
 
                 End Select
             Next
-            If SessionKeyFlds.Length > 1 Then
+            If SessionKeyFlds.Length > 2 Then
                 Dim strKey As String = SessionKeyFlds(2)
                 ' "C" is mapped to "M" and an empty action to "Z". Any other code is used as it
                 ' stands.
