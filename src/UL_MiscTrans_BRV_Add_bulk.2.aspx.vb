@@ -116,12 +116,12 @@ Partial Public Class UL_MiscTrans_BRV_Add_bulk
             If dsParentMenuDetl.Tables.Count > 0 Then
                 drwNavig = dsParentMenuDetl.Tables(0).Rows(0)
                 StrTempVar = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drwNavig("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drwNavig("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drwNavig("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drwNavig("AccessRights").Trim, "String")
-                StrLnkRet = FnChkDBNull(drwNavig("link").Trim, "String")
-                StrMenuType = FnChkDBNull(drwNavig("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drwNavig("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drwNavig("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drwNavig("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drwNavig("AccessRights"), "String").Trim
+                StrLnkRet = FnChkDBNull(drwNavig("link"), "String").Trim
+                StrMenuType = FnChkDBNull(drwNavig("MnuType"), "String").Trim
                 If StrMenuType = "M" Then
                     StrPgLnk = StrLnkRet
                 Else
@@ -153,12 +153,12 @@ Partial Public Class UL_MiscTrans_BRV_Add_bulk
             If dsParentMenuDetl.Tables.Count > 0 Then
                 drwNavig = dsParentMenuDetl.Tables(0).Rows(0)
                 StrTempVar = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drwNavig("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drwNavig("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drwNavig("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drwNavig("AccessRights").Trim, "String")
-                StrLnkRet = FnChkDBNull(drwNavig("link").Trim, "String")
-                StrMenuType = FnChkDBNull(drwNavig("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drwNavig("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drwNavig("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drwNavig("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drwNavig("AccessRights"), "String").Trim
+                StrLnkRet = FnChkDBNull(drwNavig("link"), "String").Trim
+                StrMenuType = FnChkDBNull(drwNavig("MnuType"), "String").Trim
                 If StrMenuType = "M" Then
                     StrPgLnk = StrLnkRet
                 Else
