@@ -338,6 +338,7 @@ Partial Public Class UL_MiscTrans_BRV_Add_bulk
             Dim iRow As Integer
             Dim StrNI As String
 
+            StrPgPrefix = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             iMax = DView.Count - 1
 
             For iRow = 0 To iMax
