@@ -186,7 +186,7 @@ NoFileCntnAdd:
                 FnRetriveFromDs()
                 Exit Function
             End If
-            StrScript = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & DefAction & "', 'Alert',true,'" & DefFoc & "','" & BtnType & "','" & CntnScrType & "');"
+            StrScript = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & DefAction & "', 'Alert',true,'" & DefFoc & "','" & BtnType & "','" & HttpUtility.JavaScriptStringEncode(CntnScrType) & "');"
             Dim TBScrType As String '' purpose -To Retriving changed Screen Type Then it setvalue in screen Type hidden field
             If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
                 If Not (Me.ViewState("ScrType")) = Nothing Then
