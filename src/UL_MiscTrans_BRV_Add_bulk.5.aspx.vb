@@ -259,7 +259,7 @@ Partial Public Class UL_MiscTrans_BRV_Add_bulk
                     If Not strPair(i) = "" Then
                         Dim StrVal(2) As String
                         StrVal = FnSplit(strPair(i), "|")
-                        If Not StrVal(0) = "" Then
+                        If StrVal.Length > 1 AndAlso Not StrVal(0) = "" Then
                             Session(StrVal(0)) = StrVal(1)
                         End If
                     End If
@@ -367,7 +367,8 @@ Partial Public Class UL_MiscTrans_BRV_Add_bulk
                 End With
             End If
 
-            ctrlName.Items.FindByValue(FnChkDBNull(strselvalue, "String")).Selected = True
+            Dim selItem As ListItem = ctrlName.Items.FindByValue(FnChkDBNull(strselvalue, "String"))
+            If Not IsNothing(selItem) Then selItem.Selected = True
         Catch
             Throw
         End Try
@@ -394,7 +395,7 @@ Partial Public Class UL_MiscTrans_BRV_Add_bulk
                 End Select
             Next
 
-            If StrValueArr.Length > 1 Then
+            If StrValueArr.Length > 2 Then
                 Dim StrKey As String = StrValueArr(2)
                 Select Case StrKey
                     ' A changed-data code "C" is shown as modify "M". An empty action falls into
@@ -416,7 +417,7 @@ Partial Public Class UL_MiscTrans_BRV_Add_bulk
                 ' same record.
                 Session("PRIMARYKEY") = Nothing
             Else
-                ' With fewer than two fields there is no action, and the page goes to "Z".
+                ' With fewer than three fields there is no action, and the page goes to "Z".
                 ToolTxt.Value = "Z"
             End If
 
