@@ -273,12 +273,12 @@ Namespace WELNONO
                 If DsTempUpMenu.Tables.Count > 0 Then
                     DrTmpUpMenu = DsTempUpMenu.Tables(0).Rows(0)
                     BuildUrl = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(DrTmpUpMenu.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(DrTmpUpMenu.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(DrTmpUpMenu.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(DrTmpUpMenu.Item("AccessRights").Trim, "String")
-                    strLink = FnChkDBNull(DrTmpUpMenu.Item("link").Trim, "String")
-                    strMnuType = FnChkDBNull(DrTmpUpMenu.Item("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = Trim(FnChkDBNull(DrTmpUpMenu.Item("MId"), "String")) + "|"
+                    HdnPageQryStrVal.Value += Trim(FnChkDBNull(DrTmpUpMenu.Item("ScrId"), "String")) + "|"
+                    HdnPageQryStrVal.Value += Trim(FnChkDBNull(DrTmpUpMenu.Item("MenuPath"), "String")) + "|"
+                    HdnPageQryStrVal.Value += Trim(FnChkDBNull(DrTmpUpMenu.Item("AccessRights"), "String"))
+                    strLink = Trim(FnChkDBNull(DrTmpUpMenu.Item("link"), "String"))
+                    strMnuType = Trim(FnChkDBNull(DrTmpUpMenu.Item("MnuType"), "String"))
                     If strMnuType = "M" Then
                         strTargetUrl = strLink
                     Else
@@ -309,12 +309,12 @@ Namespace WELNONO
                 If DsTempUpMenu.Tables.Count > 0 Then
                     DrTmpUpMenu = DsTempUpMenu.Tables(0).Rows(0)
                     BuildUrl = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(DrTmpUpMenu.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(DrTmpUpMenu.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(DrTmpUpMenu.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(DrTmpUpMenu.Item("AccessRights").Trim, "String")
-                    strLink = FnChkDBNull(DrTmpUpMenu.Item("link").Trim, "String")
-                    strMnuType = FnChkDBNull(DrTmpUpMenu.Item("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = Trim(FnChkDBNull(DrTmpUpMenu.Item("MId"), "String")) + "|"
+                    HdnPageQryStrVal.Value += Trim(FnChkDBNull(DrTmpUpMenu.Item("ScrId"), "String")) + "|"
+                    HdnPageQryStrVal.Value += Trim(FnChkDBNull(DrTmpUpMenu.Item("MenuPath"), "String")) + "|"
+                    HdnPageQryStrVal.Value += Trim(FnChkDBNull(DrTmpUpMenu.Item("AccessRights"), "String"))
+                    strLink = Trim(FnChkDBNull(DrTmpUpMenu.Item("link"), "String"))
+                    strMnuType = Trim(FnChkDBNull(DrTmpUpMenu.Item("MnuType"), "String"))
                     If strMnuType = "M" Then
                         strTargetUrl = strLink
                     Else
