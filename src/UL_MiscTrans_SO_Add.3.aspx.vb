@@ -806,6 +806,7 @@ Partial Public Class UL_MiscTrans_SO_Add
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As System.Xml.XmlDocument, ByVal DView As DataView)
         Dim StrScrNm As String
         Try
+            StrScrNm = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Dim StrPutId As String
             Dim strXPath As String
             Dim nodeTbro As XmlNode
