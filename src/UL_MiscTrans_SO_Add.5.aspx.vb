@@ -357,7 +357,7 @@ Partial Public Class UL_MiscTrans_SO_Add
             Else
 
                 strMsg = "<SCRIPT language='javascript'>" & _
-                              "FnDispMsg('" & StrRtnErrMsg & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & StrFldLst & "');"
+                              "FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & HttpUtility.JavaScriptStringEncode(StrFldLst) & "');"
 
                 If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
                     ' A stored ScrType wins. Otherwise the type is "Y" when the page has child
