@@ -240,7 +240,7 @@ Partial Public Class UL_MiscTrans_SO_Add
                     If RslSessVal(lintRow) <> "" Then
                         ReDim StrIndSessVal(2)
                         StrIndSessVal = FnSplit(RslSessVal(lintRow), "|")
-                        If StrIndSessVal(0) <> "" Then
+                        If StrIndSessVal.Length > 1 AndAlso StrIndSessVal(0) <> "" Then
                             Session(StrIndSessVal(0)) = StrIndSessVal(1)
                         End If
                     End If
@@ -342,7 +342,8 @@ Partial Public Class UL_MiscTrans_SO_Add
             End If
 
             'Assigns the ddl selected value to the ddl after filling up all the values
-            ctrlName.Items.FindByValue(FnChkDBNull(strCtlCode, "String")).Selected = True
+            Dim itmSel As ListItem = ctrlName.Items.FindByValue(FnChkDBNull(strCtlCode, "String"))
+            If Not IsNothing(itmSel) Then itmSel.Selected = True
         Catch
             Throw
         End Try
@@ -370,7 +371,7 @@ Partial Public Class UL_MiscTrans_SO_Add
                 End Select
             Next
 
-            If arrKeyVal.Length > 1 Then
+            If arrKeyVal.Length > 2 Then
 
                 ' The action code is mapped before use: "C" becomes "M" and an empty code becomes
                 ' "Z". Any other code is kept as it is.
