@@ -234,7 +234,7 @@ Partial Public Class UL_MiscTrans_View
 #Region "Label Caption Procedure"
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim strPrefix As String
+        Dim strPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
             For cntDNdDc As Integer = 0 To DView.Count - 1
                 Dim StrXpth As String = "DETAIL/Table[PageCtlName='" & Mid(DView.Item(cntDNdDc).Item("Name"), strPrefix.Length + 2) & "']/PageCtlName"
