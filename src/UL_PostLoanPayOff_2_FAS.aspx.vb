@@ -251,6 +251,7 @@ Partial Class UL_ServiceTaxTxn
             DTXTStCode.Text = ""
             DTXTPrdID1.Text = ""
             DTXTGlHeadID1.Text = ""
+            DTXTAcctID1.Text = ""
             TXTLtaxGL.Text = ""
             TXTLtaxGLamt.Text = ""
         Catch
