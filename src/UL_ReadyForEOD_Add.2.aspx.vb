@@ -274,7 +274,7 @@ Partial Public Class UL_ReadyForEOD_Add
     Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
 
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             Dim RetVal As Object
             RetVal = FnUIEventRtnFuncs("btnHidden", "ServerClick")
 
