@@ -234,15 +234,15 @@ Partial Class UL_ReadyForEOD_Add
         Try
             ds = New DataSet
             ds = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
-            If ds.Tables.Count > 0 Then
+            If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
                 DrMsg = ds.Tables(0).Rows(0)
                 StrTemp = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(DrMsg("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrMsg("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrMsg("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrMsg("AccessRights").Trim, "String")
-                stLink = FnChkDBNull(DrMsg("link").Trim, "String")
-                stMenuTyp = FnChkDBNull(DrMsg("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(DrMsg("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrMsg("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrMsg("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrMsg("AccessRights"), "String").Trim
+                stLink = FnChkDBNull(DrMsg("link"), "String").Trim
+                stMenuTyp = FnChkDBNull(DrMsg("MnuType"), "String").Trim
                 If stMenuTyp = "M" Then
                     StrUpLink = stLink
                 Else
@@ -272,17 +272,17 @@ Partial Class UL_ReadyForEOD_Add
             ds = New DataSet
             ds = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
 
-            If ds.Tables.Count > 0 Then
+            If ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
                 DrMsg = ds.Tables(0).Rows(0)
                 StrTemp = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(DrMsg("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrMsg("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrMsg("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrMsg("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(DrMsg("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrMsg("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrMsg("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrMsg("AccessRights"), "String").Trim
 
 
-                stLink = FnChkDBNull(DrMsg("link").Trim, "String")
-                stMenuTyp = FnChkDBNull(DrMsg("MnuType").Trim, "String")
+                stLink = FnChkDBNull(DrMsg("link"), "String").Trim
+                stMenuTyp = FnChkDBNull(DrMsg("MnuType"), "String").Trim
 
                 If stMenuTyp = "M" Then
                     StrUpLink = stLink
