@@ -315,7 +315,7 @@ Partial Public Class UL_ReadyForEOD_Add
             End If
             ' The earlier value is reselected after the rebuild; with nothing selected before, the
             ' value is "" and the placeholder is chosen.
-            ctrlName.Items.FindByValue(FnChkDBNull(StrValID, "String")).Selected = True
+            If Not ctrlName.Items.FindByValue(FnChkDBNull(StrValID, "String")) Is Nothing Then ctrlName.Items.FindByValue(FnChkDBNull(StrValID, "String")).Selected = True
         Catch
             Throw
         End Try
@@ -337,10 +337,10 @@ Partial Public Class UL_ReadyForEOD_Add
                         LBLBusnsDt.Text = arrList(4).ToString
                     Case 5
                         CBOFreq.ClearSelection()
-                        CBOFreq.Items.FindByValue(arrList(5).ToString).Selected = True
+                        If Not CBOFreq.Items.FindByValue(arrList(5).ToString) Is Nothing Then CBOFreq.Items.FindByValue(arrList(5).ToString).Selected = True
                 End Select
             Next
-            If arrList.Length > 1 Then
+            If arrList.Length > 2 Then
                 Select Case arrList(2)
                     ' Action "C" keeps "C" in ToolTxt but runs the toolbar as "M".
                     Case "C"
@@ -355,7 +355,7 @@ Partial Public Class UL_ReadyForEOD_Add
                         FnToolbarActions(ToolTxt.Value, True)
                 End Select
             Else
-                ' With fewer than two parts the page is set to "Z" without running any toolbar
+                ' With fewer than three parts the page is set to "Z" without running any toolbar
                 ' action.
                 ToolTxt.Value = "Z"
             End If
