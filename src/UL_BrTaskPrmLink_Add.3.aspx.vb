@@ -376,7 +376,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
 
         'This button click is used to raise the TR,PB,NB event proc calls after Alert Message.
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             retval = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             If retval <> "-1" Then
                 ' The event name after "#" is used by the confirmation handler to put the focus
