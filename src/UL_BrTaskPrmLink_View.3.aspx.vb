@@ -8,7 +8,7 @@ Partial Public Class UL_BrTaskPrmLink_View
     Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
         Try
 
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             Dim ProcRetValue
             ProcRetValue = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             ' Any return other than "-1" means the event still needs a message answered, so the
