@@ -258,7 +258,7 @@ Partial Public Class UL_EODLog_Add
         Dim strOnLoad As String
         Dim objOMRet As Object
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             objOMRet = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             If objOMRet <> "-1" Then
                 Me.ViewState("IsFromEvent") = "True#btnHidden"

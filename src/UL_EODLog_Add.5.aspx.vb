@@ -225,7 +225,7 @@ Partial Public Class UL_EODLog_Add
         End Try
     End Sub
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim strPrntCtl As String
+        Dim strPrntCtl As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
             Dim xmlNodes As XmlNodeList
             Dim xmlNode As XmlNode
