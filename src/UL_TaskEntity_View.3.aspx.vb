@@ -274,7 +274,7 @@ Namespace WELNONO
             Dim StrSplValue As String, objReturn As Object
 
             Try
-                btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+                btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
                 objReturn = FnUIEventRtnFuncs("btnHidden", "ServerClick")
                 ' Any result other than "-1" shows a message. IsFromEvent uses the form
                 ' "flag#controlId", which btnHdnErrMsg_ServerClick splits to restore focus to this

@@ -181,12 +181,12 @@ Partial Public Class UL_TaskEntity_View
             If dsTxnDtl.Tables.Count > 0 Then
                 Dim drTxnDtl As DataRow = dsTxnDtl.Tables(0).Rows(0)
                 Dim PageQry As String = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drTxnDtl("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTxnDtl("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTxnDtl("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTxnDtl("AccessRights").Trim, "String")
-                strMenuPath = FnChkDBNull(drTxnDtl("link").Trim, "String")
-                strMnuType = FnChkDBNull(drTxnDtl("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drTxnDtl("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drTxnDtl("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drTxnDtl("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drTxnDtl("AccessRights"), "String").Trim
+                strMenuPath = FnChkDBNull(drTxnDtl("link"), "String").Trim
+                strMnuType = FnChkDBNull(drTxnDtl("MnuType"), "String").Trim
                 If strMnuType = "M" Then
                     strOpenPgPath = strMenuPath
                 Else
@@ -213,12 +213,12 @@ Partial Public Class UL_TaskEntity_View
             If dsTxnDtl.Tables.Count > 0 Then
                 Dim drTxnDtl As DataRow = dsTxnDtl.Tables(0).Rows(0)
                 Dim PageQry As String = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drTxnDtl("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTxnDtl("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTxnDtl("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTxnDtl("AccessRights").Trim, "String")
-                strMenuPath = FnChkDBNull(drTxnDtl("link").Trim, "String")
-                strMnuType = FnChkDBNull(drTxnDtl("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(drTxnDtl("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drTxnDtl("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drTxnDtl("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(drTxnDtl("AccessRights"), "String").Trim
+                strMenuPath = FnChkDBNull(drTxnDtl("link"), "String").Trim
+                strMnuType = FnChkDBNull(drTxnDtl("MnuType"), "String").Trim
                 If strMnuType = "M" Then
                     strOpenPgPath = strMenuPath
                 Else
