@@ -278,7 +278,7 @@ Partial Public Class UL_TaskEntity_Add
 
             Dim FunResult As Object
             Dim strSplValue As String
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             FunResult = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             ' On failure the origin is stored as "flag#controlId". When the message is confirmed,
             ' "True#btnHidden" becomes IsFromEvent = "True" with focus on btnHidden, and the

@@ -248,13 +248,13 @@ Namespace WELNONO
                 If dsMenu.Tables.Count > 0 Then
                     With dsMenu.Tables(0).Rows(0)
                         strHidValues = HdnPageQryStrVal.Value
-                        HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
-                        StrLinkUpMenu = FnChkDBNull(.Item("link").Trim, "String")
+                        HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim + "|"
+                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim + "|"
+                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim + "|"
+                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim
+                        StrLinkUpMenu = FnChkDBNull(.Item("link"), "String").Trim
 
-                        strMnuType = FnChkDBNull(.Item("MnuType").Trim, "String")
+                        strMnuType = FnChkDBNull(.Item("MnuType"), "String").Trim
                         If strMnuType = "M" Then
                             StrLinkUp = StrLinkUpMenu
                         Else
@@ -291,13 +291,13 @@ Namespace WELNONO
                 If dsMenu.Tables.Count > 0 Then
                     With dsMenu.Tables(0).Rows(0)
                         StrHidVal = HdnPageQryStrVal.Value
-                        HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
-                        StrLinkCloseMenu = FnChkDBNull(.Item("link").Trim, "String")
+                        HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim + "|"
+                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim + "|"
+                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim + "|"
+                        HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim
+                        StrLinkCloseMenu = FnChkDBNull(.Item("link"), "String").Trim
 
-                        strMnuType = FnChkDBNull(.Item("MnuType").Trim, "String")
+                        strMnuType = FnChkDBNull(.Item("MnuType"), "String").Trim
                         If strMnuType = "M" Then
                             StrLinkClose = StrLinkCloseMenu
                         Else

@@ -335,7 +335,7 @@ Partial Public Class UL_TaskEntity_Add
             Dim XmlNodeList As XmlNodeList
             Dim XmlNode As XmlNode
             Dim strXPath As String
-            Dim strTrimmedCtlName As String
+            Dim strTrimmedCtlName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Dim intStartPos As Integer
 
             For intRowCount As Integer = 0 To DView.Count - 1

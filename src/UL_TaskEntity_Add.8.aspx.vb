@@ -230,9 +230,7 @@ Partial Class UL_TaskEntity_Add
                 End If
                 dttable = Nothing
             End If
-            ' If the earlier value is missing from the new list, FindByValue returns Nothing and
-            ' this line throws. An earlier "" always matches the placeholder.
-            ctrlName.Items.FindByValue(FnChkDBNull(strValue, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strValue, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strValue, "String")).Selected = True
         Catch
             Throw
         End Try
@@ -251,7 +249,7 @@ Partial Class UL_TaskEntity_Add
                         CType(TXTTaskId, TextBox).Text = StrVar(3).ToString
                 End Select
             Next
-            If StrVar.Length > 1 Then
+            If StrVar.Length > 2 Then
                 Select Case StrVar(2)
                     ' "C" is kept in ToolTxt but run as toolbar action "M". An empty action runs
                     ' as "Z".
@@ -266,7 +264,7 @@ Partial Class UL_TaskEntity_Add
                         FnToolbarActions(ToolTxt.Value, True)
                 End Select
             Else
-                ' With a single field, ToolTxt is set to "Z" but no toolbar action is run.
+                ' With fewer than three fields, ToolTxt is set to "Z" but no toolbar action is run.
                 ToolTxt.Value = "Z"
             End If
         Catch
