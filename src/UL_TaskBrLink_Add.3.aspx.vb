@@ -316,7 +316,7 @@ Partial Public Class UL_TaskBrLink_Add
         Dim result As Object
         Dim strScript As String
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
 
             result = FnUIEventRtnFuncs("btnHidden", "ServerClick")
 

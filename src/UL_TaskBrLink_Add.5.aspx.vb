@@ -200,12 +200,12 @@ Partial Class UL_TaskBrLink_Add
                 Dim hidPageQryStrVal As String
                 Dim strMnuType As String
                 hidPageQryStrVal = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dtMnuRow("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtMnuRow("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtMnuRow("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtMnuRow("AccessRights").Trim(), "String")
-                strUrl = FnChkDBNull(dtMnuRow("link").Trim(), "String")
-                strMnuType = FnChkDBNull(dtMnuRow("MnuType").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(dtMnuRow("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtMnuRow("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtMnuRow("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtMnuRow("AccessRights"), "String").Trim()
+                strUrl = FnChkDBNull(dtMnuRow("link"), "String").Trim()
+                strMnuType = FnChkDBNull(dtMnuRow("MnuType"), "String").Trim()
                 If strMnuType = "M" Then
                     strUrl = strUrl
                 Else
@@ -247,12 +247,12 @@ Partial Class UL_TaskBrLink_Add
                 Dim hidPageQryStrVal As String
                 Dim strMnuType As String
                 hidPageQryStrVal = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dtMnuRow("MId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtMnuRow("ScrId").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtMnuRow("MenuPath").Trim(), "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dtMnuRow("AccessRights").Trim(), "String")
-                strUrl = FnChkDBNull(dtMnuRow("link").Trim(), "String")
-                strMnuType = FnChkDBNull(dtMnuRow("MnuType").Trim(), "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(dtMnuRow("MId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtMnuRow("ScrId"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtMnuRow("MenuPath"), "String").Trim() + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dtMnuRow("AccessRights"), "String").Trim()
+                strUrl = FnChkDBNull(dtMnuRow("link"), "String").Trim()
+                strMnuType = FnChkDBNull(dtMnuRow("MnuType"), "String").Trim()
                 If strMnuType = "M" Then
                     strUrl = strUrl
                 Else

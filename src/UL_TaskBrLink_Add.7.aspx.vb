@@ -164,7 +164,7 @@ Partial Public Class UL_TaskBrLink_Add
                 FnRetriveFromDs()
                 Exit Function
             Else
-                Script = "<SCRIPT language='javascript'>FnDispMsg('" + StrRtnErrMsg + "','','','" + StrBtnType + "', 'Alert',true,'" + StrDefEvent + "','" + StrDefFocus + "');"
+                Script = "<SCRIPT language='javascript'>FnDispMsg('" + HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) + "','','','" + StrBtnType + "', 'Alert',true,'" + StrDefEvent + "','" + StrDefFocus + "');"
             End If
 
             ' Process messages take this branch only after a toolbar action; otherwise Validations

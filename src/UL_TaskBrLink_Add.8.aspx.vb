@@ -68,9 +68,7 @@ Partial Public Class UL_TaskBrLink_Add
                 dtTemp = Nothing
             End If
 
-            ' The saved value must exist in the rebuilt list, or FindByValue returns Nothing and
-            ' setting Selected throws.
-            ctrlName.Items.FindByValue(FnChkDBNull(strSelectedVal, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strSelectedVal, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strSelectedVal, "String")).Selected = True
         Catch
 
             Throw
@@ -128,12 +126,11 @@ Partial Public Class UL_TaskBrLink_Add
                     Case 3
                         TXTBrId.Text = strKeyWords(3).ToString
                     Case 4
-                        ' The execution time passed in must be a value already in CBOExecTime.
                         CBOExecTime.ClearSelection()
-                        CBOExecTime.Items.FindByValue(strKeyWords(4).ToString).Selected = True
+                        If Not IsNothing(CBOExecTime.Items.FindByValue(strKeyWords(4).ToString)) Then CBOExecTime.Items.FindByValue(strKeyWords(4).ToString).Selected = True
                 End Select
             Next
-            If strKeyWords.Length > 1 Then
+            If strKeyWords.Length > 2 Then
                 Select Case strKeyWords(2)
                     ' "C" runs the toolbar as "M", but ToolTxt still keeps "C".
                     Case "C"
