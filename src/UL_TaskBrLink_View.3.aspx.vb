@@ -50,7 +50,7 @@ Partial Public Class UL_TaskBrLink_View
         Try
             Dim evntRslt As Object
 
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             evntRslt = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             ' Any result other than "-1" marks the postback as coming from btnHidden, so the
             ' message handler can restore focus to it.

@@ -203,16 +203,16 @@ Partial Public Class UL_TaskBrLink_View
                 Dim strtempPath As String
                 strtempPath = HdnPageQryStrVal.Value
 
-                HdnPageQryStrVal.Value = FnChkDBNull(DrUpmn("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrUpmn("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrUpmn("MenuPath").Trim, "String") + "|"
+                HdnPageQryStrVal.Value = FnChkDBNull(DrUpmn("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrUpmn("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrUpmn("MenuPath"), "String").Trim + "|"
 
-                HdnPageQryStrVal.Value += FnChkDBNull(DrUpmn("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value += FnChkDBNull(DrUpmn("AccessRights"), "String").Trim
                 Dim mlink As String
                 Dim menutype As String
                 Dim TempMenuStr As String
-                mlink = FnChkDBNull(DrUpmn("link").Trim, "String")
-                menutype = FnChkDBNull(DrUpmn("MnuType").Trim, "String")
+                mlink = FnChkDBNull(DrUpmn("link"), "String").Trim
+                menutype = FnChkDBNull(DrUpmn("MnuType"), "String").Trim
                 If menutype = "M" Then
                     TempMenuStr = mlink
 
@@ -245,16 +245,16 @@ Partial Public Class UL_TaskBrLink_View
                 Dim strtempPath As String
                 strtempPath = HdnPageQryStrVal.Value
 
-                HdnPageQryStrVal.Value = FnChkDBNull(DrUpmn("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrUpmn("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(DrUpmn("MenuPath").Trim, "String") + "|"
+                HdnPageQryStrVal.Value = FnChkDBNull(DrUpmn("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrUpmn("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(DrUpmn("MenuPath"), "String").Trim + "|"
 
-                HdnPageQryStrVal.Value += FnChkDBNull(DrUpmn("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value += FnChkDBNull(DrUpmn("AccessRights"), "String").Trim
                 Dim mlink As String
                 Dim menutype As String
                 Dim TempMenuStr As String
-                mlink = FnChkDBNull(DrUpmn("link").Trim, "String")
-                menutype = FnChkDBNull(DrUpmn("MnuType").Trim, "String")
+                mlink = FnChkDBNull(DrUpmn("link"), "String").Trim
+                menutype = FnChkDBNull(DrUpmn("MnuType"), "String").Trim
                 If menutype = "M" Then
                     TempMenuStr = mlink
 

@@ -218,7 +218,7 @@ Partial Public Class UL_TaskBrLink_View
             If Action = "E" And FnGetTagValue(StrRtnErrMsg, "MSGVALUE") = "" Then
                 FnRetriveFromDs()
             Else
-                StrScript = "<SCRIPT language='javascript'>FnDispMsg('" + StrRtnErrMsg + "','','','" + StrMsgBoxBTNS + "', 'Alert',true,'" + StrMsgBoxDEFFOCUS + "','" + StrMsgBoxDEFEVNT + "');"
+                StrScript = "<SCRIPT language='javascript'>FnDispMsg('" + HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) + "','','','" + StrMsgBoxBTNS + "', 'Alert',true,'" + StrMsgBoxDEFFOCUS + "','" + StrMsgBoxDEFEVNT + "');"
                 If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
                     If ViewState("ScrType") <> Nothing Then
                         strTmpScrType = CType(ViewState("ScrType"), String)

@@ -64,7 +64,7 @@ Partial Public Class UL_TaskBrLink_View
             End If
 
             'Changed to avoid the combo box control errors
-            ctrlName.Items.FindByValue(FnChkDBNull(strComboValue, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strComboValue, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strComboValue, "String")).Selected = True
 
         Catch
             Throw
@@ -120,13 +120,12 @@ Partial Public Class UL_TaskBrLink_View
                     Case 3
                         CType(TXTBrId, TextBox).Text = strArrKeyField(3).ToString
                     Case 4
-                        ' CBOExecTime must already be filled and contain this value, because
-                        ' FindByValue returns Nothing for an unknown value.
-                        CBOExecTime.Items.FindByValue(strArrKeyField(4).ToString).Selected = True
+                        CBOExecTime.ClearSelection()
+                        If Not IsNothing(CBOExecTime.Items.FindByValue(strArrKeyField(4).ToString)) Then CBOExecTime.Items.FindByValue(strArrKeyField(4).ToString).Selected = True
                 End Select
             Next
             Dim strInpType As String
-            If strArrKeyField.Length > 1 Then
+            If strArrKeyField.Length > 2 Then
                 strInpType = strArrKeyField(2)
                 Select Case strInpType
                     ' "C" is kept in ToolTxt, but the toolbar is driven with "M".
@@ -144,7 +143,7 @@ Partial Public Class UL_TaskBrLink_View
                         Me.FnToolbarActions(ToolTxt.Value, True)
                 End Select
             Else
-                ' With fewer than two parts, ToolTxt is set to "Z" without calling
+                ' With fewer than three parts, ToolTxt is set to "Z" without calling
                 ' FnToolbarActions.
                 ToolTxt.Value = "Z"
             End If
