@@ -288,7 +288,7 @@ Partial Public Class UL_ViewEODStatus_Add
     Private Sub btnHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
         Try
             Dim strReturn, strOMvalue
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             strOMvalue = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             ' "-1" means the event function passed. Otherwise the message page is shown, the task
             ' group is taken from the fields, and the handler ends.

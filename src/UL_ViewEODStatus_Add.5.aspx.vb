@@ -184,13 +184,13 @@ Partial Public Class UL_ViewEODStatus_Add
             If dsUpDetl.Tables.Count > 0 Then
                 drPrevRows = dsUpDetl.Tables(0).Rows(0)
                 tmpQStr = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drPrevRows("MId").Trim, "String") + "|" 'MID
-                HdnPageQryStrVal.Value += FnChkDBNull(drPrevRows("ScrId").Trim, "String") + "|" 'SCRNID
-                HdnPageQryStrVal.Value += FnChkDBNull(drPrevRows("MenuPath").Trim, "String") + "|" ' MPATH
-                HdnPageQryStrVal.Value += FnChkDBNull(drPrevRows("AccessRights").Trim, "String") ' ACCESS RIGHTS
+                HdnPageQryStrVal.Value = FnChkDBNull(drPrevRows("MId"), "String").Trim + "|" 'MID
+                HdnPageQryStrVal.Value += FnChkDBNull(drPrevRows("ScrId"), "String").Trim + "|" 'SCRNID
+                HdnPageQryStrVal.Value += FnChkDBNull(drPrevRows("MenuPath"), "String").Trim + "|" ' MPATH
+                HdnPageQryStrVal.Value += FnChkDBNull(drPrevRows("AccessRights"), "String").Trim ' ACCESS RIGHTS
 
-                LinkPath = FnChkDBNull(drPrevRows("link").Trim, "String")
-                LnkMnType = FnChkDBNull(drPrevRows("MnuType").Trim, "String")
+                LinkPath = FnChkDBNull(drPrevRows("link"), "String").Trim
+                LnkMnType = FnChkDBNull(drPrevRows("MnuType"), "String").Trim
                 If LnkMnType = "M" Then
                     tmpActualPath = LinkPath
                 Else
@@ -229,13 +229,13 @@ Partial Public Class UL_ViewEODStatus_Add
                 drTopRows = dsCloseDetl.Tables(0).Rows(0)
 
                 tmpQStr = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drTopRows("MId").Trim, "String") + "|" 'MID
-                HdnPageQryStrVal.Value += FnChkDBNull(drTopRows("ScrId").Trim, "String") + "|" 'SCRNID
-                HdnPageQryStrVal.Value += FnChkDBNull(drTopRows("MenuPath").Trim, "String") + "|" ' MPATH
-                HdnPageQryStrVal.Value += FnChkDBNull(drTopRows("AccessRights").Trim, "String") ' ACCESS RIGHTS
+                HdnPageQryStrVal.Value = FnChkDBNull(drTopRows("MId"), "String").Trim + "|" 'MID
+                HdnPageQryStrVal.Value += FnChkDBNull(drTopRows("ScrId"), "String").Trim + "|" 'SCRNID
+                HdnPageQryStrVal.Value += FnChkDBNull(drTopRows("MenuPath"), "String").Trim + "|" ' MPATH
+                HdnPageQryStrVal.Value += FnChkDBNull(drTopRows("AccessRights"), "String").Trim ' ACCESS RIGHTS
 
-                LinkPath = FnChkDBNull(drTopRows("link").Trim, "String")
-                LnkMnType = FnChkDBNull(drTopRows("MnuType").Trim, "String")
+                LinkPath = FnChkDBNull(drTopRows("link"), "String").Trim
+                LnkMnType = FnChkDBNull(drTopRows("MnuType"), "String").Trim
 
                 If LnkMnType = "M" Then
                     tmpActualPath = LinkPath

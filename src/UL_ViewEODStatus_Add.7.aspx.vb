@@ -95,7 +95,7 @@ Partial Class UL_ViewEODStatus_Add
                 FnRetriveFromDs()
             Else
                 Dim StrScript As String
-                StrScript = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & strFn & "', 'Alert',true,'" & strEvent & "','" & StrDefault & "');"
+                StrScript = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & strFn & "', 'Alert',true,'" & strEvent & "','" & StrDefault & "');"
 
                 ' Screen type precedence is the ViewState ScrType, then "Y" for a page with a
                 ' child page, then "N".
@@ -540,7 +540,7 @@ Partial Class UL_ViewEODStatus_Add
 
     ''' <summary>
     ''' KeyWords is split by StrSeperator, and the third part is the toolbar action. "C" runs the
-    ''' "M" action while ToolTxt keeps "C". An empty action runs "Z". With fewer than two parts,
+    ''' "M" action while ToolTxt keeps "C". An empty action runs "Z". With fewer than three parts,
     ''' ToolTxt becomes "Z" and no action runs.
     ''' </summary>
     Public Function ProcRetKeyFldValFrmSes(ByVal KeyWords As String)
@@ -567,7 +567,7 @@ Partial Class UL_ViewEODStatus_Add
             '//            
 
             ' Check the Operation to be performed
-            If Arr_Keywords.Length > 1 Then
+            If Arr_Keywords.Length > 2 Then
                 Select Case Arr_Keywords(2)
                     Case "C"
                         ToolTxt.Value = Arr_Keywords(2)
