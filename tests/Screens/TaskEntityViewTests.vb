@@ -36,4 +36,12 @@ Public Class TaskEntityViewTests
         site.Toolbar("V", New Dictionary(Of String, String) From {{"TXTTaskId", "NOSUCHTASK"}})
         Assert.Equal("No record found for NOSUCHTASK.", site.Message())
     End Sub
+
+    <Fact>
+    Public Sub ShowsAMessageThatHoldsAnApostrophe()
+        Dim site As New Site
+        site.OpenFromMenu("Task Entity View")
+        site.Toolbar("V", New Dictionary(Of String, String) From {{"TXTTaskId", "O'NEIL"}})
+        Assert.Equal("No record found for O'NEIL.", site.Message())
+    End Sub
 End Class
