@@ -40,4 +40,9 @@ Public Class ReadyForEODAddTests
         MakeReady(site, "001", "EOM", dt)
         Assert.Equal("Record 001/" & dt & "/EOM already exists.", MakeReady(site, "001", "EOM", dt))
     End Sub
+
+    <Fact>
+    Public Sub ShowsAMessageThatHoldsAnApostrophe()
+        Assert.Equal("No branch D'SA.", MakeReady(New Site, "D'SA", "EOD", NewBusnsDt()))
+    End Sub
 End Class
