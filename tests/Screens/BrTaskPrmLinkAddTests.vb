@@ -54,6 +54,15 @@ Public Class BrTaskPrmLinkAddTests
     End Sub
 
     <Fact>
+    Public Sub GetItWithAnExecutionTimeNotInTheListStaysOnTheScreen()
+        Dim site As New Site
+        site.OpenFromMenu("Branch Task Parameter Link")
+        site.GetIt("BTP~M~ADY~NOSUCHTASK~NOON")
+        Assert.Contains("/UL_BrTaskPrmLink_Add.aspx", site.Url)
+        Assert.Equal("", site.Field("CBOExecTime"))
+    End Sub
+
+    <Fact>
     Public Sub RefusesATaskNotLinkedAnUnknownOrRepeatedParameterAndAMissingValue()
         Dim id = LinkedTask("PR", "BOY")
         Dim site As New Site
