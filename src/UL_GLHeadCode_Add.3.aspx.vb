@@ -377,7 +377,7 @@ Partial Public Class UL_GLHeadCode_Add
             ScrOpenFlg = HdnErrMsgvalue.Value
             ' An override is only possible when the user answered "Y" and the message includes a
             ' BRExceptions entry. The previous action is then replayed with blnAllowOverride set.
-            If ScrOpenFlg = "Y" And FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions")) Then
+            If ScrOpenFlg = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) Then
                 blnAllowOverride = True
 
                 FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
@@ -418,7 +418,7 @@ Partial Public Class UL_GLHeadCode_Add
                     ' Cancelling with a Process message: "N" blocks the cancel and forces the
                     ' cancelled state. Otherwise a page with children falls back to modify ("M").
                     If ToolTxt.Value = "C" Then
-                        If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                        If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                             If ScrOpenFlg = "N" Then
                                 disablectrl = True      'Donot Allow Cancel  
                             Else

@@ -214,8 +214,8 @@ Partial Public Class UL_GLHeadCode_Add
     End Function
 
     ''' <summary>
-    ''' Counts children of the root ERRMSG named MsgType. Callers upper-case both the XML and the
-    ''' type so the match ignores case. With no match, False is returned.
+    ''' Counts children of the root ERRMSG named MsgType. Callers upper-case the type, as the
+    ''' message names its types in upper case. With no match, False is returned.
     ''' </summary>
     Private Function FnIsMsgTypeExist(ByVal StrXML As String, ByVal MsgType As String) As Boolean
         Try
@@ -278,7 +278,7 @@ Partial Public Class UL_GLHeadCode_Add
                     Case "C", "A", "E"
                         ' Business-rule exceptions get the P038 text appended to MSGVALUE. They
                         ' are asked as yes/no, with the default event set to "no".
-                        If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) = True Then
+                        If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) = True Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             BtnType = "yesno"
                             DefaultFocus = "yes"
@@ -311,7 +311,7 @@ Partial Public Class UL_GLHeadCode_Add
                 ' escapes quotes and backslashes so the text stays within it. Actions not listed
                 ' above leave the button settings Nothing, and they are written as empty strings.
                 StrScrMsg = "<SCRIPT language='javascript'>FnDispMsg('" + System.Web.HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) + "','','','" + System.Web.HttpUtility.JavaScriptStringEncode(BtnType) + "', 'Alert',true,'" + System.Web.HttpUtility.JavaScriptStringEncode(DefaultFocus) + "','" + System.Web.HttpUtility.JavaScriptStringEncode(DefaultEvent) + "','" + System.Web.HttpUtility.JavaScriptStringEncode(ConfirmMsg) + "');"
-                If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
+                If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) = True Then
                     ' An empty string in ViewState also counts as Nothing here, so it falls back
                     ' to Y or N.
                     If ViewState("ScrType") <> Nothing Then
@@ -323,7 +323,7 @@ Partial Public Class UL_GLHeadCode_Add
                     End If
                     Me.HdnScrType.Value = Trim(StrScrType)
                     StrScrMsg = StrScrMsg & "FnAfterTBaction('" & Trim(StrScrType) & "');"
-                ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) = True Then
+                ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) = True Then
                     ' A validation failure restores the previous toolbar action and rebuilds the
                     ' toolbar for that mode.
                     Me.ToolTxt.Value = ViewState("PreTBAction")
