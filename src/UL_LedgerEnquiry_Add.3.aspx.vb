@@ -460,7 +460,7 @@ Partial Public Class UL_LedgerEnquiry_Add : Inherits System.Web.UI.Page
                     ' A "C" action whose message has a Process type, on a page with child pages,
                     ' keeps its current tag in OprtnTagTemp and falls back to "M".
                     If ToolTxt.Value = "C" Then
-                        If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                        If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                             If blnHasChildPage = True Then
                                 ViewState("OprtnTagTemp") = FnRtnColValue("evOprtnTag")
                                 ViewState("PreTBAction") = "M"
