@@ -58,4 +58,11 @@ Public Class LedgerEnquiryAddTests
         site.PostBack("CBOOption", New Dictionary(Of String, String) From {{"CBOOption", "A"}})
         Assert.Empty(GLEnquiryFTAddTests.Rows(site))
     End Sub
+
+    <Fact>
+    Public Sub ShowsTheMessageForAHeadWhoseIdHasAnAmpersand()
+        Dim site As New Site
+        site.OpenFromMenu("Ledger Enquiry")
+        Assert.Equal("No record found for R&D.", Enquire(site, New Dictionary(Of String, String) From {{"TXTGLHeadID", "R&D"}}))
+    End Sub
 End Class
