@@ -57,4 +57,12 @@ Public Class GLHeadCodeAddTests
         site.OpenRecord("TXTGLHeadId", "NOSUCH")
         Assert.Equal("No record found for NOSUCH.", site.Message())
     End Sub
+
+    <Fact>
+    Public Sub ShowsTheMessageForAnIdWithAnAmpersand()
+        Dim site As New Site
+        site.OpenFromMenu("GL Head Code")
+        site.OpenRecord("TXTGLHeadId", "R&D")
+        Assert.Equal("No record found for R&D.", site.Message())
+    End Sub
 End Class
