@@ -305,13 +305,13 @@ Partial Public Class UL_ServiceTaxTxn
                 ds1 = ds.Tables(0).Rows(0)
                 QryStr = HdnPageQryStrVal.Value
                 'DEFAULT
-                HdnPageQryStrVal.Value = FnChkDBNull(ds1("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(ds1("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(ds1("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(ds1("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(ds1("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(ds1("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(ds1("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(ds1("AccessRights"), "String").Trim
                 'DEFAULT
-                sLink = FnChkDBNull(ds1("link").Trim, "String")
-                menutype = FnChkDBNull(ds1("MnuType").Trim, "String")
+                sLink = FnChkDBNull(ds1("link"), "String").Trim
+                menutype = FnChkDBNull(ds1("MnuType"), "String").Trim
 
                 If menutype = "M" Then
                     sUrl = sLink
@@ -349,13 +349,13 @@ Partial Public Class UL_ServiceTaxTxn
                 ds1 = ds.Tables(0).Rows(0)
                 QryStr = HdnPageQryStrVal.Value
                 'DEFAULT
-                HdnPageQryStrVal.Value = FnChkDBNull(ds1("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(ds1("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(ds1("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(ds1("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(ds1("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(ds1("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(ds1("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(ds1("AccessRights"), "String").Trim
                 'DEFAULT
-                sLink = FnChkDBNull(ds1("link").Trim, "String")
-                menutype = FnChkDBNull(ds1("MnuType").Trim, "String")
+                sLink = FnChkDBNull(ds1("link"), "String").Trim
+                menutype = FnChkDBNull(ds1("MnuType"), "String").Trim
 
                 If menutype = "M" Then
                     sUrl = sLink
