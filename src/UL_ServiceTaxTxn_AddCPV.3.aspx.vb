@@ -269,12 +269,12 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             If dsTopMenuList.Tables.Count > 0 Then
                 objRow = dsTopMenuList.Tables(0).Rows(0)
                 strUpDtlsFrmQS = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(objRow.Item("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objRow.Item("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objRow.Item("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += (FnChkDBNull(objRow.Item("AccessRights").Trim, "String"))
-                StrUpLink = FnChkDBNull(objRow.Item("link").Trim, "String")
-                StrMnuType = FnChkDBNull(objRow.Item("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(objRow.Item("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objRow.Item("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objRow.Item("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += (FnChkDBNull(objRow.Item("AccessRights"), "String").Trim)
+                StrUpLink = FnChkDBNull(objRow.Item("link"), "String").Trim
+                StrMnuType = FnChkDBNull(objRow.Item("MnuType"), "String").Trim
 
                 If StrMnuType = "M" Then
                     StrLink = StrUpLink
@@ -305,12 +305,12 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             If dsTopMenuList.Tables.Count > 0 Then
                 objRow = dsTopMenuList.Tables(0).Rows(0)
                 strupDtlsFrmQs = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(objRow.Item("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objRow.Item("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(objRow.Item("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += (FnChkDBNull(objRow.Item("AccessRights").Trim, "String"))
-                StrUpLink = FnChkDBNull(objRow.Item("link").Trim, "String")
-                StrMnuType = FnChkDBNull(objRow.Item("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(objRow.Item("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objRow.Item("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(objRow.Item("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += (FnChkDBNull(objRow.Item("AccessRights"), "String").Trim)
+                StrUpLink = FnChkDBNull(objRow.Item("link"), "String").Trim
+                StrMnuType = FnChkDBNull(objRow.Item("MnuType"), "String").Trim
 
                 If StrMnuType = "M" Then
                     StrLink = StrUpLink
