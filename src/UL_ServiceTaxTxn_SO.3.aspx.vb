@@ -221,12 +221,12 @@ Partial Public Class UL_ServiceTaxTxn_SO
             If dsTp.Tables.Count > 0 Then
                 dr = dsTp.Tables(0).Rows(0)
                 Dim tmp As String = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights").Trim, "String")
-                up_Link = FnChkDBNull(dr("link").Trim, "String")
-                Dim meType As String = FnChkDBNull(dr("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights"), "String").Trim
+                up_Link = FnChkDBNull(dr("link"), "String").Trim
+                Dim meType As String = FnChkDBNull(dr("MnuType"), "String").Trim
                 If meType = "M" Then
                     LinkPath = up_Link
                 Else
@@ -251,12 +251,12 @@ Partial Public Class UL_ServiceTaxTxn_SO
             If dsTp.Tables.Count > 0 Then
                 dr = dsTp.Tables(0).Rows(0)
                 Dim tmp As String = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights").Trim, "String")
-                up_Link = FnChkDBNull(dr("link").Trim, "String")
-                Dim meType As String = FnChkDBNull(dr("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights"), "String").Trim
+                up_Link = FnChkDBNull(dr("link"), "String").Trim
+                Dim meType As String = FnChkDBNull(dr("MnuType"), "String").Trim
                 If meType = "M" Then
                     LinkPath = up_Link
                 Else
