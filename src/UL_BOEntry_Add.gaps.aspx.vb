@@ -640,7 +640,7 @@ Partial Public Class UL_BOEntry_Add
                         TTDBusnDt.Text = whereArray(4).ToString
                 End Select
             Next
-            If whereArray.Length > 1 Then
+            If whereArray.Length > 2 Then
                 Select Case whereArray(2)
                     Case "C"
                         ToolTxt.Value = "M"
