@@ -496,7 +496,7 @@ Partial Public Class UL_IBTMiscTran_Add
                         TXTBusnDt.Text = whereArray(5).ToString
                 End Select
             Next
-            If whereArray.Length > 1 Then
+            If whereArray.Length > 2 Then
                 Select Case whereArray(2)
                     Case "C"
                         ToolTxt.Value = "M"
