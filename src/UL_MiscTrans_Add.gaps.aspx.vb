@@ -1310,7 +1310,7 @@ Partial Public Class UL_MiscTrans_Add
                         LBLBusnDt.Text = whereArray(5).ToString
                 End Select
             Next
-            If whereArray.Length > 1 Then
+            If whereArray.Length > 2 Then
                 ' Position 2 holds the mode. "C" becomes "M", an empty value becomes "Z", and
                 ' anything else is used as it stands.
                 Select Case whereArray(2)
