@@ -663,7 +663,7 @@ Partial Public Class UL_MiscTrans_View
                         TTDBusnDt.Text = whereArray(5).ToString
                 End Select
             Next
-            If whereArray.Length > 1 Then
+            If whereArray.Length > 2 Then
                 Select Case whereArray(2)
                     Case "C"
                         ToolTxt.Value = "M"
