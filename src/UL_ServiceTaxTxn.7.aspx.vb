@@ -384,7 +384,7 @@ Partial Public Class UL_ServiceTaxTxn
                         LBLBusnDt.Text = strSplit(5).ToString
                 End Select
             Next
-            If strSplit.Length > 1 Then
+            If strSplit.Length > 2 Then
                 Dim strTemp = strSplit(2)
                 ' Mode "C" is loaded as "M" and an empty mode as "Z". Any other code passes
                 ' through unchanged.
