@@ -354,7 +354,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             Next
             ' The action in position 2 is mapped before use: "C" becomes "M", an empty action
             ' becomes "Z", and any other code is used as it stands.
-            If SessArr.Length > 1 Then
+            If SessArr.Length > 2 Then
                 Select Case SessArr(2)
                     Case "C"
                         Me.ToolTxt.Value = "M"
