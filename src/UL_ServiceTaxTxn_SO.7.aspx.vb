@@ -398,7 +398,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
                     Case 5 : LBLBusnDt.Text = arrKeyWrd(5).ToString()
                 End Select
             Next
-            If arrKeyWrd.Length > 1 Then
+            If arrKeyWrd.Length > 2 Then
                 Dim strRetToFld As String
                 strRetToFld = arrKeyWrd(2)
                 Select Case strRetToFld
