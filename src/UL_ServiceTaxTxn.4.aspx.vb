@@ -544,7 +544,7 @@ Partial Public Class UL_ServiceTaxTxn
     ' Parameters     :   Xml Doc and ds data view
     ' *************************************************************************************
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As System.Xml.XmlDocument, ByVal DView As DataView)
-        Dim MControls As String
+        Dim MControls As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
             Dim iIndex As Integer
             Dim iCount As Integer = DView.Count - 1
