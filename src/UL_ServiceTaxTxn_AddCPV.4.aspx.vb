@@ -471,7 +471,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
         End Try
     End Sub
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As Xml.XmlDocument, ByVal DView As DataView)
-        Dim strCtlName As String
+        Dim strCtlName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
             Dim iCnt As Integer
             Dim NodeName As String
