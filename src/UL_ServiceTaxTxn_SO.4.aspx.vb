@@ -488,7 +488,7 @@ Partial Class UL_ServiceTaxTxn_SO
     End Sub
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim strPageNm As String
+        Dim strPageNm As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
             Dim i As Integer
             Dim xmlNdListCtl As System.Xml.XmlNodeList
