@@ -263,7 +263,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                         DefFocus = "ok"
                         DefEvent = "ok"
                     Case "C", "A", "E"
-                        If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) Then
+                        If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             BtnType = "yesno"
                             DefFocus = "yes"
@@ -296,7 +296,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                 RtnScript = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & BtnType & "', 'Alert',true,'" & DefFocus & "','" & DefEvent & "','" & UFocusCtn & "');"
             End If
 
-            If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+            If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
 
                 If ViewState("ScrType") <> Nothing Then
                     ScrType = ViewState("ScrType")
@@ -311,7 +311,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                 Me.HdnScrType.Value = Trim(ScrType)
 
                 RtnScript += "FnAfterTBaction('" & Trim(ScrType) & "');"
-            ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+            ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                 Me.ToolTxt.Value = ViewState("PreTBAction")
 
                 If ViewState("ScrType") <> Nothing Then

@@ -33,7 +33,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             Dim blnIsProcessRecord As Boolean = False
             Dim strProceed As String
             strProceed = HdnErrMsgvalue.Value 'Field which captures Info msg Proceed
-            If strProceed = "Y" And FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions")) Then
+            If strProceed = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
                 FnToolbarActions(ToolTxt.Value.Trim, True)
@@ -68,7 +68,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                 '************************CB Code*******************
                 If ViewState("IsFromEvent") <> "True" Then
                     If ToolTxt.Value = "C" Then
-                        If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                        If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                             If strProceed = "N" Then
                                 blnIsProcessRecord = True
                             Else
