@@ -234,7 +234,7 @@ Partial Public Class UL_BOEntry_Add
                         StrYesOrNo = "ok"
                         StrDefFocus = "ok"
                     Case "C", "A", "E"
-                        If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) Then
+                        If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             StrBtnType = "yesno"
                             StrYesOrNo = "yes"
@@ -264,7 +264,7 @@ Partial Public Class UL_BOEntry_Add
                 Dim StrScript As String = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & HttpUtility.JavaScriptStringEncode(StrBtnType) & "', 'Alert',true,'" & HttpUtility.JavaScriptStringEncode(StrYesOrNo) & "','" & HttpUtility.JavaScriptStringEncode(StrDefFocus) & "','" & HttpUtility.JavaScriptStringEncode(StrConfMsg) & "');"
                 Dim Strtype As String
                 'Set tool bar button on message box completion
-                If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+                If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                     If Not ViewState("ScrType") = Nothing Then
                         Strtype = ViewState("ScrType")
                     Else
@@ -276,7 +276,7 @@ Partial Public Class UL_BOEntry_Add
                     End If
                     HdnScrType.Value = Trim(Strtype)
                     StrScript = StrScript + "FnAfterTBaction('" + Trim(Strtype) + "');"
-                ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+                ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                     ToolTxt.Value = ViewState("PreTBAction")
                     If Not ViewState("ScrType") = Nothing Then
                         Strtype = ViewState("ScrType")
