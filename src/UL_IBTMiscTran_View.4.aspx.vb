@@ -238,7 +238,7 @@ FinallyBlock:
                             DefaultFocus = "ok"
 
                         Case "C", "A", "E"
-                            If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) Then
+                            If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) Then
                                 StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                                 BtnType = "yesno"
                                 DefaultEvent = "yes"
@@ -268,7 +268,7 @@ FinallyBlock:
 
 
                     StrPopupString = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & BtnType & "', 'Alert',true,'" & DefaultEvent & "','" & DefaultFocus & "','" & StrTmpMsg & "');"
-                    If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+                    If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                         If ViewState("ScrType") <> Nothing Then
                             strPageScrType = ViewState("ScrType")
                         Else
@@ -280,7 +280,7 @@ FinallyBlock:
                         End If
                         HdnScrType.Value = Trim(strPageScrType)
                         StrPopupString = StrPopupString + "FnAfterTBaction('" & Trim(strPageScrType) & "');"
-                    ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+                    ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                         ToolTxt.Value = ViewState("PreTBAction")
                         If ViewState("ScrType") <> Nothing Then
                             strPageScrType = ViewState("ScrType")
