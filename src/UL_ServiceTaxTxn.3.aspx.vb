@@ -82,7 +82,7 @@ Partial Public Class UL_ServiceTaxTxn
             Dim blnErrFlg As Boolean = False
             Dim StrErrFlg As String = HdnErrMsgvalue.Value
             Dim arrEvnt As String()
-            If StrErrFlg = "Y" And FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions")) = True Then
+            If StrErrFlg = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) = True Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
                 FnToolbarActions(ToolTxt.Value.Trim(), True)
@@ -116,7 +116,7 @@ Partial Public Class UL_ServiceTaxTxn
 
                 If ViewState("IsFromEvent") <> "True" Then
                     If ToolTxt.Value = "C" Then
-                        If Me.FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) = True Then
+                        If Me.FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) = True Then
                             If StrErrFlg = "N" Then
                                 blnErrFlg = True
                             Else

@@ -326,9 +326,9 @@ Partial Public Class UL_ServiceTaxTxn
                         BtnoK = "ok"
                         FocusVal = "ok"
                     Case "C", "A", "E"      'Save =========> Errors
-                        ' XPath names are case sensitive, so both the XML and the node name are
-                        ' uppercased before the check.
-                        If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) Then
+                        ' XPath names are case sensitive; the message's type nodes are upper case,
+                        ' so only the node name is uppercased (uppercasing the XML breaks its entities).
+                        If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) Then
                             ' FnSetTagValue appends the P038 text after the existing MSGVALUE text
                             ' rather than replacing it.
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
@@ -378,7 +378,7 @@ Partial Public Class UL_ServiceTaxTxn
 
 
                 'Get draft and history handling
-                If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
+                If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) = True Then
 
                     ' A screen type saved in ViewState takes precedence; without one it is "Y"
                     ' when the page has a child page and "N" otherwise.
@@ -398,7 +398,7 @@ Partial Public Class UL_ServiceTaxTxn
                     strScript = strScript + "FnAfterTBaction('" + Trim(ScrTyp) + "');"
                 Else
 
-                    If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) = True Then
+                    If FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) = True Then
                         ' When validations failed, the toolbar action goes back to the one saved
                         ' in ViewState("PreTBAction").
                         ToolTxt.Value = Me.ViewState("PreTBAction")
