@@ -14,7 +14,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
         Try
             Dim blnClse As Boolean = False
             Dim strErrMsgVal As String = HdnErrMsgvalue.Value
-            If strErrMsgVal = "Y" And FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions")) = True Then
+            If strErrMsgVal = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) = True Then
                 blnAllowOverride = True
                 Call FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
                 Call FnToolbarActions(ToolTxt.Value.Trim, True)
@@ -45,7 +45,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
                 End If
 
                 If ViewState("IsFromEvent") <> "True" Then
-                    If ToolTxt.Value = "C" AndAlso FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                    If ToolTxt.Value = "C" AndAlso FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                         'Return error message, indicate that Operation is not successful
                         If strErrMsgVal = "N" Then
                             blnClse = True

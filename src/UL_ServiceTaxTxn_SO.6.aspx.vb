@@ -239,7 +239,8 @@ Partial Public Class UL_ServiceTaxTxn_SO
         End Try
     End Function
     ''' <summary>
-    ''' XML element names are case-sensitive, so callers upper-case both the message and the type.
+    ''' XML element names are case-sensitive; the message's type nodes are upper case, so callers
+    ''' upper-case the type only (upper-casing the message would break its entities).
     ''' Returns False when the root ERRMSG has no child of that name.
     ''' </summary>
     Private Function FnIsMsgTypeExist(ByVal StrXML As String, ByVal MsgType As String) As Boolean
@@ -302,7 +303,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
 
                         ' For C, A and E, business-rule exceptions turn the alert into a yes/no
                         ' confirm. Focus starts on yes, but the default event is no.
-                        If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) Then
+                        If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             TypeOfOk = "yesno"
                             TypeOfFocusVal = "yes"
@@ -339,7 +340,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
                 ' A process message after a toolbar action hands over to FnAfterTBaction. A
                 ' validation message restores the previous toolbar action and rebuilds the
                 ' toolbar.
-                If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+                If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
 
                     Dim StrScrType As String
                     ' ViewState's screen type wins. Otherwise the type is "Y" when there is a
@@ -354,7 +355,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
                     HdnScrType.Value = Trim(StrScrType)
                     StrMessageBox += "FnAfterTBaction('" + Trim(StrScrType) + "');"
 
-                ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+                ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                     ToolTxt.Value = ViewState("PreTBAction")
                     Dim StrScrType As String
                     If Not (ViewState("ScrType") = Nothing) Then
