@@ -267,7 +267,7 @@ FinallyBlock:
                 Else
 
 
-                    StrPopupString = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & BtnType & "', 'Alert',true,'" & DefaultEvent & "','" & DefaultFocus & "','" & StrTmpMsg & "');"
+                    StrPopupString = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & BtnType & "', 'Alert',true,'" & DefaultEvent & "','" & DefaultFocus & "','" & HttpUtility.JavaScriptStringEncode(StrTmpMsg) & "');"
                     If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                         If ViewState("ScrType") <> Nothing Then
                             strPageScrType = ViewState("ScrType")
