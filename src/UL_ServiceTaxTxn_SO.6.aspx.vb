@@ -335,7 +335,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
             If (Action = "E") And FnGetTagValue(StrRtnErrMsg, "MSGVALUE") = "" Then
                 Call FnRetriveFromDs()
             Else
-                Dim StrMessageBox As String = "<SCRIPT language='javascript'>FnDispMsg('" + StrRtnErrMsg + "','','','" + TypeOfOk + "', 'Alert',true,'" + TypeOfFocusVal + "','" + TypeOfDefaultEvent + "','" & StrBtnNav & "');"
+                Dim StrMessageBox As String = "<SCRIPT language='javascript'>FnDispMsg('" + HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) + "','','','" + TypeOfOk + "', 'Alert',true,'" + TypeOfFocusVal + "','" + TypeOfDefaultEvent + "','" & HttpUtility.JavaScriptStringEncode(StrBtnNav) & "');"
 
                 ' A process message after a toolbar action hands over to FnAfterTBaction. A
                 ' validation message restores the previous toolbar action and rebuilds the
