@@ -40,4 +40,12 @@ Public Class MiscTransAddTests
         site.OpenRecord("TXTFASTxnID", "999999")
         Assert.Equal("No record found for 999999.", site.Message())
     End Sub
+
+    <Fact>
+    Public Sub ShowsTheMessageForANumberWithAnAmpersand()
+        Dim site As New Site
+        site.OpenFromMenu("Miscellaneous Business Operation")
+        site.OpenRecord("TXTFASTxnID", "R&D7")
+        Assert.Equal("No record found for R&D7.", site.Message())
+    End Sub
 End Class
