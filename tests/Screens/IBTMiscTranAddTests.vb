@@ -36,4 +36,12 @@ Public Class IBTMiscTranAddTests
         site.OpenRecord("TXTFASTxnID", "GLSEED3")
         Assert.Equal("No record found for GLSEED3.", site.Message())
     End Sub
+
+    <Fact>
+    Public Sub ShowsTheMessageForANumberWithAnApostrophe()
+        Dim site As New Site
+        site.OpenFromMenu("IBT Miscellaneous Business Operation")
+        site.OpenRecord("TXTFASTxnID", "O'NEIL1")
+        Assert.Equal("No record found for O'NEIL1.", site.Message())
+    End Sub
 End Class
