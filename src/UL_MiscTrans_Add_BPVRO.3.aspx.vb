@@ -293,7 +293,7 @@ Partial Class UL_MiscTrans_Add_BPVRO
     ' DESCRIPTION : Assign the Captions to the Child Page Controls from Main Page Captions
     '-------------------------------------------------------------------
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As Xml.XmlDocument, ByVal DView As DataView)
-        Dim HPfx As String
+        Dim HPfx As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
             Dim Cnt As Integer
             Dim tmpnode As Xml.XmlNode
