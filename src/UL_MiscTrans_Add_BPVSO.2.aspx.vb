@@ -123,6 +123,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
             End If
             GetEntColFrmStorage()
             ProcRefreshSessions()
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             If Not Page.IsPostBack Then
                 If Not IsChildPage Then
                     BtnParent.Visible = False
@@ -338,7 +339,6 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
     ''' ********************************************************************************
     Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnHidden.ServerClick
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
             Dim objRet As Object
             objRet = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             ' Any value other than "-1" is an error. The flag "True#btnHidden" is split on "#" in
