@@ -110,6 +110,7 @@ Partial Public Class UL_MiscTrans_Add_CPV
             End If
             GetEntColFrmStorage()
             ProcRefreshSessions()
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             If Not IsPostBack Then
                 If Not IsChildPage Then BtnParent.Visible = False
                 BtnClose.Visible = False
@@ -262,7 +263,6 @@ Partial Public Class UL_MiscTrans_Add_CPV
         Dim objRtn As Object
         Dim strScript As String
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
             objRtn = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             ' On any result other than "-1", the message page is shown, the event source is
             ' recorded, and the task group is recomputed from dsFlds without refreshing the
