@@ -31,4 +31,12 @@ Public Class MiscTransAddCPVSOTests
         site.OpenRecord("TXTFASTxnID", "999999")
         Assert.Equal("No record found for 999999.", site.Message())
     End Sub
+
+    <Fact>
+    Public Sub ShowsAMessageThatHoldsAnApostrophe()
+        Dim site As New Site
+        site.OpenFromMenu("Cash Payment Voucher (SO)")
+        site.OpenRecord("TXTFASTxnID", "O'Neil")
+        Assert.Equal("No record found for O'Neil.", site.Message())
+    End Sub
 End Class
