@@ -30,4 +30,12 @@ Public Class MiscTransAddBPVTests
         site.OpenRecord("TXTFASTxnID", other)
         Assert.Equal("No record found for " & other & ".", site.Message())
     End Sub
+
+    <Fact>
+    Public Sub ShowsAMessageThatHoldsAnApostrophe()
+        Dim site As New Site
+        site.OpenFromMenu("Bank Payment Voucher")
+        site.OpenRecord("TXTFASTxnID", "O'Neil")
+        Assert.Equal("No record found for O'Neil.", site.Message())
+    End Sub
 End Class
