@@ -40,4 +40,12 @@ Public Class MiscTransAddBPVROTests
         site.OpenRecord("TXTFASTxnID", no, "U")
         Assert.Equal("No unauthorised record found for " & no & ".", site.Message())
     End Sub
+
+    <Fact>
+    Public Sub ShowsAMessageThatHoldsAnApostrophe()
+        Dim site As New Site
+        site.OpenFromMenu("Bank Payment Voucher RO")
+        site.OpenRecord("TXTFASTxnID", "O'Neil")
+        Assert.Equal("No record found for O'Neil.", site.Message())
+    End Sub
 End Class
