@@ -46,4 +46,12 @@ Public Class MiscTransAddCPVTests
         site.Toolbar("C", New Dictionary(Of String, String) From {{"CBOTxnType", "D"}, {"TXTGlHeadID", "GL200"}, {"TTNDrAmt", "0"}})
         Assert.Equal("The amount of line 1 must be greater than zero.", site.Message())
     End Sub
+
+    <Fact>
+    Public Sub ShowsAMessageThatHoldsAnApostrophe()
+        Dim site As New Site
+        site.OpenFromMenu("Cash Payment Voucher")
+        site.OpenRecord("TXTFASTxnID", "O'Neil")
+        Assert.Equal("No record found for O'Neil.", site.Message())
+    End Sub
 End Class
