@@ -515,7 +515,7 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
 		Dim StrPath As String
 		Dim NdList As XmlNodeList
 		Dim Nd As XmlNode
-		Dim StrPrefix As String
+		Dim StrPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
 		Try
 			For i As Integer = 0 To DView.Count - 1
 				'' #Issue_2
