@@ -44,4 +44,12 @@ Public Class MiscTransAddCPVSTTests
         site.OpenRecord("TXTFASTxnID", "999999")
         Assert.Equal("No record found for 999999.", site.Message())
     End Sub
+
+    <Fact>
+    Public Sub ShowsTheMessageForANumberWithAnApostrophe()
+        Dim site As New Site
+        site.OpenFromMenu("Cash Payment Voucher (ST)")
+        site.OpenRecord("TXTFASTxnID", "12'3")
+        Assert.Equal("No record found for 12'3.", site.Message())
+    End Sub
 End Class
