@@ -24,4 +24,12 @@ Public Class MiscTransAddCRVBulkTests
         Assert.Contains("/UL_MiscTrans_View.aspx", site.Url)
         Assert.Equal(m.Groups(1).Value, site.Field("TXTFASTxnID"))
     End Sub
+
+    <Fact>
+    Public Sub ShowsTheMessageForANumberWithAnApostrophe()
+        Dim site As New Site
+        site.OpenFromMenu("Cash Receipt Voucher (Bulk)")
+        site.OpenRecord("TXTFASTxnID", "12'3")
+        Assert.Equal("No record found for 12'3.", site.Message())
+    End Sub
 End Class
