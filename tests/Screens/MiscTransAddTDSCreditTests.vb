@@ -45,4 +45,12 @@ Public Class MiscTransAddTDSCreditTests
         site.OpenRecord("TXTFASTxnID", "999999")
         Assert.Equal("No record found for 999999.", site.Message())
     End Sub
+
+    <Fact>
+    Public Sub ShowsTheMessageForANumberWithAnApostrophe()
+        Dim site As New Site
+        site.OpenFromMenu("TDS Credit Voucher")
+        site.OpenRecord("TXTFASTxnID", "12'3")
+        Assert.Equal("No record found for 12'3.", site.Message())
+    End Sub
 End Class
