@@ -312,7 +312,7 @@ Partial Public Class UL_MiscTrans_BRV_AddRO
             Else
                 Dim StrMsg As String
 
-                StrMsg = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & StrDefFocus & "', 'Alert',true,'" & StrDefEvent & "','" & StrBtnType & "','" & StrMsgFC & "');"
+                StrMsg = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrDefFocus & "', 'Alert',true,'" & StrDefEvent & "','" & StrBtnType & "','" & HttpUtility.JavaScriptStringEncode(StrMsgFC) & "');"
 
                 If AfterTbAction = True And fnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
                     Dim ScrType As String
