@@ -288,8 +288,8 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
                 Exit Function
             End If
 
-            StrMsg = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & _
-                    StrBtnType & "', 'Alert',true,'" & StrYes & "','" & StrNo & "','" & StrCancel & "');"
+            StrMsg = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & _
+                    StrBtnType & "', 'Alert',true,'" & StrYes & "','" & StrNo & "','" & HttpUtility.JavaScriptStringEncode(StrCancel) & "');"
             If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
                 ' The screen type comes from ViewState first, then "Y" if there is a child page,
                 ' otherwise "N".
