@@ -32,4 +32,16 @@ Public Class MiscTransBRVAddROTests
         site.OpenRecord("TXTFASTxnID", id)
         Assert.Equal(renamed, site.Field("lblfilename"))
     End Sub
+
+    <Fact>
+    Public Sub ApprovesTheVoucherOnceAndKeepsTheApproveAction()
+        Dim site As New Site
+        site.OpenFromMenu("Bank Receipt Voucher with Office Note")
+        Dim id = site.AddRecord(New Dictionary(Of String, String) From {
+            {"CBOInstrTypCd", "CHQ"}, {"TTNChequeNo", "4457"}, {"CBOTxnType", "D"}, {"TXTAcctID", "AC9"}, {"TTNDrAmt", "8"}})
+        site.OpenRecord("TXTFASTxnID", id, "U")
+        site.Toolbar("A")
+        Assert.Equal("Record " & id & " authorised.", site.Message())
+        Assert.Equal("A", site.Field("ToolTxt"))
+    End Sub
 End Class
