@@ -262,7 +262,7 @@ Partial Public Class UL_GLEnquiryFT_Add
                         StrDefEvent = "ok"
                         StrDefFocus = "ok"
                     Case "C", "A", "E"
-                        If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) Then
+                        If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", " Do You Want to Continue? ")
                             StrBtnType = "yesno"
                             StrDefEvent = "yes"
@@ -280,7 +280,7 @@ Partial Public Class UL_GLEnquiryFT_Add
             Else
                 'Script to call the showmsg box condition
                 StrScript = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & HttpUtility.JavaScriptStringEncode(StrBtnType) & "', 'Alert',true,'" & HttpUtility.JavaScriptStringEncode(StrDefEvent) & "','" & HttpUtility.JavaScriptStringEncode(StrDefFocus) & "');"
-                If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+                If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                     Dim StrScrType As String
                     If Me.ViewState.Item("ScrType") <> Nothing Then
                         StrScrType = Me.ViewState.Item("ScrType")
@@ -292,7 +292,7 @@ Partial Public Class UL_GLEnquiryFT_Add
                     Me.HdnScrType.Value = Trim(StrScrType)
                     StrScript += "FnAfterTBaction('" & Trim(StrScrType) & "');"
                 Else
-                    If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+                    If FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                         ToolTxt.Value = Me.ViewState.Item("PreTBAction")
                         Dim StrScrType As String
                         If Me.ViewState.Item("ScrType") <> Nothing Then
