@@ -244,7 +244,7 @@ Partial Public Class UL_MiscTrans_Add_BPV
                 FnRetriveFromDs()
                 Exit Function
             Else
-                StrMsgScript = "<SCRIPT language='javascript'>" + "FnDispMsg('" & StrRtnErrMsg & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefEvent & "','" & StrDefFocus & "','" & StrTB_Btn & "');"
+                StrMsgScript = "<SCRIPT language='javascript'>" + "FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefEvent & "','" & StrDefFocus & "','" & HttpUtility.JavaScriptStringEncode(StrTB_Btn) & "');"
                 If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
                     If ViewState("ScrType") <> Nothing Then
                         StrScrType = CType(ViewState("ScrType"), String)
