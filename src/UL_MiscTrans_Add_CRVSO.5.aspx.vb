@@ -421,7 +421,7 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
                 FnRetriveFromDs()
 
             Else
-                StrShowErr = "<SCRIPT language='javascript'>FnDispMsg('" + StrRtnErrMsg + "','','','" + StrBtnType + "', 'Alert',true,'" + StrDefEvent + "','" + StrDefFocus + "','" & StrMsgTitle & "');"
+                StrShowErr = "<SCRIPT language='javascript'>FnDispMsg('" + HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) + "','','','" + StrBtnType + "', 'Alert',true,'" + StrDefEvent + "','" + StrDefFocus + "','" & HttpUtility.JavaScriptStringEncode(StrMsgTitle) & "');"
 
                 If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
                     If Me.ViewState("ScrType") <> Nothing Then
