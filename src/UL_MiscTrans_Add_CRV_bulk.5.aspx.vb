@@ -303,7 +303,7 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                 FnRetriveFromDs()
             Else
 
-                DispString = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefEvent & "','" & StrDefFocus & "','" & StrTBParam & "');"
+                DispString = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefEvent & "','" & StrDefFocus & "','" & HttpUtility.JavaScriptStringEncode(StrTBParam) & "');"
                 ' After a toolbar action with a Process message, the client toolbar callback is
                 ' added with the screen type.
                 If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
