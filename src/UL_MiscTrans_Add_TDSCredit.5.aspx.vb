@@ -335,7 +335,7 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                 FnRetriveFromDs()
             Else
 
-                StrMsgFnTag = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefEvent & "','" & StrDefFocus & "','" & ErrString & "');"
+                StrMsgFnTag = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefEvent & "','" & StrDefFocus & "','" & HttpUtility.JavaScriptStringEncode(ErrString) & "');"
                 ' A Process message after a toolbar action takes this branch even when Validations
                 ' nodes are also present.
                 If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
