@@ -525,7 +525,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
                             ' For a "Process" message on a screen that has a child page, the
                             ' current tag is kept and the previous action is forced to modify
                             ' ("M") before the revert below.
-                            If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                            If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                                 If blnHasChildPage Then
                                     'this flag for checking whether current tabaction is new/modify or not
                                     ViewState("OprtnTagTemp") = FnRtnColValue("evOprtnTag")

@@ -103,7 +103,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
                         DefFocus = "ok"
 
                     Case "C", "A"
-                        blnRetVal = FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions"))
+                        blnRetVal = FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions"))
                         If blnRetVal = True Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", " Do You Want to Continue? ")
                             StrBtnType = "yesno"
@@ -120,7 +120,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
 
             strValueToTb = "<SCRIPT language='javascript'>FnDispMsg('" & System.Web.HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & System.Web.HttpUtility.JavaScriptStringEncode(StrBtnType) & "', 'Alert',true,'" & System.Web.HttpUtility.JavaScriptStringEncode(StrDefEvent) & "','" & System.Web.HttpUtility.JavaScriptStringEncode(DefFocus) & "');"
 
-            If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
+            If AfterTbAction = True And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) = True Then
                 If ViewState("ScrType") <> Nothing Then
                     resource = CType(ViewState("ScrType"), String)
                 Else
@@ -133,7 +133,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
                 HdnScrType.Value = Trim(resource)
                 strValueToTb = strValueToTb & "FnAfterTBaction('" & System.Web.HttpUtility.JavaScriptStringEncode(Trim(resource)) & "');"
             Else
-                If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) = True Then
+                If FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) = True Then
                     ToolTxt.Value = CType(ViewState("PreTBAction"), String)
                     If ViewState("ScrType") <> Nothing Then
                         resource = CType(ViewState("ScrType"), String)
