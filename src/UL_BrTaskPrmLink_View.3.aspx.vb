@@ -135,7 +135,7 @@ Partial Public Class UL_BrTaskPrmLink_View
                     If ToolTxt.Value = "C" Then
                         ' Cancelling a "C" action whose message is a Process message on a page
                         ' with a child page keeps the current operation tag and falls back to "M".
-                        If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) = True Then
+                        If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) = True Then
                             If blnHasChildPage = True Then
                                 ViewState("OprtnTagTemp") = FnRtnColValue("evOprtnTag")
                                 ViewState("PreTBAction") = "M"

@@ -83,7 +83,7 @@ Namespace WELNONO
                         Case "C", "A"   'C-continuous, A-NEXT ID
                             Dim blnHasBRException As Boolean
                             'HasBRException --> the flag determines whether there is Business Rule Exceptions assigned into the messages or not
-                            blnHasBRException = FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions"))
+                            blnHasBRException = FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions"))
                             If blnHasBRException = True Then
                                 'This code is added for showing YesNO condition for BR Exceptions msg
                                 StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", " Do You Want to Continue? ")
@@ -104,7 +104,7 @@ Namespace WELNONO
                 Else
                     Dim ScriptQurStr As String
                     ScriptQurStr = "<SCRIPT language='javascript'>FnDispMsg('" & System.Web.HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & System.Web.HttpUtility.JavaScriptStringEncode(BtnType) & "', 'Alert',true,'" & System.Web.HttpUtility.JavaScriptStringEncode(DefEvent) & "','" & System.Web.HttpUtility.JavaScriptStringEncode(DefFocus) & "');"
-                    If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+                    If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                         If Not ViewState("ScrType") = Nothing Then
                             StrScrType = ViewState("ScrType")
                         Else
@@ -116,7 +116,7 @@ Namespace WELNONO
                         End If
                         HdnScrType.Value = Trim(StrScrType)
                         ScriptQurStr = ScriptQurStr & "FnAfterTBaction('" & Trim(StrScrType) & "');"
-                    ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+                    ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                         'Assigning the rollback state for toolbar if there is a validation
                         ToolTxt.Value = ViewState("PreTBAction")
                         'assing name for exist\new mode
