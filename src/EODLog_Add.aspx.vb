@@ -145,7 +145,7 @@ Partial Public Class UL_EODLog_Add
                 'V1.2 End
                 If ToolTxt.Value = "C" Then
                     'V1.4
-                    If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) = True Then
+                    If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) = True Then
                         ' A "Process" message after close, on a page with child pages, keeps the
                         ' current operation tag and makes "M" the action to restore.
                         If blnHasChildPage = True Then

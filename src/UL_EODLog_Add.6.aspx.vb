@@ -67,10 +67,9 @@ Partial Public Class UL_EODLog_Add
                         StrDefEvent = "ok"
                         StrDefFocus = "ok"
                     Case "C", "A"
-                        ' Both the message and the tag name are upper-cased because XPath matching
-                        ' is case-sensitive. This makes the BRExceptions check independent of the
-                        ' tag's casing.
-                        Dim IsValidation As Boolean = FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions"))
+                        ' XPath matching is case-sensitive; the message's type nodes are upper case,
+                        ' as the OM writes them.
+                        Dim IsValidation As Boolean = FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions"))
                         If IsValidation = True Then
                             ' A business-rule exception on C or A becomes a yes/no prompt, with
                             ' focus on "no" so that Enter does not confirm by default.
@@ -98,7 +97,7 @@ Partial Public Class UL_EODLog_Add
             ' After a toolbar action that returned a Process message, the screen type comes from
             ' ViewState first. If ViewState has none, it is "Y" for pages with a child page and
             ' "N" otherwise. HdnScrType carries the same value back on the next postback.
-            If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
+            If AfterTbAction = True And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) = True Then
                 'If Strtype like NEW-CLICK AND PAGE HAS NO CHILDPAGE THEN
                 If ViewState("ScrType") <> Nothing Then
                     strScrType = ViewState("ScrType")
@@ -112,7 +111,7 @@ Partial Public Class UL_EODLog_Add
                 HdnScrType.Value = Trim(strScrType)
                 StrScript = StrScript & "FnAfterTBaction('" & Trim(strScrType) & "');"
 
-            ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) = True Then
+            ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) = True Then
                 ' On a validation failure the toolbar is rebuilt for the action that preceded the
                 ' failed one.
                 ToolTxt.Value = ViewState("PreTBAction")
