@@ -215,7 +215,7 @@ Partial Public Class UL_MiscTrans_Add_BPV
                         StrDefEvent = "ok"
                         StrDefFocus = "ok"
                     Case "C", "A", "E" 'Create,Authorize,execute
-                        blnMsgTag = FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions"))
+                        blnMsgTag = FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions"))
                         If blnMsgTag Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             StrBtnType = "yesno"
@@ -245,7 +245,7 @@ Partial Public Class UL_MiscTrans_Add_BPV
                 Exit Function
             Else
                 StrMsgScript = "<SCRIPT language='javascript'>" + "FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefEvent & "','" & StrDefFocus & "','" & HttpUtility.JavaScriptStringEncode(StrTB_Btn) & "');"
-                If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
+                If AfterTbAction = True And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) = True Then
                     If ViewState("ScrType") <> Nothing Then
                         StrScrType = CType(ViewState("ScrType"), String)
                     Else
@@ -258,7 +258,7 @@ Partial Public Class UL_MiscTrans_Add_BPV
                     HdnScrType.Value = Trim(StrScrType)
                     StrMsgScript += "FnAfterTBaction('" & Trim(StrScrType) & "');"
                 Else
-                    If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) = True Then
+                    If FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) = True Then
                         ToolTxt.Value = CType(ViewState("PreTBAction"), String)
                         If ViewState("ScrType") <> Nothing Then
                             StrScrType = CType(ViewState("ScrType"), String)
