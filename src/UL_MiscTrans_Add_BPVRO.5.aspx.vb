@@ -218,7 +218,7 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                         StrDefFocus = "ok"
                         StrDefEvent = "ok"
                     Case "C", "A", "E" 'All Add Actions
-                        If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) Then
+                        If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             StrBtnType = "yesno"
                             StrDefFocus = "yes"
@@ -246,7 +246,7 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
             Else
                 Dim StrErrMsg As String = "<SCRIPT language='javascript'>" & _
                          "FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & HttpUtility.JavaScriptStringEncode(OsStrMsg) & "');"
-                If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+                If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                     If Me.ViewState("ScrType") <> Nothing Then
                         StrTBAction = Me.ViewState("ScrType")
                     Else
@@ -258,7 +258,7 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                     End If
                     HdnScrType.Value = Trim(StrTBAction)
                     StrErrMsg &= "FnAfterTBaction('" & Trim(StrTBAction) & "');"
-                ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+                ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                     ToolTxt.Value = Me.ViewState("PreTBAction")
                     If Me.ViewState("ScrType") <> Nothing Then
                         StrTBAction = Me.ViewState("ScrType")
