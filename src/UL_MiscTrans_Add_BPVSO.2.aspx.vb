@@ -532,10 +532,10 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
         Try
             errMsgVal = HdnErrMsgvalue.Value
             ' A "Y" reply is honoured only when the stored message contains the BRExceptions type.
-            ' The comparison ignores case because both sides are upper-cased. The operation tag
+            ' The type nodes are upper case, as the OM writes them. The operation tag
             ' goes back to the action before the toolbar, and the action runs again with override
             ' allowed. The hidden value is cleared so a later postback does not override again.
-            If errMsgVal = "Y" And FnIsMsgTypeExist(UCase(Me.ViewState("StrRtnErrMsg")), UCase("BRExceptions")) Then
+            If errMsgVal = "Y" And FnIsMsgTypeExist(Me.ViewState("StrRtnErrMsg"), UCase("BRExceptions")) Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
                 FnToolbarActions(ToolTxt.Value.Trim, True)
@@ -575,7 +575,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                 ' For a Process message on "C", an "N" reply cancels. Otherwise, when a child page
                 ' exists, the operation tag is kept and the action falls back to "M".
                 If ToolTxt.Value = "C" Then
-                    If FnIsMsgTypeExist(UCase(Me.ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                    If FnIsMsgTypeExist(Me.ViewState("StrRtnErrMsg"), UCase("Process")) Then
                         If errMsgVal = "N" Then
                             boolEXitFun = True
                         ElseIf blnHasChildPage Then

@@ -230,7 +230,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                         StrDefEvent = "ok"
 
                     Case "C", "A", "E"
-                        If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) = True Then
+                        If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) = True Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             StrBtnType = "yesno"
                             StrDefFocus = "yes"
@@ -263,7 +263,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                 Call FnRetriveFromDs()
             Else
                 StrScript = "<SCRIPT language='javascript'>" & "FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & HttpUtility.JavaScriptStringEncode(StrBtnType) & "', 'Alert',true,'" & HttpUtility.JavaScriptStringEncode(StrDefFocus) & "','" & HttpUtility.JavaScriptStringEncode(StrDefEvent) & "','" & HttpUtility.JavaScriptStringEncode(StrCustomMsg) & "');"
-                If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+                If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                     If ViewState("ScrType") <> Nothing Then
                         StrToolAct = ViewState("ScrType")
                     ElseIf blnHasChildPage = True Then
@@ -273,7 +273,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                     End If
                     HdnScrType.Value = Trim(StrToolAct)
                     StrScript = StrScript + "FnAfterTBaction('" + HttpUtility.JavaScriptStringEncode(Trim(StrToolAct)) + "');"
-                ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+                ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                     ToolTxt.Value = ViewState("PreTBAction")
                     If ViewState("ScrType") <> Nothing Then
                         StrToolAct = ViewState("ScrType")
