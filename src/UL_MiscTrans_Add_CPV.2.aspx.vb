@@ -17,7 +17,7 @@ Partial Public Class UL_MiscTrans_Add_CPV
         Try
             Dim BlnDoPostBack As Boolean = False
             Dim StrHdnValue As String = Me.HdnErrMsgvalue.Value
-            If StrHdnValue = "Y" And FnIsMsgTypeExist(UCase(Me.ViewState("StrRtnErrMsg")), UCase("BRExceptions")) = True Then
+            If StrHdnValue = "Y" And FnIsMsgTypeExist(Me.ViewState("StrRtnErrMsg"), UCase("BRExceptions")) = True Then
                 Me.blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", Me.ViewState("PreTBAction"), False)
                 Call FnToolbarActions(Me.ToolTxt.Value.Trim, True)
@@ -46,7 +46,7 @@ Partial Public Class UL_MiscTrans_Add_CPV
                     End Select
                 End If
                 If Me.ViewState("IsFromEvent") <> "True" Then
-                    If ToolTxt.Value = "C" AndAlso FnIsMsgTypeExist(UCase(Me.ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                    If ToolTxt.Value = "C" AndAlso FnIsMsgTypeExist(Me.ViewState("StrRtnErrMsg"), UCase("Process")) Then
                         If StrHdnValue = "N" Then
                             BlnDoPostBack = True
                         Else

@@ -232,7 +232,7 @@ Partial Public Class UL_MiscTrans_Add_CPV
                         StrCancelDefault = "ok"
                         StrDefFocus = "ok"
                     Case "C", "A", "E"
-                        If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) = True Then
+                        If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) = True Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             StrBtnType = "yesno"
                             StrCancelDefault = "yes"
@@ -263,7 +263,7 @@ Partial Public Class UL_MiscTrans_Add_CPV
                                "FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrCancelDefault & "','" & StrDefFocus & "','" & HttpUtility.JavaScriptStringEncode(strTemp) & "');"
             End If
             Dim ScrType As String
-            If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
+            If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) = True Then
                 If Me.ViewState("ScrType") <> Nothing Then
                     ScrType = Me.ViewState("ScrType")
                 ElseIf blnHasChildPage = True Then
@@ -273,7 +273,7 @@ Partial Public Class UL_MiscTrans_Add_CPV
                 End If
                 HdnScrType.Value = Trim(ScrType)
                 strScript += "FnAfterTBaction('" & Trim(ScrType) & "');"
-            ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) = True Then
+            ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) = True Then
                 ToolTxt.Value = Me.ViewState("PreTBAction")
                 If Me.ViewState("ScrType") <> Nothing Then
                     ScrType = Me.ViewState("ScrType")
