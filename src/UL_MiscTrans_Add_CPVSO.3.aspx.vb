@@ -28,7 +28,7 @@ Partial Class UL_MiscTrans_Add_CPVSO
             blnProcOnAdd = False
             Prevaction = HdnErrMsgvalue.Value
 
-            If Prevaction = "Y" And FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions")) Then
+            If Prevaction = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
                 FnToolbarActions(ToolTxt.Value.Trim, True)
@@ -65,7 +65,7 @@ Partial Class UL_MiscTrans_Add_CPVSO
 
                         'If Message type process pops up for confirmation of saving for not 
                         If ToolTxt.Value = "C" Then
-                            If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                            If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                                 If Prevaction = "N" Then
                                     blnProcOnAdd = True
                                 Else

@@ -257,7 +257,7 @@ Partial Public Class UL_MiscTrans_Add_CPVSO
                         StrDefFocus = "ok"
                         StrDefEvent = "ok"
                     Case "C", "A", "E"
-                        Value = FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions"))
+                        Value = FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions"))
                         If Value = True Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             StrBtnType = "yesno"
@@ -286,7 +286,7 @@ Partial Public Class UL_MiscTrans_Add_CPVSO
                 FnRetriveFromDs()
             Else
                 ScrTag = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" + HttpUtility.JavaScriptStringEncode(StrCallBackTrxId) + "');"
-                If (AfterTbAction) And (FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process"))) Then
+                If (AfterTbAction) And (FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process"))) Then
                     If Not Me.ViewState("ScrType") = Nothing Then
                         ScrType = CStr(Me.ViewState("ScrType"))
                     Else
@@ -299,7 +299,7 @@ Partial Public Class UL_MiscTrans_Add_CPVSO
                     HdnScrType.Value = Trim(ScrType)
                     ScrTag = ScrTag + "FnAfterTBaction('" & Trim(ScrType) & "');"
                 Else
-                    If (FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations"))) Then
+                    If (FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations"))) Then
                         ToolTxt.Value = CStr(Me.ViewState("PreTBAction"))
                         If Not Me.ViewState("ScrType") = Nothing Then
                             ScrType = CStr(Me.ViewState("ScrType"))
