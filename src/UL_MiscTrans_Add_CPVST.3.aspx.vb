@@ -21,7 +21,7 @@ Partial Public Class UL_MiscTrans_Add_CPVST
         Try
             blnCancel = False
             strHdnVal = HdnErrMsgvalue.Value
-            If strHdnVal = "Y" And Me.FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions")) Then
+            If strHdnVal = "Y" And Me.FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", Me.ViewState("PreTBAction"), False)
                 FnToolbarActions(ToolTxt.Value.Trim, True)
@@ -52,7 +52,7 @@ Partial Public Class UL_MiscTrans_Add_CPVST
                 End If
 
                 If Me.ViewState("IsFromEvent") <> "True" Then
-                    If ToolTxt.Value = "C" AndAlso Me.FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                    If ToolTxt.Value = "C" AndAlso Me.FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                         If strHdnVal = "N" Then
                             blnCancel = True
                         ElseIf blnHasChildPage Then

@@ -204,8 +204,8 @@ Partial Public Class UL_MiscTrans_Add_CPVST
     End Function
 
     ''' <summary>
-    ''' True when the ERRMSG root has at least one child named MsgType. Callers uppercase both
-    ''' arguments, so the match ignores case. A missing ERRMSG root throws. When the count is zero,
+    ''' True when the ERRMSG root has at least one child named MsgType. The type nodes are
+    ''' upper case, as the OM writes them, and callers upper-case MsgType. A missing ERRMSG root throws. When the count is zero,
     ''' the function returns False by default.
     ''' </summary>
     Private Function FnIsMsgTypeExist(ByVal StrXML As String, ByVal MsgType As String) As Boolean
@@ -274,7 +274,7 @@ Partial Public Class UL_MiscTrans_Add_CPVST
                         Dim _IsBRExceptionExist As Boolean
                         ' Business-rule exceptions become a yes/no confirmation, with resource
                         ' P038 appended to the message.
-                        _IsBRExceptionExist = FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions"))
+                        _IsBRExceptionExist = FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions"))
                         If _IsBRExceptionExist Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTDLL.FNReadResource("P038", strlang, "MSG"))
                             StrErrTyp = "yesno"
@@ -313,7 +313,7 @@ Partial Public Class UL_MiscTrans_Add_CPVST
                 ' After a toolbar action that returns a Process message, the client hook gets the
                 ' screen type. That type is taken from ViewState, or else "Y" or "N" depending on
                 ' whether there is a child page.
-                If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+                If AfterTbAction = True And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                     If Not Me.ViewState.Item("ScrType") = Nothing Then
                         strTB = Me.ViewState.Item("ScrType")
                     Else
@@ -328,7 +328,7 @@ Partial Public Class UL_MiscTrans_Add_CPVST
                 Else
                     ' A validation message restores the previous toolbar action and rebuilds the
                     ' toolbar for the same screen type.
-                    If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+                    If FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                         ToolTxt.Value = Me.ViewState.Item("PreTBAction")
                         If Not Me.ViewState.Item("ScrType") = Nothing Then
                             strTB = Me.ViewState.Item("ScrType")
