@@ -12,7 +12,7 @@ Partial Public Class UL_MiscTrans_Add_CRV
         Try
             Dim blnRetVal As Boolean = False
             Dim strErrVal As String = HdnErrMsgvalue.Value
-            If strErrVal = "Y" And FnIsMsgTypeExist(UCase(ViewState.Item("StrRtnErrMsg")), UCase("BRExceptions")) Then
+            If strErrVal = "Y" And FnIsMsgTypeExist(ViewState.Item("StrRtnErrMsg"), UCase("BRExceptions")) Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", CStr(ViewState("PreTBAction")), False)
                 FnToolbarActions(ToolTxt.Value.Trim, True)
@@ -43,7 +43,7 @@ Partial Public Class UL_MiscTrans_Add_CRV
                 End If
                 If ViewState("IsFromEvent") <> "True" Then
                     If ToolTxt.Value = "C" Then
-                        If FnIsMsgTypeExist(UCase(ViewState.Item("StrRtnErrMsg")), UCase("Process")) Then
+                        If FnIsMsgTypeExist(ViewState.Item("StrRtnErrMsg"), UCase("Process")) Then
                             If strErrVal = "N" Then
                                 blnRetVal = True
                             Else
