@@ -15,7 +15,7 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
         Try
             Dim blnHasProcess As Boolean = False
             Dim strBtnClick As String = HdnErrMsgvalue.Value
-            If strBtnClick = "Y" And FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions")) Then
+            If strBtnClick = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
                 FnToolbarActions(ToolTxt.Value.Trim(), True)
@@ -46,7 +46,7 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
                 End If
                 If ViewState("IsFromEvent") <> "True" Then
                     If ToolTxt.Value = "C" Then
-                        If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                        If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                             If strBtnClick = "N" Then
                                 blnHasProcess = True
                             Else

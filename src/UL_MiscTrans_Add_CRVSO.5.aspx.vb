@@ -386,7 +386,7 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
                         StrDefFocus = "ok"
 
                     Case "C", "A", "E" 'Confirm, Authorise, Enquiry
-                        blnIsMsgTypeExist = FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions"))  'BR Exceptions is a new Message
+                        blnIsMsgTypeExist = FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions"))  'BR Exceptions is a new Message
                         If blnIsMsgTypeExist Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             StrBtnType = "yesno"
@@ -423,7 +423,7 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
             Else
                 StrShowErr = "<SCRIPT language='javascript'>FnDispMsg('" + HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) + "','','','" + StrBtnType + "', 'Alert',true,'" + StrDefEvent + "','" + StrDefFocus + "','" & HttpUtility.JavaScriptStringEncode(StrMsgTitle) & "');"
 
-                If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+                If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                     If Me.ViewState("ScrType") <> Nothing Then
                         StrScrTyp = Me.ViewState("ScrType")
                     Else
@@ -436,7 +436,7 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
                     HdnScrType.Value = Trim(StrScrTyp)
                     StrShowErr = StrShowErr + "FnAfterTBaction('" + Trim(StrScrTyp) + "');"
                 Else
-                    If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+                    If FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                         ToolTxt.Value = Me.ViewState("PreTBAction")
                         If Me.ViewState("ScrType") <> Nothing Then
                             StrScrTyp = Me.ViewState("ScrType")
