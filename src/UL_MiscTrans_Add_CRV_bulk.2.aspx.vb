@@ -34,7 +34,7 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
         Try
             blnCancel = False
             StrErrVal = HdnErrMsgvalue.Value
-            If StrErrVal = "Y" And FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions")) Then
+            If StrErrVal = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
                 FnToolbarActions(ToolTxt.Value.Trim(), True)
@@ -63,7 +63,7 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                 End If
                 If ViewState("IsFromEvent") <> "True" Then
                     If ToolTxt.Value = "C" Then
-                        If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                        If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                             If StrErrVal = "N" Then
                                 blnCancel = True
                             ElseIf blnHasChildPage Then

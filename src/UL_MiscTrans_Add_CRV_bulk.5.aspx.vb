@@ -269,10 +269,10 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                         StrDefEvent = "ok"
                         StrDefFocus = "ok"
                     Case "C", "A", "E"
-                        ' Both strings are upper-cased, so the tag name matches in any case. A
+                        ' The type nodes are upper case, as the OM writes them. A
                         ' BRExceptions entry turns the message into a yes/no prompt with resource
                         ' P038 appended, default event yes and focus on no.
-                        If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) Then
+                        If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             StrBtnType = "yesno"
                             StrDefEvent = "yes"
@@ -306,7 +306,7 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                 DispString = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefEvent & "','" & StrDefFocus & "','" & HttpUtility.JavaScriptStringEncode(StrTBParam) & "');"
                 ' After a toolbar action with a Process message, the client toolbar callback is
                 ' added with the screen type.
-                If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+                If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                     Dim scrTypeValue As String
                     ' ScrType from ViewState wins. Without it the type is Y when a child page
                     ' exists, else N.
@@ -320,7 +320,7 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
 
                     HdnScrType.Value = Trim(scrTypeValue)
                     DispString = DispString & "FnAfterTBaction('" & Trim(scrTypeValue) & "');"
-                ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+                ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                     ' On a validation message the toolbar action is put back to the one saved
                     ' before this action, then the toolbar is rebuilt for the screen type.
                     ToolTxt.Value = Me.ViewState("PreTBAction")
