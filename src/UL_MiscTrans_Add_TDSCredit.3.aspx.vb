@@ -54,7 +54,7 @@ Partial Class UL_MiscTrans_Add_TDSCredit
         Try
             BlnActionsComplete = False
             ProcGetStatus = HdnErrMsgvalue.Value
-            If ProcGetStatus = "Y" And FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions")) Then
+            If ProcGetStatus = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
                 FnToolbarActions(ToolTxt.Value.Trim, True)
@@ -91,7 +91,7 @@ Partial Class UL_MiscTrans_Add_TDSCredit
                 If ViewState("IsFromEvent") <> "True" Then
 
                     If ToolTxt.Value = "C" Then
-                        If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                        If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                             If ProcGetStatus = "N" Then
                                 BlnActionsComplete = True
                             Else

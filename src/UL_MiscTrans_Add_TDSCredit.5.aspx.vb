@@ -239,7 +239,7 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
             XDoc.XmlResolver = Nothing
             XDoc.LoadXml(StrXML)
             RootNode = XDoc.SelectSingleNode("ERRMSG")
-            ' Callers upper-case both the XML and MsgType, so tag matching ignores case. The path
+            ' The type nodes are upper case, as the OM writes them, and callers upper-case MsgType. The path
             ' is relative to ERRMSG, so only direct children count. A document without an ERRMSG
             ' root throws.
             Count = RootNode.SelectNodes(MsgType).Count
@@ -293,7 +293,7 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                         StrDefFocus = "ok"
                     Case "C", "A", "E"
                         'Error & Exceptpions Possible only when mouse leaves the cell and onlck/onfurl or onchange event will call so only focus on correct field is imp
-                        BlnDisp = FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions"))
+                        BlnDisp = FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions"))
                         If BlnDisp = True Then
                             ' On BRExceptions the confirmation text P038 is appended to the
                             ' message and the box turns yes/no, with Yes as the default event and
@@ -338,7 +338,7 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                 StrMsgFnTag = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefEvent & "','" & StrDefFocus & "','" & HttpUtility.JavaScriptStringEncode(ErrString) & "');"
                 ' A Process message after a toolbar action takes this branch even when Validations
                 ' nodes are also present.
-                If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+                If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                     ' Screen type comes first from ViewState, then "Y" for a page with a child
                     ' page, else "N".
                     If ViewState("ScrType") <> Nothing Then
@@ -351,7 +351,7 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                     HdnScrType.Value = Trim(ScrType)
                     StrMsgFnTag = StrMsgFnTag & "FnAfterTBaction('" & Trim(ScrType) & "');"
 
-                ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+                ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                     ' Validations put the toolbar back to the action held before the failed one,
                     ' then the toolbar is rebuilt for that screen type.
                     ToolTxt.Value = ViewState("PreTBAction")
