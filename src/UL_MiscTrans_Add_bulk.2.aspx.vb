@@ -69,7 +69,7 @@ Partial Class UL_MiscTrans_Add_bulk
             Dim blnRetainPBActionChanges As Boolean = False
             Dim strValue As String
             strValue = HdnErrMsgvalue.Value
-            If strValue = "Y" And FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions")) = True Then
+            If strValue = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) = True Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
                 FnToolbarActions(ToolTxt.Value.Trim, True)
@@ -101,7 +101,7 @@ Partial Class UL_MiscTrans_Add_bulk
                 End If
                 If ViewState("IsFromEvent") <> "True" Then
                     If ToolTxt.Value = "C" Then
-                        If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                        If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                             If strValue = "N" Then
                                 blnRetainPBActionChanges = True
                             Else

@@ -251,7 +251,7 @@ Partial Public Class UL_MiscTrans_Add_bulk
                         StrDefEvent = "ok"
                         StrDefFocus = "ok"
                     Case "C", "A", "E" '-- Determine the message type
-                        If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) = True Then
+                        If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) = True Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             StrBtnType = "yesno"
                             StrDefEvent = "yes"
@@ -279,7 +279,7 @@ Partial Public Class UL_MiscTrans_Add_bulk
                 FnRetriveFromDs()
             Else
                 strscript = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefEvent & "','" & StrDefFocus & "','" & HttpUtility.JavaScriptStringEncode(StrStartMsg) & "');"
-                If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
+                If AfterTbAction = True And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) = True Then
                     Dim StrScrType As String
                     If ViewState("ScrType") <> Nothing Then
                         StrScrType = ViewState("ScrType")
@@ -293,7 +293,7 @@ Partial Public Class UL_MiscTrans_Add_bulk
 
                     HdnScrType.Value = Trim(StrScrType)
                     strscript = strscript & "FnAfterTBaction('" & Trim(StrScrType) & "');"
-                ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) = True Then
+                ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) = True Then
                     ToolTxt.Value = ViewState("PreTBAction")
                     Dim StrScrType As String
                     If ViewState("ScrType") <> Nothing Then
