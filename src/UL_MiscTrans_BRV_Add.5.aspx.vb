@@ -251,7 +251,7 @@ Partial Public Class UL_MiscTrans_BRV_Add
                     Case "F", "V", "D", "N", "M", "R", "H", "G", "U", "PB", "Z", "AP", "P"
                         Btntype = "ok" : Def_Focus = "ok" : Box_Action = "ok"
                     Case "C", "A", "E"
-                        blnIsExcep = FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions"))
+                        blnIsExcep = FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions"))
                         If blnIsExcep Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             Btntype = "yesno" : Def_Focus = "yes" : Box_Action = "no"
@@ -275,7 +275,7 @@ Partial Public Class UL_MiscTrans_BRV_Add
                 Dim strScript As String
                 strScript = "<SCRIPT language='javascript'>FnDispMsg('" + System.Web.HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) + "','','','" + System.Web.HttpUtility.JavaScriptStringEncode(Btntype) + "', 'Alert',true,'" + System.Web.HttpUtility.JavaScriptStringEncode(Def_Focus) + "','" + System.Web.HttpUtility.JavaScriptStringEncode(Box_Action) + "','" + System.Web.HttpUtility.JavaScriptStringEncode(StrChildPageConfirmation) + "');"
 
-                If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+                If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
 
                     If Me.ViewState("ScrType") <> Nothing Then
                         StrTBAction = Me.ViewState("ScrType")
@@ -288,7 +288,7 @@ Partial Public Class UL_MiscTrans_BRV_Add
                     HdnScrType.Value = Trim(StrTBAction)
 
                     strScript += "FnAfterTBaction('" & Trim(StrTBAction) & "');"
-                ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+                ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                     ToolTxt.Value = Me.ViewState("PreTBAction")
                     If Me.ViewState("ScrType") <> Nothing Then
                         StrTBAction = Me.ViewState("ScrType")
