@@ -196,7 +196,7 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
             Dim Xdoc As New System.Xml.XmlDocument
             Xdoc.LoadXml(StrXML)
             Xmlnod = Xdoc.SelectSingleNode("ERRMSG")
-            ' XPath names are case-sensitive, so callers upper-case both the XML and the type.
+            ' XPath names are case-sensitive; the message's type nodes are upper case, so callers upper-case the type only.
             ' Returns False when no node of that type exists under ERRMSG.
             Count = Xmlnod.SelectNodes(MsgType).Count
             If Count > 0 Then FnIsMsgTypeExist = True
@@ -251,7 +251,7 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
 
                         ' For create, amend or edit actions that return business-rule exceptions,
                         ' the P038 text is added to the message and a yes/no choice is offered.
-                        If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) Then
+                        If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             StrBtnType = "yesno"
                             StrYes = "yes"
@@ -290,7 +290,7 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
 
             StrMsg = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & _
                     StrBtnType & "', 'Alert',true,'" & StrYes & "','" & StrNo & "','" & HttpUtility.JavaScriptStringEncode(StrCancel) & "');"
-            If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+            If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                 ' The screen type comes from ViewState first, then "Y" if there is a child page,
                 ' otherwise "N".
                 If Me.ViewState("ScrType") <> Nothing Then
@@ -302,7 +302,7 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
                 End If
                 HdnScrType.Value = Trim(TbAction)
                 StrMsg += "FnAfterTBaction('" & Trim(TbAction) & "');"
-            ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+            ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                 ' After validation messages, the previous toolbar action is restored and the
                 ' toolbar is rebuilt for that screen type.
                 ToolTxt.Value = Me.ViewState("PreTBAction")
