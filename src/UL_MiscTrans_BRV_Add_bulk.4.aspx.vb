@@ -166,7 +166,7 @@ NoFileCntnAdd:
                     Case "F", "V", "D", "N", "M", "R", "H", "G", "U", "PB", "Z", "AP", "P"
                         DefAction = "ok" : DefFoc = "ok" : BtnType = "ok"
                     Case "C", "A", "E" 'FOR COMMIT, AUTHORISE & DELETE
-                        If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) Then
+                        If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             DefAction = "yesno" : DefFoc = "yes" : BtnType = "no"
                         Else
@@ -188,7 +188,7 @@ NoFileCntnAdd:
             End If
             StrScript = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & DefAction & "', 'Alert',true,'" & DefFoc & "','" & BtnType & "','" & HttpUtility.JavaScriptStringEncode(CntnScrType) & "');"
             Dim TBScrType As String '' purpose -To Retriving changed Screen Type Then it setvalue in screen Type hidden field
-            If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+            If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                 If Not (Me.ViewState("ScrType")) = Nothing Then
                     TBScrType = Me.ViewState("ScrType")
                 Else
@@ -200,7 +200,7 @@ NoFileCntnAdd:
                 End If
                 HdnScrType.Value = Trim(TBScrType)
                 StrScript = StrScript + "FnAfterTBaction('" + Trim(TBScrType) + "');"
-            ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+            ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                 ToolTxt.Value = Me.ViewState("PreTBAction")
                 If Not (Me.ViewState("ScrType")) = Nothing Then
                     TBScrType = Me.ViewState("ScrType")

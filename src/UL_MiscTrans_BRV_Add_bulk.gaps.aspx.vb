@@ -350,7 +350,7 @@ Partial Public Class UL_MiscTrans_BRV_Add_bulk
             btnValue = HdnErrMsgvalue.Value
             ' "Y" on a BRExceptions message allows an override. The previous toolbar action is put
             ' back into evOprtnTag and run again.
-            If btnValue = "Y" And FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions")) Then
+            If btnValue = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
                 FnToolbarActions(ToolTxt.Value.Trim, True)
@@ -388,7 +388,7 @@ Partial Public Class UL_MiscTrans_BRV_Add_bulk
                     End If
                     If ViewState("IsFromEvent") <> "True" Then
                         If ToolTxt.Value = "C" Then
-                            If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                            If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                                 ' "N" on a Process message while toolbar is "C" marks the process
                                 ' to be cancelled below.
                                 If btnValue = "N" Then 'to stop process if message is accepted
