@@ -30,7 +30,7 @@ Namespace WELNONO
                 Dim strHdnErrMsgVal As String
 
                 strHdnErrMsgVal = HdnErrMsgvalue.Value
-                If strHdnErrMsgVal = "Y" And FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions")) Then
+                If strHdnErrMsgVal = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) Then
                     blnAllowOverride = True
                     FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
                     FnToolbarActions(ToolTxt.Value.Trim, True)
@@ -68,7 +68,7 @@ Namespace WELNONO
                 If ViewState("IsFromEvent") <> "True" Then
 
                     If ToolTxt.Value = "C" Then
-                        If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                        If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                             If strHdnErrMsgVal = "N" Then
                                 blnRefresh = True
                             Else

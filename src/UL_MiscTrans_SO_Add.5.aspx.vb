@@ -327,7 +327,7 @@ Partial Public Class UL_MiscTrans_SO_Add
                         StrDefEvent = "ok"
                     Case "C", "A", "E"
                         'Step 4 C is for customized messages
-                        If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) = True Then
+                        If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) = True Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             StrBtnType = "yesno"
                             StrDefFocus = "yes"
@@ -359,7 +359,7 @@ Partial Public Class UL_MiscTrans_SO_Add
                 strMsg = "<SCRIPT language='javascript'>" & _
                               "FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & HttpUtility.JavaScriptStringEncode(StrFldLst) & "');"
 
-                If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
+                If AfterTbAction = True And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) = True Then
                     ' A stored ScrType wins. Otherwise the type is "Y" when the page has child
                     ' pages and "N" when it does not.
                     If Not Me.ViewState("ScrType") = Nothing Then
@@ -373,7 +373,7 @@ Partial Public Class UL_MiscTrans_SO_Add
                     End If
                     HdnScrType.Value = Trim(StrNavScrType)
                     strMsg = strMsg & "FnAfterTBaction('" & Trim(StrNavScrType) & "');"
-                ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) = True Then
+                ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) = True Then
                     ' After a validation message, the toolbar action goes back to the one saved
                     ' before the action, and the toolbar is rebuilt.
                     ToolTxt.Value = Me.ViewState("PreTBAction")
