@@ -225,8 +225,8 @@ Partial Public Class UL_ReadyForEOD_Add
             ' Without a resolver, DTDs and external entities in the message are not fetched.
             XmlDoc.XmlResolver = Nothing
             XmlDoc.LoadXml(StrXML)
-            ' The root must be ERRMSG. Only its direct children named MsgType are counted. Callers
-            ' upper-case both the XML and the name, so case does not affect the match.
+            ' The root must be ERRMSG. Only its direct children named MsgType are counted. The type
+            ' nodes are upper case, as the OM writes them, and callers upper-case the name.
             xmlNode = XmlDoc.SelectSingleNode("ERRMSG")
 
             Dim int As Integer = xmlNode.SelectNodes(MsgType).Count
@@ -290,7 +290,7 @@ Partial Public Class UL_ReadyForEOD_Add
                         StrEvent = "ok"
                     Case "C", "A", "E"
                         'TO CHECK WHETHER THERE IS AN EXCEPTION MESSAGE.
-                        blnExists = FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions"))
+                        blnExists = FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions"))
                         If blnExists = True Then
                             ' The question is appended to the existing text, e.g. "Limit
                             ' exceeded." becomes "Limit exceeded. Do You Want to Continue? ".
@@ -319,7 +319,7 @@ Partial Public Class UL_ReadyForEOD_Add
                 ' Only after a toolbar action does a Process message trigger FnAfterTBaction. A
                 ' Validations message instead restores the previous toolbar action and rebuilds
                 ' the toolbar.
-                If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
+                If AfterTbAction = True And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) = True Then
 
                     ' Screen type comes from ViewState when it is set, and otherwise from whether
                     ' the page has a child page: "Y" if it has one, "N" if not.
@@ -335,7 +335,7 @@ Partial Public Class UL_ReadyForEOD_Add
                     HdnScrType.Value = Trim(StrAsgnScrType)        '/***********Trim Added for run problem***************/
 
                     msg += "FnAfterTBaction('" + Trim(StrAsgnScrType) + "');" '/***********Trim Added for run problem***************/
-                ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) = True Then
+                ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) = True Then
                     ToolTxt.Value = ViewState("PreTBAction")
 
                     If ViewState("ScrType") <> Nothing Then
