@@ -139,9 +139,8 @@ Partial Public Class UL_TaskBrLink_Add
                         StrDefEvent = "ok"
                         StrDefFocus = "ok"
                     Case "C", "A"
-                        ' Both the XML and the tag name are upper-cased, so BRExceptions is found
-                        ' whatever its case in the message.
-                        IsIgnoreErrPresent = FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions"))
+                        ' The message's type nodes are upper case, as the OM writes them.
+                        IsIgnoreErrPresent = FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions"))
 
                         If IsIgnoreErrPresent = True Then
                             ' The question is appended to the existing MSGVALUE text, and the user
@@ -169,7 +168,7 @@ Partial Public Class UL_TaskBrLink_Add
 
             ' Process messages take this branch only after a toolbar action; otherwise Validations
             ' messages rebuild the toolbar from the previous action.
-            If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
+            If AfterTbAction = True And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) = True Then
                 ' A missing or empty ScrType falls back to whether this page has a child page.
                 If Me.ViewState("ScrType") <> Nothing Then
                     Mode = Me.ViewState("ScrType")
@@ -183,7 +182,7 @@ Partial Public Class UL_TaskBrLink_Add
                 HdnScrType.Value = Trim(Mode)
                 Script = Script + "FnAfterTBaction('" + Trim(Mode) + "');"
 
-            ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) = True Then
+            ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) = True Then
                 ToolTxt.Value = Me.ViewState("PreTBAction")
                 If Me.ViewState("ScrType") <> Nothing Then
                     Mode = Me.ViewState("ScrType")
