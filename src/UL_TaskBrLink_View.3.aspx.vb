@@ -176,7 +176,7 @@ Partial Public Class UL_TaskBrLink_View
                         ' For a "Process" message on close with a child page, the current
                         ' operation tag is kept in OprtnTagTemp before the previous action is
                         ' forced to "M".
-                        If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                        If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                             If blnHasChildPage = True Then
                                 ViewState("OprtnTagTemp") = FnRtnColValue("evOprtnTag")
                                 ViewState("PreTBAction") = "M"

@@ -202,7 +202,7 @@ Partial Public Class UL_TaskBrLink_View
 
                         'case the action is from record movement
                     Case "C", "A"
-                        If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) Then
+                        If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", " Do You Want to Continue? ")
                             StrMsgBoxBTNS = "yesno"
                             StrMsgBoxDEFFOCUS = "yes"
@@ -219,7 +219,7 @@ Partial Public Class UL_TaskBrLink_View
                 FnRetriveFromDs()
             Else
                 StrScript = "<SCRIPT language='javascript'>FnDispMsg('" + HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) + "','','','" + StrMsgBoxBTNS + "', 'Alert',true,'" + StrMsgBoxDEFFOCUS + "','" + StrMsgBoxDEFEVNT + "');"
-                If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+                If AfterTbAction = True And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                     If ViewState("ScrType") <> Nothing Then
                         strTmpScrType = CType(ViewState("ScrType"), String)
                     Else
@@ -232,7 +232,7 @@ Partial Public Class UL_TaskBrLink_View
                     HdnScrType.Value = Trim(strTmpScrType)
                     StrScript += "FnAfterTBaction('" & Trim(strTmpScrType) & "');"
                 Else
-                    If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+                    If FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                         ToolTxt.Value = ViewState("PreTBAction")
                         If ViewState("ScrType") <> Nothing Then
                             strTmpScrType = CType(ViewState("ScrType"), String)
