@@ -422,7 +422,7 @@ Partial Public Class UL_TaskEntity_Add
                         ' After a failed "C" action carrying a Process message, a page with a
                         ' child page falls back to "M". The current operation tag is kept in
                         ' OprtnTagTemp.
-                        If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                        If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                             'Modified dt. 18.01.2005
                             If blnHasChildPage Then
                                 'Modified dt. 18.01.2005

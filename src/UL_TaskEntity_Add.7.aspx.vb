@@ -111,7 +111,7 @@ Partial Public Class UL_TaskEntity_Add
         End Try
     End Function
     ''' <summary>
-    ''' Callers pass both the XML and the type in upper case, so element names match in upper case.
+    ''' Callers pass the message as it is and the type in upper case, as the OM writes the type nodes.
     ''' If the root is not ERRMSG, RootEle is Nothing and the next line throws. Returns False when
     ''' no node is found.
     ''' </summary>
@@ -163,7 +163,7 @@ Partial Public Class UL_TaskEntity_Add
                     Case "C", "A"
                         ' A business-rule exception on C or A adds a question to the message and
                         ' shows yes/no, with "no" as the default event.
-                        If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) = True Then
+                        If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) = True Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", " Do You Want to Continue? ")
                             StrBtnType = "yesno"
                             StrDefFocus = "yes"
@@ -183,7 +183,7 @@ Partial Public Class UL_TaskEntity_Add
                 ' JavaScript.
                 StrScript = "<SCRIPT language='javascript'>" & _
                 "FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & HttpUtility.JavaScriptStringEncode(StrBtnType) & "', 'Alert',true,'" & HttpUtility.JavaScriptStringEncode(StrDefFocus) & "','" & HttpUtility.JavaScriptStringEncode(StrDefEvent) & "');"
-                If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
+                If AfterTbAction = True And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) = True Then
                     Dim ScrType As String
                     ' Screen type comes from ViewState first, then "Y" if the page has a child
                     ' page, else "N".
@@ -196,7 +196,7 @@ Partial Public Class UL_TaskEntity_Add
                     End If
                     HdnScrType.Value = Trim(ScrType)
                     StrScript += "FnAfterTBaction('" & HttpUtility.JavaScriptStringEncode(Trim(ScrType)) & "');"
-                ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) = True Then
+                ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) = True Then
                     ' On validation messages, the previous toolbar action is put back before the
                     ' toolbar is rebuilt.
                     ToolTxt.Value = ViewState("PreTBAction")
