@@ -125,7 +125,7 @@ Partial Public Class UL_TaskEntity_View
                     Case "C", "A" ''Zero value ,but exceptions so show msgbox with ok,cancel option.
                         '' check exceptions 
 
-                        If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) Then
+                        If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) Then
                             ' Appends the question to the existing message text, e.g. "Limit
                             ' exceeded." becomes "Limit exceeded. Do You Want to Continue? ".
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", " Do You Want to Continue? ")
@@ -153,7 +153,7 @@ Partial Public Class UL_TaskEntity_View
                 strBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "');"
 
             ''If proccess has,then handles firing of pre query and post query actions using FnAfterTBaction javascript function
-            If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+            If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                 ' A screen type kept in ViewState takes precedence; otherwise "Y" is used when the
                 ' page has a child page and "N" when it does not.
                 If Me.ViewState("ScrType") <> Nothing Then ''No need to fire pre and post query actions, if origanal event itself is pre/post query.
@@ -169,7 +169,7 @@ Partial Public Class UL_TaskEntity_View
                 StrRtnScr = StrRtnScr & "FnAfterTBaction('" & Trim(ScrTyp) & "');"
             Else
                 ''If validation has,then prevents all actions after validations.Fires previous tbaction.
-                If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+                If FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                     ' Restores the previous toolbar action so no action after the failed
                     ' validation goes ahead.
                     ToolTxt.Value = Me.ViewState("PreTBAction")  '' fire previous tb action ,in order to prevent all tb actions after validations.

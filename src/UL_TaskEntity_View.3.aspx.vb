@@ -426,7 +426,7 @@ Namespace WELNONO
                         If ToolTxt.Value = "C" Then 'Change
                             ' A process error during Change on a page with a child page keeps the
                             ' current tag and sets the previous action to "M".
-                            If FnIsMsgTypeExist(UCase(Me.ViewState("StrRtnErrMsg")), UCase("Process")) Then 'process error message
+                            If FnIsMsgTypeExist(Me.ViewState("StrRtnErrMsg"), UCase("Process")) Then 'process error message
                                 If blnHasChildPage Then  'The page has child page
                                     Me.ViewState("OprtnTagTemp") = FnRtnColValue("evOprtnTag")
                                     Me.ViewState("PreTBAction") = "M"
