@@ -74,7 +74,7 @@ Partial Class UL_ViewEODStatus_Add
                         StrDefault = "ok"
                     Case "C", "A"
                         Dim blnIsMsgExist As Boolean
-                        blnIsMsgExist = FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions"))
+                        blnIsMsgExist = FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions"))
                         If blnIsMsgExist Then
                             ' Appends the question to the existing MSGVALUE text, so the business
                             ' rule message is shown with a yes/no choice that defaults to no.
@@ -99,7 +99,7 @@ Partial Class UL_ViewEODStatus_Add
 
                 ' Screen type precedence is the ViewState ScrType, then "Y" for a page with a
                 ' child page, then "N".
-                If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+                If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                     Dim sTemp As String
                     If Not Me.ViewState("ScrType") = Nothing Then
                         sTemp = Me.ViewState("ScrType")
@@ -110,7 +110,7 @@ Partial Class UL_ViewEODStatus_Add
                     End If
                     HdnScrType.Value = Trim(sTemp)
                     StrScript = StrScript & "FnAfterTBaction('" & Trim(sTemp) & "');"
-                ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+                ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                     ' Restores the toolbar action that was active before the validation failed, so
                     ' the toolbar is rebuilt for that action.
                     ToolTxt.Value = ViewState("PreTBAction")
