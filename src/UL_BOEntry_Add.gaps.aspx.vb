@@ -227,7 +227,7 @@ Partial Public Class UL_BOEntry_Add
         Dim objRtn As Object
         Dim strScript As String
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             objRtn = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             If objRtn <> "-1" Then
                 Me.ViewState("IsFromEvent") = "True#btnHidden"
