@@ -249,7 +249,7 @@ Partial Public Class UL_GLEnquiryFT_Add
     Private Sub btnHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
         Try
             Dim ObjFuncReturns As Object
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             ObjFuncReturns = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             ' Any value other than "-1" means the event routine needs a message. The control name
             ' is saved after "#" so the response handler can restore focus to it.
