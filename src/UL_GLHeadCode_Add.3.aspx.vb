@@ -286,7 +286,7 @@ Partial Public Class UL_GLHeadCode_Add
         Dim ReturnValue As Object
         Dim StrEventTrap As String
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             ReturnValue = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             ' Any value other than "-1" is an error from the OM task. "True#btnHidden" lets
             ' btnHdnErrMsg_ServerClick send focus back to this control after the message.
