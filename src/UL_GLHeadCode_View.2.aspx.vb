@@ -66,7 +66,7 @@ Partial Public Class UL_GLHeadCode_View
 #Region "Event Level Methods To Get The Field Values and Asssign the Values to Session Variables.And Asssign the Valaues to the FieldType From the Session Varibles"
     Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnHidden.ServerClick
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             Dim ObjTemp As Object = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             If ObjTemp <> "-1" Then
                 ViewState("IsFromEvent") = "True#btnHidden"
