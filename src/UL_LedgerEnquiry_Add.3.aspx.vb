@@ -321,7 +321,7 @@ Partial Public Class UL_LedgerEnquiry_Add : Inherits System.Web.UI.Page
         Dim StrScript As String
 
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
 
             strErrStatus = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             ' Any result other than "-1" shows a message. IsFromEvent records "True" and the
