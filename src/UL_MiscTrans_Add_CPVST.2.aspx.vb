@@ -307,7 +307,7 @@ Partial Public Class UL_MiscTrans_Add_CPVST
 
     Private Sub btnHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             Dim RtnObj As Object
             RtnObj = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             ' "-1" means the event function succeeded. Otherwise the source event is recorded as
