@@ -256,7 +256,7 @@ Partial Public Class UL_MiscTrans_Add_CRV
         Dim objRtn As Object
         Dim strScript As String
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             objRtn = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             ' "-1" means the event functions succeeded. On failure, the raising event is recorded
             ' before the message page is shown.
