@@ -259,7 +259,7 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
         Try
 'assgn ondemand task required in this function under the condition ...proc preserved
 
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             Dim RtnFrmOM
             RtnFrmOM = FnUIEventRtnFuncs("btnHidden", "ServerClick")
         ' Only "-1" counts as success. IsFromEvent records which control raised the message.
