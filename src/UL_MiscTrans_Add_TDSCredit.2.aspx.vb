@@ -314,7 +314,7 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
     Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
 
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             Dim objOMRetVal As Object
             objOMRetVal = FnUIEventRtnFuncs("btnHidden", "ServerClick")
 
