@@ -261,7 +261,7 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
     End Sub
     Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
 
             Dim rtnValue As Object = FnUIEventRtnFuncs("btnHidden", "ServerClick")
 
