@@ -302,7 +302,7 @@ Partial Public Class UL_MiscTrans_SO_Add
         Dim RtnMsgId As Object
         Dim SpecialJScript As String
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();") 'System JS function 
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();") 'System JS function 
 
             '<------------------------ UserDefFunBtnClk starts ------------------>
             'check if screen level functions is defined in the screen 
