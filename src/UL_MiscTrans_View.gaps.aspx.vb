@@ -192,7 +192,7 @@ Partial Public Class UL_MiscTrans_View
         Dim objRtn As Object
         Dim strScript As String
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             objRtn = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             If objRtn <> "-1" Then
                 Me.ViewState("IsFromEvent") = "True#btnHidden"
