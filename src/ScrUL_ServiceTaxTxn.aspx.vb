@@ -340,7 +340,7 @@ Partial Public Class UL_ServiceTaxTxn
         Dim objOMReturn As Object
         Dim strOMRtnExeStr As String
         Try
-            Call btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            Call btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             objOMReturn = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             ' Any result other than "-1" records the event as "True#btnHidden" in ViewState, shows
             ' the message page and loads the task group.
