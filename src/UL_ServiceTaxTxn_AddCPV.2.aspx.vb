@@ -366,7 +366,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
         Dim ObjVal As Object
         Dim strValue As String
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             ObjVal = FnUIEventRtnFuncs("btnHidden", "ServerClick")
 
             ' "-1" means the event functions succeeded. Otherwise IsFromEvent records which
