@@ -286,7 +286,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
     Private Sub btnHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
         Try
 
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             Dim objOM As Object
             objOM = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             Dim strOM As String
