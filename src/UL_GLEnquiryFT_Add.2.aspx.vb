@@ -362,7 +362,7 @@ Partial Public Class UL_GLEnquiryFT_Add
             End If
             If Not Me.ViewState("IsFromEvent") = "True" Then
                 If ToolTxt.Value = "C" Then
-                    If FnIsMsgTypeExist(UCase(Me.ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                    If FnIsMsgTypeExist(Me.ViewState("StrRtnErrMsg"), UCase("Process")) Then
                         ' With a "Process" message on a page that has child pages, the previous
                         ' action is forced to "M" because the record is shown again in the same
                         ' fields.
