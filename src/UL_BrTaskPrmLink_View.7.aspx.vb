@@ -72,7 +72,7 @@ Namespace WELNONO
                 Dim DefFocus As String
                 Dim DefEvent As String
                 If xmlNdListWarn.SelectNodes("MSGBOXSET").Count > 0 Then
-                    FnMsgBoxSettings(XDoc, BtnType, DefFocus, DefEvent) 'To retrieve buttontype,deffocus & defevents
+                    FnMsgBoxSettings(XDoc, BtnType, DefEvent, DefFocus) 'To retrieve buttontype,deffocus & defevents
                 Else
                     Select Case Action
                         Case "F", "V", "D", "N", "M", "R", "H", "G", "U", "E", "PB", "Z" '"D","N - new","M- Modify"

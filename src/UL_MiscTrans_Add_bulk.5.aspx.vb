@@ -243,7 +243,7 @@ Partial Public Class UL_MiscTrans_Add_bulk
             xnode = XmlDoc.SelectSingleNode("ERRMSG")
             If xnode.SelectNodes("MSGBOXSET").Count > 0 Then
 
-                FnMsgBoxSettings(XmlDoc, StrBtnType, StrDefFocus, StrDefEvent)
+                FnMsgBoxSettings(XmlDoc, StrBtnType, StrDefEvent, StrDefFocus)
             Else
                 Select Case Action
                     Case "F", "V", "D", "N", "M", "R", "H", "G", "U", "PB", "Z", "AP", "P" '-- Determine the message type
