@@ -473,7 +473,7 @@ Partial Public Class UL_IBTMiscTran_Add
                 Next
                 dsItemList = Nothing
             End If
-            ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String")).Selected = True
         Catch
             Throw
         End Try
