@@ -1284,7 +1284,7 @@ Partial Public Class UL_MiscTrans_Add
             End If
             ' On a first fill nothing is selected, so the value is empty and the "<Select>" entry
             ' added above is chosen.
-            ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String")).Selected = True
 
         Catch
             Throw
