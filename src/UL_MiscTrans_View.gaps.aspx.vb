@@ -641,7 +641,7 @@ Partial Public Class UL_MiscTrans_View
                 End If
                 dsItemList = Nothing
             End If
-            ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String")).Selected = True
 
         Catch
             Throw
