@@ -355,9 +355,9 @@ Partial Public Class UL_ServiceTaxTxn
                     End If
                 End With
             End If
-            ' FindByValue returns Nothing when the value kept above is not among the new items. On
+            ' A value kept above that is not among the new items leaves nothing selected. On
             ' a first fill the kept value is "", which matches the "<Select>" entry added above.
-            ctrlName.Items.FindByValue(FnChkDBNull(StrSesCalledVal, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(StrSesCalledVal, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(StrSesCalledVal, "String")).Selected = True
         Catch
             Throw
         End Try
