@@ -318,10 +318,9 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                 End If
                 dt = Nothing
             End If
-            ' The earlier selected value must still be in the refreshed list, because FindByValue
-            ' returns Nothing when no item matches and setting Selected on it then raises. With no
+            ' An earlier selected value that is not in the refreshed list leaves nothing selected. With no
             ' earlier selection the value is "", which matches the "<Select>" item added above.
-            ctrlName.Items.FindByValue(FnChkDBNull(strValue, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strValue, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strValue, "String")).Selected = True
         Catch
             Throw
         End Try
