@@ -372,9 +372,8 @@ Partial Public Class UL_ServiceTaxTxn_SO
                     End If
                 End With
             End If
-            ' The previously selected value must exist in the new list. If it does not,
-            ' FindByValue returns Nothing and this line throws.
-            ctrlName.Items.FindByValue(FnChkDBNull(strTempValue, "String")).Selected = True
+            ' A previously selected value that is not in the new list leaves nothing selected.
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strTempValue, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strTempValue, "String")).Selected = True
         Catch
             Throw
         End Try
