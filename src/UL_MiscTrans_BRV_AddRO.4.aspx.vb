@@ -278,7 +278,7 @@ Partial Public Class UL_MiscTrans_BRV_AddRO
                     Case "C", "A", "E"
                         'If type of message is BRExceptions then showbox with yesno
                         Dim blnBRExp As Boolean
-                        blnBRExp = fnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions"))
+                        blnBRExp = fnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions"))
                         If blnBRExp = True Then
                             StrRtnErrMsg = fnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             StrDefFocus = "yesno"
@@ -314,7 +314,7 @@ Partial Public Class UL_MiscTrans_BRV_AddRO
 
                 StrMsg = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrDefFocus & "', 'Alert',true,'" & StrDefEvent & "','" & StrBtnType & "','" & HttpUtility.JavaScriptStringEncode(StrMsgFC) & "');"
 
-                If AfterTbAction = True And fnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
+                If AfterTbAction = True And fnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) = True Then
                     Dim ScrType As String
                     If ViewState("ScrType") <> Nothing Then
                         ScrType = ViewState("ScrType")
@@ -326,7 +326,7 @@ Partial Public Class UL_MiscTrans_BRV_AddRO
 
                     HdnScrType.Value = Trim(ScrType)
                     StrMsg += "FnAfterTBaction('" & Trim(ScrType) & "');"
-                ElseIf fnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) = True Then
+                ElseIf fnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) = True Then
                     ToolTxt.Value = ViewState("PreTBAction")
                     Dim ScrType As String
                     If ViewState("ScrType") <> Nothing Then
