@@ -71,7 +71,7 @@ Partial Class UL_TaskBrLink_Add
         '******************************************************************
         Try
 
-            BTNFrequency.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            BTNFrequency.Attributes.Add("onclick", "fnOnProcessStart();")
             Dim Ret_value As Object
             Ret_value = FnUIEventRtnFuncs("BTNFrequency", "ServerClick")
             If Not Ret_value = ("-1") Then
