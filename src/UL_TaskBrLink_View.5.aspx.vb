@@ -56,7 +56,7 @@ Partial Public Class UL_TaskBrLink_View
 #Region " Button Events "
     Private Sub BTNFrequency_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BTNFrequency.ServerClick
         Try
-            BTNFrequency.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            BTNFrequency.Attributes.Add("onclick", "fnOnProcessStart();")
             Dim objInt As Object
             objInt = Me.FnUIEventRtnFuncs("BTNFrequency", "ServerClick")
             If objInt <> "-1" Then
