@@ -456,7 +456,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
                     If strAllPairArr(I) <> "" Then
                         Dim mArrVal(2) As String
                         mArrVal = FnSplit(strAllPairArr(I), "|")
-                        If mArrVal(0) <> "" Then
+                        If mArrVal.Length > 1 AndAlso mArrVal(0) <> "" Then
                             Session(mArrVal(0)) = mArrVal(1)
                         End If
                     End If
