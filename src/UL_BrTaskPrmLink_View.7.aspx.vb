@@ -419,7 +419,7 @@ Namespace WELNONO
                         If StrSsnVal(IntCount) <> "" Then
                             ReDim StrTmpSsnVal(2)
                             StrTmpSsnVal = FnSplit(StrSsnVal(IntCount), "|")
-                            If StrTmpSsnVal(0) <> "" Then Session(StrTmpSsnVal(0)) = StrTmpSsnVal(1)
+                            If StrTmpSsnVal.Length > 1 AndAlso StrTmpSsnVal(0) <> "" Then Session(StrTmpSsnVal(0)) = StrTmpSsnVal(1)
                         End If
                     Next
                 End If
