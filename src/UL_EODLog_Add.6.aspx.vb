@@ -436,7 +436,7 @@ Partial Public Class UL_EODLog_Add
                     If SessValPair(Cnt) <> "" Then
                         Dim sessVal(2) As String
                         sessVal = FnSplit(SessValPair(Cnt), "|")
-                        If sessVal(0) <> "" Then
+                        If sessVal.Length > 1 AndAlso sessVal(0) <> "" Then
                             Session(sessVal(0)) = sessVal(1)
                         End If
                     End If
