@@ -212,7 +212,7 @@ Partial Public Class UL_GLEnquiryFT_Add
                     If strKeyValue(x) <> "" Then
                         ReDim strKeyPair(2)
                         strKeyPair = FnSplit(strKeyValue(x), "|")
-                        If strKeyPair(0) <> "" Then
+                        If strKeyPair.Length > 1 AndAlso strKeyPair(0) <> "" Then
                             ''UPGRADE_WARNING: Couldn't resolve default property of object Session(). Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
                             Session(strKeyPair(0)) = strKeyPair(1)
                         End If
