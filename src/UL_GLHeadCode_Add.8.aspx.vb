@@ -210,7 +210,7 @@ Partial Public Class UL_GLHeadCode_Add
                     If arrStrSesValue(intCtr) <> "" Then
                         ReDim arrTempStr(2)
                         arrTempStr = FnSplit(arrStrSesValue(intCtr), "|")
-                        If arrTempStr(0) <> "" Then Session(arrTempStr(0)) = arrTempStr(1)
+                        If arrTempStr.Length > 1 AndAlso arrTempStr(0) <> "" Then Session(arrTempStr(0)) = arrTempStr(1)
                     End If
                 Next
             End If
