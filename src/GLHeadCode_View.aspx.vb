@@ -265,7 +265,7 @@ Partial Public Class UL_GLHeadCode_View
                     If Not arrSession(i) = "" Then
                         ReDim arrSessionVar(2)
                         arrSessionVar = FnSplit(arrSession(i), "|")
-                        If Not arrSessionVar(0) = "" Then
+                        If arrSessionVar.Length > 1 AndAlso Not arrSessionVar(0) = "" Then
                             Session(arrSessionVar(0)) = arrSessionVar(1)
                         End If
                     End If
