@@ -257,7 +257,7 @@ Partial Public Class UL_IBTMiscTran_View
                     If StrSesVal(i) <> "" Then
                         ReDim StrSesVariable(2)
                         StrSesVariable = FnSplit(StrSesVal(i), "|")
-                        If StrSesVariable(0) <> "" Then
+                        If StrSesVariable.Length > 1 AndAlso StrSesVariable(0) <> "" Then
                             Session(StrSesVariable(0)) = StrSesVariable(1)
                         End If
                     End If
