@@ -263,12 +263,12 @@ Partial Public Class UL_LedgerEnquiry_Add
                     If Not ArrSessVals(IntCtr) = "" Then
 
                         ReDim ArrItemVals(2)
-                        ' The Split result replaces the array from the ReDim. An entry must
-                        ' contain "|", because index 1 is read. Text after a second "|" is
+                        ' The Split result replaces the array from the ReDim. An entry without
+                        ' "|" is skipped. Text after a second "|" is
                         ' dropped.
                         ArrItemVals = FnSplit(ArrSessVals(IntCtr), "|")
 
-                        If Not ArrItemVals(0) = "" Then
+                        If ArrItemVals.Length > 1 AndAlso Not ArrItemVals(0) = "" Then
                             Session(ArrItemVals(0)) = ArrItemVals(1)
                         End If
 
