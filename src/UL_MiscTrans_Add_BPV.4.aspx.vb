@@ -243,7 +243,7 @@ Partial Public Class UL_MiscTrans_Add_BPV
                     If SplitCols(intLoop) <> "" Then
                         Dim PairArr(2) As String
                         PairArr = FnSplit(SplitCols(intLoop), "|")
-                        If PairArr(0) <> "" Then
+                        If PairArr.Length > 1 AndAlso PairArr(0) <> "" Then
                             Session(PairArr(0)) = PairArr(1)
                         End If
                     End If
