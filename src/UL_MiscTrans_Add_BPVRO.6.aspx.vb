@@ -231,7 +231,7 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                         StrVal = FnSplit(StrArr(IntPtr), "|")
                         ' An entry with an empty key is ignored rather than writing a blank
                         ' session key.
-                        If StrVal(0) <> "" Then
+                        If StrVal.Length > 1 AndAlso StrVal(0) <> "" Then
                             Session(StrVal(0)) = StrVal(1)
                         End If
                     End If
