@@ -319,7 +319,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                     If strColsValues(i) <> "" Then
                         Dim strSesVar(2) As String
                         strSesVar = FnSplit(strColsValues(i), "|")
-                        If strSesVar(0) <> "" Then
+                        If strSesVar.Length > 1 AndAlso strSesVar(0) <> "" Then
                             Session(strSesVar(0)) = strSesVar(1)
                         End If
                     End If
