@@ -263,7 +263,7 @@ Partial Public Class UL_MiscTrans_Add_CPV
                         ' This sizing is replaced by the array Split returns on the next line.
                         ReDim StrSessionItem(2)
                         StrSessionItem = FnSplit(StrArr(StrLoopCount), "|")
-                        If Not StrSessionItem(0) = "" Then
+                        If StrSessionItem.Length > 1 AndAlso Not StrSessionItem(0) = "" Then
                             Session(StrSessionItem(0)) = StrSessionItem(1)
                         End If
                     End If
