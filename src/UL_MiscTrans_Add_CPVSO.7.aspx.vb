@@ -239,7 +239,7 @@ Partial Public Class UL_MiscTrans_Add_CPVSO
                         ReDim SplitId(2)
                         SplitId = FnSplit(StrSplitter(i), "|")
                         ' An entry with an empty key, such as "|5", is skipped.
-                        If SplitId(0) <> "" Then
+                        If SplitId.Length > 1 AndAlso SplitId(0) <> "" Then
                             Session(SplitId(0)) = SplitId(1)
                         End If
                     End If
