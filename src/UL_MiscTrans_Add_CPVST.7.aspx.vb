@@ -296,10 +296,10 @@ Partial Public Class UL_MiscTrans_Add_CPVST
                 For i = 0 To strRtnSessionValue.Length - 1
                     If strRtnSessionValue(i) <> "" Then
                         ReDim strGetAllSessionValues(2)
-                        ' The split result replaces the array from ReDim, so each non-empty entry
-                        ' must contain a "|" for index 1 to exist.
+                        ' The split result replaces the array from ReDim; an entry without a "|"
+                        ' is skipped.
                         strGetAllSessionValues = FnSplit(strRtnSessionValue(i), "|")
-                        If strGetAllSessionValues(0) <> "" Then
+                        If strGetAllSessionValues.Length > 1 AndAlso strGetAllSessionValues(0) <> "" Then
                             Session(strGetAllSessionValues(0)) = strGetAllSessionValues(1)
                         End If
                     End If
