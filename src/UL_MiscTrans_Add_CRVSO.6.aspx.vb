@@ -252,7 +252,7 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
                         ' The ReDim is replaced by the array that Split returns on the next line.
                         ReDim strEachSes(2)
                         strEachSes = FnSplit(strMulSessions(strCntr), "|")
-                        If Not strEachSes(0) = "" Then
+                        If strEachSes.Length > 1 AndAlso Not strEachSes(0) = "" Then
                             Session(strEachSes(0)) = strEachSes(1)
                         End If
                     End If
