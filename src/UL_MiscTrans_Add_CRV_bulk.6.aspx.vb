@@ -273,7 +273,7 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                     If arrSessValues(iLoop) <> "" Then
                         ReDim arrEachKeyVal(2)
                         arrEachKeyVal = FnSplit(arrSessValues(iLoop), "|")
-                        If arrEachKeyVal(0) <> "" Then
+                        If arrEachKeyVal.Length > 1 AndAlso arrEachKeyVal(0) <> "" Then
                             Session(arrEachKeyVal(0)) = arrEachKeyVal(1)
                         End If
                     End If
