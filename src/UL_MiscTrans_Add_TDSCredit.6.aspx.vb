@@ -341,11 +341,11 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                 For strSplitParam = 0 To strSplitLen
                     If strOMSessionValues(strSplitParam) <> "" Then
                         ReDim strOMSplitValues(2)
-                        ' Each non-empty entry needs a "|", because part 1 is read
-                        ' unconditionally. Parts after the second are ignored, so "A|x|y" stores
+                        ' An entry without a "|" is skipped.
+                        ' Parts after the second are ignored, so "A|x|y" stores
                         ' only "x".
                         strOMSplitValues = FnSplit(strOMSessionValues(strSplitParam), "|")
-                        If strOMSplitValues(0) <> "" Then
+                        If strOMSplitValues.Length > 1 AndAlso strOMSplitValues(0) <> "" Then
                             Session(strOMSplitValues(0)) = strOMSplitValues(1)
                         End If
                     End If
