@@ -565,7 +565,7 @@ Partial Public Class UL_MiscTrans_View
                     If whereArray(IntCount) <> "" Then
                         ReDim parameters(2)
                         parameters = FnSplit(whereArray(IntCount), "|")
-                        If parameters(0) <> "" Then
+                        If parameters.Length > 1 AndAlso parameters(0) <> "" Then
                             Session(parameters(0)) = parameters(1)
                         End If
                     End If
