@@ -214,7 +214,7 @@ Partial Public Class UL_ReadyForEOD_Add
                     If arNVPair(i) <> "" Then
                         ReDim NVpair(2)
                         NVpair = FnSplit(arNVPair(i), "|")
-                        If NVpair(0) <> "" Then
+                        If NVpair.Length > 1 AndAlso NVpair(0) <> "" Then
                             Session(NVpair(0)) = NVpair(1)
                         End If
                     End If
