@@ -248,10 +248,10 @@ Partial Public Class UL_ServiceTaxTxn
                     If StrArSessions(lngI) <> "" Then
                         Dim StrKeyVal(2) As String
                         StrKeyVal = FnSplit(StrArSessions(lngI), "|")
-                        ' Each non-empty entry must contain "|". Only the first two pieces are
+                        ' An entry without "|" is skipped. Only the first two pieces are
                         ' used, so "K|V|X" stores V under K. Empty entries, such as one after a
                         ' trailing comma, are skipped, and an empty key stores nothing.
-                        If StrKeyVal(0) <> "" Then Session(StrKeyVal(0)) = StrKeyVal(1)
+                        If StrKeyVal.Length > 1 AndAlso StrKeyVal(0) <> "" Then Session(StrKeyVal(0)) = StrKeyVal(1)
                     End If
                 Next
             End If
