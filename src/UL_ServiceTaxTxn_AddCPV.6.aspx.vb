@@ -213,7 +213,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                     If SesArrNames(intSnt) <> "" Then
                         Dim SesVarName(2) As String
                         SesVarName = FnSplit(SesArrNames(intSnt), "|")
-                        If SesVarName(0) <> "" Then
+                        If SesVarName.Length > 1 AndAlso SesVarName(0) <> "" Then
                             Session(SesVarName(0)) = SesVarName(1)
                         End If
                     End If
