@@ -263,10 +263,10 @@ Partial Public Class UL_ServiceTaxTxn_SO
                 For intCntr = 0 To intLen
                     If arrList(intCntr) <> "" Then
                         ReDim strParams(2)
-                        ' Extra "|" parts are ignored. An entry with no "|" has no index 1, so the
-                        ' assignment below throws. Keys and values cannot contain "," or "|".
+                        ' Extra "|" parts are ignored. An entry with no "|" is
+                        ' skipped. Keys and values cannot contain "," or "|".
                         strParams = FnSplit(arrList(intCntr), "|")
-                        If strParams(0) <> "" Then
+                        If strParams.Length > 1 AndAlso strParams(0) <> "" Then
                             Session(strParams(0)) = strParams(1)
                         End If
                     End If
