@@ -543,10 +543,10 @@ Partial Public Class UL_TaskBrLink_Add
                 mylen = arSessval.Length - 1
                 For i = 0 To mylen
                     If arSessval(i) <> "" Then
-                        ' Each non-empty entry needs a "|", or EachVal(1) is out of range; pieces
+                        ' An entry without a "|" is skipped; pieces
                         ' after the value are ignored.
                         EachVal = FnSplit(arSessval(i), "|")
-                        If EachVal(0) <> "" Then
+                        If EachVal.Length > 1 AndAlso EachVal(0) <> "" Then
                             Session(EachVal(0)) = EachVal(1)
                         End If
                     End If
