@@ -602,7 +602,7 @@ Partial Public Class UL_TaskBrLink_View
                     If Not (arr1(counter) = "") Then
                         ReDim arr2(2)
                         arr2 = FnSplit(arr1(counter), "|")
-                        If Not arr2(0) = "" Then
+                        If arr2.Length > 1 AndAlso Not arr2(0) = "" Then
                             Session(arr2(0)) = arr2(1)
                         End If
                     End If
