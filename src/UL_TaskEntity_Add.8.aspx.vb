@@ -119,13 +119,12 @@ Partial Class UL_TaskEntity_Add
             If Not (FnRtnColValue("evOMSessionValue") = "") Then
                 SessionsArray = FnSplit(FnRtnColValue("evOMSessionValue"), ",")
                 For r As Integer = 0 To SessionsArray.Length - 1
-                    ' Empty entries, such as the one after a trailing comma, are skipped. Every
-                    ' other entry needs a "|", or reading index 1 throws and the exception is
-                    ' rethrown.
+                    ' Empty entries, such as the one after a trailing comma, are skipped. So is an
+                    ' entry without a "|".
                     If SessionsArray(r) <> "" Then
                         ReDim SessionArray(2)
                         SessionArray = FnSplit(SessionsArray(r), "|")
-                        If Not (SessionArray(0) = "") Then
+                        If SessionArray.Length > 1 AndAlso Not (SessionArray(0) = "") Then
                             ' Only the text between the first and second "|" is stored; anything
                             ' after a second "|" is dropped.
                             Session(SessionArray(0)) = SessionArray(1)
