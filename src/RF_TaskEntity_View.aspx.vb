@@ -564,7 +564,7 @@ Partial Public Class UL_TaskEntity_View
                     If SesVal(loop1) <> "" Then
                         Dim sessioname(2) As String
                         sessioname = FnSplit(SesVal(loop1), "|")
-                        If sessioname(0) <> "" Then
+                        If sessioname.Length > 1 AndAlso sessioname(0) <> "" Then
                             Session(sessioname(0)) = sessioname(1)
                         End If
                     End If
