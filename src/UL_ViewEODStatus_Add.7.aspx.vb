@@ -474,7 +474,7 @@ Partial Class UL_ViewEODStatus_Add
                     If Not StrSessVal(CntrX) = ("") Then
                         Dim StrKeyValue(2) As String
                         StrKeyValue = FnSplit(StrSessVal(CntrX), "|")
-                        If Not StrKeyValue(0) = "" Then
+                        If StrKeyValue.Length > 1 AndAlso Not StrKeyValue(0) = "" Then
                             Session(StrKeyValue(0)) = StrKeyValue(1)
                         End If
                     End If
