@@ -45,15 +45,15 @@ Public Class TaskBrLinkAddTests
     <Fact>
     Public Sub GetItOpensTheLinkTheKeyNames()
         Dim site As New Site
-        Assert.Equal("Record 001/EOD saved; it awaits authorisation.", NewLink(site, "EOD", New Dictionary(Of String, String) From {
-            {"TXTTaskId", SavedTask("BG")}, {"TTDStartDt", "01/01/2027"}, {"TTNSeqNo", "1"}}))
-        site.GetIt("TBL~M~001~EOD")
+        Assert.Equal("Record ADY/BOY saved; it awaits authorisation.", NewLink(site, "BOY", New Dictionary(Of String, String) From {
+            {"TXTTaskId", SavedTask("BG")}, {"TTDStartDt", "01/01/2027"}, {"TTNSeqNo", "1"}}, "ADY"))
+        site.GetIt("TBL~M~ADY~BOY")
         Assert.Equal("", site.Message())
-        Assert.Equal("001", site.Field("TXTBrId"))
-        Assert.Equal("EOD", site.Field("CBOExecTime"))
+        Assert.Equal("ADY", site.Field("TXTBrId"))
+        Assert.Equal("BOY", site.Field("CBOExecTime"))
         Assert.Contains("<SeqNo>1</SeqNo>", site.Field("GRDTaskDetails"))
         site.Toolbar("C")
-        Assert.Equal("Record 001/EOD saved; it awaits authorisation.", site.Message())
+        Assert.Equal("Record ADY/BOY saved; it awaits authorisation.", site.Message())
         site.GetIt("TBL~M~999~EOD")
         Assert.Equal("No record found for 999/EOD.", site.Message())
     End Sub
