@@ -125,7 +125,7 @@ Partial Public Class UL_TaskEntity_View
                     Case "C", "A" ''Zero value ,but exceptions so show msgbox with ok,cancel option.
                         '' check exceptions 
 
-                        If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions")) Then
+                        If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) Then
                             ' Appends the question to the existing message text, e.g. "Limit
                             ' exceeded." becomes "Limit exceeded. Do You Want to Continue? ".
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", " Do You Want to Continue? ")
@@ -149,11 +149,11 @@ Partial Public Class UL_TaskEntity_View
                 Exit Function
             End If
 
-            StrRtnScr = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & _
+            StrRtnScr = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & _
                 strBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "');"
 
             ''If proccess has,then handles firing of pre query and post query actions using FnAfterTBaction javascript function
-            If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+            If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                 ' A screen type kept in ViewState takes precedence; otherwise "Y" is used when the
                 ' page has a child page and "N" when it does not.
                 If Me.ViewState("ScrType") <> Nothing Then ''No need to fire pre and post query actions, if origanal event itself is pre/post query.
@@ -169,7 +169,7 @@ Partial Public Class UL_TaskEntity_View
                 StrRtnScr = StrRtnScr & "FnAfterTBaction('" & Trim(ScrTyp) & "');"
             Else
                 ''If validation has,then prevents all actions after validations.Fires previous tbaction.
-                If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+                If FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                     ' Restores the previous toolbar action so no action after the failed
                     ' validation goes ahead.
                     ToolTxt.Value = Me.ViewState("PreTBAction")  '' fire previous tb action ,in order to prevent all tb actions after validations.
@@ -564,7 +564,7 @@ Partial Public Class UL_TaskEntity_View
                     If SesVal(loop1) <> "" Then
                         Dim sessioname(2) As String
                         sessioname = FnSplit(SesVal(loop1), "|")
-                        If sessioname(0) <> "" Then
+                        If sessioname.Length > 1 AndAlso sessioname(0) <> "" Then
                             Session(sessioname(0)) = sessioname(1)
                         End If
                     End If
@@ -644,7 +644,7 @@ Partial Public Class UL_TaskEntity_View
             Next
 
             'Auth or Unauth records
-            If VarArr.Length > 1 Then
+            If VarArr.Length > 2 Then
                 FunCode = VarArr(2)
                 Select Case FunCode
                     ' Code "C" runs the "M" action while ToolTxt keeps "C".
@@ -662,7 +662,7 @@ Partial Public Class UL_TaskEntity_View
                         FnToolbarActions(ToolTxt.Value, True)
                 End Select
             Else
-                ' With fewer than two parts only ToolTxt is set; no toolbar action runs.
+                ' With fewer than three parts only ToolTxt is set; no toolbar action runs.
                 ToolTxt.Value = "Z" ''Default add Page
             End If
         Catch ex As Exception

@@ -227,7 +227,7 @@ Partial Public Class UL_BOEntry_Add
         Dim objRtn As Object
         Dim strScript As String
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             objRtn = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             If objRtn <> "-1" Then
                 Me.ViewState("IsFromEvent") = "True#btnHidden"
@@ -306,7 +306,7 @@ Partial Public Class UL_BOEntry_Add
         Try
             Dim blnRetVal As Boolean = False
             Dim strErrVal As String = HdnErrMsgvalue.Value
-            If strErrVal = "Y" And FnIsMsgTypeExist(UCase(ViewState.Item("StrRtnErrMsg")), UCase("BRExceptions")) Then
+            If strErrVal = "Y" And FnIsMsgTypeExist(ViewState.Item("StrRtnErrMsg"), UCase("BRExceptions")) Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", CStr(ViewState("PreTBAction")), False)
                 FnToolbarActions(ToolTxt.Value.Trim, True)
@@ -337,7 +337,7 @@ Partial Public Class UL_BOEntry_Add
                 End If
                 If ViewState("IsFromEvent") <> "True" Then
                     If ToolTxt.Value = "C" Then
-                        If FnIsMsgTypeExist(UCase(ViewState.Item("StrRtnErrMsg")), UCase("Process")) Then
+                        If FnIsMsgTypeExist(ViewState.Item("StrRtnErrMsg"), UCase("Process")) Then
                             If strErrVal = "N" Then
                                 blnRetVal = True
                             Else
@@ -548,7 +548,7 @@ Partial Public Class UL_BOEntry_Add
                     If whereArray(IntCount) <> "" Then
                         ReDim parameters(2)
                         parameters = FnSplit(whereArray(IntCount), "|")
-                        If parameters(0) <> "" Then
+                        If parameters.Length > 1 AndAlso parameters(0) <> "" Then
                             Session(parameters(0)) = parameters(1)
                         End If
                     End If
@@ -619,7 +619,7 @@ Partial Public Class UL_BOEntry_Add
                 Next
                 dsItemList = Nothing
             End If
-            ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String")).Selected = True
         Catch
             Throw
         End Try
@@ -640,7 +640,7 @@ Partial Public Class UL_BOEntry_Add
                         TTDBusnDt.Text = whereArray(4).ToString
                 End Select
             Next
-            If whereArray.Length > 1 Then
+            If whereArray.Length > 2 Then
                 Select Case whereArray(2)
                     Case "C"
                         ToolTxt.Value = "M"

@@ -376,7 +376,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
 
         'This button click is used to raise the TR,PB,NB event proc calls after Alert Message.
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             retval = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             If retval <> "-1" Then
                 ' The event name after "#" is used by the confirmation handler to put the focus
@@ -525,7 +525,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
                             ' For a "Process" message on a screen that has a child page, the
                             ' current tag is kept and the previous action is forced to modify
                             ' ("M") before the revert below.
-                            If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                            If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                                 If blnHasChildPage Then
                                     'this flag for checking whether current tabaction is new/modify or not
                                     ViewState("OprtnTagTemp") = FnRtnColValue("evOprtnTag")

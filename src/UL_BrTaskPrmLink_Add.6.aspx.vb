@@ -103,7 +103,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
                         DefFocus = "ok"
 
                     Case "C", "A"
-                        blnRetVal = FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions"))
+                        blnRetVal = FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions"))
                         If blnRetVal = True Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", " Do You Want to Continue? ")
                             StrBtnType = "yesno"
@@ -120,7 +120,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
 
             strValueToTb = "<SCRIPT language='javascript'>FnDispMsg('" & System.Web.HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & System.Web.HttpUtility.JavaScriptStringEncode(StrBtnType) & "', 'Alert',true,'" & System.Web.HttpUtility.JavaScriptStringEncode(StrDefEvent) & "','" & System.Web.HttpUtility.JavaScriptStringEncode(DefFocus) & "');"
 
-            If AfterTbAction = True And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) = True Then
+            If AfterTbAction = True And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) = True Then
                 If ViewState("ScrType") <> Nothing Then
                     resource = CType(ViewState("ScrType"), String)
                 Else
@@ -133,7 +133,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
                 HdnScrType.Value = Trim(resource)
                 strValueToTb = strValueToTb & "FnAfterTBaction('" & System.Web.HttpUtility.JavaScriptStringEncode(Trim(resource)) & "');"
             Else
-                If FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) = True Then
+                If FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) = True Then
                     ToolTxt.Value = CType(ViewState("PreTBAction"), String)
                     If ViewState("ScrType") <> Nothing Then
                         resource = CType(ViewState("ScrType"), String)
@@ -456,7 +456,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
                     If strAllPairArr(I) <> "" Then
                         Dim mArrVal(2) As String
                         mArrVal = FnSplit(strAllPairArr(I), "|")
-                        If mArrVal(0) <> "" Then
+                        If mArrVal.Length > 1 AndAlso mArrVal(0) <> "" Then
                             Session(mArrVal(0)) = mArrVal(1)
                         End If
                     End If
@@ -557,7 +557,9 @@ Partial Public Class UL_BrTaskPrmLink_Add
                 dtbls = Nothing
             End If
 
-            ctrlName.Items.FindByValue(CType(FnChkDBNull(StrValue, "String"), String)).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(CType(FnChkDBNull(StrValue, "String"), String))) Then
+                ctrlName.Items.FindByValue(CType(FnChkDBNull(StrValue, "String"), String)).Selected = True
+            End If
 
         Catch
             Throw

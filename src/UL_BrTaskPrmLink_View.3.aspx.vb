@@ -8,7 +8,7 @@ Partial Public Class UL_BrTaskPrmLink_View
     Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
         Try
 
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             Dim ProcRetValue
             ProcRetValue = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             ' Any return other than "-1" means the event still needs a message answered, so the
@@ -135,7 +135,7 @@ Partial Public Class UL_BrTaskPrmLink_View
                     If ToolTxt.Value = "C" Then
                         ' Cancelling a "C" action whose message is a Process message on a page
                         ' with a child page keeps the current operation tag and falls back to "M".
-                        If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) = True Then
+                        If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) = True Then
                             If blnHasChildPage = True Then
                                 ViewState("OprtnTagTemp") = FnRtnColValue("evOprtnTag")
                                 ViewState("PreTBAction") = "M"

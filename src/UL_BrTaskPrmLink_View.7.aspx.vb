@@ -72,7 +72,7 @@ Namespace WELNONO
                 Dim DefFocus As String
                 Dim DefEvent As String
                 If xmlNdListWarn.SelectNodes("MSGBOXSET").Count > 0 Then
-                    FnMsgBoxSettings(XDoc, BtnType, DefFocus, DefEvent) 'To retrieve buttontype,deffocus & defevents
+                    FnMsgBoxSettings(XDoc, BtnType, DefEvent, DefFocus) 'To retrieve buttontype,deffocus & defevents
                 Else
                     Select Case Action
                         Case "F", "V", "D", "N", "M", "R", "H", "G", "U", "E", "PB", "Z" '"D","N - new","M- Modify"
@@ -83,7 +83,7 @@ Namespace WELNONO
                         Case "C", "A"   'C-continuous, A-NEXT ID
                             Dim blnHasBRException As Boolean
                             'HasBRException --> the flag determines whether there is Business Rule Exceptions assigned into the messages or not
-                            blnHasBRException = FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions"))
+                            blnHasBRException = FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions"))
                             If blnHasBRException = True Then
                                 'This code is added for showing YesNO condition for BR Exceptions msg
                                 StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", " Do You Want to Continue? ")
@@ -104,7 +104,7 @@ Namespace WELNONO
                 Else
                     Dim ScriptQurStr As String
                     ScriptQurStr = "<SCRIPT language='javascript'>FnDispMsg('" & System.Web.HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & System.Web.HttpUtility.JavaScriptStringEncode(BtnType) & "', 'Alert',true,'" & System.Web.HttpUtility.JavaScriptStringEncode(DefEvent) & "','" & System.Web.HttpUtility.JavaScriptStringEncode(DefFocus) & "');"
-                    If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+                    If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                         If Not ViewState("ScrType") = Nothing Then
                             StrScrType = ViewState("ScrType")
                         Else
@@ -116,7 +116,7 @@ Namespace WELNONO
                         End If
                         HdnScrType.Value = Trim(StrScrType)
                         ScriptQurStr = ScriptQurStr & "FnAfterTBaction('" & Trim(StrScrType) & "');"
-                    ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+                    ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                         'Assigning the rollback state for toolbar if there is a validation
                         ToolTxt.Value = ViewState("PreTBAction")
                         'assing name for exist\new mode
@@ -419,7 +419,7 @@ Namespace WELNONO
                         If StrSsnVal(IntCount) <> "" Then
                             ReDim StrTmpSsnVal(2)
                             StrTmpSsnVal = FnSplit(StrSsnVal(IntCount), "|")
-                            If StrTmpSsnVal(0) <> "" Then Session(StrTmpSsnVal(0)) = StrTmpSsnVal(1)
+                            If StrTmpSsnVal.Length > 1 AndAlso StrTmpSsnVal(0) <> "" Then Session(StrTmpSsnVal(0)) = StrTmpSsnVal(1)
                         End If
                     Next
                 End If
@@ -508,7 +508,8 @@ Namespace WELNONO
                     End If
                     DTbl = Nothing
                 End If
-                ctrlName.Items.FindByValue(FnChkDBNull(TmpSelectValue, "String")).Selected = True
+                Dim TmpFoundItem As ListItem = ctrlName.Items.FindByValue(FnChkDBNull(TmpSelectValue, "String"))
+                If Not TmpFoundItem Is Nothing Then TmpFoundItem.Selected = True
             Catch ex As Exception
                 Throw
             End Try

@@ -249,7 +249,7 @@ Partial Public Class UL_GLEnquiryFT_Add
     Private Sub btnHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHidden.ServerClick
         Try
             Dim ObjFuncReturns As Object
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             ObjFuncReturns = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             ' Any value other than "-1" means the event routine needs a message. The control name
             ' is saved after "#" so the response handler can restore focus to it.
@@ -362,7 +362,7 @@ Partial Public Class UL_GLEnquiryFT_Add
             End If
             If Not Me.ViewState("IsFromEvent") = "True" Then
                 If ToolTxt.Value = "C" Then
-                    If FnIsMsgTypeExist(UCase(Me.ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                    If FnIsMsgTypeExist(Me.ViewState("StrRtnErrMsg"), UCase("Process")) Then
                         ' With a "Process" message on a page that has child pages, the previous
                         ' action is forced to "M" because the record is shown again in the same
                         ' fields.

@@ -321,7 +321,7 @@ Partial Public Class UL_LedgerEnquiry_Add : Inherits System.Web.UI.Page
         Dim StrScript As String
 
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
 
             strErrStatus = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             ' Any result other than "-1" shows a message. IsFromEvent records "True" and the
@@ -460,7 +460,7 @@ Partial Public Class UL_LedgerEnquiry_Add : Inherits System.Web.UI.Page
                     ' A "C" action whose message has a Process type, on a page with child pages,
                     ' keeps its current tag in OprtnTagTemp and falls back to "M".
                     If ToolTxt.Value = "C" Then
-                        If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                        If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                             If blnHasChildPage = True Then
                                 ViewState("OprtnTagTemp") = FnRtnColValue("evOprtnTag")
                                 ViewState("PreTBAction") = "M"

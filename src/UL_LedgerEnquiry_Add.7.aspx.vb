@@ -263,12 +263,12 @@ Partial Public Class UL_LedgerEnquiry_Add
                     If Not ArrSessVals(IntCtr) = "" Then
 
                         ReDim ArrItemVals(2)
-                        ' The Split result replaces the array from the ReDim. An entry must
-                        ' contain "|", because index 1 is read. Text after a second "|" is
+                        ' The Split result replaces the array from the ReDim. An entry without
+                        ' "|" is skipped. Text after a second "|" is
                         ' dropped.
                         ArrItemVals = FnSplit(ArrSessVals(IntCtr), "|")
 
-                        If Not ArrItemVals(0) = "" Then
+                        If ArrItemVals.Length > 1 AndAlso Not ArrItemVals(0) = "" Then
                             Session(ArrItemVals(0)) = ArrItemVals(1)
                         End If
 
@@ -382,7 +382,7 @@ Partial Public Class UL_LedgerEnquiry_Add
             End If
             ' The previous selection is restored by value. With no earlier selection the value is
             ' "", which selects the "<Select>" entry added above.
-            ctrlName.Items.FindByValue(FnChkDBNull(StrSelectedVal, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(StrSelectedVal, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(StrSelectedVal, "String")).Selected = True
 
         Catch ex As Exception
             Throw
@@ -425,7 +425,7 @@ Partial Public Class UL_LedgerEnquiry_Add
             Next
 
 
-            If KeyWordVal.Length > 1 Then
+            If KeyWordVal.Length > 2 Then
                 chk = KeyWordVal(2)
                 Select Case chk
                     ' A "C" action is kept in ToolTxt as "C", but the toolbar is drawn in "M"
@@ -441,7 +441,7 @@ Partial Public Class UL_LedgerEnquiry_Add
                         FnToolbarActions(ToolTxt.Value, True)
                 End Select
             Else
-                ' With a single segment the action is set to "Z" without calling FnToolbarActions.
+                ' With fewer than three segments the action is set to "Z" without calling FnToolbarActions.
                 ToolTxt.Value = "Z"
             End If
 

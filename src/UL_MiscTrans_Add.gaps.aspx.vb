@@ -262,7 +262,7 @@ Partial Public Class UL_MiscTrans_Add
         Dim objRtn As Object
         Dim strScript As String
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             objRtn = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             ' "-1" means the event functions succeeded. On failure, the raising event is recorded
             ' before the message page is shown.
@@ -1195,7 +1195,7 @@ Partial Public Class UL_MiscTrans_Add
                     If whereArray(IntCount) <> "" Then
                         ReDim parameters(2)
                         parameters = FnSplit(whereArray(IntCount), "|")
-                        If parameters(0) <> "" Then
+                        If parameters.Length > 1 AndAlso parameters(0) <> "" Then
                             Session(parameters(0)) = parameters(1)
                         End If
                     End If
@@ -1284,7 +1284,7 @@ Partial Public Class UL_MiscTrans_Add
             End If
             ' On a first fill nothing is selected, so the value is empty and the "<Select>" entry
             ' added above is chosen.
-            ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String")).Selected = True
 
         Catch
             Throw
@@ -1310,7 +1310,7 @@ Partial Public Class UL_MiscTrans_Add
                         LBLBusnDt.Text = whereArray(5).ToString
                 End Select
             Next
-            If whereArray.Length > 1 Then
+            If whereArray.Length > 2 Then
                 ' Position 2 holds the mode. "C" becomes "M", an empty value becomes "Z", and
                 ' anything else is used as it stands.
                 Select Case whereArray(2)

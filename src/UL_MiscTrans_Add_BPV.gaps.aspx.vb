@@ -107,6 +107,7 @@ Partial Public Class UL_MiscTrans_Add_BPV
             End If
             GetEntColFrmStorage()
             ProcRefreshSessions()
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             If Not Page.IsPostBack Then
                 If Not IsChildPage Then
                     BtnParent.Visible = False
@@ -325,7 +326,6 @@ Partial Public Class UL_MiscTrans_Add_BPV
     ''' ********************************************************************************
     Private Sub btnHidden_ServerClick(ByVal sender As Object, ByVal e As EventArgs) Handles btnHidden.ServerClick
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
             Dim objRet As Object
             objRet = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             ' Any value other than "-1" is an error. The flag "True#btnHidden" is split on "#" in
@@ -480,10 +480,10 @@ Partial Public Class UL_MiscTrans_Add_BPV
         Try
             errMsgVal = HdnErrMsgvalue.Value
             ' A "Y" reply is honoured only when the stored message contains the BRExceptions type.
-            ' The comparison ignores case because both sides are upper-cased. The operation tag
+            ' The type nodes are upper case, as the OM writes them. The operation tag
             ' goes back to the action before the toolbar, and the action runs again with override
             ' allowed. The hidden value is cleared so a later postback does not override again.
-            If errMsgVal = "Y" And FnIsMsgTypeExist(UCase(Me.ViewState("StrRtnErrMsg")), UCase("BRExceptions")) Then
+            If errMsgVal = "Y" And FnIsMsgTypeExist(Me.ViewState("StrRtnErrMsg"), UCase("BRExceptions")) Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
                 FnToolbarActions(ToolTxt.Value.Trim, True)
@@ -523,7 +523,7 @@ Partial Public Class UL_MiscTrans_Add_BPV
                 ' For a Process message on "C", an "N" reply cancels. Otherwise, when a child page
                 ' exists, the operation tag is kept and the action falls back to "M".
                 If ToolTxt.Value = "C" Then
-                    If FnIsMsgTypeExist(UCase(Me.ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                    If FnIsMsgTypeExist(Me.ViewState("StrRtnErrMsg"), UCase("Process")) Then
                         If errMsgVal = "N" Then
                             boolEXitFun = True
                         ElseIf blnHasChildPage Then

@@ -17,7 +17,7 @@ Partial Public Class UL_MiscTrans_Add_CPV
         Try
             Dim BlnDoPostBack As Boolean = False
             Dim StrHdnValue As String = Me.HdnErrMsgvalue.Value
-            If StrHdnValue = "Y" And FnIsMsgTypeExist(UCase(Me.ViewState("StrRtnErrMsg")), UCase("BRExceptions")) = True Then
+            If StrHdnValue = "Y" And FnIsMsgTypeExist(Me.ViewState("StrRtnErrMsg"), UCase("BRExceptions")) = True Then
                 Me.blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", Me.ViewState("PreTBAction"), False)
                 Call FnToolbarActions(Me.ToolTxt.Value.Trim, True)
@@ -46,7 +46,7 @@ Partial Public Class UL_MiscTrans_Add_CPV
                     End Select
                 End If
                 If Me.ViewState("IsFromEvent") <> "True" Then
-                    If ToolTxt.Value = "C" AndAlso FnIsMsgTypeExist(UCase(Me.ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                    If ToolTxt.Value = "C" AndAlso FnIsMsgTypeExist(Me.ViewState("StrRtnErrMsg"), UCase("Process")) Then
                         If StrHdnValue = "N" Then
                             BlnDoPostBack = True
                         Else
@@ -254,13 +254,13 @@ Partial Public Class UL_MiscTrans_Add_CPV
                 Dim ChildScr() As String
                 drUpMenu = dsUpMenu.Tables(0).Rows(0)
                 StrTempQryStr = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drUpMenu.Item("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drUpMenu.Item("ScrId").Trim, "String") + "|"
+                HdnPageQryStrVal.Value = Trim(FnChkDBNull(drUpMenu.Item("MId"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(drUpMenu.Item("ScrId"), "String")) + "|"
 
-                HdnPageQryStrVal.Value += FnChkDBNull(drUpMenu.Item("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drUpMenu.Item("AccessRights").Trim, "String")
-                StrScrName = FnChkDBNull(drUpMenu.Item("link").Trim, "String")
-                StrMnuType = FnChkDBNull(drUpMenu.Item("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(drUpMenu.Item("MenuPath"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(drUpMenu.Item("AccessRights"), "String"))
+                StrScrName = Trim(FnChkDBNull(drUpMenu.Item("link"), "String"))
+                StrMnuType = Trim(FnChkDBNull(drUpMenu.Item("MnuType"), "String"))
                 If StrMnuType = "M" Then
                     StrURL = StrScrName
                 Else
@@ -312,13 +312,13 @@ Partial Public Class UL_MiscTrans_Add_CPV
                 Dim ChildScr() As String
                 drTopMenu = dsTopMenu.Tables(0).Rows(0)
                 StrTempQryStr = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(drTopMenu.Item("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTopMenu.Item("ScrId").Trim, "String") + "|"
+                HdnPageQryStrVal.Value = Trim(FnChkDBNull(drTopMenu.Item("MId"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(drTopMenu.Item("ScrId"), "String")) + "|"
 
-                HdnPageQryStrVal.Value += FnChkDBNull(drTopMenu.Item("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(drTopMenu.Item("AccessRights").Trim, "String")
-                StrScrName = FnChkDBNull(drTopMenu.Item("link").Trim, "String")
-                StrMnuType = FnChkDBNull(drTopMenu.Item("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(drTopMenu.Item("MenuPath"), "String")) + "|"
+                HdnPageQryStrVal.Value += Trim(FnChkDBNull(drTopMenu.Item("AccessRights"), "String"))
+                StrScrName = Trim(FnChkDBNull(drTopMenu.Item("link"), "String"))
+                StrMnuType = Trim(FnChkDBNull(drTopMenu.Item("MnuType"), "String"))
                 If StrMnuType = "M" Then
                     StrURL = StrScrName
                 Else

@@ -263,7 +263,7 @@ Partial Public Class UL_MiscTrans_Add_CPV
                         ' This sizing is replaced by the array Split returns on the next line.
                         ReDim StrSessionItem(2)
                         StrSessionItem = FnSplit(StrArr(StrLoopCount), "|")
-                        If Not StrSessionItem(0) = "" Then
+                        If StrSessionItem.Length > 1 AndAlso Not StrSessionItem(0) = "" Then
                             Session(StrSessionItem(0)) = StrSessionItem(1)
                         End If
                     End If
@@ -359,7 +359,9 @@ Partial Public Class UL_MiscTrans_Add_CPV
             End If
             ' Restores the earlier selection by value. With nothing selected before, "" picks the
             ' "<Select>" entry added above.
-            ctrlName.Items.FindByValue(FnChkDBNull(strDefValue, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strDefValue, "String"))) Then
+                ctrlName.Items.FindByValue(FnChkDBNull(strDefValue, "String")).Selected = True
+            End If
         Catch ex As Exception
             Throw
         End Try
@@ -384,7 +386,7 @@ Partial Public Class UL_MiscTrans_Add_CPV
                 End Select
             Next
             Dim StrValueType As String
-            If StrArr.Length > 1 Then
+            If StrArr.Length > 2 Then
 
                 StrValueType = StrArr(2)
 

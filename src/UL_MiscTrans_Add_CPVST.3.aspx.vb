@@ -21,7 +21,7 @@ Partial Public Class UL_MiscTrans_Add_CPVST
         Try
             blnCancel = False
             strHdnVal = HdnErrMsgvalue.Value
-            If strHdnVal = "Y" And Me.FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions")) Then
+            If strHdnVal = "Y" And Me.FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", Me.ViewState("PreTBAction"), False)
                 FnToolbarActions(ToolTxt.Value.Trim, True)
@@ -52,7 +52,7 @@ Partial Public Class UL_MiscTrans_Add_CPVST
                 End If
 
                 If Me.ViewState("IsFromEvent") <> "True" Then
-                    If ToolTxt.Value = "C" AndAlso Me.FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                    If ToolTxt.Value = "C" AndAlso Me.FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                         If strHdnVal = "N" Then
                             blnCancel = True
                         ElseIf blnHasChildPage Then
@@ -268,15 +268,15 @@ Partial Public Class UL_MiscTrans_Add_CPVST
 
             dsMenuDetl = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay().ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Session("evUsrId")), CStr(Session("evJobRole")))
 
-            If dsMenuDetl.Tables.Count > 0 Then
+            If dsMenuDetl.Tables.Count > 0 AndAlso dsMenuDetl.Tables(0).Rows.Count > 0 Then
                 With dsMenuDetl.Tables(0).Rows(0)
                     StrTemp = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
-                    strlink = FnChkDBNull(.Item("link").Trim, "String")
-                    StrMnuType = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim
+                    strlink = FnChkDBNull(.Item("link"), "String").Trim
+                    StrMnuType = FnChkDBNull(.Item("MnuType"), "String").Trim
 
                     If StrMnuType = "M" Then
                         strAplNo = strlink
@@ -313,12 +313,12 @@ Partial Public Class UL_MiscTrans_Add_CPVST
             If dsMenuDetl.Tables.Count > 0 Then
                 With dsMenuDetl.Tables(0).Rows(0)
                     StrTemp = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
-                    strlink = FnChkDBNull(.Item("link").Trim, "String")
-                    StrMnuType = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim
+                    strlink = FnChkDBNull(.Item("link"), "String").Trim
+                    StrMnuType = FnChkDBNull(.Item("MnuType"), "String").Trim
 
                     If StrMnuType = "M" Then
                         strAplNo = strlink

@@ -296,10 +296,10 @@ Partial Public Class UL_MiscTrans_Add_CPVST
                 For i = 0 To strRtnSessionValue.Length - 1
                     If strRtnSessionValue(i) <> "" Then
                         ReDim strGetAllSessionValues(2)
-                        ' The split result replaces the array from ReDim, so each non-empty entry
-                        ' must contain a "|" for index 1 to exist.
+                        ' The split result replaces the array from ReDim; an entry without a "|"
+                        ' is skipped.
                         strGetAllSessionValues = FnSplit(strRtnSessionValue(i), "|")
-                        If strGetAllSessionValues(0) <> "" Then
+                        If strGetAllSessionValues.Length > 1 AndAlso strGetAllSessionValues(0) <> "" Then
                             Session(strGetAllSessionValues(0)) = strGetAllSessionValues(1)
                         End If
                     End If
@@ -408,9 +408,9 @@ Partial Public Class UL_MiscTrans_Add_CPVST
                 End If
                 dtmp = Nothing
             End If
-            ' FindByValue returns Nothing when the earlier value is not in the reloaded list, so
-            ' that value must still be offered by FnRtnListItem.
-            ctrlName.Items.FindByValue(FnChkDBNull(StrValue, "String")).Selected = True
+            ' FindByValue returns Nothing when the earlier value is not in the reloaded list, and
+            ' then no item is marked as selected.
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(StrValue, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(StrValue, "String")).Selected = True
 
         Catch
             Throw
@@ -445,7 +445,7 @@ Partial Public Class UL_MiscTrans_Add_CPVST
                 End Select
             Next
 
-            If StrKeyWrdArr.Length > 1 Then
+            If StrKeyWrdArr.Length > 2 Then
                 Dim StrTmp As String = StrKeyWrdArr(2)
                 ' Index 2 holds the toolbar mode: "C" is shown as "M", an empty part as "Z", and
                 ' any other value is used unchanged.

@@ -54,7 +54,7 @@ Partial Class UL_MiscTrans_Add_TDSCredit
         Try
             BlnActionsComplete = False
             ProcGetStatus = HdnErrMsgvalue.Value
-            If ProcGetStatus = "Y" And FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions")) Then
+            If ProcGetStatus = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
                 FnToolbarActions(ToolTxt.Value.Trim, True)
@@ -91,7 +91,7 @@ Partial Class UL_MiscTrans_Add_TDSCredit
                 If ViewState("IsFromEvent") <> "True" Then
 
                     If ToolTxt.Value = "C" Then
-                        If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                        If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                             If ProcGetStatus = "N" Then
                                 BlnActionsComplete = True
                             Else
@@ -315,13 +315,13 @@ Partial Class UL_MiscTrans_Add_TDSCredit
             If WDsMenu.Tables.Count > 0 Then
                 With WDsMenu.Tables(0).Rows(0)
                     StrLinkvalue = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
-                    StrUpLinkActual = FnChkDBNull(.Item("link").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim
+                    StrUpLinkActual = FnChkDBNull(.Item("link"), "String").Trim
 
-                    MnuType = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    MnuType = FnChkDBNull(.Item("MnuType"), "String").Trim
                     If MnuType = "M" Then
                         StrLinkName = StrUpLinkActual
                     Else
@@ -355,12 +355,12 @@ Partial Class UL_MiscTrans_Add_TDSCredit
             If WDsMenu.Tables.Count > 0 Then
                 With WDsMenu.Tables(0).Rows(0)
                     StrLinkvalue = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath").Trim, "String") + "|"
-                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights").Trim, "String")
-                    StrTopLinkActual = FnChkDBNull(.Item("link").Trim, "String")
-                    MnuType = FnChkDBNull(.Item("MnuType").Trim, "String")
+                    HdnPageQryStrVal.Value = FnChkDBNull(.Item("MId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("ScrId"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("MenuPath"), "String").Trim + "|"
+                    HdnPageQryStrVal.Value += FnChkDBNull(.Item("AccessRights"), "String").Trim
+                    StrTopLinkActual = FnChkDBNull(.Item("link"), "String").Trim
+                    MnuType = FnChkDBNull(.Item("MnuType"), "String").Trim
                     If MnuType = "M" Then
                         StrLinkName = StrTopLinkActual
                     Else

@@ -192,7 +192,7 @@ Partial Public Class UL_MiscTrans_View
         Dim objRtn As Object
         Dim strScript As String
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             objRtn = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             If objRtn <> "-1" Then
                 Me.ViewState("IsFromEvent") = "True#btnHidden"
@@ -271,7 +271,7 @@ Partial Public Class UL_MiscTrans_View
         Try
             Dim blnRetVal As Boolean = False
             Dim strErrVal As String = HdnErrMsgvalue.Value
-            If strErrVal = "Y" And FnIsMsgTypeExist(UCase(ViewState.Item("StrRtnErrMsg")), UCase("BRExceptions")) Then
+            If strErrVal = "Y" And FnIsMsgTypeExist(ViewState.Item("StrRtnErrMsg"), UCase("BRExceptions")) Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", CStr(ViewState("PreTBAction")), False)
                 FnToolbarActions(ToolTxt.Value.Trim, True)
@@ -302,7 +302,7 @@ Partial Public Class UL_MiscTrans_View
                 End If
                 If ViewState("IsFromEvent") <> "True" Then
                     If ToolTxt.Value = "C" Then
-                        If FnIsMsgTypeExist(UCase(ViewState.Item("StrRtnErrMsg")), UCase("Process")) Then
+                        If FnIsMsgTypeExist(ViewState.Item("StrRtnErrMsg"), UCase("Process")) Then
                             If strErrVal = "N" Then
                                 blnRetVal = True
                             Else
@@ -565,7 +565,7 @@ Partial Public Class UL_MiscTrans_View
                     If whereArray(IntCount) <> "" Then
                         ReDim parameters(2)
                         parameters = FnSplit(whereArray(IntCount), "|")
-                        If parameters(0) <> "" Then
+                        If parameters.Length > 1 AndAlso parameters(0) <> "" Then
                             Session(parameters(0)) = parameters(1)
                         End If
                     End If
@@ -641,7 +641,7 @@ Partial Public Class UL_MiscTrans_View
                 End If
                 dsItemList = Nothing
             End If
-            ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strSelectedValue, "String")).Selected = True
 
         Catch
             Throw
@@ -663,7 +663,7 @@ Partial Public Class UL_MiscTrans_View
                         TTDBusnDt.Text = whereArray(5).ToString
                 End Select
             Next
-            If whereArray.Length > 1 Then
+            If whereArray.Length > 2 Then
                 Select Case whereArray(2)
                     Case "C"
                         ToolTxt.Value = "M"

@@ -82,7 +82,7 @@ Partial Public Class UL_ServiceTaxTxn
             Dim blnErrFlg As Boolean = False
             Dim StrErrFlg As String = HdnErrMsgvalue.Value
             Dim arrEvnt As String()
-            If StrErrFlg = "Y" And FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions")) = True Then
+            If StrErrFlg = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) = True Then
                 blnAllowOverride = True
                 FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
                 FnToolbarActions(ToolTxt.Value.Trim(), True)
@@ -116,7 +116,7 @@ Partial Public Class UL_ServiceTaxTxn
 
                 If ViewState("IsFromEvent") <> "True" Then
                     If ToolTxt.Value = "C" Then
-                        If Me.FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) = True Then
+                        If Me.FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) = True Then
                             If StrErrFlg = "N" Then
                                 blnErrFlg = True
                             Else
@@ -305,13 +305,13 @@ Partial Public Class UL_ServiceTaxTxn
                 ds1 = ds.Tables(0).Rows(0)
                 QryStr = HdnPageQryStrVal.Value
                 'DEFAULT
-                HdnPageQryStrVal.Value = FnChkDBNull(ds1("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(ds1("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(ds1("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(ds1("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(ds1("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(ds1("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(ds1("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(ds1("AccessRights"), "String").Trim
                 'DEFAULT
-                sLink = FnChkDBNull(ds1("link").Trim, "String")
-                menutype = FnChkDBNull(ds1("MnuType").Trim, "String")
+                sLink = FnChkDBNull(ds1("link"), "String").Trim
+                menutype = FnChkDBNull(ds1("MnuType"), "String").Trim
 
                 If menutype = "M" Then
                     sUrl = sLink
@@ -349,13 +349,13 @@ Partial Public Class UL_ServiceTaxTxn
                 ds1 = ds.Tables(0).Rows(0)
                 QryStr = HdnPageQryStrVal.Value
                 'DEFAULT
-                HdnPageQryStrVal.Value = FnChkDBNull(ds1("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(ds1("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(ds1("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(ds1("AccessRights").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(ds1("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(ds1("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(ds1("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(ds1("AccessRights"), "String").Trim
                 'DEFAULT
-                sLink = FnChkDBNull(ds1("link").Trim, "String")
-                menutype = FnChkDBNull(ds1("MnuType").Trim, "String")
+                sLink = FnChkDBNull(ds1("link"), "String").Trim
+                menutype = FnChkDBNull(ds1("MnuType"), "String").Trim
 
                 If menutype = "M" Then
                     sUrl = sLink

@@ -248,10 +248,10 @@ Partial Public Class UL_ServiceTaxTxn
                     If StrArSessions(lngI) <> "" Then
                         Dim StrKeyVal(2) As String
                         StrKeyVal = FnSplit(StrArSessions(lngI), "|")
-                        ' Each non-empty entry must contain "|". Only the first two pieces are
+                        ' An entry without "|" is skipped. Only the first two pieces are
                         ' used, so "K|V|X" stores V under K. Empty entries, such as one after a
                         ' trailing comma, are skipped, and an empty key stores nothing.
-                        If StrKeyVal(0) <> "" Then Session(StrKeyVal(0)) = StrKeyVal(1)
+                        If StrKeyVal.Length > 1 AndAlso StrKeyVal(0) <> "" Then Session(StrKeyVal(0)) = StrKeyVal(1)
                     End If
                 Next
             End If
@@ -355,9 +355,9 @@ Partial Public Class UL_ServiceTaxTxn
                     End If
                 End With
             End If
-            ' FindByValue returns Nothing when the value kept above is not among the new items. On
+            ' A value kept above that is not among the new items leaves nothing selected. On
             ' a first fill the kept value is "", which matches the "<Select>" entry added above.
-            ctrlName.Items.FindByValue(FnChkDBNull(StrSesCalledVal, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(StrSesCalledVal, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(StrSesCalledVal, "String")).Selected = True
         Catch
             Throw
         End Try
@@ -384,7 +384,7 @@ Partial Public Class UL_ServiceTaxTxn
                         LBLBusnDt.Text = strSplit(5).ToString
                 End Select
             Next
-            If strSplit.Length > 1 Then
+            If strSplit.Length > 2 Then
                 Dim strTemp = strSplit(2)
                 ' Mode "C" is loaded as "M" and an empty mode as "Z". Any other code passes
                 ' through unchanged.

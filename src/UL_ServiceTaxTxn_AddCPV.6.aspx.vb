@@ -213,7 +213,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                     If SesArrNames(intSnt) <> "" Then
                         Dim SesVarName(2) As String
                         SesVarName = FnSplit(SesArrNames(intSnt), "|")
-                        If SesVarName(0) <> "" Then
+                        If SesVarName.Length > 1 AndAlso SesVarName(0) <> "" Then
                             Session(SesVarName(0)) = SesVarName(1)
                         End If
                     End If
@@ -318,10 +318,9 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                 End If
                 dt = Nothing
             End If
-            ' The earlier selected value must still be in the refreshed list, because FindByValue
-            ' returns Nothing when no item matches and setting Selected on it then raises. With no
+            ' An earlier selected value that is not in the refreshed list leaves nothing selected. With no
             ' earlier selection the value is "", which matches the "<Select>" item added above.
-            ctrlName.Items.FindByValue(FnChkDBNull(strValue, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strValue, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strValue, "String")).Selected = True
         Catch
             Throw
         End Try
@@ -354,7 +353,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             Next
             ' The action in position 2 is mapped before use: "C" becomes "M", an empty action
             ' becomes "Z", and any other code is used as it stands.
-            If SessArr.Length > 1 Then
+            If SessArr.Length > 2 Then
                 Select Case SessArr(2)
                     Case "C"
                         Me.ToolTxt.Value = "M"

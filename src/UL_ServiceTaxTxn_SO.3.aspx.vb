@@ -14,7 +14,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
         Try
             Dim blnClse As Boolean = False
             Dim strErrMsgVal As String = HdnErrMsgvalue.Value
-            If strErrMsgVal = "Y" And FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("BRExceptions")) = True Then
+            If strErrMsgVal = "Y" And FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("BRExceptions")) = True Then
                 blnAllowOverride = True
                 Call FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
                 Call FnToolbarActions(ToolTxt.Value.Trim, True)
@@ -45,7 +45,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
                 End If
 
                 If ViewState("IsFromEvent") <> "True" Then
-                    If ToolTxt.Value = "C" AndAlso FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                    If ToolTxt.Value = "C" AndAlso FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                         'Return error message, indicate that Operation is not successful
                         If strErrMsgVal = "N" Then
                             blnClse = True
@@ -221,12 +221,12 @@ Partial Public Class UL_ServiceTaxTxn_SO
             If dsTp.Tables.Count > 0 Then
                 dr = dsTp.Tables(0).Rows(0)
                 Dim tmp As String = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights").Trim, "String")
-                up_Link = FnChkDBNull(dr("link").Trim, "String")
-                Dim meType As String = FnChkDBNull(dr("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights"), "String").Trim
+                up_Link = FnChkDBNull(dr("link"), "String").Trim
+                Dim meType As String = FnChkDBNull(dr("MnuType"), "String").Trim
                 If meType = "M" Then
                     LinkPath = up_Link
                 Else
@@ -251,12 +251,12 @@ Partial Public Class UL_ServiceTaxTxn_SO
             If dsTp.Tables.Count > 0 Then
                 dr = dsTp.Tables(0).Rows(0)
                 Dim tmp As String = HdnPageQryStrVal.Value
-                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath").Trim, "String") + "|"
-                HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights").Trim, "String")
-                up_Link = FnChkDBNull(dr("link").Trim, "String")
-                Dim meType As String = FnChkDBNull(dr("MnuType").Trim, "String")
+                HdnPageQryStrVal.Value = FnChkDBNull(dr("MId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("ScrId"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("MenuPath"), "String").Trim + "|"
+                HdnPageQryStrVal.Value += FnChkDBNull(dr("AccessRights"), "String").Trim
+                up_Link = FnChkDBNull(dr("link"), "String").Trim
+                Dim meType As String = FnChkDBNull(dr("MnuType"), "String").Trim
                 If meType = "M" Then
                     LinkPath = up_Link
                 Else

@@ -263,10 +263,10 @@ Partial Public Class UL_ServiceTaxTxn_SO
                 For intCntr = 0 To intLen
                     If arrList(intCntr) <> "" Then
                         ReDim strParams(2)
-                        ' Extra "|" parts are ignored. An entry with no "|" has no index 1, so the
-                        ' assignment below throws. Keys and values cannot contain "," or "|".
+                        ' Extra "|" parts are ignored. An entry with no "|" is
+                        ' skipped. Keys and values cannot contain "," or "|".
                         strParams = FnSplit(arrList(intCntr), "|")
-                        If strParams(0) <> "" Then
+                        If strParams.Length > 1 AndAlso strParams(0) <> "" Then
                             Session(strParams(0)) = strParams(1)
                         End If
                     End If
@@ -372,9 +372,8 @@ Partial Public Class UL_ServiceTaxTxn_SO
                     End If
                 End With
             End If
-            ' The previously selected value must exist in the new list. If it does not,
-            ' FindByValue returns Nothing and this line throws.
-            ctrlName.Items.FindByValue(FnChkDBNull(strTempValue, "String")).Selected = True
+            ' A previously selected value that is not in the new list leaves nothing selected.
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strTempValue, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strTempValue, "String")).Selected = True
         Catch
             Throw
         End Try
@@ -398,7 +397,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
                     Case 5 : LBLBusnDt.Text = arrKeyWrd(5).ToString()
                 End Select
             Next
-            If arrKeyWrd.Length > 1 Then
+            If arrKeyWrd.Length > 2 Then
                 Dim strRetToFld As String
                 strRetToFld = arrKeyWrd(2)
                 Select Case strRetToFld

@@ -316,7 +316,7 @@ Partial Public Class UL_TaskBrLink_Add
         Dim result As Object
         Dim strScript As String
         Try
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
 
             result = FnUIEventRtnFuncs("btnHidden", "ServerClick")
 
@@ -472,7 +472,7 @@ Partial Public Class UL_TaskBrLink_Add
 
                         'Need Not be Called For Save, Refresh and if there are No Tasks
 
-                        If Me.FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                        If Me.FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                             If blnHasChildPage Then
                                 ViewState("OprtnTagTemp") = FnRtnColValue("evOprtnTag")
                                 ViewState("PreTBAction") = "M"

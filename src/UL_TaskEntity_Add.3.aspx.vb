@@ -278,7 +278,7 @@ Partial Public Class UL_TaskEntity_Add
 
             Dim FunResult As Object
             Dim strSplValue As String
-            btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+            btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
             FunResult = FnUIEventRtnFuncs("btnHidden", "ServerClick")
             ' On failure the origin is stored as "flag#controlId". When the message is confirmed,
             ' "True#btnHidden" becomes IsFromEvent = "True" with focus on btnHidden, and the
@@ -422,7 +422,7 @@ Partial Public Class UL_TaskEntity_Add
                         ' After a failed "C" action carrying a Process message, a page with a
                         ' child page falls back to "M". The current operation tag is kept in
                         ' OprtnTagTemp.
-                        If FnIsMsgTypeExist(UCase(ViewState("StrRtnErrMsg")), UCase("Process")) Then
+                        If FnIsMsgTypeExist(ViewState("StrRtnErrMsg"), UCase("Process")) Then
                             'Modified dt. 18.01.2005
                             If blnHasChildPage Then
                                 'Modified dt. 18.01.2005

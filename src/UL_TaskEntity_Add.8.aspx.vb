@@ -119,13 +119,12 @@ Partial Class UL_TaskEntity_Add
             If Not (FnRtnColValue("evOMSessionValue") = "") Then
                 SessionsArray = FnSplit(FnRtnColValue("evOMSessionValue"), ",")
                 For r As Integer = 0 To SessionsArray.Length - 1
-                    ' Empty entries, such as the one after a trailing comma, are skipped. Every
-                    ' other entry needs a "|", or reading index 1 throws and the exception is
-                    ' rethrown.
+                    ' Empty entries, such as the one after a trailing comma, are skipped. So is an
+                    ' entry without a "|".
                     If SessionsArray(r) <> "" Then
                         ReDim SessionArray(2)
                         SessionArray = FnSplit(SessionsArray(r), "|")
-                        If Not (SessionArray(0) = "") Then
+                        If SessionArray.Length > 1 AndAlso Not (SessionArray(0) = "") Then
                             ' Only the text between the first and second "|" is stored; anything
                             ' after a second "|" is dropped.
                             Session(SessionArray(0)) = SessionArray(1)
@@ -230,9 +229,7 @@ Partial Class UL_TaskEntity_Add
                 End If
                 dttable = Nothing
             End If
-            ' If the earlier value is missing from the new list, FindByValue returns Nothing and
-            ' this line throws. An earlier "" always matches the placeholder.
-            ctrlName.Items.FindByValue(FnChkDBNull(strValue, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(strValue, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(strValue, "String")).Selected = True
         Catch
             Throw
         End Try
@@ -251,7 +248,7 @@ Partial Class UL_TaskEntity_Add
                         CType(TXTTaskId, TextBox).Text = StrVar(3).ToString
                 End Select
             Next
-            If StrVar.Length > 1 Then
+            If StrVar.Length > 2 Then
                 Select Case StrVar(2)
                     ' "C" is kept in ToolTxt but run as toolbar action "M". An empty action runs
                     ' as "Z".
@@ -266,7 +263,7 @@ Partial Class UL_TaskEntity_Add
                         FnToolbarActions(ToolTxt.Value, True)
                 End Select
             Else
-                ' With a single field, ToolTxt is set to "Z" but no toolbar action is run.
+                ' With fewer than three fields, ToolTxt is set to "Z" but no toolbar action is run.
                 ToolTxt.Value = "Z"
             End If
         Catch

@@ -274,7 +274,7 @@ Namespace WELNONO
             Dim StrSplValue As String, objReturn As Object
 
             Try
-                btnHidden.Attributes.Add("OnServerClick", "fnOnProcessStart();")
+                btnHidden.Attributes.Add("onclick", "fnOnProcessStart();")
                 objReturn = FnUIEventRtnFuncs("btnHidden", "ServerClick")
                 ' Any result other than "-1" shows a message. IsFromEvent uses the form
                 ' "flag#controlId", which btnHdnErrMsg_ServerClick splits to restore focus to this
@@ -426,7 +426,7 @@ Namespace WELNONO
                         If ToolTxt.Value = "C" Then 'Change
                             ' A process error during Change on a page with a child page keeps the
                             ' current tag and sets the previous action to "M".
-                            If FnIsMsgTypeExist(UCase(Me.ViewState("StrRtnErrMsg")), UCase("Process")) Then 'process error message
+                            If FnIsMsgTypeExist(Me.ViewState("StrRtnErrMsg"), UCase("Process")) Then 'process error message
                                 If blnHasChildPage Then  'The page has child page
                                     Me.ViewState("OprtnTagTemp") = FnRtnColValue("evOprtnTag")
                                     Me.ViewState("PreTBAction") = "M"

@@ -74,7 +74,7 @@ Partial Class UL_ViewEODStatus_Add
                         StrDefault = "ok"
                     Case "C", "A"
                         Dim blnIsMsgExist As Boolean
-                        blnIsMsgExist = FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("BRExceptions"))
+                        blnIsMsgExist = FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions"))
                         If blnIsMsgExist Then
                             ' Appends the question to the existing MSGVALUE text, so the business
                             ' rule message is shown with a yes/no choice that defaults to no.
@@ -95,11 +95,11 @@ Partial Class UL_ViewEODStatus_Add
                 FnRetriveFromDs()
             Else
                 Dim StrScript As String
-                StrScript = "<SCRIPT language='javascript'>FnDispMsg('" & StrRtnErrMsg & "','','','" & strFn & "', 'Alert',true,'" & strEvent & "','" & StrDefault & "');"
+                StrScript = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & strFn & "', 'Alert',true,'" & strEvent & "','" & StrDefault & "');"
 
                 ' Screen type precedence is the ViewState ScrType, then "Y" for a page with a
                 ' child page, then "N".
-                If AfterTbAction And FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Process")) Then
+                If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                     Dim sTemp As String
                     If Not Me.ViewState("ScrType") = Nothing Then
                         sTemp = Me.ViewState("ScrType")
@@ -110,7 +110,7 @@ Partial Class UL_ViewEODStatus_Add
                     End If
                     HdnScrType.Value = Trim(sTemp)
                     StrScript = StrScript & "FnAfterTBaction('" & Trim(sTemp) & "');"
-                ElseIf FnIsMsgTypeExist(UCase(StrRtnErrMsg), UCase("Validations")) Then
+                ElseIf FnIsMsgTypeExist(StrRtnErrMsg, UCase("Validations")) Then
                     ' Restores the toolbar action that was active before the validation failed, so
                     ' the toolbar is rebuilt for that action.
                     ToolTxt.Value = ViewState("PreTBAction")
@@ -474,7 +474,7 @@ Partial Class UL_ViewEODStatus_Add
                     If Not StrSessVal(CntrX) = ("") Then
                         Dim StrKeyValue(2) As String
                         StrKeyValue = FnSplit(StrSessVal(CntrX), "|")
-                        If Not StrKeyValue(0) = "" Then
+                        If StrKeyValue.Length > 1 AndAlso Not StrKeyValue(0) = "" Then
                             Session(StrKeyValue(0)) = StrKeyValue(1)
                         End If
                     End If
@@ -540,7 +540,7 @@ Partial Class UL_ViewEODStatus_Add
 
     ''' <summary>
     ''' KeyWords is split by StrSeperator, and the third part is the toolbar action. "C" runs the
-    ''' "M" action while ToolTxt keeps "C". An empty action runs "Z". With fewer than two parts,
+    ''' "M" action while ToolTxt keeps "C". An empty action runs "Z". With fewer than three parts,
     ''' ToolTxt becomes "Z" and no action runs.
     ''' </summary>
     Public Function ProcRetKeyFldValFrmSes(ByVal KeyWords As String)
@@ -567,7 +567,7 @@ Partial Class UL_ViewEODStatus_Add
             '//            
 
             ' Check the Operation to be performed
-            If Arr_Keywords.Length > 1 Then
+            If Arr_Keywords.Length > 2 Then
                 Select Case Arr_Keywords(2)
                     Case "C"
                         ToolTxt.Value = Arr_Keywords(2)
