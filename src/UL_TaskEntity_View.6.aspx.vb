@@ -232,6 +232,7 @@ Partial Public Class UL_TaskEntity_View
         Try
             Dim itemp As Integer
             Dim strXp, strTSet, strTbl As String
+            strTSet = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Dim xnode As XmlNode
             Dim xds As XmlNodeList
             For itemp = 0 To DView.Count - 1
