@@ -244,7 +244,7 @@ Partial Public Class UL_ViewEODStatus_Add
     End Sub
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As Xml.XmlDocument, ByVal DView As DataView)
-        Dim strTblPrefix As String
+        Dim strTblPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Dim NewXmlNode As Xml.XmlNode
         Dim TmpXmlNodeLst As Xml.XmlNodeList
         Dim StrFldId As String
