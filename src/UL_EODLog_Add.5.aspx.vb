@@ -17,7 +17,7 @@ Partial Public Class UL_EODLog_Add
     Private Sub ProcCancelAction()
         Try
             ' Child pages leave the parent frame's controls alone.
-            If IsChildPage = False Then 'Bug #17818
+            If IsChildPage = False Then
                 FnClearParentFrmCtls()
                 FnClearParentFrmKeyCtls()
             End If
@@ -37,8 +37,8 @@ Partial Public Class UL_EODLog_Add
             Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN") = Nothing
             ' Restores the default task group. It is registered under "DefaultOMTask", a key
             ' separate from "OMTask", so both scripts can go out in one response.
-            ViewState("OMTaskGroup") = ViewState("DefaultOMTask") 'Bug #19598
-            If ViewState("OMTaskGroup") <> Nothing Then ProcRegStartOMTask(ViewState("OMTaskGroup").ToString, True) 'Bug #19598
+            ViewState("OMTaskGroup") = ViewState("DefaultOMTask")
+            If ViewState("OMTaskGroup") <> Nothing Then ProcRegStartOMTask(ViewState("OMTaskGroup").ToString, True)
             FnChangeColValues("evTaskName", "")
             FnClearCtls()
             FnClearDataset()
@@ -50,17 +50,17 @@ Partial Public Class UL_EODLog_Add
     End Sub
     Private Sub ProcClearAction()
         Try
-            If ViewState("ClrKeyFlds") = True Then 'Bug #11331
+            If ViewState("ClrKeyFlds") = True Then
                 FnClearKeyCtls()
-                If IsChildPage = False Then FnClearParentFrmKeyCtls() 'Bug #14039
+                If IsChildPage = False Then FnClearParentFrmKeyCtls()
                 ' SetFocus registers its script under "focus", and a later script under the same
                 ' key is ignored. So when key fields were cleared and focused first, the non-key
                 ' focus below is skipped.
                 If IsStartupScriptRegistered("focus") = False Then FnFocusToFirstKCtl()
             End If
-            If ViewState("ClrNonKeyFlds") = True Then 'Bug #11331
+            If ViewState("ClrNonKeyFlds") = True Then
                 FnClearCtls()
-                If IsChildPage = False Then FnClearParentFrmCtls() 'Bug #14039
+                If IsChildPage = False Then FnClearParentFrmCtls()
                 If IsStartupScriptRegistered("focus") = False Then FnFocusToFirstCtl()
             End If
             FnClearDataset()
@@ -78,14 +78,14 @@ Partial Public Class UL_EODLog_Add
             Else
                 ' A record with modified status "Y" sends the current action plus "#D|Y" to the
                 ' client toolbar.
-                If FnRtnColValue("evRecModifiedStatus") = "Y" Then HdnDynTlBrChange.Value = ToolTxt.Value & "#D|Y" 'Bug #25965'
+                If FnRtnColValue("evRecModifiedStatus") = "Y" Then HdnDynTlBrChange.Value = ToolTxt.Value & "#D|Y"
                 FnRetriveFromDs()
                 ' Edit keeps both key and non-key fields on the next Clear; Add keeps key fields
                 ' but clears the others. ProcClearAction reads these flags.
                 ViewState("ClrKeyFlds") = False
                 ViewState("ClrNonKeyFlds") = False
                 FnShowNonKeyFlds(True)
-                FnEnableBtnCtls(True) 'Bug #25965
+                FnEnableBtnCtls(True)
             End If
         Catch
             Throw
@@ -97,7 +97,7 @@ Partial Public Class UL_EODLog_Add
             If Result <> "-1" Then
                 FnShowMsgPage(ToolTxt.Value.Trim())
             Else
-                If IsChildPage = False Then FnClearParentFrmCtls() 'Bug #14100
+                If IsChildPage = False Then FnClearParentFrmCtls()
                 FnClearCtls()
                 FnRetriveFromDs()
                 ViewState("ClrKeyFlds") = False
@@ -123,8 +123,8 @@ Partial Public Class UL_EODLog_Add
                 ' State is saved before the redirect so the opened page can read it. Redirect with
                 ' False does not end the response, so nothing after it may assume the request has
                 ' stopped.
-                AsgnEntColintoStorage() 'Bug #20744
-                AsgnDsfldsintoSession() 'Bug #20744
+                AsgnEntColintoStorage()
+                AsgnDsfldsintoSession()
                 ViewState("DoLdCMenu") = "Y"
                 If IsChildPage = True Then
                     ' Segments 1 to 4 of HdnPageQryStrVal are sent as MID, SCR, MPT and ACR.
@@ -151,7 +151,7 @@ Partial Public Class UL_EODLog_Add
             ViewState("ClrNonKeyFlds") = False
             FnShowNonKeyFlds(True, False) 'False : tocheck visible property for non key fields
             FnEnableCtls(False)
-            FnEnableSubCtls(False) 'Bug #25909
+            FnEnableSubCtls(False)
             FnEnableBtnCtls(True)
         Catch
             Throw
@@ -197,7 +197,7 @@ Partial Public Class UL_EODLog_Add
             ' strTaskGroup is written out unchanged as JavaScript, so it must be script text, not
             ' a task name.
             Dim StrAutoLoadOMTask As String = "<SCRIPT language='javascript'>" & strTaskGroup & "</SCRIPT>"
-            If IsFromPB = False Then RegisterStartupScript("OMTask", StrAutoLoadOMTask) Else RegisterStartupScript("DefaultOMTask", StrAutoLoadOMTask) 'Bug #19598
+            If IsFromPB = False Then RegisterStartupScript("OMTask", StrAutoLoadOMTask) Else RegisterStartupScript("DefaultOMTask", StrAutoLoadOMTask)
         Catch
             Throw
         End Try
@@ -258,7 +258,7 @@ Partial Public Class UL_EODLog_Add
             Throw
         End Try
     End Sub
-    Private Function FnGHUToolBarAction(ByVal Action As String, Optional blnFrmShowMsg As Boolean = False) 'Bug #20744
+    Private Function FnGHUToolBarAction(ByVal Action As String, Optional blnFrmShowMsg As Boolean = False)
         Try
             Dim ModuleID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Dim ScreenID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
@@ -267,17 +267,17 @@ Partial Public Class UL_EODLog_Add
             If ToolTxt.Value.Trim() = "G" Then
                 ' Calls with blnFrmShowMsg True write no audit row. The row is dated with today's
                 ' date in Global_asax.DateFormat.
-                If blnFrmShowMsg = False Then 'Bug #20744
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft") 'Bug #17671
+                If blnFrmShowMsg = False Then
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                 End If
                 ' On a view page (tag "V") the action is stored in Session(ScreenID & "CALLED")
                 ' and the add page is opened. Any other tag runs the action on this page. The tag
                 ' is changed before the state is stored, so the stored state carries the new tag.
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(ScreenID & "CALLED", "G")
-                    FnChangeColValues("evOprtnTag", "G") 'Bug #11340
-                    AsgnEntColintoStorage() 'Bug #20744
-                    AsgnDsfldsintoSession() 'Bug #20744
+                    FnChangeColValues("evOprtnTag", "G")
+                    AsgnEntColintoStorage()
+                    AsgnDsfldsintoSession()
                     If IsChildPage = True Then
                         Response.Redirect(StrAddPageName & "?ACR=" & MenuID & "&MID=" & ModuleID & "&SCR=" & ScreenID & "&MPT=" & _
                                        PageModeID & "&CHILD=YES", False)
@@ -286,20 +286,20 @@ Partial Public Class UL_EODLog_Add
                                        PageModeID, False)
                     End If
                 Else
-                    FnChangeColValues("evOprtnTag", "G") 'Bug #11340
+                    FnChangeColValues("evOprtnTag", "G")
                     ProcGetDraftAction()
-                    AsgnEntColintoStorage() 'Bug #20744
-                    AsgnDsfldsintoSession() 'Bug #20744
+                    AsgnEntColintoStorage()
+                    AsgnDsfldsintoSession()
                 End If
             ElseIf ToolTxt.Value.Trim() = "H" Then
-                If blnFrmShowMsg = False Then 'Bug #20744
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History") 'Bug #17671
+                If blnFrmShowMsg = False Then
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(ScreenID & "CALLED", "H")
-                    FnChangeColValues("evOprtnTag", "H") 'Bug #11340
-                    AsgnEntColintoStorage() 'Bug #20744
-                    AsgnDsfldsintoSession() 'Bug #20744
+                    FnChangeColValues("evOprtnTag", "H")
+                    AsgnEntColintoStorage()
+                    AsgnDsfldsintoSession()
                     If IsChildPage = True Then
                         Response.Redirect(StrAddPageName & "?ACR=" & MenuID & "&MID=" & ModuleID & "&SCR=" & ScreenID & "&MPT=" & _
                                        PageModeID & "&CHILD=YES", False)
@@ -308,20 +308,20 @@ Partial Public Class UL_EODLog_Add
                                        PageModeID, False)
                     End If
                 Else
-                    FnChangeColValues("evOprtnTag", "H") 'Bug #11340
+                    FnChangeColValues("evOprtnTag", "H")
                     ProcGetHistoryAction()
-                    AsgnEntColintoStorage() 'Bug #20744
-                    AsgnDsfldsintoSession() 'Bug #20744
+                    AsgnEntColintoStorage()
+                    AsgnDsfldsintoSession()
                 End If
             ElseIf ToolTxt.Value.Trim() = "U" Then
-                If blnFrmShowMsg = False Then 'Bug #20744
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised") 'Bug #17671
+                If blnFrmShowMsg = False Then
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(ScreenID & "CALLED", "U")
-                    FnChangeColValues("evOprtnTag", "U") 'Bug #11340
-                    AsgnEntColintoStorage() 'Bug #20744
-                    AsgnDsfldsintoSession() 'Bug #20744
+                    FnChangeColValues("evOprtnTag", "U")
+                    AsgnEntColintoStorage()
+                    AsgnDsfldsintoSession()
                     If IsChildPage = True Then
                         Response.Redirect(StrAddPageName & "?ACR=" & MenuID & "&MID=" & ModuleID & "&SCR=" & ScreenID & "&MPT=" & _
                                        PageModeID & "&CHILD=YES", False)
@@ -330,10 +330,10 @@ Partial Public Class UL_EODLog_Add
                                        PageModeID, False)
                     End If
                 Else
-                    FnChangeColValues("evOprtnTag", "U") 'Bug #11340
+                    FnChangeColValues("evOprtnTag", "U")
                     ProcGetUnauthorised()
-                    AsgnEntColintoStorage() 'Bug #20744
-                    AsgnDsfldsintoSession() 'Bug #20744
+                    AsgnEntColintoStorage()
+                    AsgnDsfldsintoSession()
                 End If
             End If
         Catch

@@ -61,7 +61,7 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
 					_Add = True
 					FnShowNonKeyFlds(False, _Add)
 					FnEnableBtnCtls(True)
-					SetFocus("txtGetIt") '' #issue_5   
+					SetFocus("txtGetIt")
 				Case Else
 					FnShowMsgPage([ToolTxt].Value.Trim(), False)
 			End Select
@@ -233,10 +233,10 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
 	Private Sub ProcCancelAction()
 		Try
 			' Parent frame controls are cleared only when this page is not opened as a child.
-			If IsChildPage = False Then '' #Issue_1  
+			If IsChildPage = False Then
 				FnClearParentFrmCtls()
 				FnClearParentFrmKeyCtls()
-			End If '' #Issue_1  
+			End If
 			sbRecStatus.InnerText = ""
 			sbRecModifiedStatus.InnerText = ""
 			sbModifiedBy.InnerText = ""
@@ -277,9 +277,9 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
 			' empties key controls, non-key controls, or both.
 			If ViewState("ClrKeyFlds") = True Then
 				FnClearKeyCtls()
-				If IsChildPage = False Then '' #Issue_1  
+				If IsChildPage = False Then
 					FnClearParentFrmKeyCtls()
-				End If '' #Issue_1  
+				End If
 				' SetFocus registers under the key focus, so a focus already set during this
 				' request is kept, and the first key or non-key control gets focus only when none
 				' was set.
@@ -290,9 +290,9 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
 
 			If ViewState("ClrNonKeyFlds") = True Then
 				FnClearCtls()
-				If IsChildPage = False Then '' #Issue_1  
+				If IsChildPage = False Then
 					FnClearParentFrmCtls()
-				End If '' #Issue_1  
+				End If
 				If Not IsStartupScriptRegistered("focus") Then
 					FnFocusToFirstCtl()
 				End If
@@ -350,7 +350,7 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
 				Case "-1"
 					' The non-key fields are cleared before the retrieve, and ClrKeyFlds stays
 					' False so the key the user entered survives the next clear.
-					If Not IsChildPage Then FnClearParentFrmCtls() '' #Issue_5  
+					If Not IsChildPage Then FnClearParentFrmCtls()
 					FnClearCtls()
 					'fill the non-key fields with data of the key fields
 					FnRetriveFromDs()
@@ -428,7 +428,7 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
 			FnEnableBtnCtls(True)
 
 			''Set focus to text box control in the KeyCtls Pane
-			SetFocus("txtGetIt") '' #issue_5  
+			SetFocus("txtGetIt")
 		Catch
 			Throw
 		End Try
@@ -518,10 +518,7 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
 		Dim StrPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
 		Try
 			For i As Integer = 0 To DView.Count - 1
-				'' #Issue_2
-				'''# code of issue_2 starts here 
 				StrPath = "DETAIL/Table[PageCtlName='" & Mid(DView.Item(i)("Name"), StrPrefix.Length + 2) & "']/PageCtlName" '##Ctrls
-				'''# code of issue_2 ends here 
 				''Path of the PageCtlName tag inside Table tag
 				Nd = xmlDoc.SelectSingleNode(StrPath)
 				If Not IsNothing(Nd) Then

@@ -234,7 +234,6 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
         ' When the lookup box holds the acronym, the lookup runs during PreRender. The pending
         ' ACRONYM is cleared first so BtnParent does not reuse it.
         If txtGetIt.Value <> "" And txtGetIt.Value = HDNQryVUAcronym.Value Then
-                ' Bug #1802636 
                 ' When btnGetit causes page refresh, execute the click of the getit button
                 Session("ACRONYM") = Nothing
             FnGetIt()

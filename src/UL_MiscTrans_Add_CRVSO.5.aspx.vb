@@ -47,7 +47,6 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
 
             If ToolTxt.Value.Trim() = "G" Then
                 If Not blnFrmShowMsg Then
-                    'CR051
                     objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then 'Add
@@ -71,7 +70,6 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
                 End If
             ElseIf ToolTxt.Value.Trim() = "H" Then 'History
                 If Not blnFrmShowMsg Then
-                    'CR051
                     objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
@@ -95,7 +93,6 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
                 End If
             ElseIf ToolTxt.Value.Trim() = "U" Then 'Unauthorised
                 If Not blnFrmShowMsg Then
-                    'CR051
                     objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 End If
 
