@@ -105,7 +105,7 @@ Partial Public Class UL_ReadyForEOD_Add
         Try
             Dim StrItem As String
             Dim ColGetIt As Collection
-            StrItem = CType(Request.Form("txtGetIt"), String).ToUpper
+            StrItem = Request.Form("txtGetIt").ToUpper
 
             ColGetIt = New Collection
             ColGetIt = objUIFunctions.FnGetItCommon(StrItem, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))

@@ -109,9 +109,9 @@ Partial Public Class UL_GLHeadCode_View
             End Select
             ' All CR and LF characters are removed, so the result is one trimmed line; a 0 from
             ' above comes back as the string "0".
-            strValue = Replace(strValue, CChar(ChrW(13)) & CChar(ChrW(10)), "")
-            strValue = Replace(strValue, CChar(ChrW(13)), "")
-            strValue = Replace(strValue, CChar(ChrW(10)), "")
+            strValue = Replace(strValue, ChrW(13) & ChrW(10), "")
+            strValue = Replace(strValue, ChrW(13), "")
+            strValue = Replace(strValue, ChrW(10), "")
             Return Trim(strValue)
         Catch
             Throw
@@ -390,7 +390,7 @@ Partial Public Class UL_GLHeadCode_View
                 Select Case i
                     Case 3
                     Case 4 'AccGroCode
-                        CType(TXTGLHeadId, TextBox).Text = arrList(4).ToString
+                        TXTGLHeadId.Text = arrList(4).ToString
                 End Select
             Next
             If arrList.Length > 2 Then

@@ -639,7 +639,7 @@ Partial Public Class UL_TaskEntity_View
                 Select Case loop1
                     Case 3
                         ' The cast requires TXTTaskId to be a TextBox at run time.
-                        CType(TXTTaskId, TextBox).Text = VarArr(3).ToString()
+                        TXTTaskId.Text = VarArr(3).ToString()
                 End Select
             Next
 

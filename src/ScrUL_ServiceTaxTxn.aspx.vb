@@ -190,7 +190,7 @@ Partial Public Class UL_ServiceTaxTxn
                             Exit Sub
                         End If
 
-                        Call FnChangeColValues("evOprtnTag", CStr(TtlAct), False)
+                        Call FnChangeColValues("evOprtnTag", TtlAct, False)
                         Call GetEntColFrmStorage()
                         Call GetDsfldsFrmSession()
                         ' The page-specific dataset is copied to the shared "Dsflds" key before

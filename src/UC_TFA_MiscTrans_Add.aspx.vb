@@ -146,15 +146,15 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
                 dsFlds.Tables("TBLCONTROL").Rows.Add(newRowTBLCONTROL)
             End If
             With dsFlds.Tables("TBLCONTROL").Rows(0)
-                .Item("IBTNo") = HDNIBTNo.Value.ToString
+                .Item("IBTNo") = HDNIBTNo.Value
                 .Item("TranDet_GrdXml") = GRDTranDet.GetGridXml
                 .Item("TranDet_TotXml") = GRDTranDet.GetTotXml
                 .Item("TranDet_DelRows") = GRDTranDet.GetDelRows
                 .Item("TranDet_GridRecCnt") = GRDTranDet.GetRecCnt
                 .Item("DrAmt") = TTNDrAmt.NumericValue
                 .Item("CrAmt") = TTNCrAmt.NumericValue
-                .Item("OprBrID") = HDNOprBrID.Value.ToString
-                .Item("BOID") = HDNBOID.Value.ToString
+                .Item("OprBrID") = HDNOprBrID.Value
+                .Item("BOID") = HDNBOID.Value
             End With
             'Header table
             If dsFlds.Tables("INT_tMiscTxnHdr").Rows.Count <= 0 Then
@@ -162,10 +162,10 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
                 dsFlds.Tables("INT_tMiscTxnHdr").Rows.Add(newRowTBLSAMPLE)
             End If
             With dsFlds.Tables("INT_tMiscTxnHdr").Rows(0)
-                .Item("FASTxnID") = TXTFASTxnID.Text.ToString
+                .Item("FASTxnID") = TXTFASTxnID.Text
                 .Item("IsRvrsl") = FnRtnBlnValue(CHKIsRvrsl)
-                .Item("BusnDt") = LBLBusnDt.Text.ToString
-                .Item("InsGrpID") = HDNInsGrpID.Value.ToString
+                .Item("BusnDt") = LBLBusnDt.Text
+                .Item("InsGrpID") = HDNInsGrpID.Value
                 ' The column is String, so DataRow converts the numeric value to text when it is
                 ' stored.
                 .Item("cashamt") = TTNCashAmt.NumericValue
@@ -178,27 +178,27 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
             With dsFlds.Tables("INT_tMiscTxnDet").Rows(0)
                 ' SelectedItem is Nothing when no entry is chosen, and this line then throws. A
                 ' transaction type and a currency must be selected before saving.
-                .Item("TxnType") = CBOTxnType.SelectedItem.Value.ToString
-                .Item("TxnCyID") = CBOTxnCyID.SelectedItem.Value.ToString
-                .Item("ValueDt") = TTDValueDt.Text.ToString
-                .Item("DBrID") = DTXTBrID.Text.ToString
-                .Item("BrID") = TXTBrID.Text.ToString
-                .Item("DPrdID") = DTXTPrdID.Text.ToString
-                .Item("PrdID") = TXTPrdID.Text.ToString
-                .Item("DGlHeadID") = DTXTGlHeadID.Text.ToString
-                .Item("GlHeadID") = TXTGlHeadID.Text.ToString
-                .Item("DAcctID") = DTXTAcctID.Text.ToString
-                .Item("AcctID") = TXTAcctID.Text.ToString
+                .Item("TxnType") = CBOTxnType.SelectedItem.Value
+                .Item("TxnCyID") = CBOTxnCyID.SelectedItem.Value
+                .Item("ValueDt") = TTDValueDt.Text
+                .Item("DBrID") = DTXTBrID.Text
+                .Item("BrID") = TXTBrID.Text
+                .Item("DPrdID") = DTXTPrdID.Text
+                .Item("PrdID") = TXTPrdID.Text
+                .Item("DGlHeadID") = DTXTGlHeadID.Text
+                .Item("GlHeadID") = TXTGlHeadID.Text
+                .Item("DAcctID") = DTXTAcctID.Text
+                .Item("AcctID") = TXTAcctID.Text
                 ' The narration is stored encoded and is decoded on the way back in
                 ' FnRetriveFromDs. Both sides must use the same objEncoder, or the text will not
                 ' round-trip.
-                .Item("Narration") = objEncoder.Encode(MULNarration.Text.ToString)
-                .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value.ToString
-                .Item("TxnIDHdr") = HDNTxnIDHdr.Value.ToString
-                .Item("OptnType") = HDNOptnType.Value.ToString
-                .Item("OptnTypeID") = HDNOptnTypeID.Value.ToString
-                .Item("OptnID") = HDNOptnID.Value.ToString
-                .Item("TTNDAcctlsas") = TTNDAcctlsas.Text.ToString
+                .Item("Narration") = objEncoder.Encode(MULNarration.Text)
+                .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value
+                .Item("TxnIDHdr") = HDNTxnIDHdr.Value
+                .Item("OptnType") = HDNOptnType.Value
+                .Item("OptnTypeID") = HDNOptnTypeID.Value
+                .Item("OptnID") = HDNOptnID.Value
+                .Item("TTNDAcctlsas") = TTNDAcctlsas.Text
             End With
 
             'Control Definiton Table
@@ -208,10 +208,10 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
             End If
 
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
-                .Item("URL") = HDN_URL.Value.ToString
-                .Item("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
-                .Item("DisableAll") = HDNDisableAll.Value.ToString
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+                .Item("URL") = HDN_URL.Value
+                .Item("DynTlBrChange") = HdnDynTlBrChange.Value
+                .Item("DisableAll") = HDNDisableAll.Value
             End With
 
             'OM Task Flag Table

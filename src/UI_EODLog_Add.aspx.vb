@@ -295,10 +295,10 @@ Partial Public Class UL_EODLog_Add
             End If
 
             objRow = dsFlds.Tables("FAS_tTaskBrLink").Rows(0)
-            objRow("BrId") = TXTBrId.Text.ToString()
+            objRow("BrId") = TXTBrId.Text
             ' A DropDownList with items always has a SelectedItem, but an empty list gives Nothing
             ' here and this line throws.
-            objRow("ExecTime") = CBOExecTime.SelectedItem.Value.ToString()
+            objRow("ExecTime") = CBOExecTime.SelectedItem.Value
 
 
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
@@ -307,14 +307,14 @@ Partial Public Class UL_EODLog_Add
             End If
 
             objRow = dsFlds.Tables("TBLCONTROL").Rows(0)
-            objRow("BusnsDt") = TTDBusnsDt.Text.ToString()
+            objRow("BusnsDt") = TTDBusnsDt.Text
 
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
                 TblCntrlDefRow = dsFlds.Tables("TBLCONTROLDEF").NewRow()
                 dsFlds.Tables("TBLCONTROLDEF").Rows.Add(TblCntrlDefRow)
             End If
             objRow = dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-            objRow("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString()
+            objRow("HDU_PK_ID") = HDN_HDU_PK_ID.Value
 
             If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then
                 TblOMTaskRow = dsFlds.Tables("TBLOMTASK").NewRow()

@@ -104,7 +104,7 @@ Partial Public Class UL_GLHeadCode_View
                 IsChildPage = Me.ViewState("IsChildPage")
             End If
 
-            Session("UNQID") = CStr(Session.SessionID)
+            Session("UNQID") = Session.SessionID
             StratMnuAction = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString(), Session("evBrId"), Session("evJobRole"), StrErrMsg)
             ' Any result other than "-1" from the menu-rights check takes this branch. The first
             ' time, the message page is shown and IsFromPostBack is set. Any later postback goes

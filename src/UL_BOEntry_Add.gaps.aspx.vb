@@ -878,27 +878,27 @@ Partial Public Class UL_BOEntry_Add
                 dsFlds.Tables("INT_tBOEntry").Rows.Add(objdr)
             End If
             With dsFlds.Tables("INT_tBOEntry").Rows(0)
-                .Item("InsGrpID") = TTNInsGrpID.Text.ToString
-                .Item("BusnDt") = TTDBusnDt.Text.ToString
-                .Item("HeadType") = CBOHeadType.SelectedItem.Value.ToString
-                .Item("OppBrId") = TXTOppBrId.Text.ToString
-                .Item("DOppBrId") = DTXTOppBrId.Text.ToString
-                .Item("OppAcctId") = TXTOppAcctId.Text.ToString
-                .Item("DOppAcctId") = DTXTOppAcctId.Text.ToString
-                .Item("OppOprID") = TXTOppOprID.Text.ToString
-                .Item("DOppOprID") = DTXTOppOprID.Text.ToString
-                .Item("OppPrdId") = LBLOppPrdId.Text.ToString
-                .Item("InstrNo") = TXTInstrNo.Text.ToString
-                .Item("InstrDt") = TTDInstrDt.Text.ToString
-                .Item("DrawnBr") = TXTDrawnBr.Text.ToString
-                .Item("DDrawnBr") = DTXTDrawnBr.Text.ToString
-                .Item("Favouring") = TXTFavouring.Text.ToString
+                .Item("InsGrpID") = TTNInsGrpID.Text
+                .Item("BusnDt") = TTDBusnDt.Text
+                .Item("HeadType") = CBOHeadType.SelectedItem.Value
+                .Item("OppBrId") = TXTOppBrId.Text
+                .Item("DOppBrId") = DTXTOppBrId.Text
+                .Item("OppAcctId") = TXTOppAcctId.Text
+                .Item("DOppAcctId") = DTXTOppAcctId.Text
+                .Item("OppOprID") = TXTOppOprID.Text
+                .Item("DOppOprID") = DTXTOppOprID.Text
+                .Item("OppPrdId") = LBLOppPrdId.Text
+                .Item("InstrNo") = TXTInstrNo.Text
+                .Item("InstrDt") = TTDInstrDt.Text
+                .Item("DrawnBr") = TXTDrawnBr.Text
+                .Item("DDrawnBr") = DTXTDrawnBr.Text
+                .Item("Favouring") = TXTFavouring.Text
                 .Item("DDAmount") = TTNDDAmount.NumericValue
                 .Item("CommAmount") = TTNCommAmount.NumericValue
                 .Item("ServiceTax") = TTNServiceTax.NumericValue
-                .Item("ChequeNo") = TXTChequeNo.Text.ToString
-                .Item("ChequeDt") = TXTChequeDt.Text.ToString
-                .Item("Narration") = objEncoder.Encode(MULNarration.Text.ToString)
+                .Item("ChequeNo") = TXTChequeNo.Text
+                .Item("ChequeDt") = TXTChequeDt.Text
+                .Item("Narration") = objEncoder.Encode(MULNarration.Text)
             End With
 
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
@@ -906,10 +906,10 @@ Partial Public Class UL_BOEntry_Add
                 dsFlds.Tables("TBLCONTROLDEF").Rows.Add(objdr)
             End If
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
-                .Item("URL") = HDN_URL.Value.ToString
-                .Item("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
-                .Item("DisableAll") = HDNDisableAll.Value.ToString
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+                .Item("URL") = HDN_URL.Value
+                .Item("DynTlBrChange") = HdnDynTlBrChange.Value
+                .Item("DisableAll") = HDNDisableAll.Value
             End With
 
             If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then

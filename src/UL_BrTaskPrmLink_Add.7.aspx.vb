@@ -339,16 +339,16 @@ Partial Public Class UL_BrTaskPrmLink_Add
             End If
             'Assign Values from Page to DataSet
             drPrmLink = dsFlds.Tables("FAS_tTaskPrmLink").Rows(0)
-            drPrmLink("DBrId") = DTXTBrId.Text.ToString
-            drPrmLink("BrId") = CType(TXTBrId, TTClientControls.TextBox).Text.ToString
-            drPrmLink("DTaskId") = DTXTTaskId.Text.ToString
-            drPrmLink("TaskId") = CType(TXTTaskId, TTClientControls.TextBox).Text.ToString
+            drPrmLink("DBrId") = DTXTBrId.Text
+            drPrmLink("BrId") = TXTBrId.Text
+            drPrmLink("DTaskId") = DTXTTaskId.Text
+            drPrmLink("TaskId") = TXTTaskId.Text
             ' An item must be selected in CBOExecTime. SelectedItem is Nothing otherwise and this
             ' line throws, for example after FnClearKeyCtls.
-            drPrmLink("ExecTime") = CBOExecTime.SelectedItem.Value.ToString
-            drPrmLink("PrmId") = LBLPrmId.Text.ToString
-            drPrmLink("Prmvalue") = CType(TXTPrmvalue, TTClientControls.TextBox).Text.ToString
-            drPrmLink("TskBrLnk_FK") = HDNTskBrLnk_FK.Value.ToString
+            drPrmLink("ExecTime") = CBOExecTime.SelectedItem.Value
+            drPrmLink("PrmId") = LBLPrmId.Text
+            drPrmLink("Prmvalue") = TXTPrmvalue.Text
+            drPrmLink("TskBrLnk_FK") = HDNTskBrLnk_FK.Value
             drPrmLink = Nothing
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
                 drControl = dsFlds.Tables("TBLCONTROL").NewRow
@@ -362,8 +362,8 @@ Partial Public Class UL_BrTaskPrmLink_Add
             drParent("PrmDet_TotXml") = GRDPrmDet.GetTotXml
             drParent("PrmDet_DelRows") = GRDPrmDet.GetDelRows
             drParent("PrmDet_GridRecCnt") = GRDPrmDet.GetRecCnt
-            drParent("Note") = LBLNote.Text.ToString
-            drParent("OprBrID") = HDNOprBrID.Value.ToString
+            drParent("Note") = LBLNote.Text
+            drParent("OprBrID") = HDNOprBrID.Value
             drParent = Nothing
             If dsFlds.Tables("FAS_tTaskPrmEntity").Rows.Count <= 0 Then
                 drPrmEntity = dsFlds.Tables("FAS_tTaskPrmEntity").NewRow
@@ -372,9 +372,9 @@ Partial Public Class UL_BrTaskPrmLink_Add
             End If
             drControl = dsFlds.Tables("FAS_tTaskPrmEntity").Rows(0)
 
-            drControl("PrmName") = LBLPrmName.Text.ToString
-            drControl("OptionalPrm") = LBLOptionalPrm.Text.ToString
-            drControl("OutputPrm") = LBLOutputPrm.Text.ToString
+            drControl("PrmName") = LBLPrmName.Text
+            drControl("OptionalPrm") = LBLOptionalPrm.Text
+            drControl("OutputPrm") = LBLOutputPrm.Text
             drControl = Nothing
             'To Check if Dataset is already having a datarow created. If not then add a blank record
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
@@ -384,7 +384,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
             End If
             'Dataset Table Control
             drHdu = dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-            drHdu("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
+            drHdu("HDU_PK_ID") = HDN_HDU_PK_ID.Value
 
             drHdu = Nothing
             'To Check if Dataset is already having a datarow created. If not then add a blank record
@@ -424,9 +424,9 @@ Partial Public Class UL_BrTaskPrmLink_Add
             drPrmLink = dsFlds.Tables("FAS_tTaskPrmLink").Rows(0)
 
             DTXTBrId.Text = FnChkDBNull(drPrmLink("DBrId"), "String")
-            CType(TXTBrId, TTClientControls.TextBox).Text = FnChkDBNull(drPrmLink("BrId"), "String")
+            TXTBrId.Text = FnChkDBNull(drPrmLink("BrId"), "String")
             DTXTTaskId.Text = FnChkDBNull(drPrmLink("DTaskId"), "String")
-            CType(TXTTaskId, TTClientControls.TextBox).Text = FnChkDBNull(drPrmLink("TaskId"), "String")
+            TXTTaskId.Text = FnChkDBNull(drPrmLink("TaskId"), "String")
             ' Setting Selected on one item does not unselect the others, so the old choice is
             ' cleared before the stored value is marked.
             CBOExecTime.ClearSelection()
@@ -436,7 +436,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
             ' throws.
             CBOExecTime.Items.FindByValue(FnChkDBNull(drPrmLink("ExecTime"), "String")).Selected = True
             LBLPrmId.Text = FnChkDBNull(drPrmLink("PrmId"), "String")
-            CType(TXTPrmvalue, TTClientControls.TextBox).Text = FnChkDBNull(drPrmLink("Prmvalue"), "String")
+            TXTPrmvalue.Text = FnChkDBNull(drPrmLink("Prmvalue"), "String")
             HDNTskBrLnk_FK.Value = FnChkDBNull(drPrmLink("TskBrLnk_FK"), "String")
             drPrmLink = Nothing
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
@@ -516,7 +516,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
             GRDPrmDet.ClearGrid()
             LBLPrmId.Text = ""
             LBLPrmName.Text = ""
-            CType(TXTPrmvalue, TTClientControls.TextBox).Text = ""
+            TXTPrmvalue.Text = ""
             LBLOptionalPrm.Text = ""
             LBLOutputPrm.Text = ""
             HDNTskBrLnk_FK.Value = ""
@@ -546,7 +546,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
         Try
 
             DTXTTaskId.Text = ""
-            CType(TXTTaskId, TTClientControls.TextBox).Text = ""
+            TXTTaskId.Text = ""
             CBOExecTime.ClearSelection()
 
         Catch
@@ -560,11 +560,11 @@ Partial Public Class UL_BrTaskPrmLink_Add
 
             If IsChildPage Then
                 ' Focus goes to TXTPrmvalue only while it is enabled, whichever branch runs.
-                If CType(TXTPrmvalue, TTClientControls.TextBox).Enabled Then
+                If TXTPrmvalue.Enabled Then
                     SetFocus("TXTPrmvalue")
                 End If
             Else
-                If CType(TXTPrmvalue, TTClientControls.TextBox).Enabled Then
+                If TXTPrmvalue.Enabled Then
                     SetFocus("TXTPrmvalue")
                 End If
             End If
@@ -588,7 +588,7 @@ Partial Public Class UL_BrTaskPrmLink_Add
             GRDPrmDet.Enabled = Enabled
             LBLPrmId.Enabled = Enabled
             LBLPrmName.Enabled = Enabled
-            CType(TXTPrmvalue, TTClientControls.TextBox).Enabled = Enabled
+            TXTPrmvalue.Enabled = Enabled
             LBLOptionalPrm.Enabled = Enabled
             LBLOutputPrm.Enabled = Enabled
             LBLNote.Enabled = Enabled
@@ -627,8 +627,8 @@ Partial Public Class UL_BrTaskPrmLink_Add
     Function FnEnableKeyCtls(ByVal Enabled As Boolean)
         Try
 
-            CType(TXTBrId, TTClientControls.TextBox).Enabled = Enabled
-            CType(TXTTaskId, TTClientControls.TextBox).Enabled = Enabled
+            TXTBrId.Enabled = Enabled
+            TXTTaskId.Enabled = Enabled
             CBOExecTime.Enabled = Enabled
         Catch
             Throw

@@ -464,7 +464,7 @@ Namespace WELNONO
                         End If
                     End If
                 Else
-                    If ViewState("DynTlBar") <> CStr("") Then 'To check whether the context is shifted to other record
+                    If ViewState("DynTlBar") <> "" Then 'To check whether the context is shifted to other record
                         StrDynTlBrChange = Split(ViewState("DynTlBar"), "#")
                         If StrDynTlBrChange(0) = ToolTxt.Value Then 'If the record is just modified previously
                             HdnDynTlBrChange.Value = ViewState("DynTlBar")

@@ -342,14 +342,14 @@ Partial Public Class UL_BrTaskPrmLink_View
             End If
 
             With dsFlds.Tables("FAS_tTaskPrmLink").Rows(0)
-                .Item("DBrId") = DTXTBrId.Text.ToString()
-                .Item("BrId") = TXTBrId.Text.ToString()
-                .Item("DTaskId") = DTXTTaskId.Text.ToString()
-                .Item("TaskId") = TXTTaskId.Text.ToString()
-                .Item("ExecTime") = CBOExecTime.SelectedItem.Value.ToString()
-                .Item("PrmId") = VLBPrmId.Text.ToString()
-                .Item("Prmvalue") = VLBPrmvalue.Text.ToString()
-                .Item("TskBrLnk_FK") = HDNTskBrLnk_FK.Value.ToString()
+                .Item("DBrId") = DTXTBrId.Text
+                .Item("BrId") = TXTBrId.Text
+                .Item("DTaskId") = DTXTTaskId.Text
+                .Item("TaskId") = TXTTaskId.Text
+                .Item("ExecTime") = CBOExecTime.SelectedItem.Value
+                .Item("PrmId") = VLBPrmId.Text
+                .Item("Prmvalue") = VLBPrmvalue.Text
+                .Item("TskBrLnk_FK") = HDNTskBrLnk_FK.Value
 
             End With
 
@@ -363,7 +363,7 @@ Partial Public Class UL_BrTaskPrmLink_View
                 .Item("PrmDet_TotXml") = GRDPrmDet.GetTotXml
                 .Item("PrmDet_DelRows") = GRDPrmDet.GetDelRows
                 .Item("PrmDet_GridRecCnt") = GRDPrmDet.GetRecCnt
-                .Item("OprBrID") = HDNOprBrID.Value.ToString()
+                .Item("OprBrID") = HDNOprBrID.Value
             End With
 
             If dsFlds.Tables("FAS_tTaskPrmEntity").Rows.Count <= 0 Then
@@ -372,9 +372,9 @@ Partial Public Class UL_BrTaskPrmLink_View
             End If
 
             With dsFlds.Tables("FAS_tTaskPrmEntity").Rows(0)
-                .Item("PrmName") = VLBPrmName.Text.ToString()
-                .Item("OptionalPrm") = VLBOptionalPrm.Text.ToString()
-                .Item("OutputPrm") = VLBOutputPrm.Text.ToString()
+                .Item("PrmName") = VLBPrmName.Text
+                .Item("OptionalPrm") = VLBOptionalPrm.Text
+                .Item("OutputPrm") = VLBOutputPrm.Text
             End With
 
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
@@ -383,7 +383,7 @@ Partial Public Class UL_BrTaskPrmLink_View
             End If
 
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString()
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
             End With
 
             If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then

@@ -99,17 +99,17 @@ Partial Public Class UL_GLEnquiryFT_Add
                 dsFlds.Tables("FAS_tGL").Rows.Add(DR)
             End If
             With dsFlds.Tables("FAS_tGL").Rows(0)
-                .Item("DBrID") = DTXTBrID.Text.ToString
-                .Item("BrID") = TXTBrID.Text.ToString
-                .Item("DGLHeadID") = DTXTGLHeadID.Text.ToString
-                .Item("GLHeadID") = TXTGLHeadID.Text.ToString
-                .Item("DGLHeadTo") = DTXTGLHeadTo.Text.ToString
-                .Item("GLHeadTo") = TXTGLHeadTo.Text.ToString
+                .Item("DBrID") = DTXTBrID.Text
+                .Item("BrID") = TXTBrID.Text
+                .Item("DGLHeadID") = DTXTGLHeadID.Text
+                .Item("GLHeadID") = TXTGLHeadID.Text
+                .Item("DGLHeadTo") = DTXTGLHeadTo.Text
+                .Item("GLHeadTo") = TXTGLHeadTo.Text
                 ' Dates travel as the controls' text, unconverted. The server gets whatever format
                 ' the date controls show.
-                .Item("BusnsDt") = TTDBusnsDt.Text.ToString
-                .Item("FromDate") = TTDFromDate.Text.ToString
-                .Item("ToDate") = TTDToDate.Text.ToString
+                .Item("BusnsDt") = TTDBusnsDt.Text
+                .Item("FromDate") = TTDFromDate.Text
+                .Item("ToDate") = TTDToDate.Text
             End With
             Dim DRTBLCONTROL As DataRow
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
@@ -119,7 +119,7 @@ Partial Public Class UL_GLEnquiryFT_Add
             With dsFlds.Tables("TBLCONTROL").Rows(0)
                 ' With no explicit selection, a DropDownList reports its first item. With no
                 ' items, SelectedItem is Nothing, so the list must be filled before this runs.
-                .Item("CboDate") = CBOCboDate.SelectedItem.Value.ToString
+                .Item("CboDate") = CBOCboDate.SelectedItem.Value
             End With
             Dim DRTBLCONTROLDEF As DataRow
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
@@ -127,9 +127,9 @@ Partial Public Class UL_GLEnquiryFT_Add
                 dsFlds.Tables("TBLCONTROLDEF").Rows.Add(DRTBLCONTROLDEF)
             End If
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
-                .Item("URL") = HDN_URL.Value.ToString
-                .Item("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+                .Item("URL") = HDN_URL.Value
+                .Item("DynTlBrChange") = HdnDynTlBrChange.Value
             End With
             Dim DRGLENQ As DataRow
             If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then

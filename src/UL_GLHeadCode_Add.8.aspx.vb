@@ -17,10 +17,10 @@ Partial Public Class UL_GLHeadCode_Add
             ' string when present, otherwise from the same position of the previous value. That is
             ' why the old value is copied into strTemp before the field is overwritten, and why
             ' postbacks without a query string keep the screen identity.
-            If CStr(Request.QueryString("MID")) <> "" Then HdnPageQryStrVal.Value = Request.QueryString("MID") & "|" Else HdnPageQryStrVal.Value = FnRetPageHdnVal(strTemp, 1) & "|"
-            If CStr(Request.QueryString("SCR")) <> "" Then HdnPageQryStrVal.Value &= Request.QueryString("SCR") & "|" Else HdnPageQryStrVal.Value &= FnRetPageHdnVal(strTemp, 2) & "|"
-            If CStr(Request.QueryString("MPT")) <> "" Then HdnPageQryStrVal.Value &= Request.QueryString("MPT") & "|" Else HdnPageQryStrVal.Value &= FnRetPageHdnVal(strTemp, 3) & "|"
-            If CStr(Request.QueryString("ACR")) <> "" Then HdnPageQryStrVal.Value &= Request.QueryString("ACR") Else HdnPageQryStrVal.Value &= FnRetPageHdnVal(strTemp, 4)
+            If Request.QueryString("MID") <> "" Then HdnPageQryStrVal.Value = Request.QueryString("MID") & "|" Else HdnPageQryStrVal.Value = FnRetPageHdnVal(strTemp, 1) & "|"
+            If Request.QueryString("SCR") <> "" Then HdnPageQryStrVal.Value &= Request.QueryString("SCR") & "|" Else HdnPageQryStrVal.Value &= FnRetPageHdnVal(strTemp, 2) & "|"
+            If Request.QueryString("MPT") <> "" Then HdnPageQryStrVal.Value &= Request.QueryString("MPT") & "|" Else HdnPageQryStrVal.Value &= FnRetPageHdnVal(strTemp, 3) & "|"
+            If Request.QueryString("ACR") <> "" Then HdnPageQryStrVal.Value &= Request.QueryString("ACR") Else HdnPageQryStrVal.Value &= FnRetPageHdnVal(strTemp, 4)
             ' HdnStrTag changes only when the ACR part is non-empty. Otherwise it keeps its
             ' earlier value.
             If FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) <> "" Then HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)

@@ -130,46 +130,46 @@ Partial Public Class UL_GLHeadCode_Add
                 ' guard repeats for every table.
                 If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then Dim drowTbl As DataRow = dsFlds.Tables("TBLCONTROL").NewRow : dsFlds.Tables("TBLCONTROL").Rows.Add(drowTbl)
                 With dsFlds.Tables("TBLCONTROL").Rows(0)
-                    .Item("GLHeadDet_TreeValue") = CType(TREGLHeadDet.SelectedNode.ToString, String)
-                    .Item("GLHeadDet_TreeData") = CType(TREGLHeadDet.XMLData, String)
-                    .Item("OprBrID") = CType(HDNOprBrID.Value.ToString, String)
+                    .Item("GLHeadDet_TreeValue") = TREGLHeadDet.SelectedNode.ToString
+                    .Item("GLHeadDet_TreeData") = TREGLHeadDet.XMLData
+                    .Item("OprBrID") = HDNOprBrID.Value
                 End With
 
                 If dsFlds.Tables("FAS_tGLHead").Rows.Count <= 0 Then Dim drowTbl As DataRow = dsFlds.Tables("FAS_tGLHead").NewRow : dsFlds.Tables("FAS_tGLHead").Rows.Add(drowTbl)
                 With dsFlds.Tables("FAS_tGLHead").Rows(0)
-                    .Item("GLHeadId") = CType(TXTGLHeadId.Text, String)
-                    .Item("HeadName") = CType(TXTHeadName.Text, String)
+                    .Item("GLHeadId") = TXTGLHeadId.Text
+                    .Item("HeadName") = TXTHeadName.Text
                     ' SelectedItem is read directly, so each list must have an item selected or
                     ' this raises NullReferenceException.
-                    .Item("HeadType") = CType(CBOHeadType.SelectedItem.Value, String)
-                    .Item("HeadCatg") = CType(CBOHeadCatg.SelectedItem.Value, String)
-                    .Item("DTopLvlHeadId") = CType(DTXTTopLvlHeadId.Text, String)
-                    .Item("TopLvlHeadId") = CType(TXTTopLvlHeadId.Text, String)
-                    .Item("PostedHead") = CType(FnRtnBlnValue(CHKPostedHead), String)
-                    .Item("DirectPosting") = CType(FnRtnBlnValue(CHKDirectPosting), String)
-                    .Item("MultiCyId") = CType(FnRtnBlnValue(CHKMultiCyId), String)
-                    .Item("CyId") = CType(CBOCyId.SelectedItem.Value, String)
+                    .Item("HeadType") = CBOHeadType.SelectedItem.Value
+                    .Item("HeadCatg") = CBOHeadCatg.SelectedItem.Value
+                    .Item("DTopLvlHeadId") = DTXTTopLvlHeadId.Text
+                    .Item("TopLvlHeadId") = TXTTopLvlHeadId.Text
+                    .Item("PostedHead") = FnRtnBlnValue(CHKPostedHead)
+                    .Item("DirectPosting") = FnRtnBlnValue(CHKDirectPosting)
+                    .Item("MultiCyId") = FnRtnBlnValue(CHKMultiCyId)
+                    .Item("CyId") = CBOCyId.SelectedItem.Value
                 End With
 
                 If dsFlds.Tables("Fas_tGlHead").Rows.Count <= 0 Then Dim drowTbl As DataRow = dsFlds.Tables("Fas_tGlHead").NewRow : dsFlds.Tables("Fas_tGlHead").Rows.Add(drowTbl)
                 With dsFlds.Tables("Fas_tGlHead").Rows(0)
-                    .Item("HasLwLvl") = CType(FnRtnBlnValue(CHKHasLwLvl), String)
+                    .Item("HasLwLvl") = FnRtnBlnValue(CHKHasLwLvl)
                 End With
 
                 If dsFlds.Tables("FAS_tGLCatgMst").Rows.Count <= 0 Then Dim drowTbl As DataRow = dsFlds.Tables("FAS_tGLCatgMst").NewRow : dsFlds.Tables("FAS_tGLCatgMst").Rows.Add(drowTbl)
                 With dsFlds.Tables("FAS_tGLCatgMst").Rows(0)
-                    .Item("CatgId") = CType(TXTCatgId.Text, String)
-                    .Item("CatgName") = CType(TXTCatgName.Text, String)
-                    .Item("BALCATGID") = CType(TXTBALCATGID.Text, String)
-                    .Item("BALCatgName") = CType(TXTBALCatgName.Text, String)
+                    .Item("CatgId") = TXTCatgId.Text
+                    .Item("CatgName") = TXTCatgName.Text
+                    .Item("BALCATGID") = TXTBALCATGID.Text
+                    .Item("BALCatgName") = TXTBALCatgName.Text
                 End With
 
                 If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then Dim drowTbl As DataRow = dsFlds.Tables("TBLCONTROLDEF").NewRow : dsFlds.Tables("TBLCONTROLDEF").Rows.Add(drowTbl)
                 With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-                    .Item("HDU_PK_ID") = CType(HDN_HDU_PK_ID.Value.ToString, String)
-                    .Item("URL") = CType(HDN_URL.Value.ToString, String)
-                    .Item("DynTlBrChange") = CType(HdnDynTlBrChange.Value.ToString, String)
-                    .Item("DisableAll") = CType(HDNDisableAll.Value.ToString, String)
+                    .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+                    .Item("URL") = HDN_URL.Value
+                    .Item("DynTlBrChange") = HdnDynTlBrChange.Value
+                    .Item("DisableAll") = HDNDisableAll.Value
                 End With
 
                 ' For TBLOMTASK only the row is ensured. Its columns are not filled from controls
@@ -455,45 +455,45 @@ Partial Public Class UL_GLHeadCode_Add
             With dsFlds.Tables("TBLCONTROL").Rows(0)
                 ' GLHeadDet_TreeData is not reset, so the tree's XML survives a clear while its
                 ' selected value does not.
-                .Item("GLHeadDet_TreeValue") = CType("", String)
-                .Item("OprBrID") = CType("", String)
+                .Item("GLHeadDet_TreeValue") = ""
+                .Item("OprBrID") = ""
             End With
 
             If dsFlds.Tables("FAS_tGLHead").Rows.Count <= 0 Then Dim drowTbl As DataRow = dsFlds.Tables("FAS_tGLHead").NewRow : dsFlds.Tables("FAS_tGLHead").Rows.Add(drowTbl)
             With dsFlds.Tables("FAS_tGLHead").Rows(0)
-                .Item("GLHeadId") = CType("", String)
-                .Item("HeadName") = CType("", String)
-                .Item("HeadType") = CType("", String)
-                .Item("HeadCatg") = CType("", String)
-                .Item("DTopLvlHeadId") = CType("", String)
-                .Item("TopLvlHeadId") = CType("", String)
+                .Item("GLHeadId") = ""
+                .Item("HeadName") = ""
+                .Item("HeadType") = ""
+                .Item("HeadCatg") = ""
+                .Item("DTopLvlHeadId") = ""
+                .Item("TopLvlHeadId") = ""
                 ' Flags become "" here, whereas FnClearCtls sets the checkboxes with "False".
-                .Item("PostedHead") = CType("", String)
-                .Item("DirectPosting") = CType("", String)
-                .Item("MultiCyId") = CType("", String)
-                .Item("CyId") = CType("", String)
+                .Item("PostedHead") = ""
+                .Item("DirectPosting") = ""
+                .Item("MultiCyId") = ""
+                .Item("CyId") = ""
             End With
 
             If dsFlds.Tables("Fas_tGlHead").Rows.Count <= 0 Then Dim drowTbl As DataRow = dsFlds.Tables("Fas_tGlHead").NewRow : dsFlds.Tables("Fas_tGlHead").Rows.Add(drowTbl)
             With dsFlds.Tables("Fas_tGlHead").Rows(0)
-                .Item("HasLwLvl") = CType("", String)
+                .Item("HasLwLvl") = ""
 
             End With
 
             If dsFlds.Tables("FAS_tGLCatgMst").Rows.Count <= 0 Then Dim drowTbl As DataRow = dsFlds.Tables("FAS_tGLCatgMst").NewRow : dsFlds.Tables("FAS_tGLCatgMst").Rows.Add(drowTbl)
             With dsFlds.Tables("FAS_tGLCatgMst").Rows(0)
-                .Item("CatgId") = CType("", String)
-                .Item("CatgName") = CType("", String)
-                .Item("BALCATGID") = CType("", String)
-                .Item("BALCatgName") = CType("", String)
+                .Item("CatgId") = ""
+                .Item("CatgName") = ""
+                .Item("BALCATGID") = ""
+                .Item("BALCatgName") = ""
             End With
 
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then Dim drowTbl As DataRow = dsFlds.Tables("TBLCONTROLDEF").NewRow : dsFlds.Tables("TBLCONTROLDEF").Rows.Add(drowTbl)
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-                .Item("HDU_PK_ID") = CType("", String)
-                .Item("URL") = CType("", String)
-                .Item("DynTlBrChange") = CType("", String)
-                .Item("DisableAll") = CType("", String)
+                .Item("HDU_PK_ID") = ""
+                .Item("URL") = ""
+                .Item("DynTlBrChange") = ""
+                .Item("DisableAll") = ""
             End With
 
             If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then Dim drowTbl As DataRow = dsFlds.Tables("TBLOMTASK").NewRow : dsFlds.Tables("TBLOMTASK").Rows.Add(drowTbl)

@@ -106,50 +106,50 @@ Partial Public Class UL_GLHeadCode_View
             With dsFlds.Tables("TBLCONTROL").Rows(0)
                 .Item("GLHeadDet_TreeValue") = TREGLHeadDet.SelectedNode.ToString
                 .Item("GLHeadDet_TreeData") = TREGLHeadDet.XMLData
-                .Item("OprBrID") = HDNOprBrID.Value.ToString
+                .Item("OprBrID") = HDNOprBrID.Value
             End With
             If dsFlds.Tables("FAS_tGLHead").Rows.Count <= 0 Then
                 drFlds1 = dsFlds.Tables("FAS_tGLHead").NewRow
                 dsFlds.Tables("FAS_tGLHead").Rows.Add(drFlds1)
             End If
             With dsFlds.Tables("FAS_tGLHead").Rows(0)
-                .Item("GLHeadId") = CType(TXTGLHeadId, TextBox).Text.ToString
-                .Item("HeadName") = VLBHeadName.Text.ToString
-                .Item("HeadType") = VLBHeadType.Text.ToString
-                .Item("HeadCatg") = VLBHeadCatg.Text.ToString
-                .Item("DTopLvlHeadId") = DVLBTopLvlHeadId.Text.ToString
-                .Item("TopLvlHeadId") = VLBTopLvlHeadId.Text.ToString
+                .Item("GLHeadId") = TXTGLHeadId.Text
+                .Item("HeadName") = VLBHeadName.Text
+                .Item("HeadType") = VLBHeadType.Text
+                .Item("HeadCatg") = VLBHeadCatg.Text
+                .Item("DTopLvlHeadId") = DVLBTopLvlHeadId.Text
+                .Item("TopLvlHeadId") = VLBTopLvlHeadId.Text
                 .Item("PostedHead") = FnRtnBlnValue(CHKPostedHead)
                 .Item("DirectPosting") = FnRtnBlnValue(CHKDirectPosting)
                 .Item("MultiCyId") = FnRtnBlnValue(CHKMultiCyId)
                 ' This needs an item selected in CBOCyId, because SelectedItem is Nothing when the
                 ' selection has been cleared.
-                .Item("CyId") = CBOCyId.SelectedItem.Value.ToString
+                .Item("CyId") = CBOCyId.SelectedItem.Value
             End With
             If dsFlds.Tables("Fas_tGlHead").Rows.Count <= 0 Then
                 drFlds2 = dsFlds.Tables("Fas_tGlHead").NewRow
                 dsFlds.Tables("Fas_tGlHead").Rows.Add(drFlds2)
             End If
             With dsFlds.Tables("Fas_tGlHead").Rows(0)
-                .Item("HasLwLvl") = CType(TXTHasLwLvl, TextBox).Text.ToString
+                .Item("HasLwLvl") = TXTHasLwLvl.Text
             End With
             If dsFlds.Tables("FAS_tGLCatgMst").Rows.Count <= 0 Then
                 drFlds3 = dsFlds.Tables("FAS_tGLCatgMst").NewRow
                 dsFlds.Tables("FAS_tGLCatgMst").Rows.Add(drFlds3)
             End If
             With dsFlds.Tables("FAS_tGLCatgMst").Rows(0)
-                .Item("CatgId") = CType(TXTCatgId, TextBox).Text.ToString
-                .Item("CatgName") = CType(TXTCatgName, TextBox).Text.ToString
+                .Item("CatgId") = TXTCatgId.Text
+                .Item("CatgName") = TXTCatgName.Text
             End With
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
                 drFlds4 = dsFlds.Tables("TBLCONTROLDEF").NewRow
                 dsFlds.Tables("TBLCONTROLDEF").Rows.Add(drFlds4)
             End If
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
-                .Item("URL") = HDN_URL.Value.ToString
-                .Item("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
-                .Item("DisableAll") = HDNDisableAll.Value.ToString
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+                .Item("URL") = HDN_URL.Value
+                .Item("DynTlBrChange") = HdnDynTlBrChange.Value
+                .Item("DisableAll") = HDNDisableAll.Value
             End With
             If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then
                 drFlds0 = dsFlds.Tables("TBLOMTASK").NewRow
@@ -187,7 +187,7 @@ Partial Public Class UL_GLHeadCode_View
                 dsFlds.Tables("FAS_tGLHead").Rows.Add(drFlds1)
             End If
             With dsFlds.Tables("FAS_tGLHead").Rows(0)
-                CType(TXTGLHeadId, TextBox).Text = FnChkDBNull(.Item("GLHeadId"), "String")
+                TXTGLHeadId.Text = FnChkDBNull(.Item("GLHeadId"), "String")
                 VLBHeadName.Text = FnChkDBNull(.Item("HeadName"), "String")
                 VLBHeadType.Text = FnChkDBNull(.Item("HeadType"), "String")
                 VLBHeadCatg.Text = FnChkDBNull(.Item("HeadCatg"), "String")
@@ -208,15 +208,15 @@ Partial Public Class UL_GLHeadCode_View
                 dsFlds.Tables("Fas_tGlHead").Rows.Add(drFlds2)
             End If
             With dsFlds.Tables("Fas_tGlHead").Rows(0)
-                CType(TXTHasLwLvl, TextBox).Text = FnChkDBNull(.Item("HasLwLvl"), "String")
+                TXTHasLwLvl.Text = FnChkDBNull(.Item("HasLwLvl"), "String")
             End With
             If dsFlds.Tables("FAS_tGLCatgMst").Rows.Count <= 0 Then
                 drFlds3 = dsFlds.Tables("FAS_tGLCatgMst").NewRow
                 dsFlds.Tables("FAS_tGLCatgMst").Rows.Add(drFlds3)
             End If
             With dsFlds.Tables("FAS_tGLCatgMst").Rows(0)
-                CType(TXTCatgId, TextBox).Text = FnChkDBNull(.Item("CatgId"), "String")
-                CType(TXTCatgName, TextBox).Text = FnChkDBNull(.Item("CatgName"), "String")
+                TXTCatgId.Text = FnChkDBNull(.Item("CatgId"), "String")
+                TXTCatgName.Text = FnChkDBNull(.Item("CatgName"), "String")
             End With
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
                 drFlds4 = dsFlds.Tables("TBLCONTROLDEF").NewRow
@@ -259,9 +259,9 @@ Partial Public Class UL_GLHeadCode_View
             FnSetBlnValue(CHKDirectPosting, False)
             FnSetBlnValue(CHKMultiCyId, False)
             CBOCyId.ClearSelection()
-            CType(TXTHasLwLvl, TextBox).Text = ""
-            CType(TXTCatgId, TextBox).Text = ""
-            CType(TXTCatgName, TextBox).Text = ""
+            TXTHasLwLvl.Text = ""
+            TXTCatgId.Text = ""
+            TXTCatgName.Text = ""
             HDN_HDU_PK_ID.Value = ""
             HDN_URL.Value = ""
             HdnDynTlBrChange.Value = ""
@@ -282,7 +282,7 @@ Partial Public Class UL_GLHeadCode_View
     ''' </summary>
     Public Function FnClearKeyCtls()
         Try
-            CType(TXTGLHeadId, TextBox).Text = ""
+            TXTGLHeadId.Text = ""
         Catch ex As Exception
             Throw
         End Try
@@ -318,9 +318,9 @@ Partial Public Class UL_GLHeadCode_View
             CHKDirectPosting.Enabled = Enabled
             CHKMultiCyId.Enabled = Enabled
             CBOCyId.Enabled = Enabled
-            CType(TXTHasLwLvl, WebControl).Enabled = Enabled
-            CType(TXTCatgId, WebControl).Enabled = Enabled
-            CType(TXTCatgName, WebControl).Enabled = Enabled
+            TXTHasLwLvl.Enabled = Enabled
+            TXTCatgId.Enabled = Enabled
+            TXTCatgName.Enabled = Enabled
         Catch ex As Exception
             Throw
         End Try
@@ -346,7 +346,7 @@ Partial Public Class UL_GLHeadCode_View
     Public Function FnEnableKeyCtls(ByVal Enabled As Boolean)
         Try
             TREGLHeadDet.Enabled = Enabled
-            CType(TXTGLHeadId, WebControl).Enabled = Enabled
+            TXTGLHeadId.Enabled = Enabled
         Catch ex As Exception
             Throw
         End Try
@@ -497,9 +497,9 @@ Partial Public Class UL_GLHeadCode_View
     Public Function FnFocusToFirstKCtl()
         Try
             If IsChildPage = True Then
-                If CType(TXTGLHeadId, WebControl).Enabled Then Call SetFocus("TXTGLHeadId")
+                If TXTGLHeadId.Enabled Then Call SetFocus("TXTGLHeadId")
             Else
-                If CType(TXTGLHeadId, WebControl).Enabled Then Call SetFocus("TXTGLHeadId")
+                If TXTGLHeadId.Enabled Then Call SetFocus("TXTGLHeadId")
             End If
         Catch ex As Exception
             Throw

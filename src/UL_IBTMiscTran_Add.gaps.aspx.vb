@@ -724,15 +724,15 @@ Partial Public Class UL_IBTMiscTran_Add
                 dsFlds.Tables("TBLCONTROL").Rows.Add(objdr)
             End If
             With dsFlds.Tables("TBLCONTROL").Rows(0)
-                .Item("IBTNo") = TXTIBTNo.Text.ToString
+                .Item("IBTNo") = TXTIBTNo.Text
                 .Item("TranDet_GrdXml") = GRDTranDet.GetGridXml
                 .Item("TranDet_TotXml") = GRDTranDet.GetTotXml
                 .Item("TranDet_DelRows") = GRDTranDet.GetDelRows
                 .Item("TranDet_GridRecCnt") = GRDTranDet.GetRecCnt
                 .Item("DrAmt") = TTNDrAmt.NumericValue
                 .Item("CrAmt") = TTNCrAmt.NumericValue
-                .Item("OprBrID") = HDNOprBrID.Value.ToString
-                .Item("BOID") = HDNBOID.Value.ToString
+                .Item("OprBrID") = HDNOprBrID.Value
+                .Item("BOID") = HDNBOID.Value
             End With
 
             If dsFlds.Tables("INT_tMiscTxnHdr").Rows.Count <= 0 Then
@@ -740,11 +740,11 @@ Partial Public Class UL_IBTMiscTran_Add
                 dsFlds.Tables("INT_tMiscTxnHdr").Rows.Add(objdr)
             End If
             With dsFlds.Tables("INT_tMiscTxnHdr").Rows(0)
-                .Item("FASTxnID") = TXTFASTxnID.Text.ToString
+                .Item("FASTxnID") = TXTFASTxnID.Text
                 .Item("VchType") = "IBT"
-                .Item("IBTNo") = TXTIBTNo.Text.ToString
-                .Item("BusnDt") = TXTBusnDt.Text.ToString
-                .Item("InsGrpID") = HDNInsGrpID.Value.ToString
+                .Item("IBTNo") = TXTIBTNo.Text
+                .Item("BusnDt") = TXTBusnDt.Text
+                .Item("InsGrpID") = HDNInsGrpID.Value
             End With
 
             If dsFlds.Tables("INT_tMiscTxnDet").Rows.Count <= 0 Then
@@ -752,23 +752,23 @@ Partial Public Class UL_IBTMiscTran_Add
                 dsFlds.Tables("INT_tMiscTxnDet").Rows.Add(objdr)
             End If
             With dsFlds.Tables("INT_tMiscTxnDet").Rows(0)
-                .Item("TxnType") = CBOTxnType.SelectedItem.Value.ToString
-                .Item("TxnCyID") = CBOTxnCyID.SelectedItem.Value.ToString
-                .Item("ValueDt") = TTDValueDt.Text.ToString
-                .Item("DBrID") = DTXTBrID.Text.ToString
-                .Item("BrID") = TXTBrID.Text.ToString
-                .Item("DPrdID") = DTXTPrdID.Text.ToString
-                .Item("PrdID") = TXTPrdID.Text.ToString
-                .Item("DGlHeadID") = DTXTGlHeadID.Text.ToString
-                .Item("GlHeadID") = TXTGlHeadID.Text.ToString
-                .Item("DAcctID") = DTXTAcctID.Text.ToString
-                .Item("AcctID") = TXTAcctID.Text.ToString
-                .Item("Narration") = objEncoder.Encode(MULNarration.Text.ToString)
-                .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value.ToString
-                .Item("TxnIDHdr") = HDNTxnIDHdr.Value.ToString
-                .Item("OptnType") = HDNOptnType.Value.ToString
-                .Item("OptnTypeID") = HDNOptnTypeID.Value.ToString
-                .Item("OptnID") = HDNOptnID.Value.ToString
+                .Item("TxnType") = CBOTxnType.SelectedItem.Value
+                .Item("TxnCyID") = CBOTxnCyID.SelectedItem.Value
+                .Item("ValueDt") = TTDValueDt.Text
+                .Item("DBrID") = DTXTBrID.Text
+                .Item("BrID") = TXTBrID.Text
+                .Item("DPrdID") = DTXTPrdID.Text
+                .Item("PrdID") = TXTPrdID.Text
+                .Item("DGlHeadID") = DTXTGlHeadID.Text
+                .Item("GlHeadID") = TXTGlHeadID.Text
+                .Item("DAcctID") = DTXTAcctID.Text
+                .Item("AcctID") = TXTAcctID.Text
+                .Item("Narration") = objEncoder.Encode(MULNarration.Text)
+                .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value
+                .Item("TxnIDHdr") = HDNTxnIDHdr.Value
+                .Item("OptnType") = HDNOptnType.Value
+                .Item("OptnTypeID") = HDNOptnTypeID.Value
+                .Item("OptnID") = HDNOptnID.Value
             End With
 
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
@@ -776,10 +776,10 @@ Partial Public Class UL_IBTMiscTran_Add
                 dsFlds.Tables("TBLCONTROLDEF").Rows.Add(objdr)
             End If
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
-                .Item("URL") = HDN_URL.Value.ToString
-                .Item("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
-                .Item("DisableAll") = HDNDisableAll.Value.ToString
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+                .Item("URL") = HDN_URL.Value
+                .Item("DynTlBrChange") = HdnDynTlBrChange.Value
+                .Item("DisableAll") = HDNDisableAll.Value
             End With
 
             If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then

@@ -460,15 +460,15 @@ Partial Public Class UL_IBTMiscTran_View
                 dsFlds.Tables("TBLCONTROL").Rows.Add(objdr)
             End If
             With dsFlds.Tables("TBLCONTROL").Rows(0)
-                .Item("IBTNo") = TXTIBTNo.Text.ToString
+                .Item("IBTNo") = TXTIBTNo.Text
                 .Item("TranDet_GrdXml") = GRDTranDet.GetGridXml
                 .Item("TranDet_TotXml") = GRDTranDet.GetTotXml
                 .Item("TranDet_DelRows") = GRDTranDet.GetDelRows
                 .Item("TranDet_GridRecCnt") = GRDTranDet.GetRecCnt
                 .Item("DrAmt") = Val(VLBDrAmt.Text)
                 .Item("CrAmt") = Val(VLBCrAmt.Text)
-                .Item("OprBrID") = HDNOprBrID.Value.ToString
-                .Item("BOID") = HDNBOID.Value.ToString
+                .Item("OprBrID") = HDNOprBrID.Value
+                .Item("BOID") = HDNBOID.Value
             End With
 
             If dsFlds.Tables("INT_tMiscTxnHdr").Rows.Count <= 0 Then
@@ -476,11 +476,11 @@ Partial Public Class UL_IBTMiscTran_View
                 dsFlds.Tables("INT_tMiscTxnHdr").Rows.Add(objdr)
             End If
             With dsFlds.Tables("INT_tMiscTxnHdr").Rows(0)
-                .Item("FASTxnID") = TXTFASTxnID.Text.ToString
+                .Item("FASTxnID") = TXTFASTxnID.Text
                 .Item("VchType") = "IBT"
-                .Item("IBTNo") = TXTIBTNo.Text.ToString
-                .Item("BusnDt") = TXTBusnDt.Text.ToString
-                .Item("InsGrpID") = HDNInsGrpID.Value.ToString
+                .Item("IBTNo") = TXTIBTNo.Text
+                .Item("BusnDt") = TXTBusnDt.Text
+                .Item("InsGrpID") = HDNInsGrpID.Value
             End With
 
             If dsFlds.Tables("INT_tMiscTxnDet").Rows.Count <= 0 Then
@@ -488,23 +488,23 @@ Partial Public Class UL_IBTMiscTran_View
                 dsFlds.Tables("INT_tMiscTxnDet").Rows.Add(objdr)
             End If
             With dsFlds.Tables("INT_tMiscTxnDet").Rows(0)
-                .Item("TxnType") = VLBTxnType.Text.ToString
-                .Item("TxnCyID") = VLBTxnCyID.Text.ToString
-                .Item("ValueDt") = VLBValueDt.Text.ToString
-                .Item("DBrID") = DVLBBrID.Text.ToString
-                .Item("BrID") = VLBBrID.Text.ToString
-                .Item("DPrdID") = DVLBPrdID.Text.ToString
-                .Item("PrdID") = VLBPrdID.Text.ToString
-                .Item("DGlHeadID") = DVLBGlHeadID.Text.ToString
-                .Item("GlHeadID") = VLBGlHeadID.Text.ToString
-                .Item("DAcctID") = DVLBAcctID.Text.ToString
-                .Item("AcctID") = VLBAcctID.Text.ToString
-                .Item("Narration") = objEncoder.Encode(MULNarration.Text.ToString)
-                .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value.ToString
-                .Item("TxnIDHdr") = HDNTxnIDHdr.Value.ToString
-                .Item("OptnType") = HDNOptnType.Value.ToString
-                .Item("OptnTypeID") = HDNOptnTypeID.Value.ToString
-                .Item("OptnID") = HDNOptnID.Value.ToString
+                .Item("TxnType") = VLBTxnType.Text
+                .Item("TxnCyID") = VLBTxnCyID.Text
+                .Item("ValueDt") = VLBValueDt.Text
+                .Item("DBrID") = DVLBBrID.Text
+                .Item("BrID") = VLBBrID.Text
+                .Item("DPrdID") = DVLBPrdID.Text
+                .Item("PrdID") = VLBPrdID.Text
+                .Item("DGlHeadID") = DVLBGlHeadID.Text
+                .Item("GlHeadID") = VLBGlHeadID.Text
+                .Item("DAcctID") = DVLBAcctID.Text
+                .Item("AcctID") = VLBAcctID.Text
+                .Item("Narration") = objEncoder.Encode(MULNarration.Text)
+                .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value
+                .Item("TxnIDHdr") = HDNTxnIDHdr.Value
+                .Item("OptnType") = HDNOptnType.Value
+                .Item("OptnTypeID") = HDNOptnTypeID.Value
+                .Item("OptnID") = HDNOptnID.Value
             End With
 
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
@@ -512,9 +512,9 @@ Partial Public Class UL_IBTMiscTran_View
                 dsFlds.Tables("TBLCONTROLDEF").Rows.Add(objdr)
             End If
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
-                .Item("URL") = HDN_URL.Value.ToString
-                .Item("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+                .Item("URL") = HDN_URL.Value
+                .Item("DynTlBrChange") = HdnDynTlBrChange.Value
             End With
 
             If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then

@@ -153,7 +153,7 @@ Partial Public Class UL_LedgerEnquiry_Add
             Dim rwControl As DataRow = dsFlds.Tables("TBLCONTROL").Rows(0)
 
             '-- Assign Fields to Dataset
-            rwControl("Option") = CBOOption.SelectedItem.Value.ToString
+            rwControl("Option") = CBOOption.SelectedItem.Value
 
             rwControl = Nothing
 
@@ -167,30 +167,30 @@ Partial Public Class UL_LedgerEnquiry_Add
             Dim rowKey As DataRow = dsFlds.Tables("FAS_tYearTrans").Rows(0)
 
             '-- Assign Fields to Dataset
-            rowKey("DBrID") = DTXTBrID.Text.ToString
+            rowKey("DBrID") = DTXTBrID.Text
             ' The cast requires TTtext to be a TextBox. Otherwise it throws InvalidCastException
             ' at run time, and the same applies to every TXT cast below.
-            rowKey("BrID") = CType(TXTBrID, TextBox).Text.ToString
+            rowKey("BrID") = TXTBrID.Text
 
 
-            rowKey("DOprtngBrID") = DTXTOprtngBrID.Text.ToString
-            rowKey("OprtngBrID") = CType(TXTOprtngBrID, TextBox).Text.ToString
+            rowKey("DOprtngBrID") = DTXTOprtngBrID.Text
+            rowKey("OprtngBrID") = TXTOprtngBrID.Text
 
-            rowKey("DPrdID") = DTXTPrdID.Text.ToString
-            rowKey("PrdID") = CType(TXTPrdID, TextBox).Text.ToString
-
-
-            rowKey("DGLHeadID") = DTXTGLHeadID.Text.ToString
-            rowKey("GLHeadID") = CType(TXTGLHeadID, TextBox).Text.ToString
+            rowKey("DPrdID") = DTXTPrdID.Text
+            rowKey("PrdID") = TXTPrdID.Text
 
 
-            rowKey("DAcctID") = DTXTAcctID.Text.ToString
-            rowKey("AcctID") = CType(TXTAcctID, TextBox).Text.ToString
+            rowKey("DGLHeadID") = DTXTGLHeadID.Text
+            rowKey("GLHeadID") = TXTGLHeadID.Text
+
+
+            rowKey("DAcctID") = DTXTAcctID.Text
+            rowKey("AcctID") = TXTAcctID.Text
 
 
 
-            rowKey("ValDt") = TTDValDt.Text.ToString
-            rowKey("AvalDt") = TTDAvalDt.Text.ToString
+            rowKey("ValDt") = TTDValDt.Text
+            rowKey("AvalDt") = TTDAvalDt.Text
             rowKey = Nothing
 
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
@@ -198,9 +198,9 @@ Partial Public Class UL_LedgerEnquiry_Add
                 dsFlds.Tables("TBLCONTROLDEF").Rows.Add(rowNonCtlFields)
             End If
             Dim rwNonCtlFields As DataRow = dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-            rwNonCtlFields("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
-            rwNonCtlFields("URL") = HDN_URL.Value.ToString
-            rwNonCtlFields("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
+            rwNonCtlFields("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+            rwNonCtlFields("URL") = HDN_URL.Value
+            rwNonCtlFields("DynTlBrChange") = HdnDynTlBrChange.Value
             rwNonCtlFields = Nothing
 
             If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then
@@ -262,15 +262,15 @@ Partial Public Class UL_LedgerEnquiry_Add
             DTXTBrID.Text = CStr(FnChkDBNull(rowKey("DBrID"), "String"))
             ' FnChkDBNull turns the DBNull left in never-written columns into a string, so CStr
             ' does not fail.
-            CType(TXTBrID, TextBox).Text = CStr(FnChkDBNull(rowKey("BrID"), "String"))
+            TXTBrID.Text = CStr(FnChkDBNull(rowKey("BrID"), "String"))
             DTXTOprtngBrID.Text = CStr(FnChkDBNull(rowKey("DOprtngBrID"), "String"))
-            CType(TXTOprtngBrID, TextBox).Text = CStr(FnChkDBNull(rowKey("OprtngBrID"), "String"))
+            TXTOprtngBrID.Text = CStr(FnChkDBNull(rowKey("OprtngBrID"), "String"))
             DTXTPrdID.Text = CStr(FnChkDBNull(rowKey("DPrdID"), "String"))
-            CType(TXTPrdID, TextBox).Text = CStr(FnChkDBNull(rowKey("PrdID"), "String"))
+            TXTPrdID.Text = CStr(FnChkDBNull(rowKey("PrdID"), "String"))
             DTXTGLHeadID.Text = CStr(FnChkDBNull(rowKey("DGLHeadID"), "String"))
-            CType(TXTGLHeadID, TextBox).Text = CStr(FnChkDBNull(rowKey("GLHeadID"), "String"))
+            TXTGLHeadID.Text = CStr(FnChkDBNull(rowKey("GLHeadID"), "String"))
             DTXTAcctID.Text = CStr(FnChkDBNull(rowKey("DAcctID"), "String"))
-            CType(TXTAcctID, TextBox).Text = CStr(FnChkDBNull(rowKey("AcctID"), "String"))
+            TXTAcctID.Text = CStr(FnChkDBNull(rowKey("AcctID"), "String"))
             TTDValDt.Text = CStr(FnChkDBNull(rowKey("ValDt"), "String"))
             TTDAvalDt.Text = CStr(FnChkDBNull(rowKey("AvalDt"), "String"))
             rowKey = Nothing
@@ -363,20 +363,20 @@ Partial Public Class UL_LedgerEnquiry_Add
             CBOOption.ClearSelection()
 
             DTXTBrID.Text = ""
-            CType(TXTBrID, TextBox).Text = ""
+            TXTBrID.Text = ""
 
 
             DTXTOprtngBrID.Text = ""
-            CType(TXTOprtngBrID, TextBox).Text = ""
+            TXTOprtngBrID.Text = ""
 
             DTXTPrdID.Text = ""
-            CType(TXTPrdID, TextBox).Text = ""
+            TXTPrdID.Text = ""
 
             DTXTGLHeadID.Text = ""
-            CType(TXTGLHeadID, TextBox).Text = ""
+            TXTGLHeadID.Text = ""
 
             DTXTAcctID.Text = ""
-            CType(TXTAcctID, TextBox).Text = ""
+            TXTAcctID.Text = ""
 
             TTDValDt.Text = ""
             TTDAvalDt.Text = ""
@@ -481,11 +481,11 @@ Partial Public Class UL_LedgerEnquiry_Add
 
             CBOOption.Enabled = Enabled
 
-            CType(TXTBrID, TextBox).Enabled = Enabled
-            CType(TXTOprtngBrID, TextBox).Enabled = Enabled
-            CType(TXTPrdID, TextBox).Enabled = Enabled
-            CType(TXTGLHeadID, TextBox).Enabled = Enabled
-            CType(TXTAcctID, TextBox).Enabled = Enabled
+            TXTBrID.Enabled = Enabled
+            TXTOprtngBrID.Enabled = Enabled
+            TXTPrdID.Enabled = Enabled
+            TXTGLHeadID.Enabled = Enabled
+            TXTAcctID.Enabled = Enabled
             TTDValDt.Enabled = Enabled
             TTDAvalDt.Enabled = Enabled
 

@@ -42,7 +42,7 @@ Partial Public Class UL_MiscTrans_Add
                     ' of day is recorded.
                     If blnFrmShowMsg = False Then
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), _
-                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Format(Now.Date, Global_asax.DateFormat)), "Draft")
+                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Draft")
                     End If
 
                     ' In view mode the action is not run here. The code is stored under strMenuId
@@ -73,7 +73,7 @@ Partial Public Class UL_MiscTrans_Add
 
                     If blnFrmShowMsg = False Then
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), _
-                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Format(Now.Date, Global_asax.DateFormat)), "View")
+                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "View")
                     End If
                     FnChangeColValues("evOprtnTag", Action, False)
                     ProcMainPgOpenAction()
@@ -82,7 +82,7 @@ Partial Public Class UL_MiscTrans_Add
 
                     If blnFrmShowMsg = False Then
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), _
-                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Format(Now.Date, Global_asax.DateFormat)), "Delete")
+                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Delete")
                     End If
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -104,7 +104,7 @@ Partial Public Class UL_MiscTrans_Add
 
                     If blnFrmShowMsg = False Then
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), _
-                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Format(Now.Date, Global_asax.DateFormat)), "Add")
+                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Add")
                     End If
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -126,7 +126,7 @@ Partial Public Class UL_MiscTrans_Add
 
                     If blnFrmShowMsg = False Then
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), _
-                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Format(Now.Date, Global_asax.DateFormat)), "Modify")
+                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Modify")
                     End If
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -148,7 +148,7 @@ Partial Public Class UL_MiscTrans_Add
 
                     If blnFrmShowMsg = False Then
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), _
-                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Format(Now.Date, Global_asax.DateFormat)), "Cancel")
+                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Cancel")
                     End If
 
                     ' Cancel does not use the redirect-then-continue pattern of the other cases.
@@ -183,7 +183,7 @@ Partial Public Class UL_MiscTrans_Add
 
                     If blnFrmShowMsg = False Then
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), _
-                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Format(Now.Date, Global_asax.DateFormat)), "Confirm")
+                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Confirm")
                     End If
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -205,7 +205,7 @@ Partial Public Class UL_MiscTrans_Add
 
                     If blnFrmShowMsg = False Then
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), _
-                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Format(Now.Date, Global_asax.DateFormat)), "Approval")
+                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Approval")
                     End If
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -236,7 +236,7 @@ Partial Public Class UL_MiscTrans_Add
 
                     If blnFrmShowMsg = False Then
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), _
-                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Format(Now.Date, Global_asax.DateFormat)), "Reject")
+                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Reject")
                     End If
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -258,7 +258,7 @@ Partial Public Class UL_MiscTrans_Add
 
                     If blnFrmShowMsg = False Then
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), _
-                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Format(Now.Date, Global_asax.DateFormat)), "Clear")
+                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Clear")
                     End If
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -282,7 +282,7 @@ Partial Public Class UL_MiscTrans_Add
 
                     If blnFrmShowMsg = False Then
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), _
-                        FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Format(Now.Date, Global_asax.DateFormat)), "Print")
+                        FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Print")
                     End If
                     FnChangeColValues("evOprtnTag", Action, False)
                     ProcPrintAction()
@@ -294,7 +294,7 @@ Partial Public Class UL_MiscTrans_Add
 
                     If blnFrmShowMsg = False Then
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), _
-                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Format(Now.Date, Global_asax.DateFormat)), "History")
+                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
                     End If
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -316,7 +316,7 @@ Partial Public Class UL_MiscTrans_Add
 
                     If blnFrmShowMsg = False Then
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), _
-                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Format(Now.Date, Global_asax.DateFormat)), "GetDraft")
+                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                     End If
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -338,7 +338,7 @@ Partial Public Class UL_MiscTrans_Add
 
                     If blnFrmShowMsg = False Then
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), _
-                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Format(Now.Date, Global_asax.DateFormat)), "GetUnauthorised")
+                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                     End If
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -360,7 +360,7 @@ Partial Public Class UL_MiscTrans_Add
 
                     If blnFrmShowMsg = False Then
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), _
-                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Format(Now.Date, Global_asax.DateFormat)), "Execute")
+                                                     FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Execute")
                     End If
 
                     If FnRtnColValue("evOprtnTag") = "V" Then

@@ -1565,7 +1565,7 @@ Partial Public Class UL_MiscTrans_Add
                 objTBLCONTROL = dsFlds.Tables("TBLCONTROL").Rows(0)
                 With objTBLCONTROL
 
-                    .Item("IBTNo") = HDNIBTNo.Value.ToString
+                    .Item("IBTNo") = HDNIBTNo.Value
                     .Item("TranDet_GrdXml") = GRDTranDet.GetGridXml
                     .Item("TranDet_TotXml") = GRDTranDet.GetTotXml
                     .Item("TranDet_DelRows") = GRDTranDet.GetDelRows
@@ -1574,8 +1574,8 @@ Partial Public Class UL_MiscTrans_Add
                     ' values are converted to the column type when stored.
                     .Item("DrAmt") = TTNDrAmt.NumericValue
                     .Item("CrAmt") = TTNCrAmt.NumericValue
-                    .Item("OprBrID") = HDNOprBrID.Value.ToString
-                    .Item("BOID") = HDNBOID.Value.ToString
+                    .Item("OprBrID") = HDNOprBrID.Value
+                    .Item("BOID") = HDNBOID.Value
                 End With
 
                 'INT_tMiscTxnHdr
@@ -1585,14 +1585,14 @@ Partial Public Class UL_MiscTrans_Add
                 End If
                 objInt_tMiscTxnHdr = dsFlds.Tables("INT_tMiscTxnHdr").Rows(0)
                 With objInt_tMiscTxnHdr
-                    .Item("FASTxnID") = TXTFASTxnID.Text.ToString
+                    .Item("FASTxnID") = TXTFASTxnID.Text
                     .Item("IsRvrsl") = FnRtnBlnValue(CHKIsRvrsl)
-                    .Item("BusnDt") = LBLBusnDt.Text.ToString
-                    .Item("InsGrpID") = HDNInsGrpID.Value.ToString
-                    .Item("Attach") = lblfilename.Text.ToString
+                    .Item("BusnDt") = LBLBusnDt.Text
+                    .Item("InsGrpID") = HDNInsGrpID.Value
+                    .Item("Attach") = lblfilename.Text
                     ' TTNDAcctlsas is written to both the header and the detail row;
                     ' FnRetriveFromDs restores the screen only from the detail copy.
-                    .Item("TTNDAcctlsas") = TTNDAcctlsas.Text.ToString
+                    .Item("TTNDAcctlsas") = TTNDAcctlsas.Text
                 End With
 
                 'INT_tMiscTxnDet
@@ -1604,26 +1604,26 @@ Partial Public Class UL_MiscTrans_Add
                 With objInt_tMiscTxnDet
                     ' SelectedItem is Nothing when no item is selected, and reading Value then
                     ' throws; the Catch rethrows it to the caller.
-                    .Item("TxnType") = CBOTxnType.SelectedItem.Value.ToString
-                    .Item("TxnCyID") = CBOTxnCyID.SelectedItem.Value.ToString
-                    .Item("ValueDt") = TTDValueDt.Text.ToString
-                    .Item("DBrID") = DTXTBrID.Text.ToString
-                    .Item("BrID") = TXTBrID.Text.ToString
-                    .Item("DPrdID") = DTXTPrdID.Text.ToString
-                    .Item("PrdID") = TXTPrdID.Text.ToString
-                    .Item("DGlHeadID") = DTXTGlHeadID.Text.ToString
-                    .Item("GlHeadID") = TXTGlHeadID.Text.ToString
-                    .Item("DAcctID") = DTXTAcctID.Text.ToString
-                    .Item("AcctID") = TXTAcctID.Text.ToString
+                    .Item("TxnType") = CBOTxnType.SelectedItem.Value
+                    .Item("TxnCyID") = CBOTxnCyID.SelectedItem.Value
+                    .Item("ValueDt") = TTDValueDt.Text
+                    .Item("DBrID") = DTXTBrID.Text
+                    .Item("BrID") = TXTBrID.Text
+                    .Item("DPrdID") = DTXTPrdID.Text
+                    .Item("PrdID") = TXTPrdID.Text
+                    .Item("DGlHeadID") = DTXTGlHeadID.Text
+                    .Item("GlHeadID") = TXTGlHeadID.Text
+                    .Item("DAcctID") = DTXTAcctID.Text
+                    .Item("AcctID") = TXTAcctID.Text
                     ' Narration is stored encoded and decoded again in FnRetriveFromDs; changing
                     ' one side without the other corrupts the text on the round trip.
-                    .Item("Narration") = objEncoder.Encode(MULNarration.Text.ToString)
-                    .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value.ToString
-                    .Item("TxnIDHdr") = HDNTxnIDHdr.Value.ToString
-                    .Item("OptnType") = HDNOptnType.Value.ToString
-                    .Item("OptnTypeID") = HDNOptnTypeID.Value.ToString
-                    .Item("OptnID") = HDNOptnID.Value.ToString
-                    .Item("TTNDAcctlsas") = TTNDAcctlsas.Text.ToString
+                    .Item("Narration") = objEncoder.Encode(MULNarration.Text)
+                    .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value
+                    .Item("TxnIDHdr") = HDNTxnIDHdr.Value
+                    .Item("OptnType") = HDNOptnType.Value
+                    .Item("OptnTypeID") = HDNOptnTypeID.Value
+                    .Item("OptnID") = HDNOptnID.Value
+                    .Item("TTNDAcctlsas") = TTNDAcctlsas.Text
                 End With
 
 
@@ -1634,10 +1634,10 @@ Partial Public Class UL_MiscTrans_Add
                 End If
                 objLclTable = dsFlds.Tables("TBLCONTROLDEF").Rows(0)
                 With objLclTable
-                    .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
-                    .Item("URL") = HDN_URL.Value.ToString
-                    .Item("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
-                    .Item("DisableAll") = HDNDisableAll.Value.ToString
+                    .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+                    .Item("URL") = HDN_URL.Value
+                    .Item("DynTlBrChange") = HdnDynTlBrChange.Value
+                    .Item("DisableAll") = HDNDisableAll.Value
                 End With
 
                 'TBLOMTASK

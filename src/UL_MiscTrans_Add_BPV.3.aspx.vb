@@ -130,7 +130,7 @@ Partial Public Class UL_MiscTrans_Add_BPV
     Public Function FnChangeColValues(ByVal ItemName As String, ByVal ItemValue As String, Optional ByVal Append As Boolean = False) As Object
         Try
             Dim StgVar As Object
-            For intCnt As Integer = 0 To CInt(UBound(ColnEntVar, 1))
+            For intCnt As Integer = 0 To UBound(ColnEntVar, 1)
                 If ColnEntVar(intCnt)("NAME") = ItemName Then
                     StgVar = ColnEntVar(intCnt)("INNERTEXT")
                     ColnEntVar(intCnt).Remove("INNERTEXT")
@@ -149,7 +149,7 @@ Partial Public Class UL_MiscTrans_Add_BPV
         Try
             FnRtnColValue = ""
             If Not IsNothing(ColnEntVar) Then
-                For intCnt As Integer = 0 To CInt(UBound(ColnEntVar, 1))
+                For intCnt As Integer = 0 To UBound(ColnEntVar, 1)
                     If ColnEntVar(intCnt)("NAME") = ItemName Then
                         FnRtnColValue = ColnEntVar(intCnt)("INNERTEXT")
                         Exit For

@@ -371,7 +371,7 @@ Partial Public Class UL_MiscTrans_Add_BPV
                     Case 3 'Record Id
                         HDNIBTNo.Value = arrSplRtn(3).ToString()
                     Case 4
-                        CType(TXTFASTxnID, TTtext.FRW.TTtext).Text = arrSplRtn(4).ToString()
+                        TXTFASTxnID.Text = arrSplRtn(4).ToString()
                     Case 5
                         LBLBusnDt.Text = arrSplRtn(5).ToString()
                 End Select
@@ -414,10 +414,10 @@ Partial Public Class UL_MiscTrans_Add_BPV
                     Session("ParentPgAction") = Left(CStr(Me.ViewState("OprtnTagTemp")), 1)
                 End If
             Else
-                If Left(CStr(FnRtnColValue("evOprtnTag")), 1) = "G" Then
+                If Left(FnRtnColValue("evOprtnTag"), 1) = "G" Then
                     Session("ParentPgAction") = "N"
                 Else
-                    Session("ParentPgAction") = Left(CStr(FnRtnColValue("evOprtnTag")), 1) '- It Is Assumed That The First Letter Of OprtnTag Reveals The ToolBar Action.
+                    Session("ParentPgAction") = Left(FnRtnColValue("evOprtnTag"), 1) '- It Is Assumed That The First Letter Of OprtnTag Reveals The ToolBar Action.
                 End If
             End If
         Catch

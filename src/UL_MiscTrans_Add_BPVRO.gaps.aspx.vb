@@ -84,7 +84,7 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
 
             ' The page key is field 2 of the hidden query-string value. The timestamp is the date
             ' in the app format, then two spaces, then the time of day.
-            arrMenuRightsWithStatusMsg = objSecurity.FuncisMnuValid(Session("UNQID"), CType(Session("evUsrId"), String), FnRetPageHdnVal(CType(HdnPageQryStrVal.Value, String), 2), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
+            arrMenuRightsWithStatusMsg = objSecurity.FuncisMnuValid(Session("UNQID"), CType(Session("evUsrId"), String), FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
             ' "-1" in element 0 means the user has rights. Any other value means no rights, and
             ' element 1 holds the message. The first denial shows the message and sets the flag. A
             ' later load that finds the flag already set goes up a level instead.
@@ -116,7 +116,7 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                 BtnClose.Visible = False
                 ' An operation tag starting with "V" loads the fields kept in the session instead
                 ' of building a new dataset.
-                If Not Strings.Left(CType(FnRtnColValue("evOprtnTag"), String), 1) = "V" Then
+                If Not Strings.Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then
                     FnInitDataset()
                     procInitEntVar()
                 Else
@@ -136,11 +136,11 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                 objOMan.ScrXmlSchema = StrDetXmlSchema
                 ViewState("StrDetXmlSchema") = StrDetXmlSchema
                 ' The audit entry is written only on the first load, not on postbacks.
-                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", CType(Session("evUsrId"), String), FnRetPageHdnVal(CType(HdnPageQryStrVal.Value, String), 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
+                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", CType(Session("evUsrId"), String), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
                 FnFillcombo(CBOTxnType, "TXNTYP")
                 FnFillcombo(CBOTxnCyID, "CY")
-                Dim strDate As String = Format((CType(TTDValueDt.Text, String)), Global_asax.DateFormat)
-                If Strings.Left(CType(FnRtnColValue("evOprtnTag"), String), 1) = "V" Then 'To set the initial Combo select for the View Page alone
+                Dim strDate As String = Format((TTDValueDt.Text), Global_asax.DateFormat)
+                If Strings.Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then 'To set the initial Combo select for the View Page alone
                     ProcViewPgOpenAction()
                 End If
                 'blk opp action
@@ -154,7 +154,7 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                         ' The parent's toolbar action is stored under the page key plus
                         ' "PrntTlBarAXN". If it is empty there is nothing to resume. Exit Sub then
                         ' also skips the storage writes at the end of this method.
-                        Dim strTask As String = CType(Session(FnRetPageHdnVal(CType(HdnPageQryStrVal.Value, String), 2) & "PrntTlBarAXN"), String)
+                        Dim strTask As String = CType(Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN"), String)
                         If strTask = "" Then
                             Exit Sub
                         Else
@@ -163,11 +163,11 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                             GetDsfldsFrmSession()
                             ' The page's own dataset is copied into the shared "Dsflds" entry. It
                             ' is read back and removed after the toolbar actions run.
-                            Session("Dsflds") = Session(FnRetPageHdnVal(CType(HdnPageQryStrVal.Value, String), 2) & "Dsflds")
+                            Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
                         End If
                         FnExecuteTask(False)
                         FnRetriveFromDs()
-                        ToolTxt.Value = CType(Session(FnRetPageHdnVal(CType(HdnPageQryStrVal.Value, String), 2) & "PrntTlBarAXN"), String)
+                        ToolTxt.Value = CType(Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN"), String)
                         FnToolbarActions(ToolTxt.Value, True)
                         dsFlds = CType(Session("Dsflds"), DataSet)
                         Session.Remove("Dsflds")
@@ -175,7 +175,7 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                     End If
 
                 End If
-                If Not Strings.Left(CType(FnRtnColValue("evOprtnTag"), String), 1) = "V" Then
+                If Not Strings.Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then
                     If IsChildPage Then
                         BtnParent.Visible = True
                         FnInitDataset()
@@ -194,7 +194,7 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                     ' btnHdnErrMsg_ServerClick.
                     If Not objRet = "-1" Then 'no rights on Page
                         Me.ViewState("IsFromPostBack") = "True"
-                        FnShowMsgPage(Strings.Left(CType(FnRtnColValue("evOprtnTag"), String), 1), False)
+                        FnShowMsgPage(Strings.Left(FnRtnColValue("evOprtnTag"), 1), False)
                         Exit Sub
                     Else
                         FnRetriveFromDs()
@@ -204,10 +204,10 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                         ViewState("DefaultOMTask") = ViewState("OMTaskGroup")
                         ' A toolbar action chosen here in view mode is left under this screen's CALLED key with the
                         ' voucher in the session (see FnToolbarActions): the voucher's number is taken and the action run.
-                        Dim strCalled As String = CType(Session(FnRetPageHdnVal(CType(HdnPageQryStrVal.Value, String), 2) & "CALLED"), String)
-                        Dim dsCalled As DataSet = CType(Session(FnRetPageHdnVal(CType(HdnPageQryStrVal.Value, String), 2) & "Dsflds"), DataSet)
+                        Dim strCalled As String = CType(Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "CALLED"), String)
+                        Dim dsCalled As DataSet = CType(Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds"), DataSet)
                         If Len(strCalled) = 1 AndAlso Not dsCalled Is Nothing AndAlso dsCalled.Tables.Contains("INT_tMiscTxnHdr") Then
-                            DirectCast(TXTFASTxnID, TextBox).Text = FnChkDBNull(dsCalled.Tables("INT_tMiscTxnHdr").Rows(0).Item("FASTxnID"), "String")
+                            TXTFASTxnID.Text = FnChkDBNull(dsCalled.Tables("INT_tMiscTxnHdr").Rows(0).Item("FASTxnID"), "String")
                             ToolTxt.Value = strCalled
                             FnToolbarActions(strCalled, True)
                         End If
@@ -255,7 +255,7 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
 
             Dim strScr As String
             Dim strPageName As String
-            strPageName = FnRetPageHdnVal(CType(HdnPageQryStrVal.Value, String), 2)
+            strPageName = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
             If Not IsPostBack Then
                 ' On the first load the parent's action and the CALLED marker are removed, so each
                 ' is used by only one load.
@@ -341,9 +341,9 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                 FnAssgnSessValFrmOM()
                 ' The special value is registered exactly as it is, so it has to be a complete
                 ' script block.
-                If Not CType(FnRtnColValue("evOMSplValue"), String) = "" Then
+                If Not FnRtnColValue("evOMSplValue") = "" Then
                     Dim strSplValue As String
-                    strSplValue = CType(FnRtnColValue("evOMSplValue"), String)
+                    strSplValue = FnRtnColValue("evOMSplValue")
                     RegisterStartupScript("btnHidden", strSplValue)
                 End If
             End If
@@ -498,7 +498,7 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                 End If
 
                 Me.ViewState("IsFromPostBack") = "False"
-                Dim strPageName As String = FnRetPageHdnVal(CType(HdnPageQryStrVal.Value, String), 2)
+                Dim strPageName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
                 Session(strPageName & "EntColl") = Nothing
                 Session(strPageName & "Dsflds") = Nothing
 
@@ -689,7 +689,7 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                 dsFlds.Tables("TBLCONTROL").Rows.Add(dr1)
             End If
             With dsFlds.Tables("TBLCONTROL").Rows(0)
-                .Item("IBTNo") = HDNIBTNo.Value.ToString
+                .Item("IBTNo") = HDNIBTNo.Value
                 .Item("TranDet_GrdXml") = GRDTranDet.GetGridXml
                 .Item("TranDet_TotXml") = GRDTranDet.GetTotXml
                 .Item("TranDet_DelRows") = GRDTranDet.GetDelRows
@@ -698,8 +698,8 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                 .Item("TranDet_GridRecCnt") = GRDTranDet.GetRecCnt
                 .Item("DrAmt") = TTNDrAmt.NumericValue
                 .Item("CrAmt") = TTNCrAmt.NumericValue
-                .Item("OprBrID") = HDNOprBrID.Value.ToString
-                .Item("BOID") = HDNBOID.Value.ToString '' Unit Node Matuirity BPV- VSO
+                .Item("OprBrID") = HDNOprBrID.Value
+                .Item("BOID") = HDNBOID.Value '' Unit Node Matuirity BPV- VSO
             End With
 
             If dsFlds.Tables("INT_tMiscTxnHdr").Rows.Count <= 0 Then
@@ -707,24 +707,24 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                 dsFlds.Tables("INT_tMiscTxnHdr").Rows.Add(dr2)
             End If
             With dsFlds.Tables("INT_tMiscTxnHdr").Rows(0)
-                .Item("FASTxnID") = DirectCast(TXTFASTxnID, TextBox).Text.ToString
+                .Item("FASTxnID") = TXTFASTxnID.Text
                 ' IsRvrsl is written through FnRtnBlnValue and read back through FnSetBlnValue, so
                 ' both helpers must agree on the stored form of the flag.
                 .Item("IsRvrsl") = FnRtnBlnValue(CHKIsRvrsl)
-                .Item("BusnDt") = LBLBusnDt.Text.ToString
-                .Item("InsGrpID") = HDNInsGrpID.Value.ToString
-                .Item("Attach") = lblfilename.Text.ToString
+                .Item("BusnDt") = LBLBusnDt.Text
+                .Item("InsGrpID") = HDNInsGrpID.Value
+                .Item("Attach") = lblfilename.Text
 
                 ' cashamt is a String column, yet it is filled from NumericValue and read back
                 ' through FnChkDBNull with "Double". Keep both conversions in step if the column
                 ' type changes.
                 .Item("cashamt") = TTNChquehAmt.NumericValue '' Added  for 2540
-                .Item("TXTtrBrID") = TXTtrBrID.Text.ToString '' Added  for 2540
-                .Item("TXTTrnACNo") = TXTTrnACNo.Text.ToString '' Added  for 2540
-                .Item("TXTCHQSlNo") = TXTCHQSlNo.Text.ToString '' Added  for 2540
-                .Item("TXTCHQNo") = TXTCHQNo.Text.ToString '' Added  for 2540
-                .Item("TTDCHQDt") = TTDCHQDt.Text.ToString '' Added  for 2540
-                .Item("TXTInFavour") = TXTInFavour.Text.ToString '' Added  for 2540
+                .Item("TXTtrBrID") = TXTtrBrID.Text '' Added  for 2540
+                .Item("TXTTrnACNo") = TXTTrnACNo.Text '' Added  for 2540
+                .Item("TXTCHQSlNo") = TXTCHQSlNo.Text '' Added  for 2540
+                .Item("TXTCHQNo") = TXTCHQNo.Text '' Added  for 2540
+                .Item("TTDCHQDt") = TTDCHQDt.Text '' Added  for 2540
+                .Item("TXTInFavour") = TXTInFavour.Text '' Added  for 2540
 
             End With
 
@@ -733,29 +733,29 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                 dsFlds.Tables("INT_tMiscTxnDet").Rows.Add(dr3)
             End If
             With dsFlds.Tables("INT_tMiscTxnDet").Rows(0)
-                .Item("TxnType") = CBOTxnType.SelectedItem.Value.ToString
-                .Item("TxnCyID") = CBOTxnCyID.SelectedItem.Value.ToString
-                .Item("ValueDt") = TTDValueDt.Text.ToString
-                .Item("DBrID") = DTXTBrID.Text.ToString
-                .Item("BrID") = DirectCast(TXTBrID, TextBox).Text.ToString
-                .Item("DPrdID") = DTXTPrdID.Text.ToString
-                .Item("PrdID") = DirectCast(TXTPrdID, TextBox).Text.ToString
-                .Item("DGlHeadID") = DTXTGlHeadID.Text.ToString
-                .Item("GlHeadID") = DirectCast(TXTGlHeadID, TextBox).Text.ToString
-                .Item("DAcctID") = DTXTAcctID.Text.ToString
-                .Item("AcctID") = DirectCast(TXTAcctID, TextBox).Text.ToString
+                .Item("TxnType") = CBOTxnType.SelectedItem.Value
+                .Item("TxnCyID") = CBOTxnCyID.SelectedItem.Value
+                .Item("ValueDt") = TTDValueDt.Text
+                .Item("DBrID") = DTXTBrID.Text
+                .Item("BrID") = TXTBrID.Text
+                .Item("DPrdID") = DTXTPrdID.Text
+                .Item("PrdID") = TXTPrdID.Text
+                .Item("DGlHeadID") = DTXTGlHeadID.Text
+                .Item("GlHeadID") = TXTGlHeadID.Text
+                .Item("DAcctID") = DTXTAcctID.Text
+                .Item("AcctID") = TXTAcctID.Text
                 ' Narration is stored in encoded form, and FnRetriveFromDs decodes it with
                 ' objEncoder.Decode. If you change one side, change the other, or the text comes
                 ' back altered.
-                .Item("Narration") = objEncoder.Encode(MULNarration.Text.ToString)
-                .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value.ToString
-                .Item("TxnIDHdr") = HDNTxnIDHdr.Value.ToString
-                .Item("OptnType") = HDNOptnType.Value.ToString
-                .Item("OptnTypeID") = HDNOptnTypeID.Value.ToString
-                .Item("OptnID") = HDNOptnID.Value.ToString
+                .Item("Narration") = objEncoder.Encode(MULNarration.Text)
+                .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value
+                .Item("TxnIDHdr") = HDNTxnIDHdr.Value
+                .Item("OptnType") = HDNOptnType.Value
+                .Item("OptnTypeID") = HDNOptnTypeID.Value
+                .Item("OptnID") = HDNOptnID.Value
                 ' Only the detail table's TTNDAcctlsas is filled and read. The header table's
                 ' column of the same name is not touched here.
-                .Item("TTNDAcctlsas") = DirectCast(TTNDAcctlsas, TextBox).Text.ToString '' Added  for 2440 
+                .Item("TTNDAcctlsas") = TTNDAcctlsas.Text '' Added  for 2440 
 
             End With
 
@@ -766,10 +766,10 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                 dsFlds.Tables("TBLCONTROLDEF").Rows.Add(dr6)
             End If
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
-                .Item("URL") = HDN_URL.Value.ToString
-                .Item("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
-                .Item("DisableAll") = HDNDisableAll.Value.ToString
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+                .Item("URL") = HDN_URL.Value
+                .Item("DynTlBrChange") = HdnDynTlBrChange.Value
+                .Item("DisableAll") = HDNDisableAll.Value
             End With
 
             If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then
@@ -812,8 +812,8 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                 GRDTranDet.GetTotXml = FnChkDBNull(.Item("TranDet_TotXml"), "String")
                 GRDTranDet.GetDelRows = FnChkDBNull(.Item("TranDet_DelRows"), "String")
                 GRDTranDet.GetRecCnt = FnChkDBNull(.Item("TranDet_GridRecCnt"), "Int32")
-                DirectCast(TTNDrAmt, TextBox).Text = FnChkDBNull(.Item("DrAmt"), "Double")
-                DirectCast(TTNCrAmt, TextBox).Text = FnChkDBNull(.Item("CrAmt"), "Double")
+                TTNDrAmt.Text = FnChkDBNull(.Item("DrAmt"), "Double")
+                TTNCrAmt.Text = FnChkDBNull(.Item("CrAmt"), "Double")
                 HDNOprBrID.Value = FnChkDBNull(.Item("OprBrID"), "String")
                 HDNBOID.Value = FnChkDBNull(.Item("BOID"), "String")
             End With
@@ -823,13 +823,13 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                 dsFlds.Tables("INT_tMiscTxnHdr").Rows.Add(dr2)
             End If
             With dsFlds.Tables("INT_tMiscTxnHdr").Rows(0)
-                DirectCast(TXTFASTxnID, TextBox).Text = FnChkDBNull(.Item("FASTxnID"), "String")
+                TXTFASTxnID.Text = FnChkDBNull(.Item("FASTxnID"), "String")
                 FnSetBlnValue(CHKIsRvrsl, FnChkDBNull(.Item("IsRvrsl"), "String"))
                 LBLBusnDt.Text = FnChkDBNull(.Item("BusnDt"), "String")
                 HDNInsGrpID.Value = FnChkDBNull(.Item("InsGrpID"), "String")
                 lblfilename.Text = FnChkDBNull(.Item("Attach"), "String")
 
-                DirectCast(TTNChquehAmt, TextBox).Text = FnChkDBNull(.Item("cashamt"), "Double")
+                TTNChquehAmt.Text = FnChkDBNull(.Item("cashamt"), "Double")
                 TXTtrBrID.Text = (FnChkDBNull(.Item("TXTtrBrID"), "String"))
                 TXTTrnACNo.Text = (FnChkDBNull(.Item("TXTTrnACNo"), "String"))
                 TXTCHQSlNo.Text = (FnChkDBNull(.Item("TXTCHQSlNo"), "String"))
@@ -858,20 +858,20 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                 CBOTxnCyID.Items.FindByValue(FnChkDBNull(.Item("TxnCyID"), "String")).Selected = True
                 TTDValueDt.Text = FnChkDBNull(.Item("ValueDt"), "String")
                 DTXTBrID.Text = FnChkDBNull(.Item("DBrID"), "String")
-                DirectCast(TXTBrID, TextBox).Text = FnChkDBNull(.Item("BrID"), "String")
+                TXTBrID.Text = FnChkDBNull(.Item("BrID"), "String")
                 DTXTPrdID.Text = FnChkDBNull(.Item("DPrdID"), "String")
-                DirectCast(TXTPrdID, TextBox).Text = FnChkDBNull(.Item("PrdID"), "String")
+                TXTPrdID.Text = FnChkDBNull(.Item("PrdID"), "String")
                 DTXTGlHeadID.Text = FnChkDBNull(.Item("DGlHeadID"), "String")
-                DirectCast(TXTGlHeadID, TextBox).Text = FnChkDBNull(.Item("GlHeadID"), "String")
+                TXTGlHeadID.Text = FnChkDBNull(.Item("GlHeadID"), "String")
                 DTXTAcctID.Text = FnChkDBNull(.Item("DAcctID"), "String")
-                DirectCast(TXTAcctID, TextBox).Text = FnChkDBNull(.Item("AcctID"), "String")
+                TXTAcctID.Text = FnChkDBNull(.Item("AcctID"), "String")
                 MULNarration.Text = objEncoder.Decode(FnChkDBNull(.Item("Narration"), "String"))
                 HDNTxnInsGrpSlNo.Value = FnChkDBNull(.Item("TxnInsGrpSlNo"), "String")
                 HDNTxnIDHdr.Value = FnChkDBNull(.Item("TxnIDHdr"), "String")
                 HDNOptnType.Value = FnChkDBNull(.Item("OptnType"), "String")
                 HDNOptnTypeID.Value = FnChkDBNull(.Item("OptnTypeID"), "String")
                 HDNOptnID.Value = FnChkDBNull(.Item("OptnID"), "String")
-                DirectCast(TTNDAcctlsas, TextBox).Text = FnChkDBNull(.Item("TTNDAcctlsas"), "String") '' Added  for 2440 
+                TTNDAcctlsas.Text = FnChkDBNull(.Item("TTNDAcctlsas"), "String") '' Added  for 2440 
             End With
 
             ''Assign to Control Table Def
@@ -919,14 +919,14 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
             GRDTranDet.ClearGrid()
 
             CBOTxnType.ClearSelection()
-            DirectCast(TTNDrAmt, TextBox).Text = ""
-            DirectCast(TTNCrAmt, TextBox).Text = ""
+            TTNDrAmt.Text = ""
+            TTNCrAmt.Text = ""
             DTXTPrdID.Text = ""
-            DirectCast(TXTPrdID, TextBox).Text = ""
+            TXTPrdID.Text = ""
             DTXTGlHeadID.Text = ""
-            DirectCast(TXTGlHeadID, TextBox).Text = ""
+            TXTGlHeadID.Text = ""
             DTXTAcctID.Text = ""
-            DirectCast(TXTAcctID, TextBox).Text = ""
+            TXTAcctID.Text = ""
             MULNarration.Text = objEncoder.Decode("")
             HDNInsGrpID.Value = ""
             lblfilename.Text = ""
@@ -941,7 +941,7 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
             HDN_URL.Value = ""
             HdnDynTlBrChange.Value = ""
             HDNDisableAll.Value = ""
-            DirectCast(TTNChquehAmt, TextBox).Text = "" ''Added
+            TTNChquehAmt.Text = "" ''Added
             TXTtrBrID.Text = "" ''Added
             TXTTrnACNo.Text = "" ''Added
             TXTCHQSlNo.Text = "" ''Added
@@ -965,7 +965,7 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
             ' The transaction keys are cleared here, not in FnClearCtls, so a form clear keeps the
             ' current transaction identity.
             HDNIBTNo.Value = ""
-            DirectCast(TXTFASTxnID, TextBox).Text = ""
+            TXTFASTxnID.Text = ""
         Catch Ex As Exception
             Throw
         End Try
@@ -1010,14 +1010,14 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
             ' The add button exposes Disabled rather than Enabled, so the flag is inverted.
             btnAddToGRDTranDet.Disabled = Not (Enabled)
             CBOTxnType.Enabled = Enabled
-            DirectCast(TTNDrAmt, TextBox).Enabled = Enabled
-            DirectCast(TTNCrAmt, TextBox).Enabled = Enabled
+            TTNDrAmt.Enabled = Enabled
+            TTNCrAmt.Enabled = Enabled
             CBOTxnCyID.Enabled = Enabled
             TTDValueDt.Enabled = Enabled
-            DirectCast(TXTBrID, TextBox).Enabled = Enabled
-            DirectCast(TXTPrdID, TextBox).Enabled = Enabled
-            DirectCast(TXTGlHeadID, TextBox).Enabled = Enabled
-            DirectCast(TXTAcctID, TextBox).Enabled = Enabled
+            TXTBrID.Enabled = Enabled
+            TXTPrdID.Enabled = Enabled
+            TXTGlHeadID.Enabled = Enabled
+            TXTAcctID.Enabled = Enabled
             MULNarration.Enabled = Enabled
         Catch Ex As Exception
             Throw
@@ -1044,7 +1044,7 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
         Try
             ' The cheque fields and the business date follow the key-control state, not
             ' FnEnableCtls. They stay editable or locked together with the transaction ID.
-            DirectCast(TXTFASTxnID, TextBox).Enabled = Enabled
+            TXTFASTxnID.Enabled = Enabled
             LBLBusnDt.Enabled = Enabled
             TXTtrBrID.Enabled = Enabled
             TXTTrnACNo.Enabled = Enabled

@@ -100,7 +100,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
 
             ' The page key is field 2 of the hidden query-string value. The timestamp is the date
             ' in the app format, then two spaces, then the time of day.
-            arrMenuRightsWithStatusMsg = objSecurity.FuncisMnuValid(Session("UNQID"), CType(Session("evUsrId"), String), FnRetPageHdnVal(CType(HdnPageQryStrVal.Value, String), 2), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
+            arrMenuRightsWithStatusMsg = objSecurity.FuncisMnuValid(Session("UNQID"), CType(Session("evUsrId"), String), FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
             ' "-1" in element 0 means the user has rights. Any other value means no rights, and
             ' element 1 holds the message. The first denial shows the message and sets the flag. A
             ' later load that finds the flag already set goes up a level instead.
@@ -132,7 +132,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                 BtnClose.Visible = False
                 ' An operation tag starting with "V" loads the fields kept in the session instead
                 ' of building a new dataset.
-                If Not Strings.Left(CType(FnRtnColValue("evOprtnTag"), String), 1) = "V" Then
+                If Not Strings.Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then
                     FnInitDataset()
                     procInitEntVar()
                 Else
@@ -152,11 +152,11 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                 objOMan.ScrXmlSchema = StrDetXmlSchema
                 ViewState("StrDetXmlSchema") = StrDetXmlSchema
                 ' The audit entry is written only on the first load, not on postbacks.
-                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", CType(Session("evUsrId"), String), FnRetPageHdnVal(CType(HdnPageQryStrVal.Value, String), 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
+                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", CType(Session("evUsrId"), String), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
                 FnFillcombo(CBOTxnType, "TXNTYP")
                 FnFillcombo(CBOTxnCyID, "CY")
-                Dim strDate As String = Format((CType(TTDValueDt.Text, String)), Global_asax.DateFormat)
-                If Strings.Left(CType(FnRtnColValue("evOprtnTag"), String), 1) = "V" Then 'To set the initial Combo select for the View Page alone
+                Dim strDate As String = Format((TTDValueDt.Text), Global_asax.DateFormat)
+                If Strings.Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then 'To set the initial Combo select for the View Page alone
                     ProcViewPgOpenAction()
                 End If
                 'blk opp action
@@ -170,7 +170,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                         ' The parent's toolbar action is stored under the page key plus
                         ' "PrntTlBarAXN". If it is empty there is nothing to resume. Exit Sub then
                         ' also skips the storage writes at the end of this method.
-                        Dim strTask As String = CType(Session(FnRetPageHdnVal(CType(HdnPageQryStrVal.Value, String), 2) & "PrntTlBarAXN"), String)
+                        Dim strTask As String = CType(Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN"), String)
                         If strTask = "" Then
                             Exit Sub
                         Else
@@ -179,11 +179,11 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                             GetDsfldsFrmSession()
                             ' The page's own dataset is copied into the shared "Dsflds" entry. It
                             ' is read back and removed after the toolbar actions run.
-                            Session("Dsflds") = Session(FnRetPageHdnVal(CType(HdnPageQryStrVal.Value, String), 2) & "Dsflds")
+                            Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
                         End If
                         FnExecuteTask(False)
                         FnRetriveFromDs()
-                        ToolTxt.Value = CType(Session(FnRetPageHdnVal(CType(HdnPageQryStrVal.Value, String), 2) & "PrntTlBarAXN"), String)
+                        ToolTxt.Value = CType(Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN"), String)
                         FnToolbarActions(ToolTxt.Value, True)
                         dsFlds = CType(Session("Dsflds"), DataSet)
                         Session.Remove("Dsflds")
@@ -191,7 +191,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                     End If
 
                 End If
-                If Not Strings.Left(CType(FnRtnColValue("evOprtnTag"), String), 1) = "V" Then
+                If Not Strings.Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then
                     If IsChildPage Then
                         BtnParent.Visible = True
                         FnInitDataset()
@@ -210,7 +210,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                     ' btnHdnErrMsg_ServerClick.
                     If Not objRet = "-1" Then 'no rights on Page
                         Me.ViewState("IsFromPostBack") = "True"
-                        FnShowMsgPage(Strings.Left(CType(FnRtnColValue("evOprtnTag"), String), 1), False)
+                        FnShowMsgPage(Strings.Left(FnRtnColValue("evOprtnTag"), 1), False)
                         Exit Sub
                     Else
                         FnRetriveFromDs()
@@ -264,7 +264,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
 
             Dim strScr As String
             Dim strPageName As String
-            strPageName = FnRetPageHdnVal(CType(HdnPageQryStrVal.Value, String), 2)
+            strPageName = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
             If Not IsPostBack Then
                 ' On the first load the parent's action and the CALLED marker are removed, so each
                 ' is used by only one load.
@@ -354,9 +354,9 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                 FnAssgnSessValFrmOM()
                 ' The special value is registered exactly as it is, so it has to be a complete
                 ' script block.
-                If Not CType(FnRtnColValue("evOMSplValue"), String) = "" Then
+                If Not FnRtnColValue("evOMSplValue") = "" Then
                     Dim strSplValue As String
-                    strSplValue = CType(FnRtnColValue("evOMSplValue"), String)
+                    strSplValue = FnRtnColValue("evOMSplValue")
                     RegisterStartupScript("btnHidden", strSplValue)
                 End If
             End If
@@ -550,7 +550,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                 End If
 
                 Me.ViewState("IsFromPostBack") = "False"
-                Dim strPageName As String = FnRetPageHdnVal(CType(HdnPageQryStrVal.Value, String), 2)
+                Dim strPageName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
                 Session(strPageName & "EntColl") = Nothing
                 Session(strPageName & "Dsflds") = Nothing
 

@@ -140,7 +140,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                 dsFlds.Tables("TBLCONTROL").Rows.Add(dr1)
             End If
             With dsFlds.Tables("TBLCONTROL").Rows(0)
-                .Item("IBTNo") = HDNIBTNo.Value.ToString
+                .Item("IBTNo") = HDNIBTNo.Value
                 .Item("TranDet_GrdXml") = GRDTranDet.GetGridXml
                 .Item("TranDet_TotXml") = GRDTranDet.GetTotXml
                 .Item("TranDet_DelRows") = GRDTranDet.GetDelRows
@@ -149,8 +149,8 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                 .Item("TranDet_GridRecCnt") = GRDTranDet.GetRecCnt
                 .Item("DrAmt") = TTNDrAmt.NumericValue
                 .Item("CrAmt") = TTNCrAmt.NumericValue
-                .Item("OprBrID") = HDNOprBrID.Value.ToString
-                .Item("BOID") = HDNBOID.Value.ToString '' Unit Node Matuirity BPV- VSO
+                .Item("OprBrID") = HDNOprBrID.Value
+                .Item("BOID") = HDNBOID.Value '' Unit Node Matuirity BPV- VSO
             End With
 
             If dsFlds.Tables("INT_tMiscTxnHdr").Rows.Count <= 0 Then
@@ -158,23 +158,23 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                 dsFlds.Tables("INT_tMiscTxnHdr").Rows.Add(dr2)
             End If
             With dsFlds.Tables("INT_tMiscTxnHdr").Rows(0)
-                .Item("FASTxnID") = DirectCast(TXTFASTxnID, TextBox).Text.ToString
+                .Item("FASTxnID") = TXTFASTxnID.Text
                 ' IsRvrsl is written through FnRtnBlnValue and read back through FnSetBlnValue, so
                 ' both helpers must agree on the stored form of the flag.
                 .Item("IsRvrsl") = FnRtnBlnValue(CHKIsRvrsl)
-                .Item("BusnDt") = LBLBusnDt.Text.ToString
-                .Item("InsGrpID") = HDNInsGrpID.Value.ToString
+                .Item("BusnDt") = LBLBusnDt.Text
+                .Item("InsGrpID") = HDNInsGrpID.Value
 
                 ' cashamt is a String column, yet it is filled from NumericValue and read back
                 ' through FnChkDBNull with "Double". Keep both conversions in step if the column
                 ' type changes.
                 .Item("cashamt") = TTNChquehAmt.NumericValue '' Added  for 2540
-                .Item("TXTtrBrID") = TXTtrBrID.Text.ToString '' Added  for 2540
-                .Item("TXTTrnACNo") = TXTTrnACNo.Text.ToString '' Added  for 2540
-                .Item("TXTCHQSlNo") = TXTCHQSlNo.Text.ToString '' Added  for 2540
-                .Item("TXTCHQNo") = TXTCHQNo.Text.ToString '' Added  for 2540
-                .Item("TTDCHQDt") = TTDCHQDt.Text.ToString '' Added  for 2540
-                .Item("TXTInFavour") = TXTInFavour.Text.ToString '' Added  for 2540
+                .Item("TXTtrBrID") = TXTtrBrID.Text '' Added  for 2540
+                .Item("TXTTrnACNo") = TXTTrnACNo.Text '' Added  for 2540
+                .Item("TXTCHQSlNo") = TXTCHQSlNo.Text '' Added  for 2540
+                .Item("TXTCHQNo") = TXTCHQNo.Text '' Added  for 2540
+                .Item("TTDCHQDt") = TTDCHQDt.Text '' Added  for 2540
+                .Item("TXTInFavour") = TXTInFavour.Text '' Added  for 2540
 
             End With
 
@@ -183,29 +183,29 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                 dsFlds.Tables("INT_tMiscTxnDet").Rows.Add(dr3)
             End If
             With dsFlds.Tables("INT_tMiscTxnDet").Rows(0)
-                .Item("TxnType") = CBOTxnType.SelectedItem.Value.ToString
-                .Item("TxnCyID") = CBOTxnCyID.SelectedItem.Value.ToString
-                .Item("ValueDt") = TTDValueDt.Text.ToString
-                .Item("DBrID") = DTXTBrID.Text.ToString
-                .Item("BrID") = DirectCast(TXTBrID, TextBox).Text.ToString
-                .Item("DPrdID") = DTXTPrdID.Text.ToString
-                .Item("PrdID") = DirectCast(TXTPrdID, TextBox).Text.ToString
-                .Item("DGlHeadID") = DTXTGlHeadID.Text.ToString
-                .Item("GlHeadID") = DirectCast(TXTGlHeadID, TextBox).Text.ToString
-                .Item("DAcctID") = DTXTAcctID.Text.ToString
-                .Item("AcctID") = DirectCast(TXTAcctID, TextBox).Text.ToString
+                .Item("TxnType") = CBOTxnType.SelectedItem.Value
+                .Item("TxnCyID") = CBOTxnCyID.SelectedItem.Value
+                .Item("ValueDt") = TTDValueDt.Text
+                .Item("DBrID") = DTXTBrID.Text
+                .Item("BrID") = TXTBrID.Text
+                .Item("DPrdID") = DTXTPrdID.Text
+                .Item("PrdID") = TXTPrdID.Text
+                .Item("DGlHeadID") = DTXTGlHeadID.Text
+                .Item("GlHeadID") = TXTGlHeadID.Text
+                .Item("DAcctID") = DTXTAcctID.Text
+                .Item("AcctID") = TXTAcctID.Text
                 ' Narration is stored in encoded form, and FnRetriveFromDs decodes it with
                 ' objEncoder.Decode. If you change one side, change the other, or the text comes
                 ' back altered.
-                .Item("Narration") = objEncoder.Encode(MULNarration.Text.ToString)
-                .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value.ToString
-                .Item("TxnIDHdr") = HDNTxnIDHdr.Value.ToString
-                .Item("OptnType") = HDNOptnType.Value.ToString
-                .Item("OptnTypeID") = HDNOptnTypeID.Value.ToString
-                .Item("OptnID") = HDNOptnID.Value.ToString
+                .Item("Narration") = objEncoder.Encode(MULNarration.Text)
+                .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value
+                .Item("TxnIDHdr") = HDNTxnIDHdr.Value
+                .Item("OptnType") = HDNOptnType.Value
+                .Item("OptnTypeID") = HDNOptnTypeID.Value
+                .Item("OptnID") = HDNOptnID.Value
                 ' Only the detail table's TTNDAcctlsas is filled and read. The header table's
                 ' column of the same name is not touched here.
-                .Item("TTNDAcctlsas") = DirectCast(TTNDAcctlsas, TextBox).Text.ToString '' Added  for 2440 
+                .Item("TTNDAcctlsas") = TTNDAcctlsas.Text '' Added  for 2440 
 
             End With
 
@@ -216,10 +216,10 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                 dsFlds.Tables("TBLCONTROLDEF").Rows.Add(dr6)
             End If
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
-                .Item("URL") = HDN_URL.Value.ToString
-                .Item("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
-                .Item("DisableAll") = HDNDisableAll.Value.ToString
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+                .Item("URL") = HDN_URL.Value
+                .Item("DynTlBrChange") = HdnDynTlBrChange.Value
+                .Item("DisableAll") = HDNDisableAll.Value
             End With
 
             If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then
@@ -265,8 +265,8 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                 GRDTranDet.GetTotXml = FnChkDBNull(.Item("TranDet_TotXml"), "String")
                 GRDTranDet.GetDelRows = FnChkDBNull(.Item("TranDet_DelRows"), "String")
                 GRDTranDet.GetRecCnt = FnChkDBNull(.Item("TranDet_GridRecCnt"), "Int32")
-                DirectCast(TTNDrAmt, TextBox).Text = FnChkDBNull(.Item("DrAmt"), "Double")
-                DirectCast(TTNCrAmt, TextBox).Text = FnChkDBNull(.Item("CrAmt"), "Double")
+                TTNDrAmt.Text = FnChkDBNull(.Item("DrAmt"), "Double")
+                TTNCrAmt.Text = FnChkDBNull(.Item("CrAmt"), "Double")
                 HDNOprBrID.Value = FnChkDBNull(.Item("OprBrID"), "String")
                 HDNBOID.Value = FnChkDBNull(.Item("BOID"), "String")
             End With
@@ -276,12 +276,12 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                 dsFlds.Tables("INT_tMiscTxnHdr").Rows.Add(dr2)
             End If
             With dsFlds.Tables("INT_tMiscTxnHdr").Rows(0)
-                DirectCast(TXTFASTxnID, TextBox).Text = FnChkDBNull(.Item("FASTxnID"), "String")
+                TXTFASTxnID.Text = FnChkDBNull(.Item("FASTxnID"), "String")
                 FnSetBlnValue(CHKIsRvrsl, FnChkDBNull(.Item("IsRvrsl"), "String"))
                 LBLBusnDt.Text = FnChkDBNull(.Item("BusnDt"), "String")
                 HDNInsGrpID.Value = FnChkDBNull(.Item("InsGrpID"), "String")
 
-                DirectCast(TTNChquehAmt, TextBox).Text = FnChkDBNull(.Item("cashamt"), "Double")
+                TTNChquehAmt.Text = FnChkDBNull(.Item("cashamt"), "Double")
                 TXTtrBrID.Text = (FnChkDBNull(.Item("TXTtrBrID"), "String"))
                 TXTTrnACNo.Text = (FnChkDBNull(.Item("TXTTrnACNo"), "String"))
                 TXTCHQSlNo.Text = (FnChkDBNull(.Item("TXTCHQSlNo"), "String"))
@@ -310,20 +310,20 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
                 CBOTxnCyID.Items.FindByValue(FnChkDBNull(.Item("TxnCyID"), "String")).Selected = True
                 TTDValueDt.Text = FnChkDBNull(.Item("ValueDt"), "String")
                 DTXTBrID.Text = FnChkDBNull(.Item("DBrID"), "String")
-                DirectCast(TXTBrID, TextBox).Text = FnChkDBNull(.Item("BrID"), "String")
+                TXTBrID.Text = FnChkDBNull(.Item("BrID"), "String")
                 DTXTPrdID.Text = FnChkDBNull(.Item("DPrdID"), "String")
-                DirectCast(TXTPrdID, TextBox).Text = FnChkDBNull(.Item("PrdID"), "String")
+                TXTPrdID.Text = FnChkDBNull(.Item("PrdID"), "String")
                 DTXTGlHeadID.Text = FnChkDBNull(.Item("DGlHeadID"), "String")
-                DirectCast(TXTGlHeadID, TextBox).Text = FnChkDBNull(.Item("GlHeadID"), "String")
+                TXTGlHeadID.Text = FnChkDBNull(.Item("GlHeadID"), "String")
                 DTXTAcctID.Text = FnChkDBNull(.Item("DAcctID"), "String")
-                DirectCast(TXTAcctID, TextBox).Text = FnChkDBNull(.Item("AcctID"), "String")
+                TXTAcctID.Text = FnChkDBNull(.Item("AcctID"), "String")
                 MULNarration.Text = objEncoder.Decode(FnChkDBNull(.Item("Narration"), "String"))
                 HDNTxnInsGrpSlNo.Value = FnChkDBNull(.Item("TxnInsGrpSlNo"), "String")
                 HDNTxnIDHdr.Value = FnChkDBNull(.Item("TxnIDHdr"), "String")
                 HDNOptnType.Value = FnChkDBNull(.Item("OptnType"), "String")
                 HDNOptnTypeID.Value = FnChkDBNull(.Item("OptnTypeID"), "String")
                 HDNOptnID.Value = FnChkDBNull(.Item("OptnID"), "String")
-                DirectCast(TTNDAcctlsas, TextBox).Text = FnChkDBNull(.Item("TTNDAcctlsas"), "String") '' Added  for 2440 
+                TTNDAcctlsas.Text = FnChkDBNull(.Item("TTNDAcctlsas"), "String") '' Added  for 2440 
             End With
 
             ''Assign to Control Table Def
@@ -377,14 +377,14 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
             GRDTranDet.ClearGrid()
 
             CBOTxnType.ClearSelection()
-            DirectCast(TTNDrAmt, TextBox).Text = ""
-            DirectCast(TTNCrAmt, TextBox).Text = ""
+            TTNDrAmt.Text = ""
+            TTNCrAmt.Text = ""
             DTXTPrdID.Text = ""
-            DirectCast(TXTPrdID, TextBox).Text = ""
+            TXTPrdID.Text = ""
             DTXTGlHeadID.Text = ""
-            DirectCast(TXTGlHeadID, TextBox).Text = ""
+            TXTGlHeadID.Text = ""
             DTXTAcctID.Text = ""
-            DirectCast(TXTAcctID, TextBox).Text = ""
+            TXTAcctID.Text = ""
             MULNarration.Text = objEncoder.Decode("")
             HDNInsGrpID.Value = ""
             HDNTxnInsGrpSlNo.Value = ""
@@ -398,7 +398,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
             HDN_URL.Value = ""
             HdnDynTlBrChange.Value = ""
             HDNDisableAll.Value = ""
-            DirectCast(TTNChquehAmt, TextBox).Text = "" ''Added
+            TTNChquehAmt.Text = "" ''Added
             TXTtrBrID.Text = "" ''Added
             TXTTrnACNo.Text = "" ''Added
             TXTCHQSlNo.Text = "" ''Added
@@ -426,7 +426,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
             ' The transaction keys are cleared here, not in FnClearCtls, so a form clear keeps the
             ' current transaction identity.
             HDNIBTNo.Value = ""
-            DirectCast(TXTFASTxnID, TextBox).Text = ""
+            TXTFASTxnID.Text = ""
         Catch Ex As Exception
             Throw
         End Try
@@ -481,14 +481,14 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
             ' The add button exposes Disabled rather than Enabled, so the flag is inverted.
             btnAddToGRDTranDet.Disabled = Not (Enabled)
             CBOTxnType.Enabled = Enabled
-            DirectCast(TTNDrAmt, TextBox).Enabled = Enabled
-            DirectCast(TTNCrAmt, TextBox).Enabled = Enabled
+            TTNDrAmt.Enabled = Enabled
+            TTNCrAmt.Enabled = Enabled
             CBOTxnCyID.Enabled = Enabled
             TTDValueDt.Enabled = Enabled
-            DirectCast(TXTBrID, TextBox).Enabled = Enabled
-            DirectCast(TXTPrdID, TextBox).Enabled = Enabled
-            DirectCast(TXTGlHeadID, TextBox).Enabled = Enabled
-            DirectCast(TXTAcctID, TextBox).Enabled = Enabled
+            TXTBrID.Enabled = Enabled
+            TXTPrdID.Enabled = Enabled
+            TXTGlHeadID.Enabled = Enabled
+            TXTAcctID.Enabled = Enabled
             MULNarration.Enabled = Enabled
         Catch Ex As Exception
             Throw
@@ -540,7 +540,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
         Try
             ' The cheque fields and the business date follow the key-control state, not
             ' FnEnableCtls. They stay editable or locked together with the transaction ID.
-            DirectCast(TXTFASTxnID, TextBox).Enabled = Enabled
+            TXTFASTxnID.Enabled = Enabled
             LBLBusnDt.Enabled = Enabled
             TXTtrBrID.Enabled = Enabled
             TXTTrnACNo.Enabled = Enabled

@@ -188,7 +188,7 @@ Partial Public Class UL_MiscTrans_Add_CPV
             ColnEntVar(12).Add(Session("evBrCyId"), "INNERTEXT")
             ColnEntVar(12).Add("evBrCyId", "NAME")
             ColnEntVar(13) = New Collection
-            ColnEntVar(13).Add(CType(Session("evBrDefLangId"), Object), "INNERTEXT")
+            ColnEntVar(13).Add(Session("evBrDefLangId"), "INNERTEXT")
             ColnEntVar(13).Add("evBrDefLangId", "NAME")
 
             ColnEntVar(14) = New Collection

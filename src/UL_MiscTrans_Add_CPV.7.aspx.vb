@@ -123,7 +123,7 @@ Partial Public Class UL_MiscTrans_Add_CPV
                 dsFlds.Tables("TBLCONTROL").Rows.Add(dr)
             End If
             dr = dsFlds.Tables("TBLCONTROL").Rows(0)
-            dr("IBTNo") = HDNIBTNo.Value.ToString
+            dr("IBTNo") = HDNIBTNo.Value
             ' The grid is carried as XML text, totals, deleted rows and a record count, not as
             ' rows of INT_tMiscTxnDet. FnRetriveFromDs restores the same four properties.
             dr("TranDet_GrdXml") = GRDTranDet.GetGridXml
@@ -132,18 +132,18 @@ Partial Public Class UL_MiscTrans_Add_CPV
             dr("TranDet_GridRecCnt") = GRDTranDet.GetRecCnt
             dr("DrAmt") = TTNDrAmt.NumericValue
             dr("CrAmt") = TTNCrAmt.NumericValue
-            dr("OprBrID") = HDNOprBrID.Value.ToString
-            dr("BOID") = HDNBOID.Value.ToString
+            dr("OprBrID") = HDNOprBrID.Value
+            dr("BOID") = HDNBOID.Value
             dr = Nothing
             If dsFlds.Tables("INT_tMiscTxnHdr").Rows.Count <= 0 Then
                 dr = dsFlds.Tables("INT_tMiscTxnHdr").NewRow()
                 dsFlds.Tables("INT_tMiscTxnHdr").Rows.Add(dr)
             End If
             dr = dsFlds.Tables("INT_tMiscTxnHdr").Rows(0)
-            dr("FASTxnID") = TXTFASTxnID.Text.ToString
+            dr("FASTxnID") = TXTFASTxnID.Text
             dr("IsRvrsl") = FnRtnBlnValue(CHKIsRvrsl)
-            dr("BusnDt") = LBLBusnDt.Text.ToString
-            dr("InsGrpID") = HDNInsGrpID.Value.ToString
+            dr("BusnDt") = LBLBusnDt.Text
+            dr("InsGrpID") = HDNInsGrpID.Value
             ' The cashamt column is typed String, so the numeric value is kept as text and is read
             ' back through the "Double" conversion.
             dr("cashamt") = TTNCashAmt.NumericValue
@@ -155,36 +155,36 @@ Partial Public Class UL_MiscTrans_Add_CPV
             dr = dsFlds.Tables("INT_tMiscTxnDet").Rows(0)
             ' SelectedItem is Nothing when no transaction type is selected, which makes this line
             ' throw, so a type and a currency must be selected before the screen is saved.
-            dr("TxnType") = CBOTxnType.SelectedItem.Value.ToString
-            dr("TxnCyID") = CBOTxnCyID.SelectedItem.Value.ToString
-            dr("ValueDt") = TTDValueDt.Text.ToString
-            dr("DBrID") = DTXTBrID.Text.ToString
-            dr("BrID") = TXTBrID.Text.ToString
-            dr("DPrdID") = DTXTPrdID.Text.ToString
-            dr("PrdID") = TXTPrdID.Text.ToString
-            dr("DGlHeadID") = DTXTGlHeadID.Text.ToString
-            dr("GlHeadID") = TXTGlHeadID.Text.ToString
-            dr("DAcctID") = DTXTAcctID.Text.ToString
-            dr("AcctID") = TXTAcctID.Text.ToString
+            dr("TxnType") = CBOTxnType.SelectedItem.Value
+            dr("TxnCyID") = CBOTxnCyID.SelectedItem.Value
+            dr("ValueDt") = TTDValueDt.Text
+            dr("DBrID") = DTXTBrID.Text
+            dr("BrID") = TXTBrID.Text
+            dr("DPrdID") = DTXTPrdID.Text
+            dr("PrdID") = TXTPrdID.Text
+            dr("DGlHeadID") = DTXTGlHeadID.Text
+            dr("GlHeadID") = TXTGlHeadID.Text
+            dr("DAcctID") = DTXTAcctID.Text
+            dr("AcctID") = TXTAcctID.Text
             ' The narration is stored encoded and is decoded with the same objEncoder in
             ' FnRetriveFromDs, so both calls have to change together.
-            dr("Narration") = objEncoder.Encode(MULNarration.Text.ToString)
-            dr("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value.ToString
-            dr("TxnIDHdr") = HDNTxnIDHdr.Value.ToString
-            dr("OptnType") = HDNOptnType.Value.ToString
-            dr("OptnTypeID") = HDNOptnTypeID.Value.ToString
-            dr("OptnID") = HDNOptnID.Value.ToString
-            dr("TTNDAcctlsas") = TTNDAcctlsas.Text.ToString
+            dr("Narration") = objEncoder.Encode(MULNarration.Text)
+            dr("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value
+            dr("TxnIDHdr") = HDNTxnIDHdr.Value
+            dr("OptnType") = HDNOptnType.Value
+            dr("OptnTypeID") = HDNOptnTypeID.Value
+            dr("OptnID") = HDNOptnID.Value
+            dr("TTNDAcctlsas") = TTNDAcctlsas.Text
             dr = Nothing
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
                 dr = dsFlds.Tables("TBLCONTROLDEF").NewRow()
                 dsFlds.Tables("TBLCONTROLDEF").Rows.Add(dr)
             End If
             dr = dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-            dr("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
-            dr("URL") = HDN_URL.Value.ToString
-            dr("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
-            dr("DisableAll") = HDNDisableAll.Value.ToString
+            dr("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+            dr("URL") = HDN_URL.Value
+            dr("DynTlBrChange") = HdnDynTlBrChange.Value
+            dr("DisableAll") = HDNDisableAll.Value
             dr = Nothing
             ' TBLOMTASK only needs a row to exist before it is passed on. No field of it is set
             ' here.

@@ -129,11 +129,11 @@ Partial Class UL_MiscTrans_Add_CPV
     Function FnFocusToFirstKCtl() As Object
         Try
             If IsChildPage Then
-                If (CType(Me.TXTFASTxnID, WebControl).Enabled) Then
+                If (Me.TXTFASTxnID.Enabled) Then
                     SetFocus("TXTFASTxnID")
                 End If
             Else
-                If (CType(Me.TXTFASTxnID, WebControl).Enabled) Then
+                If (Me.TXTFASTxnID.Enabled) Then
                     SetFocus("TXTFASTxnID")
                 End If
             End If

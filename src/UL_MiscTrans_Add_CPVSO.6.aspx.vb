@@ -32,7 +32,7 @@ Partial Public Class UL_MiscTrans_Add_CPVSO
         Try
             Dim StrMnuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Dim StrScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim StrMPath As String = CStr(FnRetPageHdnVal(HdnPageQryStrVal.Value, 3))
+            Dim StrMPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
             Dim StrAcr As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
             If ToolTxt.Value.Trim = "G" Then
                 If Not blnFrmShowMsg Then
@@ -316,7 +316,7 @@ Partial Public Class UL_MiscTrans_Add_CPVSO
                 End If
                 ScrTag = ScrTag + "</SCRIPT>"
                 RegisterStartupScript("ErrorMsg", ScrTag)
-                Me.ViewState("StrRtnErrMsg") = CStr(StrRtnErrMsg)
+                Me.ViewState("StrRtnErrMsg") = StrRtnErrMsg
             End If
         Catch
             Throw

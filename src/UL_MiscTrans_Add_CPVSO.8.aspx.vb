@@ -137,7 +137,7 @@ Partial Public Class UL_MiscTrans_Add_CPVSO
             'Handle when dr has to be retried from dataset
             drTBLCONTROL = dsFlds.Tables("TBLCONTROL").Rows(0)
             ' Only Rows(0) is written. Any further rows in the table are left untouched.
-            drTBLCONTROL("IBTNo") = HDNIBTNo.Value.ToString
+            drTBLCONTROL("IBTNo") = HDNIBTNo.Value
             ' The grid's XML, totals, deleted rows and record count travel as four separate
             ' fields. FnRetriveFromDs restores all four, so add or drop them together.
             drTBLCONTROL("TranDet_GrdXml") = GRDTranDet.GetGridXml
@@ -146,8 +146,8 @@ Partial Public Class UL_MiscTrans_Add_CPVSO
             drTBLCONTROL("TranDet_GridRecCnt") = GRDTranDet.GetRecCnt
             drTBLCONTROL("DrAmt") = TTNDrAmt.NumericValue
             drTBLCONTROL("CrAmt") = TTNCrAmt.NumericValue
-            drTBLCONTROL("OprBrID") = HDNOprBrID.Value.ToString
-            drTBLCONTROL("BOID") = HDNBOID.Value.ToString
+            drTBLCONTROL("OprBrID") = HDNOprBrID.Value
+            drTBLCONTROL("BOID") = HDNBOID.Value
             ' Clearing the local reference does not affect the values already stored in the row.
             drTBLCONTROL = Nothing
             'INT_tMiscTxnHdr
@@ -157,10 +157,10 @@ Partial Public Class UL_MiscTrans_Add_CPVSO
             End If
             'Handle when dr has to be retried from dataset
             drINT_tMiscTxnHdr = dsFlds.Tables("INT_tMiscTxnHdr").Rows(0)
-            drINT_tMiscTxnHdr("FASTxnID") = TXTFASTxnID.Text.ToString
+            drINT_tMiscTxnHdr("FASTxnID") = TXTFASTxnID.Text
             drINT_tMiscTxnHdr("IsRvrsl") = FnRtnBlnValue(CHKIsRvrsl)
-            drINT_tMiscTxnHdr("BusnDt") = LBLBusnDt.Text.ToString
-            drINT_tMiscTxnHdr("InsGrpID") = HDNInsGrpID.Value.ToString
+            drINT_tMiscTxnHdr("BusnDt") = LBLBusnDt.Text
+            drINT_tMiscTxnHdr("InsGrpID") = HDNInsGrpID.Value
             drINT_tMiscTxnHdr("cashamt") = TTNCashAmt.NumericValue
             drINT_tMiscTxnHdr = Nothing
             'INT_tMiscTxnDet
@@ -172,26 +172,26 @@ Partial Public Class UL_MiscTrans_Add_CPVSO
             drINT_tMiscTxnDet = dsFlds.Tables("INT_tMiscTxnDet").Rows(0)
             ' If no item is selected, SelectedItem is Nothing and this line throws. The exception
             ' goes back to the caller through the rethrow.
-            drINT_tMiscTxnDet("TxnType") = CBOTxnType.SelectedItem.Value.ToString
-            drINT_tMiscTxnDet("TxnCyID") = CBOTxnCyID.SelectedItem.Value.ToString
-            drINT_tMiscTxnDet("ValueDt") = TTDValueDt.Text.ToString
-            drINT_tMiscTxnDet("DBrID") = DTXTBrID.Text.ToString
-            drINT_tMiscTxnDet("BrID") = TXTBrID.Text.ToString
-            drINT_tMiscTxnDet("DPrdID") = DTXTPrdID.Text.ToString
-            drINT_tMiscTxnDet("PrdID") = TXTPrdID.Text.ToString
-            drINT_tMiscTxnDet("DGlHeadID") = DTXTGlHeadID.Text.ToString
-            drINT_tMiscTxnDet("GlHeadID") = TXTGlHeadID.Text.ToString
-            drINT_tMiscTxnDet("DAcctID") = DTXTAcctID.Text.ToString
-            drINT_tMiscTxnDet("AcctID") = TXTAcctID.Text.ToString
+            drINT_tMiscTxnDet("TxnType") = CBOTxnType.SelectedItem.Value
+            drINT_tMiscTxnDet("TxnCyID") = CBOTxnCyID.SelectedItem.Value
+            drINT_tMiscTxnDet("ValueDt") = TTDValueDt.Text
+            drINT_tMiscTxnDet("DBrID") = DTXTBrID.Text
+            drINT_tMiscTxnDet("BrID") = TXTBrID.Text
+            drINT_tMiscTxnDet("DPrdID") = DTXTPrdID.Text
+            drINT_tMiscTxnDet("PrdID") = TXTPrdID.Text
+            drINT_tMiscTxnDet("DGlHeadID") = DTXTGlHeadID.Text
+            drINT_tMiscTxnDet("GlHeadID") = TXTGlHeadID.Text
+            drINT_tMiscTxnDet("DAcctID") = DTXTAcctID.Text
+            drINT_tMiscTxnDet("AcctID") = TXTAcctID.Text
             ' Narration is stored encoded. FnRetriveFromDs decodes it with the same objEncoder, so
             ' the two calls must stay paired.
-            drINT_tMiscTxnDet("Narration") = objEncoder.Encode(MULNarration.Text.ToString)
-            drINT_tMiscTxnDet("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value.ToString
-            drINT_tMiscTxnDet("TxnIDHdr") = HDNTxnIDHdr.Value.ToString
-            drINT_tMiscTxnDet("OptnType") = HDNOptnType.Value.ToString
-            drINT_tMiscTxnDet("OptnTypeID") = HDNOptnTypeID.Value.ToString
-            drINT_tMiscTxnDet("OptnID") = HDNOptnID.Value.ToString
-            drINT_tMiscTxnDet("TTNDAcctlsas") = TTNDAcctlsas.Text.ToString
+            drINT_tMiscTxnDet("Narration") = objEncoder.Encode(MULNarration.Text)
+            drINT_tMiscTxnDet("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value
+            drINT_tMiscTxnDet("TxnIDHdr") = HDNTxnIDHdr.Value
+            drINT_tMiscTxnDet("OptnType") = HDNOptnType.Value
+            drINT_tMiscTxnDet("OptnTypeID") = HDNOptnTypeID.Value
+            drINT_tMiscTxnDet("OptnID") = HDNOptnID.Value
+            drINT_tMiscTxnDet("TTNDAcctlsas") = TTNDAcctlsas.Text
             drINT_tMiscTxnDet = Nothing
             'TBLCONTROLDEF
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
@@ -200,10 +200,10 @@ Partial Public Class UL_MiscTrans_Add_CPVSO
             End If
             'Handle when dr has to be retried from dataset
             drTBLCONTROLDEF = dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-            drTBLCONTROLDEF("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
-            drTBLCONTROLDEF("URL") = HDN_URL.Value.ToString
-            drTBLCONTROLDEF("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
-            drTBLCONTROLDEF("DisableAll") = HDNDisableAll.Value.ToString
+            drTBLCONTROLDEF("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+            drTBLCONTROLDEF("URL") = HDN_URL.Value
+            drTBLCONTROLDEF("DynTlBrChange") = HdnDynTlBrChange.Value
+            drTBLCONTROLDEF("DisableAll") = HDNDisableAll.Value
             drTBLCONTROLDEF = Nothing
             'TBLOMTASK
             If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then

@@ -149,7 +149,7 @@ Partial Public Class UL_MiscTrans_Add_CPVST
                 dsFlds.Tables("TBLCONTROL").Rows.Add(drFlds)
             End If
             With dsFlds.Tables("TBLCONTROL").Rows(0)
-                .Item("IBTNo") = HDNIBTNo.Value.ToString()
+                .Item("IBTNo") = HDNIBTNo.Value
                 ' The grid's XML, totals, deleted rows and record count travel as four separate
                 ' columns and are restored the same way.
                 .Item("TranDet_GrdXml") = GRDTranDet.GetGridXml
@@ -158,8 +158,8 @@ Partial Public Class UL_MiscTrans_Add_CPVST
                 .Item("TranDet_GridRecCnt") = GRDTranDet.GetRecCnt()
                 .Item("DrAmt") = TTNDrAmt.NumericValue
                 .Item("CrAmt") = TTNCrAmt.NumericValue
-                .Item("OprBrID") = HDNOprBrID.Value.ToString()
-                .Item("BOID") = HDNBOID.Value.ToString
+                .Item("OprBrID") = HDNOprBrID.Value
+                .Item("BOID") = HDNBOID.Value
             End With
 
 
@@ -168,12 +168,12 @@ Partial Public Class UL_MiscTrans_Add_CPVST
                 dsFlds.Tables("INT_tMiscTxnHdr").Rows.Add(drFldsHdr)
             End If
             With dsFlds.Tables("INT_tMiscTxnHdr").Rows(0)
-                .Item("FASTxnID") = TXTFASTxnID.Text.ToString()
+                .Item("FASTxnID") = TXTFASTxnID.Text
                 ' The checkbox state goes through FnRtnBlnValue into a String column.
                 ' FnSetBlnValue reads it back in FnRetriveFromDs.
                 .Item("IsRvrsl") = FnRtnBlnValue(CHKIsRvrsl)
-                .Item("BusnDt") = LBLBusnDt.Text.ToString()
-                .Item("InsGrpID") = HDNInsGrpID.Value.ToString()
+                .Item("BusnDt") = LBLBusnDt.Text
+                .Item("InsGrpID") = HDNInsGrpID.Value
                 ' NumericValue is stored in the cashamt column, which is typed String.
                 .Item("cashamt") = TTNCashAmt.NumericValue
 
@@ -186,25 +186,25 @@ Partial Public Class UL_MiscTrans_Add_CPVST
             With dsFlds.Tables("INT_tMiscTxnDet").Rows(0)
                 ' Each list needs a selected item here. With no selection SelectedItem is Nothing
                 ' and this line throws.
-                .Item("TxnType") = CBOTxnType.SelectedItem.Value.ToString()
-                .Item("TxnCyID") = CBOTxnCyID.SelectedItem.Value.ToString()
-                .Item("ValueDt") = TTDValueDt.Text.ToString()
-                .Item("DBrID") = DTXTBrID.Text.ToString()
-                .Item("BrID") = TXTBrID.Text.ToString
-                .Item("DPrdID") = DTXTPrdID.Text.ToString()
-                .Item("PrdID") = TXTPrdID.Text.ToString
-                .Item("DGlHeadID") = DTXTGlHeadID.Text.ToString
-                .Item("GlHeadID") = TXTGlHeadID.Text.ToString
-                .Item("DAcctID") = DTXTAcctID.Text.ToString
-                .Item("AcctID") = TXTAcctID.Text.ToString
+                .Item("TxnType") = CBOTxnType.SelectedItem.Value
+                .Item("TxnCyID") = CBOTxnCyID.SelectedItem.Value
+                .Item("ValueDt") = TTDValueDt.Text
+                .Item("DBrID") = DTXTBrID.Text
+                .Item("BrID") = TXTBrID.Text
+                .Item("DPrdID") = DTXTPrdID.Text
+                .Item("PrdID") = TXTPrdID.Text
+                .Item("DGlHeadID") = DTXTGlHeadID.Text
+                .Item("GlHeadID") = TXTGlHeadID.Text
+                .Item("DAcctID") = DTXTAcctID.Text
+                .Item("AcctID") = TXTAcctID.Text
                 ' Narration is stored encoded with objEncoder and decoded on the way back, so both
                 ' sides must keep using the same encoder.
-                .Item("Narration") = objEncoder.Encode(MULNarration.Text.ToString())
-                .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value.ToString()
-                .Item("TxnIDHdr") = HDNTxnIDHdr.Value.ToString()
-                .Item("OptnType") = HDNOptnType.Value.ToString()
-                .Item("OptnTypeID") = HDNOptnTypeID.Value.ToString()
-                .Item("OptnID") = HDNOptnID.Value.ToString()
+                .Item("Narration") = objEncoder.Encode(MULNarration.Text)
+                .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value
+                .Item("TxnIDHdr") = HDNTxnIDHdr.Value
+                .Item("OptnType") = HDNOptnType.Value
+                .Item("OptnTypeID") = HDNOptnTypeID.Value
+                .Item("OptnID") = HDNOptnID.Value
             End With
 
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
@@ -212,10 +212,10 @@ Partial Public Class UL_MiscTrans_Add_CPVST
                 dsFlds.Tables("TBLCONTROLDEF").Rows.Add(drFldsDef)
             End If
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString()
-                .Item("URL") = HDN_URL.Value.ToString()
-                .Item("DynTlBrChange") = HdnDynTlBrChange.Value.ToString()
-                .Item("DisableAll") = HDNDisableAll.Value.ToString()
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+                .Item("URL") = HDN_URL.Value
+                .Item("DynTlBrChange") = HdnDynTlBrChange.Value
+                .Item("DisableAll") = HDNDisableAll.Value
             End With
 
             ' The OM task row is ensured before ProcClearOMTaskDS receives the dataset.

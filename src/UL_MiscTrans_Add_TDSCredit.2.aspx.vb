@@ -51,7 +51,7 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
             End If
 
             Session("UNQID") = Session.SessionID
-            Dim MenuVal As String() = objSecurity.FuncisMnuValid(CType(CType(Session("UNQID"), String), String), CType(CType(Session("evUsrId"), String), String), CType(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), String), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, CType(CType(Session("evBrId"), String), String), CType(CType(Session("evJobRole"), String), String), StrErrMsg)
+            Dim MenuVal As String() = objSecurity.FuncisMnuValid(CType(Session("UNQID"), String), CType(Session("evUsrId"), String), FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, CType(Session("evBrId"), String), CType(Session("evJobRole"), String), StrErrMsg)
 
             ' If RTH is invalid, Go to the error page
             If MenuVal(0) <> "-1" Then

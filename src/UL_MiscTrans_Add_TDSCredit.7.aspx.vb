@@ -129,15 +129,15 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                 dsFlds.Tables("TBLCONTROL").Rows.Add(tblNewRow)
             End If
             With dsFlds.Tables("TBLCONTROL").Rows(0)
-                .Item("IBTNo") = HDNIBTNo.Value.ToString
+                .Item("IBTNo") = HDNIBTNo.Value
                 .Item("TranDet_GrdXml") = GRDTranDet.GetGridXml
                 .Item("TranDet_TotXml") = GRDTranDet.GetTotXml
                 .Item("TranDet_DelRows") = GRDTranDet.GetDelRows
                 .Item("TranDet_GridRecCnt") = GRDTranDet.GetRecCnt
                 .Item("DrAmt") = TTNDrAmt.NumericValue
                 .Item("CrAmt") = TTNCrAmt.NumericValue
-                .Item("OprBrID") = HDNOprBrID.Value.ToString
-                .Item("BOID") = HDNBOID.Value.ToString
+                .Item("OprBrID") = HDNOprBrID.Value
+                .Item("BOID") = HDNBOID.Value
             End With
 
             ' ************************************Assigns Header Table Filed to DS Server
@@ -146,14 +146,14 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                 dsFlds.Tables("INT_tMiscTxnHdr").Rows.Add(tblNewRow)
             End If
             With dsFlds.Tables("INT_tMiscTxnHdr").Rows(0)
-                .Item("FASTxnID") = CType(TXTFASTxnID, Global.System.Web.UI.WebControls.TextBox).Text.ToString
+                .Item("FASTxnID") = TXTFASTxnID.Text
                 ' IsRvrsl is a string column, so the checkbox state is stored as text.
                 ' FnSetBlnValue turns it back on retrieval.
                 .Item("IsRvrsl") = FnRtnBlnValue(CHKIsRvrsl)
-                .Item("BusnDt") = LBLBusnDt.Text.ToString
-                .Item("InsGrpID") = HDNInsGrpID.Value.ToString
+                .Item("BusnDt") = LBLBusnDt.Text
+                .Item("InsGrpID") = HDNInsGrpID.Value
                 ' Attach keeps the file name shown in the label, not the file content.
-                .Item("Attach") = lblfilename.Text.ToString
+                .Item("Attach") = lblfilename.Text
 
             End With
 
@@ -165,28 +165,28 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
             With dsFlds.Tables("INT_tMiscTxnDet").Rows(0)
                 ' Both combos must have a selected item at this point. Otherwise SelectedItem is
                 ' Nothing and the read fails before the row is filled.
-                .Item("TxnType") = CBOTxnType.SelectedItem.Value.ToString
-                .Item("TxnCyID") = CBOTxnCyID.SelectedItem.Value.ToString
-                .Item("ValueDt") = TTDValueDt.Text.ToString
-                .Item("DBrID") = DTXTBrID.Text.ToString
+                .Item("TxnType") = CBOTxnType.SelectedItem.Value
+                .Item("TxnCyID") = CBOTxnCyID.SelectedItem.Value
+                .Item("ValueDt") = TTDValueDt.Text
+                .Item("DBrID") = DTXTBrID.Text
                 ' Each lookup has a display box and an id box, and both are saved so they can be
                 ' restored together.
-                .Item("BrID") = CType(TXTBrID, Global.System.Web.UI.WebControls.TextBox).Text.ToString
-                .Item("DPrdID") = DTXTPrdID.Text.ToString
-                .Item("PrdID") = CType(TXTPrdID, Global.System.Web.UI.WebControls.TextBox).Text.ToString
-                .Item("DGlHeadID") = DTXTGlHeadID.Text.ToString
-                .Item("GlHeadID") = CType(TXTGlHeadID, Global.System.Web.UI.WebControls.TextBox).Text.ToString
-                .Item("DAcctID") = DTXTAcctID.Text.ToString
-                .Item("AcctID") = CType(TXTAcctID, Global.System.Web.UI.WebControls.TextBox).Text.ToString
+                .Item("BrID") = TXTBrID.Text
+                .Item("DPrdID") = DTXTPrdID.Text
+                .Item("PrdID") = TXTPrdID.Text
+                .Item("DGlHeadID") = DTXTGlHeadID.Text
+                .Item("GlHeadID") = TXTGlHeadID.Text
+                .Item("DAcctID") = DTXTAcctID.Text
+                .Item("AcctID") = TXTAcctID.Text
                 ' Narration is stored encoded and decoded again on retrieval. The encode and
                 ' decode calls must stay paired, or the text is shown in its stored form.
-                .Item("Narration") = objEncoder.Encode(MULNarration.Text.ToString)
-                .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value.ToString
-                .Item("TxnIDHdr") = HDNTxnIDHdr.Value.ToString
-                .Item("OptnType") = HDNOptnType.Value.ToString
-                .Item("OptnTypeID") = HDNOptnTypeID.Value.ToString
-                .Item("OptnID") = HDNOptnID.Value.ToString
-                .Item("TTNDAcctlsas") = CType(TTNDAcctlsas, Global.System.Web.UI.WebControls.TextBox).Text.ToString
+                .Item("Narration") = objEncoder.Encode(MULNarration.Text)
+                .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value
+                .Item("TxnIDHdr") = HDNTxnIDHdr.Value
+                .Item("OptnType") = HDNOptnType.Value
+                .Item("OptnTypeID") = HDNOptnTypeID.Value
+                .Item("OptnID") = HDNOptnID.Value
+                .Item("TTNDAcctlsas") = TTNDAcctlsas.Text
             End With
 
 
@@ -196,10 +196,10 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                 dsFlds.Tables("TBLCONTROLDEF").Rows.Add(tblNewRow)
             End If
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
-                .Item("URL") = HDN_URL.Value.ToString
-                .Item("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
-                .Item("DisableAll") = HDNDisableAll.Value.ToString
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+                .Item("URL") = HDN_URL.Value
+                .Item("DynTlBrChange") = HdnDynTlBrChange.Value
+                .Item("DisableAll") = HDNDisableAll.Value
             End With
 
             ' The OMTASK row must exist before ProcClearOMTaskDS writes the button state into
@@ -240,8 +240,8 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                 GRDTranDet.GetRecCnt = FnChkDBNull(.Item("TranDet_GridRecCnt"), "Int32")
                 ' The amounts are saved from NumericValue but restored through the TextBox text.
                 ' The Double in the row is shown as its string form.
-                CType(TTNDrAmt, Global.System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(.Item("DrAmt"), "Double")
-                CType(TTNCrAmt, Global.System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(.Item("CrAmt"), "Double")
+                TTNDrAmt.Text = FnChkDBNull(.Item("DrAmt"), "Double")
+                TTNCrAmt.Text = FnChkDBNull(.Item("CrAmt"), "Double")
                 HDNOprBrID.Value = FnChkDBNull(.Item("OprBrID"), "String")
                 HDNBOID.Value = FnChkDBNull(.Item("BOID"), "String")
             End With
@@ -254,7 +254,7 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
 
 
             With dsFlds.Tables("INT_tMiscTxnHdr").Rows(0)
-                CType(TXTFASTxnID, Global.System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(.Item("FASTxnID"), "String")
+                TXTFASTxnID.Text = FnChkDBNull(.Item("FASTxnID"), "String")
                 FnSetBlnValue(CHKIsRvrsl, FnChkDBNull(.Item("IsRvrsl"), "String"))
                 LBLBusnDt.Text = FnChkDBNull(.Item("BusnDt"), "String")
                 HDNInsGrpID.Value = FnChkDBNull(.Item("InsGrpID"), "String")
@@ -279,20 +279,20 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                 CBOTxnCyID.Items.FindByValue(FnChkDBNull(.Item("TxnCyID"), "String")).Selected = True
                 TTDValueDt.Text = FnChkDBNull(.Item("ValueDt"), "String")
                 DTXTBrID.Text = FnChkDBNull(.Item("DBrID"), "String")
-                CType(TXTBrID, Global.System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(.Item("BrID"), "String")
+                TXTBrID.Text = FnChkDBNull(.Item("BrID"), "String")
                 DTXTPrdID.Text = FnChkDBNull(.Item("DPrdID"), "String")
-                CType(TXTPrdID, Global.System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(.Item("PrdID"), "String")
+                TXTPrdID.Text = FnChkDBNull(.Item("PrdID"), "String")
                 DTXTGlHeadID.Text = FnChkDBNull(.Item("DGlHeadID"), "String")
-                CType(TXTGlHeadID, Global.System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(.Item("GlHeadID"), "String")
+                TXTGlHeadID.Text = FnChkDBNull(.Item("GlHeadID"), "String")
                 DTXTAcctID.Text = FnChkDBNull(.Item("DAcctID"), "String")
-                CType(TXTAcctID, Global.System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(.Item("AcctID"), "String")
+                TXTAcctID.Text = FnChkDBNull(.Item("AcctID"), "String")
                 MULNarration.Text = objEncoder.Decode(FnChkDBNull(.Item("Narration"), "String"))
                 HDNTxnInsGrpSlNo.Value = FnChkDBNull(.Item("TxnInsGrpSlNo"), "String")
                 HDNTxnIDHdr.Value = FnChkDBNull(.Item("TxnIDHdr"), "String")
                 HDNOptnType.Value = FnChkDBNull(.Item("OptnType"), "String")
                 HDNOptnTypeID.Value = FnChkDBNull(.Item("OptnTypeID"), "String")
                 HDNOptnID.Value = FnChkDBNull(.Item("OptnID"), "String")
-                CType(TTNDAcctlsas, Global.System.Web.UI.WebControls.TextBox).Text = FnChkDBNull(.Item("TTNDAcctlsas"), "String")
+                TTNDAcctlsas.Text = FnChkDBNull(.Item("TTNDAcctlsas"), "String")
             End With
 
             ' Retrieving Control Information from the TBLCONTROLDEF Table
@@ -347,17 +347,17 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
             GRDTranDet.ClearGrid()
             CBOTxnType.ClearSelection()
 
-            CType(TTNDrAmt, Global.System.Web.UI.WebControls.TextBox).Text = ""
-            CType(TTNCrAmt, Global.System.Web.UI.WebControls.TextBox).Text = ""
+            TTNDrAmt.Text = ""
+            TTNCrAmt.Text = ""
 
             DTXTPrdID.Text = ""
-            CType(TXTPrdID, Global.System.Web.UI.WebControls.TextBox).Text = ""
+            TXTPrdID.Text = ""
 
             DTXTGlHeadID.Text = ""
-            CType(TXTGlHeadID, Global.System.Web.UI.WebControls.TextBox).Text = ""
+            TXTGlHeadID.Text = ""
 
             DTXTAcctID.Text = ""
-            CType(TXTAcctID, Global.System.Web.UI.WebControls.TextBox).Text = ""
+            TXTAcctID.Text = ""
 
             MULNarration.Text = objEncoder.Decode("")
 
@@ -394,7 +394,7 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
     Public Function FnClearKeyCtls()
         Try
             HDNIBTNo.Value = ""
-            CType(TXTFASTxnID, Global.System.Web.UI.WebControls.TextBox).Text = ""
+            TXTFASTxnID.Text = ""
         Catch
             Throw
         End Try
@@ -446,14 +446,14 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
             ' Enabled properties around it.
             btnAddToGRDTranDet.Disabled = Not Enabled
             CBOTxnType.Enabled = Enabled
-            CType(TTNDrAmt, Global.System.Web.UI.WebControls.WebControl).Enabled = Enabled
-            CType(TTNCrAmt, Global.System.Web.UI.WebControls.WebControl).Enabled = Enabled
+            TTNDrAmt.Enabled = Enabled
+            TTNCrAmt.Enabled = Enabled
             CBOTxnCyID.Enabled = Enabled
             TTDValueDt.Enabled = Enabled
-            CType(TXTBrID, Global.System.Web.UI.WebControls.WebControl).Enabled = Enabled
-            CType(TXTPrdID, Global.System.Web.UI.WebControls.WebControl).Enabled = Enabled
-            CType(TXTGlHeadID, Global.System.Web.UI.WebControls.WebControl).Enabled = Enabled
-            CType(TXTAcctID, Global.System.Web.UI.WebControls.WebControl).Enabled = Enabled
+            TXTBrID.Enabled = Enabled
+            TXTPrdID.Enabled = Enabled
+            TXTGlHeadID.Enabled = Enabled
+            TXTAcctID.Enabled = Enabled
             MULNarration.Enabled = Enabled
         Catch
             Throw
@@ -494,7 +494,7 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
         Try
             ' Only the transaction id and business date count as key fields. Detail fields are
             ' handled by FnEnableCtls.
-            CType(TXTFASTxnID, Global.System.Web.UI.WebControls.WebControl).Enabled = Enabled
+            TXTFASTxnID.Enabled = Enabled
 
             LBLBusnDt.Enabled = Enabled
 

@@ -425,7 +425,7 @@ Partial Public Class UL_MiscTrans_Add_bulk
                     Case 3
                         HDNIBTNo.Value = strKeyVals(3).ToString()
                     Case 4
-                        CType(TXTFASTxnID, TextBox).Text = strKeyVals(4).ToString()
+                        TXTFASTxnID.Text = strKeyVals(4).ToString()
                     Case 5
                         LBLBusnDt.Text = strKeyVals(5).ToString()
                 End Select

@@ -359,7 +359,7 @@ Partial Public Class UL_MiscTrans_BRV_Add
                     Case 3
                         HDNIBTNo.value = strArKey(3).ToString()
                     Case 4
-                        CType(TXTFASTxnID, TTText.FRW.TTText).Text = strArKey(4).ToString()
+                        TXTFASTxnID.Text = strArKey(4).ToString()
                     Case 5
                         LBLBusnDt.text = strArKey(5).ToString()
                 End Select
@@ -402,10 +402,10 @@ Partial Public Class UL_MiscTrans_BRV_Add
                     Session("ParentPgAction") = Left(CStr(ViewState("OprtnTagTemp")), 1)
                 End If
             Else
-                If Left(CStr(FnRtnColValue("evOprtnTag")), 1) = "G" Then
+                If Left(FnRtnColValue("evOprtnTag"), 1) = "G" Then
                     Session("ParentPgAction") = "N"
                 Else
-                    Session("ParentPgAction") = Left(CStr(FnRtnColValue("evOprtnTag")), 1)
+                    Session("ParentPgAction") = Left(FnRtnColValue("evOprtnTag"), 1)
                 End If
             End If
         Catch

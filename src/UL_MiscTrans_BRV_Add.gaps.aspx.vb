@@ -591,7 +591,7 @@ Partial Public Class UL_MiscTrans_BRV_Add
                 dsFlds.Tables("TBLCONTROL").Rows.Add(drowFas)
             End If
             drowDepIfsca = dsFlds.Tables("TBLCONTROL").Rows(0)
-            drowDepIfsca("IBTNo") = HDNIBTNo.Value.ToString
+            drowDepIfsca("IBTNo") = HDNIBTNo.Value
             drowDepIfsca("TranDet_GrdXml") = GRDTranDet.GetGridXml
             drowDepIfsca("TranDet_TotXml") = GRDTranDet.GetTotXml
             drowDepIfsca("TranDet_DelRows") = GRDTranDet.GetDelRows
@@ -600,8 +600,8 @@ Partial Public Class UL_MiscTrans_BRV_Add
             drowDepIfsca("TranDet_GridRecCnt") = GRDTranDet.GetRecCnt
             drowDepIfsca("DrAmt") = TTNDrAmt.NumericValue
             drowDepIfsca("CrAmt") = TTNCrAmt.NumericValue
-            drowDepIfsca("OprBrID") = HDNOprBrID.Value.ToString
-            drowDepIfsca("BOID") = HDNBOID.Value.ToString
+            drowDepIfsca("OprBrID") = HDNOprBrID.Value
+            drowDepIfsca("BOID") = HDNBOID.Value
             drowDepIfsca = Nothing
 
             '****************************************************************
@@ -612,24 +612,24 @@ Partial Public Class UL_MiscTrans_BRV_Add
             End If
             drowInsIns = dsFlds.Tables("INT_tMiscTxnHdr").Rows(0)
 
-            drowInsIns("FASTxnID") = TXTFASTxnID.Text.ToString
+            drowInsIns("FASTxnID") = TXTFASTxnID.Text
             drowInsIns("IsRvrsl") = FnRtnBlnValue(CHKIsRvrsl)
-            drowInsIns("BusnDt") = LBLBusnDt.Text.ToString
-            drowInsIns("InsGrpID") = HDNInsGrpID.Value.ToString
+            drowInsIns("BusnDt") = LBLBusnDt.Text
+            drowInsIns("InsGrpID") = HDNInsGrpID.Value
             ' SelectedItem is Nothing when the list has no selected item, and reading Value from
             ' it then throws.
-            drowInsIns("InstrTyp") = CBOInstrTypCd.SelectedItem.Value.ToString
+            drowInsIns("InstrTyp") = CBOInstrTypCd.SelectedItem.Value
             ' The instrument number and cheque number go into Double columns, not String, so any
             ' leading zeros in them are not kept in the record.
             drowInsIns("InstrNo") = TTNInstrNo.NumericValue
             drowInsIns("InstrAmt") = TTCInstrAmt.NumericValue
-            drowInsIns("InstrDt") = TTDInstrDt.Text.ToString
-            drowInsIns("DrawnBnk") = TXTDrawnBnk.Text.ToString
-            drowInsIns("DrawnBr") = TXTDrawnBr.Text.ToString
+            drowInsIns("InstrDt") = TTDInstrDt.Text
+            drowInsIns("DrawnBnk") = TXTDrawnBnk.Text
+            drowInsIns("DrawnBr") = TXTDrawnBr.Text
             drowInsIns("ChequeNo") = TTNChequeNo.NumericValue
             ' The account value is written to both the header row and the detail row. On
             ' retrieval, only the detail row's copy is put back into the field.
-            drowInsIns("TTNDAcctlsas") = TTNDAcctlsas.Text.ToString
+            drowInsIns("TTNDAcctlsas") = TTNDAcctlsas.Text
             drowInsIns = Nothing
 
             '****************************************************************
@@ -640,26 +640,26 @@ Partial Public Class UL_MiscTrans_BRV_Add
             End If
             drowValue = dsFlds.Tables("INT_tMiscTxnDet").Rows(0)
 
-            drowValue("TxnType") = CBOTxnType.SelectedItem.Value.ToString
-            drowValue("TxnCyID") = CBOTxnCyID.SelectedItem.Value.ToString
-            drowValue("ValueDt") = TTDValueDt.Text.ToString
-            drowValue("DBrID") = DTXTBrID.Text.ToString
-            drowValue("BrID") = TXTBrID.Text.ToString
-            drowValue("DPrdID") = DTXTPrdID.Text.ToString
-            drowValue("PrdID") = TXTPrdID.Text.ToString
-            drowValue("DGlHeadID") = DTXTGlHeadID.Text.ToString
-            drowValue("GlHeadID") = TXTGlHeadID.Text.ToString
-            drowValue("DAcctID") = DTXTAcctID.Text.ToString
-            drowValue("AcctID") = TXTAcctID.Text.ToString
+            drowValue("TxnType") = CBOTxnType.SelectedItem.Value
+            drowValue("TxnCyID") = CBOTxnCyID.SelectedItem.Value
+            drowValue("ValueDt") = TTDValueDt.Text
+            drowValue("DBrID") = DTXTBrID.Text
+            drowValue("BrID") = TXTBrID.Text
+            drowValue("DPrdID") = DTXTPrdID.Text
+            drowValue("PrdID") = TXTPrdID.Text
+            drowValue("DGlHeadID") = DTXTGlHeadID.Text
+            drowValue("GlHeadID") = TXTGlHeadID.Text
+            drowValue("DAcctID") = DTXTAcctID.Text
+            drowValue("AcctID") = TXTAcctID.Text
             ' Narration is stored encoded by objEncoder. FnRetriveFromDs decodes it with the same
             ' object, so Encode and Decode must stay paired when either side changes.
-            drowValue("Narration") = objEncoder.Encode(MULNarration.Text.ToString)
-            drowValue("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value.ToString
-            drowValue("TxnIDHdr") = HDNTxnIDHdr.Value.ToString
-            drowValue("OptnType") = HDNOptnType.Value.ToString
-            drowValue("OptnTypeID") = HDNOptnTypeID.Value.ToString
-            drowValue("OptnID") = HDNOptnID.Value.ToString
-            drowValue("TTNDAcctlsas") = TTNDAcctlsas.Text.ToString
+            drowValue("Narration") = objEncoder.Encode(MULNarration.Text)
+            drowValue("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value
+            drowValue("TxnIDHdr") = HDNTxnIDHdr.Value
+            drowValue("OptnType") = HDNOptnType.Value
+            drowValue("OptnTypeID") = HDNOptnTypeID.Value
+            drowValue("OptnID") = HDNOptnID.Value
+            drowValue("TTNDAcctlsas") = TTNDAcctlsas.Text
             drowValue = Nothing
             '***************************************************************
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
@@ -667,10 +667,10 @@ Partial Public Class UL_MiscTrans_BRV_Add
                 dsFlds.Tables("TBLCONTROLDEF").Rows.Add(drowFas)
             End If
             drowDepIfsca = dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-            drowDepIfsca("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
-            drowDepIfsca("URL") = HDN_URL.Value.ToString
-            drowDepIfsca("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
-            drowDepIfsca("DisableAll") = HDNDisableAll.Value.ToString
+            drowDepIfsca("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+            drowDepIfsca("URL") = HDN_URL.Value
+            drowDepIfsca("DynTlBrChange") = HdnDynTlBrChange.Value
+            drowDepIfsca("DisableAll") = HDNDisableAll.Value
             drowDepIfsca = Nothing
             '****************************************************************
             If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then

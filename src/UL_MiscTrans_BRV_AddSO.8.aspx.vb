@@ -317,10 +317,10 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
     ''' current toolbar action is parked in ViewState and the field is cleared. On the error-message
     ''' pass, it is restored only when its action matches ToolTxt, and then ViewState is emptied.
     ''' </summary>
-    Private Function FnRecModifyStatus(Optional ByVal IsFrmErrMsg As Boolean = CType(False, Boolean))
+    Private Function FnRecModifyStatus(Optional ByVal IsFrmErrMsg As Boolean = False)
         Try
             Dim HDNSplit() As String
-            If IsFrmErrMsg = CType(False, Boolean) Then
+            If IsFrmErrMsg = False Then
                 If HdnDynTlBrChange.Value <> "" Then
                     HDNSplit = Split(HdnDynTlBrChange.Value, "#")
                     If HDNSplit(0) <> ToolTxt.Value Then ' DM event passed through the HDN not on the Form Action
@@ -455,16 +455,16 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
     Public Function FnAsgnSessionVar()
         Try
             If ViewState("OprtnTagTemp") <> Nothing Then
-                If CType(Left(CType(ViewState("OprtnTagTemp"), String), 1), String) = "G" Then
+                If Left(CType(ViewState("OprtnTagTemp"), String), 1) = "G" Then
                     Session("ParentPgAction") = "N"
                 Else
-                    Session("ParentPgAction") = CType(Left(CStr(ViewState("OprtnTagTemp")), 1), String)
+                    Session("ParentPgAction") = Left(CStr(ViewState("OprtnTagTemp")), 1)
                 End If
             Else
-                If CType(Left(CType(FnRtnColValue("evOprtnTag"), String), 1), String) = "G" Then
+                If Left(CType(FnRtnColValue("evOprtnTag"), String), 1) = "G" Then
                     Session("ParentPgAction") = "N"
                 Else
-                    Session("ParentPgAction") = CType(Left(CStr(FnRtnColValue("evOprtnTag")), 1), String)
+                    Session("ParentPgAction") = Left(CStr(FnRtnColValue("evOprtnTag")), 1)
                 End If
             End If
         Catch

@@ -364,7 +364,7 @@ Partial Public Class UL_MiscTrans_SO_Add
                     Case 3
                         HDNIBTNo.Value = arrKeyVal(3).ToString
                     Case 4
-                        CType(TXTFASTxnID, TextBox).Text = arrKeyVal(4).ToString
+                        TXTFASTxnID.Text = arrKeyVal(4).ToString
                     Case 5
                         LBLBusnDt.Text = arrKeyVal(5).ToString
 

@@ -895,8 +895,8 @@ Partial Public Class UL_MiscTrans_View
                     .Item("TranDet_GridRecCnt") = GRDTranDet.GetRecCnt
                     .Item("DrAmt") = Val(VLBDrAmt.Text)
                     .Item("CrAmt") = Val(VLBCrAmt.Text)
-                    .Item("OprBrID") = HDNOprBrID.Value.ToString
-                    .Item("BOID") = HDNBOID.Value.ToString
+                    .Item("OprBrID") = HDNOprBrID.Value
+                    .Item("BOID") = HDNBOID.Value
                 End With
 
                 If dsFlds.Tables("INT_tMiscTxnHdr").Rows.Count <= 0 Then
@@ -905,9 +905,9 @@ Partial Public Class UL_MiscTrans_View
                 End If
                 objInt_tMiscTxnHdr = dsFlds.Tables("INT_tMiscTxnHdr").Rows(0)
                 With objInt_tMiscTxnHdr
-                    .Item("FASTxnID") = TXTFASTxnID.Text.ToString
-                    .Item("BusnDt") = TTDBusnDt.Text.ToString
-                    .Item("InsGrpID") = HDNInsGrpID.Value.ToString
+                    .Item("FASTxnID") = TXTFASTxnID.Text
+                    .Item("BusnDt") = TTDBusnDt.Text
+                    .Item("InsGrpID") = HDNInsGrpID.Value
                 End With
 
                 If dsFlds.Tables("INT_tMiscTxnDet").Rows.Count <= 0 Then
@@ -916,23 +916,23 @@ Partial Public Class UL_MiscTrans_View
                 End If
                 objInt_tMiscTxnDet = dsFlds.Tables("INT_tMiscTxnDet").Rows(0)
                 With objInt_tMiscTxnDet
-                    .Item("TxnType") = VLBTxnType.Text.ToString
-                    .Item("TxnCyID") = VLBTxnCyID.Text.ToString
-                    .Item("ValueDt") = VLBValueDt.Text.ToString
-                    .Item("DBrID") = DVLBBrID.Text.ToString
-                    .Item("BrID") = VLBBrID.Text.ToString
-                    .Item("DPrdID") = DVLBPrdID.Text.ToString
-                    .Item("PrdID") = VLBPrdID.Text.ToString
-                    .Item("DGlHeadID") = DVLBGlHeadID.Text.ToString
-                    .Item("GlHeadID") = VLBGlHeadID.Text.ToString
-                    .Item("DAcctID") = DVLBAcctID.Text.ToString
-                    .Item("AcctID") = VLBAcctID.Text.ToString
-                    .Item("Narration") = objEncoder.Encode(MULNarration.Text.ToString)
-                    .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value.ToString
-                    .Item("TxnIDHdr") = HDNTxnIDHdr.Value.ToString
-                    .Item("OptnType") = HDNOptnType.Value.ToString
-                    .Item("OptnTypeID") = HDNOptnTypeID.Value.ToString
-                    .Item("OptnID") = HDNOptnID.Value.ToString
+                    .Item("TxnType") = VLBTxnType.Text
+                    .Item("TxnCyID") = VLBTxnCyID.Text
+                    .Item("ValueDt") = VLBValueDt.Text
+                    .Item("DBrID") = DVLBBrID.Text
+                    .Item("BrID") = VLBBrID.Text
+                    .Item("DPrdID") = DVLBPrdID.Text
+                    .Item("PrdID") = VLBPrdID.Text
+                    .Item("DGlHeadID") = DVLBGlHeadID.Text
+                    .Item("GlHeadID") = VLBGlHeadID.Text
+                    .Item("DAcctID") = DVLBAcctID.Text
+                    .Item("AcctID") = VLBAcctID.Text
+                    .Item("Narration") = objEncoder.Encode(MULNarration.Text)
+                    .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value
+                    .Item("TxnIDHdr") = HDNTxnIDHdr.Value
+                    .Item("OptnType") = HDNOptnType.Value
+                    .Item("OptnTypeID") = HDNOptnTypeID.Value
+                    .Item("OptnID") = HDNOptnID.Value
                 End With
 
 
@@ -942,9 +942,9 @@ Partial Public Class UL_MiscTrans_View
                 End If
                 objLclTable = dsFlds.Tables("TBLCONTROLDEF").Rows(0)
                 With objLclTable
-                    .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
-                    .Item("URL") = HDN_URL.Value.ToString
-                    .Item("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
+                    .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+                    .Item("URL") = HDN_URL.Value
+                    .Item("DynTlBrChange") = HdnDynTlBrChange.Value
                 End With
 
                 If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then

@@ -40,7 +40,7 @@ Partial Public Class UL_ReadyForEOD_Add
 
             ' A missing user id also matches here, because Nothing compares equal to "". The Exit
             ' Sub also skips the storage writes at the end of Page_Load.
-            If Session("evUsrId") = CStr("") Then
+            If Session("evUsrId") = "" Then
                 Dim script As String
                 script = "<SCRIPT language='javascript'>FnLinkUp('/UI_login.aspx')</SCRIPT>"
                 RegisterStartupScript("Login", script)
@@ -259,7 +259,7 @@ Partial Public Class UL_ReadyForEOD_Add
 
     Private Sub btnToolHidden_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnToolHidden.ServerClick
         Try
-            FnToolbarActions(CStr(ToolTxt.Value.Trim()), False)
+            FnToolbarActions(ToolTxt.Value.Trim(), False)
         Catch objException As Exception
 
             WELNONOFRW.FRW.TTErrorHandler.ExceptionManager.Publish(objException)
@@ -281,7 +281,7 @@ Partial Public Class UL_ReadyForEOD_Add
             ' Any value other than "-1" is a failure. The event is recorded as "True#btnHidden"
             ' before the message is shown.
             If RetVal <> "-1" Then
-                ViewState("IsFromEvent") = "True" + "#" + CStr("btnHidden")
+                ViewState("IsFromEvent") = "True" + "#" + "btnHidden"
                 FnShowMsgPage(ToolTxt.Value.Trim, False)
                 FnGetOMTaskGroup(dsFlds)
                 Exit Sub
@@ -317,7 +317,7 @@ Partial Public Class UL_ReadyForEOD_Add
                 FnChangeToPreTBAction()
                 Exit Sub
             End If
-            FnGHUToolBarAction(CStr(ToolTxt.Value.Trim), False)
+            FnGHUToolBarAction(ToolTxt.Value.Trim, False)
         Catch objException As Exception
 
             WELNONOFRW.FRW.TTErrorHandler.ExceptionManager.Publish(objException)

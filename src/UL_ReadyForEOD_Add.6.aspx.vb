@@ -332,7 +332,7 @@ Partial Public Class UL_ReadyForEOD_Add
             For count = 3 To arrList.Length - 1
                 Select Case count
                     Case 3
-                        CType(Me.TXTBrID, TextBox).Text = arrList(3).ToString
+                        Me.TXTBrID.Text = arrList(3).ToString
                     Case 4
                         LBLBusnsDt.Text = arrList(4).ToString
                     Case 5

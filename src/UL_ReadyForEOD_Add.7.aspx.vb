@@ -26,14 +26,14 @@ Partial Public Class UL_ReadyForEOD_Add
             End If
             'Assign Database values for dataset rows and columns from text fields if not parent row and only if tables has values.
             With dsFlds.Tables("TBLCONTROL").Rows(0)
-                .Item("DBrID") = DTXTBrID.Text.ToString()
-                .Item("BrID") = TXTBrID.Text.ToString()
+                .Item("DBrID") = DTXTBrID.Text
+                .Item("BrID") = TXTBrID.Text
                 ' The business date is sent as the text shown, not as a parsed date.
-                .Item("BusnsDt") = LBLBusnsDt.Text.ToString()
+                .Item("BusnsDt") = LBLBusnsDt.Text
                 ' SelectedItem is Nothing when the list has no items, and this line then throws.
                 ' With items, the first is selected by default.
-                .Item("Freq") = CBOFreq.SelectedItem.Value.ToString()
-                .Item("OprBrID") = HDNOprBrID.Value.ToString()
+                .Item("Freq") = CBOFreq.SelectedItem.Value
+                .Item("OprBrID") = HDNOprBrID.Value
             End With
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
                 DRCntrlDef = dsFlds.Tables("TBLCONTROLDEF").NewRow
@@ -41,9 +41,9 @@ Partial Public Class UL_ReadyForEOD_Add
             End If
             'Assign Database values for dataset rows and columns from text fields if not parent row and only if tables has values.
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString()
-                .Item("URL") = HDN_URL.Value.ToString()
-                .Item("DynTlBrChange") = HdnDynTlBrChange.Value.ToString()
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+                .Item("URL") = HDN_URL.Value
+                .Item("DynTlBrChange") = HdnDynTlBrChange.Value
             End With
 
             'If Dataset table does not have a row, create a row and assign the form values to that row.

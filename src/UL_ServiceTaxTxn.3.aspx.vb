@@ -107,10 +107,10 @@ Partial Public Class UL_ServiceTaxTxn
                         Case 0
                             ViewState("IsFromEvent") = "False"
                         Case 1
-                            ViewState("IsFromEvent") = CStr(arrEvnt(0))
+                            ViewState("IsFromEvent") = arrEvnt(0)
                         Case 2
-                            ViewState("IsFromEvent") = CStr(arrEvnt(0))
-                            SetFocus(CStr(arrEvnt(1)))
+                            ViewState("IsFromEvent") = arrEvnt(0)
+                            SetFocus(arrEvnt(1))
                     End Select
                 End If
 

@@ -171,15 +171,15 @@ Partial Public Class UL_ServiceTaxTxn
                 dsFlds.Tables("TBLCONTROL").Rows.Add(drctrl)
             End If
             With dsFlds.Tables("TBLCONTROL").Rows(0)
-                .Item("IBTNo") = HDNIBTNo.Value.ToString
+                .Item("IBTNo") = HDNIBTNo.Value
                 .Item("TranDet_GrdXml") = GRDTranDet.GetGridXml
                 .Item("TranDet_TotXml") = GRDTranDet.GetTotXml
                 .Item("TranDet_DelRows") = GRDTranDet.GetDelRows
                 .Item("TranDet_GridRecCnt") = Me.GRDTranDet.GetRecCnt
                 .Item("DrAmt") = TTNDrAmt.NumericValue
                 .Item("CrAmt") = TTNCrAmt.NumericValue
-                .Item("OprBrID") = HDNOprBrID.Value.ToString
-                .Item("BOID") = HDNBOID.Value.ToString
+                .Item("OprBrID") = HDNOprBrID.Value
+                .Item("BOID") = HDNBOID.Value
             End With
             If dsFlds.Tables("INT_tMiscTxnHdr").Rows.Count <= 0 Then
                 Dim drheader As DataRow
@@ -189,45 +189,45 @@ Partial Public Class UL_ServiceTaxTxn
             With dsFlds.Tables("INT_tMiscTxnHdr").Rows(0)
                 ' The TTtext controls are read through a TextBox cast. The cast throws
                 ' InvalidCastException unless the control is a TextBox at run time.
-                .Item("FASTxnID") = CType(TXTFASTxnID, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("BusnDt") = LBLBusnDt.Text.ToString
-                .Item("InsGrpID") = HDNInsGrpID.Value.ToString
+                .Item("FASTxnID") = TXTFASTxnID.Text
+                .Item("BusnDt") = LBLBusnDt.Text
+                .Item("InsGrpID") = HDNInsGrpID.Value
                 .Item("cashamt") = TTNChquehAmt.NumericValue
-                .Item("TXTCHQNo") = TXTCHQNo.Text.ToString
-                .Item("TTDCHQDt") = TTDCHQDt.Text.ToString
-                .Item("TXTInFavour") = TXTInFavour.Text.ToString
-                .Item("DBrID1") = DTXTBrID1.Text.ToString
-                .Item("DStCode") = DTXTStCode.Text.ToString
-                .Item("BrID1") = CType(TXTBrID1, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("StCode") = CType(TXTStCode, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("GSTNo") = CType(TXTGSTNo, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("GST") = CType(TXTGST, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("DPrdID1") = DTXTPrdID1.Text.ToString
-                .Item("PrdID1") = CType(TXTPrdID1, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("DGlHeadID1") = DTXTGlHeadID1.Text.ToString
-                .Item("GlHeadID1") = CType(TXTGLHeadID1, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("DAcctID1") = DTXTAcctID1.Text.ToString
-                .Item("AcctID1") = CType(TXTAcctID1, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("STApp") = CType(TXTSTApp, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("TDSApp") = CType(TXTTDSApp, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("STRegNo") = CType(TTNSTRegNo, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("STPercent") = CType(TTNSTPercent, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("STAmt") = CType(TTNSTAmt, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("STEligiblePercentage") = CType(TTNSTEligiblePercentage, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("STGrossAmt") = CType(TTNSTGrossAmt, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("TDSPanNo") = CType(TXTTDSPanNo, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("TDSPercent") = CType(TTNTDSPercent, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("TDSAmt") = CType(TTNTDSAmt, System.Web.UI.WebControls.TextBox).Text.ToString()
+                .Item("TXTCHQNo") = TXTCHQNo.Text
+                .Item("TTDCHQDt") = TTDCHQDt.Text
+                .Item("TXTInFavour") = TXTInFavour.Text
+                .Item("DBrID1") = DTXTBrID1.Text
+                .Item("DStCode") = DTXTStCode.Text
+                .Item("BrID1") = TXTBrID1.Text
+                .Item("StCode") = TXTStCode.Text
+                .Item("GSTNo") = TXTGSTNo.Text
+                .Item("GST") = TXTGST.Text
+                .Item("DPrdID1") = DTXTPrdID1.Text
+                .Item("PrdID1") = TXTPrdID1.Text
+                .Item("DGlHeadID1") = DTXTGlHeadID1.Text
+                .Item("GlHeadID1") = TXTGLHeadID1.Text
+                .Item("DAcctID1") = DTXTAcctID1.Text
+                .Item("AcctID1") = TXTAcctID1.Text
+                .Item("STApp") = TXTSTApp.Text
+                .Item("TDSApp") = TXTTDSApp.Text
+                .Item("STRegNo") = TTNSTRegNo.Text
+                .Item("STPercent") = TTNSTPercent.Text
+                .Item("STAmt") = TTNSTAmt.Text
+                .Item("STEligiblePercentage") = TTNSTEligiblePercentage.Text
+                .Item("STGrossAmt") = TTNSTGrossAmt.Text
+                .Item("TDSPanNo") = TXTTDSPanNo.Text
+                .Item("TDSPercent") = TTNTDSPercent.Text
+                .Item("TDSAmt") = TTNTDSAmt.Text
                 ' Only the two narrations pass through objEncoder. Every other field is stored
                 ' exactly as the form holds it.
-                .Item("Narration1") = objEncoder.Encode(Me.MULNarration1.Text.ToString)
-                .Item("TLimit") = CType(TTNTLimit, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("TCumAmt") = CType(TTNTCumAmt, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("TXTLtaxGL") = TXTLtaxGL.Text.ToString
-                .Item("TXTLtaxGLamt") = TXTLtaxGLamt.Text.ToString
-                .Item("StCode") = CType(TXTStCode, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("GSTNo") = CType(TXTGSTNo, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("GST") = CType(TXTGST, System.Web.UI.WebControls.TextBox).Text.ToString()
+                .Item("Narration1") = objEncoder.Encode(Me.MULNarration1.Text)
+                .Item("TLimit") = TTNTLimit.Text
+                .Item("TCumAmt") = TTNTCumAmt.Text
+                .Item("TXTLtaxGL") = TXTLtaxGL.Text
+                .Item("TXTLtaxGLamt") = TXTLtaxGLamt.Text
+                .Item("StCode") = TXTStCode.Text
+                .Item("GSTNo") = TXTGSTNo.Text
+                .Item("GST") = TXTGST.Text
 
             End With
             If dsFlds.Tables("INT_tMiscTxnDet").Rows.Count <= 0 Then
@@ -238,23 +238,23 @@ Partial Public Class UL_ServiceTaxTxn
             With dsFlds.Tables("INT_tMiscTxnDet").Rows(0)
                 ' SelectedItem is Nothing when the list is empty, and that fails here with
                 ' NullReferenceException before any detail value is stored.
-                .Item("TxnType") = CBOTxnType.SelectedItem.Value.ToString
-                .Item("TxnCyID") = CBOTxnCyID.SelectedItem.Value.ToString
-                .Item("ValueDt") = TTDValueDt.Text.ToString
-                .Item("DBrID") = DTXTBrID.Text.ToString
-                .Item("BrID") = CType(TXTBrID, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("DPrdID") = DTXTPrdID.Text.ToString
-                .Item("PrdID") = CType(TXTPrdID, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("DGlHeadID") = DTXTGlHeadID.Text.ToString
-                .Item("GlHeadID") = CType(TXTGlHeadID, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("DAcctID") = DTXTAcctID.Text.ToString
-                .Item("AcctID") = CType(TXTAcctID, System.Web.UI.WebControls.TextBox).Text.ToString()
-                .Item("Narration") = objEncoder.Encode(Me.MULNarration.Text.ToString)
-                .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value.ToString
-                .Item("TxnIDHdr") = HDNTxnIDHdr.Value.ToString
-                .Item("OptnType") = HDNOptnType.Value.ToString
-                .Item("OptnTypeID") = HDNOptnTypeID.Value.ToString
-                .Item("OptnID") = HDNOptnID.Value.ToString
+                .Item("TxnType") = CBOTxnType.SelectedItem.Value
+                .Item("TxnCyID") = CBOTxnCyID.SelectedItem.Value
+                .Item("ValueDt") = TTDValueDt.Text
+                .Item("DBrID") = DTXTBrID.Text
+                .Item("BrID") = TXTBrID.Text
+                .Item("DPrdID") = DTXTPrdID.Text
+                .Item("PrdID") = TXTPrdID.Text
+                .Item("DGlHeadID") = DTXTGlHeadID.Text
+                .Item("GlHeadID") = TXTGlHeadID.Text
+                .Item("DAcctID") = DTXTAcctID.Text
+                .Item("AcctID") = TXTAcctID.Text
+                .Item("Narration") = objEncoder.Encode(Me.MULNarration.Text)
+                .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value
+                .Item("TxnIDHdr") = HDNTxnIDHdr.Value
+                .Item("OptnType") = HDNOptnType.Value
+                .Item("OptnTypeID") = HDNOptnTypeID.Value
+                .Item("OptnID") = HDNOptnID.Value
             End With
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
                 Dim drctrldef As DataRow
@@ -262,10 +262,10 @@ Partial Public Class UL_ServiceTaxTxn
                 dsFlds.Tables("TBLCONTROLDEF").Rows.Add(drctrldef)
             End If
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
-                .Item("URL") = HDN_URL.Value.ToString
-                .Item("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
-                .Item("DisableAll") = HDNDisableAll.Value.ToString
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+                .Item("URL") = HDN_URL.Value
+                .Item("DynTlBrChange") = HdnDynTlBrChange.Value
+                .Item("DisableAll") = HDNDisableAll.Value
             End With
             If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then
                 Dim drctrlOM As DataRow

@@ -21,7 +21,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                 FnRetriveFromDs()
                 ' The current action code and "#" are put in front of the existing value, so the
                 ' newest action always comes first.
-                HdnDynTlBrChange.Value = CType(ToolTxt.Value + "#" + HdnDynTlBrChange.Value, String)
+                HdnDynTlBrChange.Value = ToolTxt.Value + "#" + HdnDynTlBrChange.Value
                 ' Both flags are read by ProcClearAction, so after a successful save the next
                 ' clear empties key and non-key fields.
                 ViewState("ClrKeyFlds") = True
@@ -42,7 +42,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                 Exit Sub
             End If
             FnRetriveFromDs()
-            HdnDynTlBrChange.Value = CType(ToolTxt.Value + "#" + HdnDynTlBrChange.Value, String)
+            HdnDynTlBrChange.Value = ToolTxt.Value + "#" + HdnDynTlBrChange.Value
             ' The flags are False, so a later clear keeps the fetched record on screen.
             ViewState("ClrKeyFlds") = False
             ViewState("ClrNonKeyFlds") = False
@@ -63,7 +63,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                 Exit Sub
             End If
             FnRetriveFromDs()
-            HdnDynTlBrChange.Value = CType(ToolTxt.Value + "#" + HdnDynTlBrChange.Value, String)
+            HdnDynTlBrChange.Value = ToolTxt.Value + "#" + HdnDynTlBrChange.Value
             ViewState("ClrKeyFlds") = False
             ViewState("ClrNonKeyFlds") = False
             FnShowNonKeyFlds(True, True)
@@ -82,7 +82,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                 Exit Sub
             End If
             FnRetriveFromDs()
-            HdnDynTlBrChange.Value = CType(ToolTxt.Value + "#" + HdnDynTlBrChange.Value, String)
+            HdnDynTlBrChange.Value = ToolTxt.Value + "#" + HdnDynTlBrChange.Value
             ViewState("ClrKeyFlds") = False
             ViewState("ClrNonKeyFlds") = False
             ' Key and sub-key controls are disabled, so the identity of the fetched record cannot
@@ -105,7 +105,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                 FnShowMsgPage(ToolTxt.Value.Trim, False)
             Else
                 FnRetriveFromDs()
-                HdnDynTlBrChange.Value = CType(ToolTxt.Value + "#" + HdnDynTlBrChange.Value, String)
+                HdnDynTlBrChange.Value = ToolTxt.Value + "#" + HdnDynTlBrChange.Value
                 ViewState("ClrKeyFlds") = True
                 ViewState("ClrNonKeyFlds") = True
                 HdnErrMsgTxt.Value = "-1"
@@ -124,7 +124,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                 FnShowMsgPage(ToolTxt.Value.Trim, False)
             Else
                 FnRetriveFromDs()
-                HdnDynTlBrChange.Value = CType(ToolTxt.Value + "#" + HdnDynTlBrChange.Value, String)
+                HdnDynTlBrChange.Value = ToolTxt.Value + "#" + HdnDynTlBrChange.Value
                 ViewState("ClrKeyFlds") = True
                 ViewState("ClrNonKeyFlds") = True
                 HdnErrMsgTxt.Value = "-1"
@@ -143,7 +143,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                 FnShowMsgPage(ToolTxt.Value.Trim, False)
             Else
                 FnRetriveFromDs()
-                HdnDynTlBrChange.Value = CType(ToolTxt.Value + "#" + HdnDynTlBrChange.Value, String)
+                HdnDynTlBrChange.Value = ToolTxt.Value + "#" + HdnDynTlBrChange.Value
                 ViewState("ClrKeyFlds") = True
                 ViewState("ClrNonKeyFlds") = True
                 HdnErrMsgTxt.Value = "-1"
@@ -198,7 +198,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                 FnShowMsgPage(ToolTxt.Value.Trim, False)
             Else
                 FnRetriveFromDs()
-                HdnDynTlBrChange.Value = CType(ToolTxt.Value + "#" + HdnDynTlBrChange.Value, String)
+                HdnDynTlBrChange.Value = ToolTxt.Value + "#" + HdnDynTlBrChange.Value
                 HdnErrMsgTxt.Value = "-1"
                 FnShowMsgPage("D", True)
             End If
@@ -283,9 +283,9 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             FnRetriveFromDs()
             ' The extra "D|Y:P|Y:" segment is added only when the record's modified status is "Y".
             If FnRtnColValue("evRecModifiedStatus") = "Y" Then
-                HdnDynTlBrChange.Value = CType(ToolTxt.Value + "#" + "D|Y:P|Y:" + HdnDynTlBrChange.Value, String)
+                HdnDynTlBrChange.Value = ToolTxt.Value + "#" + "D|Y:P|Y:" + HdnDynTlBrChange.Value
             Else
-                HdnDynTlBrChange.Value = CType(ToolTxt.Value + "#" + HdnDynTlBrChange.Value, String)
+                HdnDynTlBrChange.Value = ToolTxt.Value + "#" + HdnDynTlBrChange.Value
             End If
             ViewState("ClrKeyFlds") = False
             ViewState("ClrNonKeyFlds") = False
@@ -317,7 +317,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             ' wiped.
             FnClearCtls()
             FnRetriveFromDs()
-            HdnDynTlBrChange.Value = CType(ToolTxt.Value + "#" + HdnDynTlBrChange.Value, String)
+            HdnDynTlBrChange.Value = ToolTxt.Value + "#" + HdnDynTlBrChange.Value
             ViewState("ClrKeyFlds") = False
             ' Keys are kept after an add and only non-key fields are cleared, so another entry can
             ' be added under the same key.
@@ -375,7 +375,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             ToolTxt.Value = "V"
             FnChangeToPreTBAction()
             FnRetriveFromDs()
-            HdnDynTlBrChange.Value = CType(ToolTxt.Value + "#" + HdnDynTlBrChange.Value, String)
+            HdnDynTlBrChange.Value = ToolTxt.Value + "#" + HdnDynTlBrChange.Value
             ViewState("ClrKeyFlds") = False
             ViewState("ClrNonKeyFlds") = False
 
@@ -533,7 +533,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                 dsChildMnu.Tables(1).TableName = "items"
                 ' createConstraints is True. Duplicate parent keys or child rows without a parent
                 ' make this throw.
-                dr = New DataRelation(CType("items", String), dsChildMnu.Tables(0).Columns(0), dsChildMnu.Tables(1).Columns(0), True)
+                dr = New DataRelation("items", dsChildMnu.Tables(0).Columns(0), dsChildMnu.Tables(1).Columns(0), True)
                 dsChildMnu.Relations.Add(dr)
                 ' Nested relations make GetXml write child rows inside their parent row instead of
                 ' as separate lists.
@@ -545,7 +545,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                 If iLoop + 1 <= dsChildMnu.Tables.Count - 1 Then
                     ' Each level links its column 1 to column 0 of the next table. Example:
                     ' items1.col1 -> items2.col0.
-                    dr = New DataRelation(CType("items" & iLoop, String), dsChildMnu.Tables(iLoop).Columns(1), dsChildMnu.Tables(iLoop + 1).Columns(0), True)
+                    dr = New DataRelation("items" & iLoop, dsChildMnu.Tables(iLoop).Columns(1), dsChildMnu.Tables(iLoop + 1).Columns(0), True)
                     dsChildMnu.Relations.Add(dr)
                     dr.Nested = CType(1, Boolean)
                 End If

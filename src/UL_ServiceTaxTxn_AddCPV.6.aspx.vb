@@ -17,24 +17,24 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             ' This builds "MID|SCR|MPT|ACR". A non-empty query string value takes precedence,
             ' otherwise the same position of the previous hidden value is kept, so a postback
             ' without the query string keeps the page identity.
-            If CStr(Request.QueryString("MID")) <> "" Then
-                Me.HdnPageQryStrVal.Value = CStr(Request.QueryString("MID")) & "|"
+            If Request.QueryString("MID") <> "" Then
+                Me.HdnPageQryStrVal.Value = Request.QueryString("MID") & "|"
             Else
                 Me.HdnPageQryStrVal.Value = FnRetPageHdnVal(StrTmp, 1) & "|"
             End If
-            If CStr(Request.QueryString("SCR")) <> "" Then
-                Me.HdnPageQryStrVal.Value = Me.HdnPageQryStrVal.Value & CStr(Request.QueryString("SCR")) & "|"
+            If Request.QueryString("SCR") <> "" Then
+                Me.HdnPageQryStrVal.Value = Me.HdnPageQryStrVal.Value & Request.QueryString("SCR") & "|"
             Else
                 Me.HdnPageQryStrVal.Value = Me.HdnPageQryStrVal.Value & FnRetPageHdnVal(StrTmp, 2) & "|"
             End If
-            If CStr(Request.QueryString("MPT")) <> "" Then
-                Me.HdnPageQryStrVal.Value = Me.HdnPageQryStrVal.Value & CStr(Request.QueryString("MPT")) & "|"
+            If Request.QueryString("MPT") <> "" Then
+                Me.HdnPageQryStrVal.Value = Me.HdnPageQryStrVal.Value & Request.QueryString("MPT") & "|"
             Else
                 Me.HdnPageQryStrVal.Value = Me.HdnPageQryStrVal.Value & FnRetPageHdnVal(StrTmp, 3) & "|"
             End If
-            If CStr(Request.QueryString("ACR")) <> "" Then
+            If Request.QueryString("ACR") <> "" Then
                 ' The last segment has no trailing "|".
-                Me.HdnPageQryStrVal.Value = Me.HdnPageQryStrVal.Value & CStr(Request.QueryString("ACR"))
+                Me.HdnPageQryStrVal.Value = Me.HdnPageQryStrVal.Value & Request.QueryString("ACR")
             Else
                 Me.HdnPageQryStrVal.Value = Me.HdnPageQryStrVal.Value & FnRetPageHdnVal(StrTmp, 4)
             End If
@@ -290,7 +290,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             Dim i As Integer, intrno As Integer
             ' The timestamp is set before the request XML is built so the list request carries the
             ' current time. The format is the configured date, two spaces, then the time of day.
-            FnChangeColValues("evDateTime", CStr(Format(Now.Date, Global_asax.DateFormat)) & "  " & Now.TimeOfDay.ToString, False)
+            FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, False)
             objDs = objTdll.FnXMLToDS(objOMan.FnRtnListItem(strPurpose, objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), False), "")
 
             ' The selection is captured before Clear so it can be reselected after the refill.
@@ -346,7 +346,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                         Me.HDNIBTNo.Value = SessArr(3).ToString
                     Case 4
                         ' TXTFASTxnID must be convertible to TextBox, or CType raises.
-                        CType(Me.TXTFASTxnID, TextBox).Text = SessArr(4).ToString
+                        Me.TXTFASTxnID.Text = SessArr(4).ToString
                     Case 5
                         Me.LBLBusnDt.Text = SessArr(5).ToString
                 End Select
@@ -391,16 +391,16 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                 ' The pending tag in ViewState takes precedence over evOprtnTag. Only the first
                 ' character is kept, and "G" is stored as "N". For example, "GX" gives "N" and
                 ' "M1" gives "M".
-                If CType(Left(Me.ViewState("OprtnTagTemp"), 1), String) = "G" Then
+                If Left(Me.ViewState("OprtnTagTemp"), 1) = "G" Then
                     Session("ParentPgAction") = "N"
                 Else
-                    Session("ParentPgAction") = CType(Left(Me.ViewState("OprtnTagTemp"), 1), String)
+                    Session("ParentPgAction") = Left(Me.ViewState("OprtnTagTemp"), 1)
                 End If
             Else
-                If CType(Left(FnRtnColValue("evOprtnTag"), 1), String) = "G" Then
+                If Left(FnRtnColValue("evOprtnTag"), 1) = "G" Then
                     Session("ParentPgAction") = "N"
                 Else
-                    Session("ParentPgAction") = CType(Left(FnRtnColValue("evOprtnTag"), 1), String)
+                    Session("ParentPgAction") = Left(FnRtnColValue("evOprtnTag"), 1)
                 End If
             End If
         Catch
@@ -436,7 +436,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             ' dsRes(0) is returned as the result. dsRes(1) is parsed back into the entity values
             ' and dataset before the follow-up tasks run, so dsRes needs at least two elements.
             FnAssignToDataset()
-            FnChangeColValues("evDateTime", CStr(Format(Now.Date, Global_asax.DateFormat)) & "  " & Now.TimeOfDay.ToString, False)
+            FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, False)
             Dim dsRes() As String = objOMan.FnSetToDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), Me.blnAllowOverride)
             objXmlMsg.FuncGetXMLString(dsRes(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
             FnSaveValues = dsRes(0)
@@ -448,7 +448,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
     Public Function FnRetValues() As String
         Try
             FnAssignToDataset()
-            FnChangeColValues("evDateTime", CStr(Format(Now.Date, Global_asax.DateFormat)) & "  " & Now.TimeOfDay.ToString, False)
+            FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, False)
             Dim dsRes() As String = objOMan.FnFetchFrmDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), Me.blnAllowOverride)
             objXmlMsg.FuncGetXMLString(dsRes(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
             FnRetValues = dsRes(0)
@@ -460,7 +460,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
     Public Function FnGetUnauthorised() As String
         Try
             FnAssignToDataset()
-            FnChangeColValues("evDateTime", CStr(Format(Now.Date, Global_asax.DateFormat)) & "  " & Now.TimeOfDay.ToString, False)
+            FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, False)
             ' The unauthorised, history and draft fetches make the same call. Any difference
             ' between them comes only from the entity values set before the call.
             Dim dsRes() As String = objOMan.FnFetchFrmDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), Me.blnAllowOverride)
@@ -474,7 +474,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
     Public Function FnGetHistoryValues() As String
         Try
             FnAssignToDataset()
-            FnChangeColValues("evDateTime", CStr(Format(Now.Date, Global_asax.DateFormat)) & "  " & Now.TimeOfDay.ToString, False)
+            FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, False)
             Dim dsRes() As String = objOMan.FnFetchFrmDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), Me.blnAllowOverride)
             objXmlMsg.FuncGetXMLString(dsRes(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
             FnGetHistoryValues = dsRes(0)
@@ -486,7 +486,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
     Public Function FnGetDraftValues() As String
         Try
             FnAssignToDataset()
-            FnChangeColValues("evDateTime", CStr(Format(Now.Date, Global_asax.DateFormat)) & "  " & Now.TimeOfDay.ToString, False)
+            FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, False)
             Dim dsRes() As String = objOMan.FnFetchFrmDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), Me.blnAllowOverride)
             objXmlMsg.FuncGetXMLString(dsRes(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
             FnGetDraftValues = dsRes(0)
@@ -498,7 +498,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
     Public Function FnDeleteValues() As String
         Try
             FnAssignToDataset()
-            FnChangeColValues("evDateTime", CStr(Format(Now.Date, Global_asax.DateFormat)) & "  " & Now.TimeOfDay.ToString, False)
+            FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, False)
             Dim dsRes() As String = objOMan.FnDeleteFrmDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), Me.blnAllowOverride)
             objXmlMsg.FuncGetXMLString(dsRes(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
             FnDeleteValues = dsRes(0)

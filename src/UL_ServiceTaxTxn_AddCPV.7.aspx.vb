@@ -139,7 +139,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                 dsFlds.Tables("TBLCONTROL").Rows.Add(R)
             End If
             With dsFlds.Tables("TBLCONTROL").Rows(0)
-                .Item("IBTNo") = HDNIBTNo.Value.ToString()
+                .Item("IBTNo") = HDNIBTNo.Value
                 'Key Detail Table
                 .Item("TranDet_GrdXml") = GRDTranDet.GetGridXml
                 .Item("TranDet_TotXml") = GRDTranDet.GetTotXml
@@ -151,8 +151,8 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                 ' and throws if it cannot.
                 .Item("DrAmt") = TTNDrAmt.NumericValue
                 .Item("CrAmt") = TTNCrAmt.NumericValue
-                .Item("OprBrID") = HDNOprBrID.Value.ToString()
-                .Item("BOID") = HDNBOID.Value.ToString()
+                .Item("OprBrID") = HDNOprBrID.Value
+                .Item("BOID") = HDNBOID.Value
             End With
             If dsFlds.Tables("INT_tMiscTxnHdr").Rows.Count <= 0 Then
                 Dim R As DataRow
@@ -162,52 +162,52 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             With dsFlds.Tables("INT_tMiscTxnHdr").Rows(0)
                 ' The cast compiles only because TTtext derives from TextBox. Text is taken as
                 ' typed, with no parsing or trimming.
-                .Item("FASTxnID") = CType(TXTFASTxnID, TextBox).Text.ToString()
-                .Item("BusnDt") = LBLBusnDt.Text.ToString()
-                .Item("InsGrpID") = HDNInsGrpID.Value.ToString()
+                .Item("FASTxnID") = TXTFASTxnID.Text
+                .Item("BusnDt") = LBLBusnDt.Text
+                .Item("InsGrpID") = HDNInsGrpID.Value
                 ' cashamt is a String column, so the numeric value is stored in its text form.
                 .Item("cashamt") = TTNChquehAmt.NumericValue
-                .Item("TXTCHQNo") = TXTCHQNo.Text.ToString()
-                .Item("TTDCHQDt") = TTDCHQDt.Text.ToString()
-                .Item("TXTInFavour") = TXTInFavour.Text.ToString()
+                .Item("TXTCHQNo") = TXTCHQNo.Text
+                .Item("TTDCHQDt") = TTDCHQDt.Text
+                .Item("TXTInFavour") = TXTInFavour.Text
                 ' Each code is captured twice, from the DTXT box into the D-prefixed column and
                 ' from the TXT box into the plain one.
-                .Item("DBrID1") = DTXTBrID1.Text.ToString()
-                .Item("BrID1") = CType(TXTBrID1, TextBox).Text.ToString()
-                .Item("StCode") = CType(TXTStCode, TextBox).Text.ToString()
-                .Item("GSTNo") = CType(TXTGSTNo, TextBox).Text.ToString()
-                .Item("GST") = CType(TXTGST, TextBox).Text.ToString()
+                .Item("DBrID1") = DTXTBrID1.Text
+                .Item("BrID1") = TXTBrID1.Text
+                .Item("StCode") = TXTStCode.Text
+                .Item("GSTNo") = TXTGSTNo.Text
+                .Item("GST") = TXTGST.Text
 
-                .Item("DPrdID1") = DTXTPrdID1.Text.ToString()
-                .Item("PrdID1") = CType(TXTPrdID1, TextBox).Text.ToString()
-                .Item("DGlHeadID1") = DTXTGlHeadID1.Text.ToString()
-                .Item("GlHeadID1") = CType(TXTGlHeadID1, TextBox).Text.ToString()
-                .Item("DAcctID1") = DTXTAcctID1.Text.ToString()
-                .Item("AcctID1") = CType(TXTAcctID1, TextBox).Text.ToString()
+                .Item("DPrdID1") = DTXTPrdID1.Text
+                .Item("PrdID1") = TXTPrdID1.Text
+                .Item("DGlHeadID1") = DTXTGlHeadID1.Text
+                .Item("GlHeadID1") = TXTGlHeadID1.Text
+                .Item("DAcctID1") = DTXTAcctID1.Text
+                .Item("AcctID1") = TXTAcctID1.Text
 
-                .Item("STApp") = CType(TXTSTApp, TextBox).Text.ToString()
-                .Item("TDSApp") = CType(TXTTDSApp, TextBox).Text.ToString()
+                .Item("STApp") = TXTSTApp.Text
+                .Item("TDSApp") = TXTTDSApp.Text
 
                 ' ST and TDS rates and amounts are String columns copied as typed; nothing here
                 ' checks or recomputes them, and an empty box is stored as an empty string.
-                .Item("STRegNo") = CType(TTNSTRegNo, TextBox).Text.ToString()
-                .Item("STPercent") = CType(TTNSTPercent, TextBox).Text.ToString()
-                .Item("STAmt") = CType(TTNSTAmt, TextBox).Text.ToString()
-                .Item("STEligiblePercentage") = CType(TTNSTEligiblePercentage, TextBox).Text.ToString()
-                .Item("STGrossAmt") = CType(TTNSTGrossAmt, TextBox).Text.ToString()
+                .Item("STRegNo") = TTNSTRegNo.Text
+                .Item("STPercent") = TTNSTPercent.Text
+                .Item("STAmt") = TTNSTAmt.Text
+                .Item("STEligiblePercentage") = TTNSTEligiblePercentage.Text
+                .Item("STGrossAmt") = TTNSTGrossAmt.Text
 
-                .Item("TDSPanNo") = CType(TXTTDSPanNo, TextBox).Text.ToString()
-                .Item("TDSPercent") = CType(TTNTDSPercent, TextBox).Text.ToString()
-                .Item("TDSAmt") = CType(TTNTDSAmt, TextBox).Text.ToString()
+                .Item("TDSPanNo") = TXTTDSPanNo.Text
+                .Item("TDSPercent") = TTNTDSPercent.Text
+                .Item("TDSAmt") = TTNTDSAmt.Text
 
                 ' Narration is stored encoded, not as typed, so whatever reads Narration1 back
                 ' needs the matching decoder.
-                .Item("Narration1") = objEncoder.Encode(MULNarration1.Text.ToString())
-                .Item("TLimit") = CType(TTNTLimit, TextBox).Text.ToString()
-                .Item("TCumAmt") = CType(TTNTCumAmt, TextBox).Text.ToString()
-                .Item("StCode") = CType(TXTStCode, TextBox).Text.ToString()
-                .Item("GSTNo") = CType(TXTGSTNo, TextBox).Text.ToString()
-                .Item("GST") = CType(TXTGST, TextBox).Text.ToString()
+                .Item("Narration1") = objEncoder.Encode(MULNarration1.Text)
+                .Item("TLimit") = TTNTLimit.Text
+                .Item("TCumAmt") = TTNTCumAmt.Text
+                .Item("StCode") = TXTStCode.Text
+                .Item("GSTNo") = TXTGSTNo.Text
+                .Item("GST") = TXTGST.Text
 
             End With
 
@@ -219,24 +219,24 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             With dsFlds.Tables("INT_tMiscTxnDet").Rows(0)
                 ' SelectedItem is Nothing when the list has no items, which makes this line throw,
                 ' so both dropdowns must be populated before saving.
-                .Item("TxnType") = CBOTxnType.SelectedItem.Value.ToString()
-                .Item("TxnCyID") = CBOTxnCyID.SelectedItem.Value.ToString()
-                .Item("ValueDt") = TTDValueDt.Text.ToString()
-                .Item("DBrID") = DTXTBrID.Text.ToString()
-                .Item("BrID") = CType(TXTBrID, TextBox).Text.ToString()
-                .Item("DPrdID") = DTXTPrdID.Text.ToString()
-                .Item("PrdID") = CType(TXTPrdID, TextBox).Text.ToString()
-                .Item("DGlHeadID") = DTXTGlHeadID.Text.ToString()
-                .Item("GlHeadID") = CType(TXTGlHeadID, TextBox).Text.ToString()
-                .Item("DAcctID") = DTXTAcctID.Text.ToString()
-                .Item("AcctID") = CType(TXTAcctID, TextBox).Text.ToString()
+                .Item("TxnType") = CBOTxnType.SelectedItem.Value
+                .Item("TxnCyID") = CBOTxnCyID.SelectedItem.Value
+                .Item("ValueDt") = TTDValueDt.Text
+                .Item("DBrID") = DTXTBrID.Text
+                .Item("BrID") = TXTBrID.Text
+                .Item("DPrdID") = DTXTPrdID.Text
+                .Item("PrdID") = TXTPrdID.Text
+                .Item("DGlHeadID") = DTXTGlHeadID.Text
+                .Item("GlHeadID") = TXTGlHeadID.Text
+                .Item("DAcctID") = DTXTAcctID.Text
+                .Item("AcctID") = TXTAcctID.Text
                 ' Encoded the same way as Narration1, so both narrations must be decoded alike.
-                .Item("Narration") = objEncoder.Encode(MULNarration.Text.ToString())
-                .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value.ToString()
-                .Item("TxnIDHdr") = HDNTxnIDHdr.Value.ToString()
-                .Item("OptnType") = HDNOptnType.Value.ToString()
-                .Item("OptnTypeID") = HDNOptnTypeID.Value.ToString()
-                .Item("OptnID") = HDNOptnID.Value.ToString()
+                .Item("Narration") = objEncoder.Encode(MULNarration.Text)
+                .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value
+                .Item("TxnIDHdr") = HDNTxnIDHdr.Value
+                .Item("OptnType") = HDNOptnType.Value
+                .Item("OptnTypeID") = HDNOptnTypeID.Value
+                .Item("OptnID") = HDNOptnID.Value
             End With
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
                 Dim R As DataRow
@@ -246,10 +246,10 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
                 ' Hidden-field state is copied as strings. Nothing here checks it against the
                 ' other tables.
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString()
-                .Item("URL") = HDN_URL.Value.ToString()
-                .Item("DynTlBrChange") = HdnDynTlBrChange.Value.ToString()
-                .Item("DisableAll") = HDNDisableAll.Value.ToString()
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+                .Item("URL") = HDN_URL.Value
+                .Item("DynTlBrChange") = HdnDynTlBrChange.Value
+                .Item("DisableAll") = HDNDisableAll.Value
             End With
 
             ' Only guarantees that TBLOMTASK has its single row before the dataset is passed to

@@ -67,7 +67,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
                 Session("UNQID") = Session.SessionID
                 ' The rights check gets the session, user, page id (element 2), current date and
                 ' time, branch and job role.
-                strValidMnu = objSecurity.FuncisMnuValid(CType(Session("UNQID"), String), CType(Session("evUsrId"), String), FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), CType(Format(Now.Date, Global_asax.DateFormat) & Space(2) & Now.TimeOfDay.ToString, String), CType(Session("evBrId"), String), CType(Session("evJobRole"), String), StrErrMsg)
+                strValidMnu = objSecurity.FuncisMnuValid(CType(Session("UNQID"), String), CType(Session("evUsrId"), String), FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Format(Now.Date, Global_asax.DateFormat) & Space(2) & Now.TimeOfDay.ToString, CType(Session("evBrId"), String), CType(Session("evJobRole"), String), StrErrMsg)
 
                 ' A first element of "-1" means the menu right is valid. Any other value lands
                 ' here, and the page shows the message from element (1) instead of doing its work.
@@ -124,7 +124,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
                         Me.ViewState("StrDetXmlSchema") = StrDetXmlSchema
                         ' The audit entry uses element 1 of the page value and the date only, and
                         ' is written only on the first load.
-                        objAudTrl.FnCallFrmUIInsertAudit(CType(Session("UNQID"), String), "Screen", CType(Session("evUsrId"), String), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CType(Format(Now.Date, Global_asax.DateFormat), String), "PageLoad")
+                        objAudTrl.FnCallFrmUIInsertAudit(CType(Session("UNQID"), String), "Screen", CType(Session("evUsrId"), String), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
                         FnFillcombo(CBOTxnType, "TXNTYP")
                         FnFillcombo(CBOTxnCyID, "CY")
                         Format(TTDValueDt.Text, Global_asax.DateFormat)

@@ -393,7 +393,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
             For Intcnt = 3 To intlen
                 Select Case Intcnt
                     Case 3 : HDNIBTNo.Value = arrKeyWrd(3).ToString()
-                    Case 4 : CType(TXTFASTxnID, TextBox).Text = arrKeyWrd(4).ToString()
+                    Case 4 : TXTFASTxnID.Text = arrKeyWrd(4).ToString()
                     Case 5 : LBLBusnDt.Text = arrKeyWrd(5).ToString()
                 End Select
             Next

@@ -158,7 +158,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
             ' This row carries the grid's XML, its totals XML and its deleted-row list as plain
             ' strings, alongside the record count.
             With dsFlds.Tables("TBLCONTROL").Rows(0)
-                .Item("IBTNo") = HDNIBTNo.Value.ToString
+                .Item("IBTNo") = HDNIBTNo.Value
                 .Item("TranDet_GrdXml") = GRDTranDet.GetGridXml
                 .Item("TranDet_TotXml") = GRDTranDet.GetTotXml
                 .Item("TranDet_DelRows") = GRDTranDet.GetDelRows
@@ -168,50 +168,50 @@ Partial Public Class UL_ServiceTaxTxn_SO
                 ' values.
                 .Item("DrAmt") = TTNDrAmt.NumericValue
                 .Item("CrAmt") = TTNCrAmt.NumericValue
-                .Item("OprBrID") = HDNOprBrID.Value.ToString
-                .Item("BOID") = HDNBOID.Value.ToString
+                .Item("OprBrID") = HDNOprBrID.Value
+                .Item("BOID") = HDNBOID.Value
             End With
             If dsFlds.Tables("INT_tMiscTxnHdr").Rows.Count <= 0 Then
                 drHdr1 = dsFlds.Tables("INT_tMiscTxnHdr").NewRow()
                 dsFlds.Tables("INT_tMiscTxnHdr").Rows.Add(drHdr1)
             End If
             With dsFlds.Tables("INT_tMiscTxnHdr").Rows(0)
-                .Item("FASTxnID") = TXTFASTxnID.Text.ToString
-                .Item("BusnDt") = LBLBusnDt.Text.ToString
-                .Item("InsGrpID") = HDNInsGrpID.Value.ToString
+                .Item("FASTxnID") = TXTFASTxnID.Text
+                .Item("BusnDt") = LBLBusnDt.Text
+                .Item("InsGrpID") = HDNInsGrpID.Value
                 ' cashamt is a String column, so this numeric value is stored as text.
                 .Item("cashamt") = TTNChquehAmt.NumericValue
-                .Item("TXTCHQNo") = TXTCHQNo.Text.ToString
-                .Item("TTDCHQDt") = TTDCHQDt.Text.ToString
-                .Item("TXTInFavour") = TXTInFavour.Text.ToString
-                .Item("DBrID1") = DTXTBrID1.Text.ToString
-                .Item("BrID1") = TXTBrID1.Text.ToString
-                .Item("DPrdID1") = DTXTPrdID1.Text.ToString
-                .Item("PrdID1") = TXTPrdID1.Text.ToString
-                .Item("DGlHeadID1") = DTXTGlHeadID1.Text.ToString
+                .Item("TXTCHQNo") = TXTCHQNo.Text
+                .Item("TTDCHQDt") = TTDCHQDt.Text
+                .Item("TXTInFavour") = TXTInFavour.Text
+                .Item("DBrID1") = DTXTBrID1.Text
+                .Item("BrID1") = TXTBrID1.Text
+                .Item("DPrdID1") = DTXTPrdID1.Text
+                .Item("PrdID1") = TXTPrdID1.Text
+                .Item("DGlHeadID1") = DTXTGlHeadID1.Text
                 ' Column lookup by name ignores case when only one column matches, so GlHeadID1
                 ' reaches the GLHeadID1 column. Adding a column that differs from it only in case
                 ' would break that lookup.
-                .Item("GlHeadID1") = TXTGLHeadID1.Text.ToString
-                .Item("DAcctID1") = DTXTAcctID1.Text.ToString
-                .Item("AcctID1") = TXTAcctID1.Text.ToString
-                .Item("STApp") = TXTSTApp.Text.ToString
-                .Item("TDSApp") = TXTTDSApp.Text.ToString
-                .Item("STRegNo") = TTNSTRegNo.Text.ToString
-                .Item("STPercent") = TTNSTPercent.Text.ToString
-                .Item("STAmt") = TTNSTAmt.Text.ToString
-                .Item("STEligiblePercentage") = TTNSTEligiblePercentage.Text.ToString
-                .Item("STGrossAmt") = TTNSTGrossAmt.Text.ToString
-                .Item("TDSPanNo") = TXTTDSPanNo.Text.ToString
-                .Item("TDSPercent") = TTNTDSPercent.Text.ToString
-                .Item("TDSAmt") = TTNTDSAmt.Text.ToString
+                .Item("GlHeadID1") = TXTGLHeadID1.Text
+                .Item("DAcctID1") = DTXTAcctID1.Text
+                .Item("AcctID1") = TXTAcctID1.Text
+                .Item("STApp") = TXTSTApp.Text
+                .Item("TDSApp") = TXTTDSApp.Text
+                .Item("STRegNo") = TTNSTRegNo.Text
+                .Item("STPercent") = TTNSTPercent.Text
+                .Item("STAmt") = TTNSTAmt.Text
+                .Item("STEligiblePercentage") = TTNSTEligiblePercentage.Text
+                .Item("STGrossAmt") = TTNSTGrossAmt.Text
+                .Item("TDSPanNo") = TXTTDSPanNo.Text
+                .Item("TDSPercent") = TTNTDSPercent.Text
+                .Item("TDSAmt") = TTNTDSAmt.Text
                 ' The narrations go through objEncoder, while every other text field is stored as
                 ' typed.
-                .Item("Narration1") = objEncoder.Encode(MULNarration1.Text.ToString)
-                .Item("TLimit") = TTNTLimit.Text.ToString
-                .Item("TCumAmt") = TTNTCumAmt.Text.ToString
-                .Item("TXTLtaxGL") = TXTLtaxGL.Text.ToString
-                .Item("TXTLtaxGLamt") = TXTLtaxGLamt.Text.ToString
+                .Item("Narration1") = objEncoder.Encode(MULNarration1.Text)
+                .Item("TLimit") = TTNTLimit.Text
+                .Item("TCumAmt") = TTNTCumAmt.Text
+                .Item("TXTLtaxGL") = TXTLtaxGL.Text
+                .Item("TXTLtaxGLamt") = TXTLtaxGLamt.Text
             End With
             If dsFlds.Tables("INT_tMiscTxnDet").Rows.Count <= 0 Then
                 drDet = dsFlds.Tables("INT_tMiscTxnDet").NewRow()
@@ -220,35 +220,35 @@ Partial Public Class UL_ServiceTaxTxn_SO
             With dsFlds.Tables("INT_tMiscTxnDet").Rows(0)
                 ' SelectedItem is Nothing when the list has no items, and the dereference then
                 ' throws. Both lists must be bound before this runs.
-                .Item("TxnType") = CBOTxnType.SelectedItem.Value.ToString
-                .Item("TxnCyID") = CBOTxnCyID.SelectedItem.Value.ToString
-                .Item("ValueDt") = TTDValueDt.Text.ToString
+                .Item("TxnType") = CBOTxnType.SelectedItem.Value
+                .Item("TxnCyID") = CBOTxnCyID.SelectedItem.Value
+                .Item("ValueDt") = TTDValueDt.Text
                 ' Each location field is written twice: from the DTXT control into the D-prefixed
                 ' column, and from the TXT control into the plain one.
-                .Item("DBrID") = DTXTBrID.Text.ToString
-                .Item("BrID") = TXTBrID.Text.ToString
-                .Item("DPrdID") = DTXTPrdID.Text.ToString
-                .Item("PrdID") = TXTPrdID.Text.ToString
-                .Item("DGlHeadID") = DTXTGlHeadID.Text.ToString
-                .Item("GlHeadID") = TXTGlHeadID.Text.ToString
-                .Item("DAcctID") = DTXTAcctID.Text.ToString
-                .Item("AcctID") = TXTAcctID.Text.ToString
-                .Item("Narration") = objEncoder.Encode(MULNarration.Text.ToString)
-                .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value.ToString
-                .Item("TxnIDHdr") = HDNTxnIDHdr.Value.ToString
-                .Item("OptnType") = HDNOptnType.Value.ToString
-                .Item("OptnTypeID") = HDNOptnTypeID.Value.ToString
-                .Item("OptnID") = HDNOptnID.Value.ToString
+                .Item("DBrID") = DTXTBrID.Text
+                .Item("BrID") = TXTBrID.Text
+                .Item("DPrdID") = DTXTPrdID.Text
+                .Item("PrdID") = TXTPrdID.Text
+                .Item("DGlHeadID") = DTXTGlHeadID.Text
+                .Item("GlHeadID") = TXTGlHeadID.Text
+                .Item("DAcctID") = DTXTAcctID.Text
+                .Item("AcctID") = TXTAcctID.Text
+                .Item("Narration") = objEncoder.Encode(MULNarration.Text)
+                .Item("TxnInsGrpSlNo") = HDNTxnInsGrpSlNo.Value
+                .Item("TxnIDHdr") = HDNTxnIDHdr.Value
+                .Item("OptnType") = HDNOptnType.Value
+                .Item("OptnTypeID") = HDNOptnTypeID.Value
+                .Item("OptnID") = HDNOptnID.Value
             End With
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
                 drControlDef = dsFlds.Tables("TBLCONTROLDEF").NewRow()
                 dsFlds.Tables("TBLCONTROLDEF").Rows.Add(drControlDef)
             End If
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
-                .Item("URL") = HDN_URL.Value.ToString
-                .Item("DynTlBrChange") = HdnDynTlBrChange.Value.ToString
-                .Item("DisableAll") = HDNDisableAll.Value.ToString
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
+                .Item("URL") = HDN_URL.Value
+                .Item("DynTlBrChange") = HdnDynTlBrChange.Value
+                .Item("DisableAll") = HDNDisableAll.Value
             End With
             ' Only this table's row is ensured here. None of its fields are set before
             ' ProcClearOMTaskDS receives the whole dataset.

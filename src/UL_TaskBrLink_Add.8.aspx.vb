@@ -407,16 +407,16 @@ Partial Public Class UL_TaskBrLink_Add
                 dsFlds.Tables("FAS_tTaskBrLink").Rows.Add(dtrFAStTaskBrLink)
             End If
             With dsFlds.Tables("FAS_tTaskBrLink").Rows(0)
-                .Item("DBrId") = DTXTBrId.Text.ToString
-                .Item("BrId") = TXTBrId.Text.ToString
+                .Item("DBrId") = DTXTBrId.Text
+                .Item("BrId") = TXTBrId.Text
                 ' CBOExecTime must have a selected item, or SelectedItem is Nothing and this line
                 ' throws.
-                .Item("ExecTime") = CBOExecTime.SelectedItem.Value.ToString
-                .Item("DTaskId") = DTXTTaskId.Text.ToString
-                .Item("TaskId") = TXTTaskId.Text.ToString
-                .Item("Purpose") = TXTPurpose.Text.ToString
-                .Item("StartDt") = TTDStartDt.Text.ToString
-                .Item("EndDt") = TTDEndDt.Text.ToString
+                .Item("ExecTime") = CBOExecTime.SelectedItem.Value
+                .Item("DTaskId") = DTXTTaskId.Text
+                .Item("TaskId") = TXTTaskId.Text
+                .Item("Purpose") = TXTPurpose.Text
+                .Item("StartDt") = TTDStartDt.Text
+                .Item("EndDt") = TTDEndDt.Text
                 .Item("SeqNo") = TTNSeqNo.NumericValue
                 .Item("Predec") = TTNPredec.NumericValue
                 .Item("Success") = TTNSuccess.NumericValue
@@ -430,8 +430,8 @@ Partial Public Class UL_TaskBrLink_Add
                 .Item("TaskDetails_TotXml") = GRDTaskDetails.GetTotXml
                 .Item("TaskDetails_DelRows") = GRDTaskDetails.GetDelRows
                 .Item("TaskDetails_GridRecCnt") = GRDTaskDetails.GetRecCnt
-                .Item("FreqDet") = HDNFreqDet.Value.ToString
-                .Item("OprBrID") = HDNOprBrID.Value.ToString
+                .Item("FreqDet") = HDNFreqDet.Value
+                .Item("OprBrID") = HDNOprBrID.Value
             End With
 
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
@@ -439,7 +439,7 @@ Partial Public Class UL_TaskBrLink_Add
                 dsFlds.Tables("TBLCONTROLDEF").Rows.Add(dtrTBLCONTROLDEF)
             End If
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
             End With
 
 

@@ -118,7 +118,7 @@ Partial Public Class UL_TaskBrLink_View
             For intStr = 3 To MaxCnt
                 Select Case intStr
                     Case 3
-                        CType(TXTBrId, TextBox).Text = strArrKeyField(3).ToString
+                        TXTBrId.Text = strArrKeyField(3).ToString
                     Case 4
                         CBOExecTime.ClearSelection()
                         If Not IsNothing(CBOExecTime.Items.FindByValue(strArrKeyField(4).ToString)) Then CBOExecTime.Items.FindByValue(strArrKeyField(4).ToString).Selected = True
@@ -392,18 +392,18 @@ Partial Public Class UL_TaskBrLink_View
                 dsFlds.Tables("FAS_tTaskBrLink").Rows.Add(drw)
             End If
             With dsFlds.Tables("FAS_tTaskBrLink").Rows(0)
-                .Item("DBrId") = DTXTBrId.Text.ToString
-                .Item("BrId") = CType(TXTBrId, TextBox).Text.ToString
+                .Item("DBrId") = DTXTBrId.Text
+                .Item("BrId") = TXTBrId.Text
                 ' A DropDownList with items always has a SelectedItem, so CBOExecTime must hold at
                 ' least the placeholder before this runs.
-                .Item("ExecTime") = CBOExecTime.SelectedItem.Value.ToString
-                .Item("TaskId") = VLBTaskId.Text.ToString
-                .Item("Purpose") = VLBPurpose.Text.ToString
-                .Item("StartDt") = VLBStartDt.Text.ToString
-                .Item("EndDt") = VLBEndDt.Text.ToString
-                .Item("SeqNo") = VLBSeqNo.Text.ToString
-                .Item("Predec") = VLBPredec.Text.ToString
-                .Item("Success") = VLBSuccess.Text.ToString
+                .Item("ExecTime") = CBOExecTime.SelectedItem.Value
+                .Item("TaskId") = VLBTaskId.Text
+                .Item("Purpose") = VLBPurpose.Text
+                .Item("StartDt") = VLBStartDt.Text
+                .Item("EndDt") = VLBEndDt.Text
+                .Item("SeqNo") = VLBSeqNo.Text
+                .Item("Predec") = VLBPredec.Text
+                .Item("Success") = VLBSuccess.Text
             End With
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
                 drwCtr = dsFlds.Tables("TBLCONTROL").NewRow
@@ -415,15 +415,15 @@ Partial Public Class UL_TaskBrLink_View
                 .Item("TaskDetails_TotXml") = GRDTaskDetails.GetTotXml
                 .Item("TaskDetails_DelRows") = GRDTaskDetails.GetDelRows
                 .Item("TaskDetails_GridRecCnt") = GRDTaskDetails.GetRecCnt
-                .Item("FreqDet") = HDNFreqDet.Value.ToString
-                .Item("OprBrID") = HDNOprBrID.Value.ToString
+                .Item("FreqDet") = HDNFreqDet.Value
+                .Item("OprBrID") = HDNOprBrID.Value
             End With
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
                 drwCtrDef = dsFlds.Tables("TBLCONTROLDEF").NewRow
                 dsFlds.Tables("TBLCONTROLDEF").Rows.Add(drwCtrDef)
             End If
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
             End With
             ' TBLOMTASK must have a row before ProcClearOMTaskDS is called on the dataset.
             If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then
@@ -453,7 +453,7 @@ Partial Public Class UL_TaskBrLink_View
             End If
             With dsFlds.Tables("FAS_tTaskBrLink").Rows(0)
                 DTXTBrId.Text = FnChkDBNull(.Item("DBrId"), "String")
-                CType(TXTBrId, TextBox).Text = FnChkDBNull(.Item("BrId"), "String")
+                TXTBrId.Text = FnChkDBNull(.Item("BrId"), "String")
                 ' ClearSelection is required first because a DropDownList throws when more than
                 ' one item is marked Selected.
                 CBOExecTime.ClearSelection()
@@ -546,7 +546,7 @@ Partial Public Class UL_TaskBrLink_View
     Public Function FnClearKeyCtls()
         Try
             DTXTBrId.Text = ""
-            CType(TXTBrId, TextBox).Text = ""
+            TXTBrId.Text = ""
 
             'Changed to avoid the combo box control errors
             CBOExecTime.ClearSelection()
@@ -634,7 +634,7 @@ Partial Public Class UL_TaskBrLink_View
         Try
             ' TXTBrId is cast to WebControl to reach Enabled, the same way it is cast to TextBox
             ' elsewhere to reach Text.
-            CType(TXTBrId, WebControl).Enabled = Enabled
+            TXTBrId.Enabled = Enabled
             CBOExecTime.Enabled = Enabled
         Catch
             Throw

@@ -245,7 +245,7 @@ Partial Class UL_TaskEntity_Add
             For c As Integer = 3 To StrVar.Length - 1
                 Select Case c
                     Case 3
-                        CType(TXTTaskId, TextBox).Text = StrVar(3).ToString
+                        TXTTaskId.Text = StrVar(3).ToString
                 End Select
             Next
             If StrVar.Length > 2 Then
@@ -492,19 +492,19 @@ Partial Class UL_TaskEntity_Add
             Dim drowTask As DataRow
             drowTask = dsFlds.Tables("FAS_tTaskEntity").Rows(0)
             With drowTask
-                .Item("TaskId") = CType(TXTTaskId, TextBox).Text.ToString
-                .Item("TaskName") = CType(TXTTaskName, TextBox).Text.ToString
+                .Item("TaskId") = TXTTaskId.Text
+                .Item("TaskName") = TXTTaskName.Text
                 ' SelectedItem is read directly, which relies on the drop-down having been filled.
                 ' Its "<Select>" entry sends "".
-                .Item("BasedOn") = CBOBasedOn.SelectedItem.Value.ToString
-                .Item("TaskType") = CBOTaskType.SelectedItem.Value.ToString
-                .Item("QryTxt") = CType(TXTQryTxt, TextBox).Text.ToString
-                .Item("Path") = CType(TXTPath, TextBox).Text.ToString
-                .Item("CompName") = CType(TXTCompName, TextBox).Text.ToString
-                .Item("CompNameSpace") = CType(TXTCompNameSpace, TextBox).Text.ToString
-                .Item("CompClass") = CType(TXTCompClass, TextBox).Text.ToString
-                .Item("CompFnName") = CType(TXTCompFnName, TextBox).Text.ToString
-                .Item("CompFnRtnType") = CBOCompFnRtnType.SelectedItem.Value.ToString
+                .Item("BasedOn") = CBOBasedOn.SelectedItem.Value
+                .Item("TaskType") = CBOTaskType.SelectedItem.Value
+                .Item("QryTxt") = TXTQryTxt.Text
+                .Item("Path") = TXTPath.Text
+                .Item("CompName") = TXTCompName.Text
+                .Item("CompNameSpace") = TXTCompNameSpace.Text
+                .Item("CompClass") = TXTCompClass.Text
+                .Item("CompFnName") = TXTCompFnName.Text
+                .Item("CompFnRtnType") = CBOCompFnRtnType.SelectedItem.Value
             End With
             drowTask = Nothing
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
@@ -518,7 +518,7 @@ Partial Class UL_TaskEntity_Add
                 .Item("ParamDet_TotXml") = GRDParamDet.GetTotXml
                 .Item("ParamDet_DelRows") = GRDParamDet.GetDelRows
                 .Item("ParamDet_GridRecCnt") = GRDParamDet.GetRecCnt
-                .Item("OprBrID") = HDNOprBrID.Value.ToString
+                .Item("OprBrID") = HDNOprBrID.Value
             End With
             drowCtrl = Nothing
             If dsFlds.Tables("FAS_tTaskPrmEntity").Rows.Count <= 0 Then
@@ -528,11 +528,11 @@ Partial Class UL_TaskEntity_Add
             Dim drowPrmValues As DataRow
             drowPrmValues = dsFlds.Tables("FAS_tTaskPrmEntity").Rows(0)
             With drowPrmValues
-                .Item("PrmName") = CType(TXTPrmName, TextBox).Text.ToString
-                .Item("PrmType") = CBOPrmType.SelectedItem.Value.ToString
+                .Item("PrmName") = TXTPrmName.Text
+                .Item("PrmType") = CBOPrmType.SelectedItem.Value
                 .Item("OptionalPrm") = FnRtnBlnValue(CHKOptionalPrm)
                 .Item("OutputPrm") = FnRtnBlnValue(CHKOutputPrm)
-                .Item("PrmId") = HDNPrmId.Value.ToString
+                .Item("PrmId") = HDNPrmId.Value
             End With
             drowPrmValues = Nothing
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
@@ -542,7 +542,7 @@ Partial Class UL_TaskEntity_Add
             Dim drowhdu_pk_id As DataRow
             drowhdu_pk_id = dsFlds.Tables("TBLCONTROLDEF").Rows(0)
             With drowhdu_pk_id
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
             End With
             drowhdu_pk_id = Nothing
             ' A TBLOMTASK row is made to exist before the table is handed to ProcClearOMTaskDS.

@@ -235,16 +235,16 @@ Partial Public Class UL_TaskEntity_View
             Row = dsFlds.Tables("FAS_tTaskEntity").Rows(0)
             ' The CType to TextBox throws if TXTTaskId is not a TextBox; the same applies in
             ' FnRetriveFromDs and FnClearKeyCtls.
-            Row.Item("TaskId") = CType(TXTTaskId, TextBox).Text.ToString
-            Row.Item("TaskName") = VLBTaskName.Text.ToString
-            Row.Item("TaskType") = VLBTaskType.Text.ToString
-            Row.Item("QryTxt") = VLBQryTxt.Text.ToString
-            Row.Item("Path") = VLBPath.Text.ToString
-            Row.Item("CompName") = VLBCompName.Text.ToString
-            Row.Item("CompNameSpace") = VLBCompNameSpace.Text.ToString
-            Row.Item("CompClass") = VLBCompClass.Text.ToString
-            Row.Item("CompFnName") = VLBCompFnName.Text.ToString
-            Row.Item("CompFnRtnType") = VLBCompFnRtnType.Text.ToString
+            Row.Item("TaskId") = TXTTaskId.Text
+            Row.Item("TaskName") = VLBTaskName.Text
+            Row.Item("TaskType") = VLBTaskType.Text
+            Row.Item("QryTxt") = VLBQryTxt.Text
+            Row.Item("Path") = VLBPath.Text
+            Row.Item("CompName") = VLBCompName.Text
+            Row.Item("CompNameSpace") = VLBCompNameSpace.Text
+            Row.Item("CompClass") = VLBCompClass.Text
+            Row.Item("CompFnName") = VLBCompFnName.Text
+            Row.Item("CompFnRtnType") = VLBCompFnRtnType.Text
             Row = Nothing
 
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
@@ -257,26 +257,26 @@ Partial Public Class UL_TaskEntity_View
             CntrlRow.Item("ParamDet_DelRows") = GRDParamDet.GetDelRows
             CntrlRow.Item("ParamDet_GridRecCnt") = GRDParamDet.GetRecCnt
             ' OprBrID has no visible field; it is carried only in the hidden HDNOprBrID.
-            CntrlRow.Item("OprBrID") = HDNOprBrID.Value.ToString
+            CntrlRow.Item("OprBrID") = HDNOprBrID.Value
             CntrlRow = Nothing
 
             If dsFlds.Tables("FAS_tTaskPrmEntity").Rows.Count <= 0 Then
                 PrmFldDetRow = dsFlds.Tables("FAS_tTaskPrmEntity").NewRow() : dsFlds.Tables("FAS_tTaskPrmEntity").Rows.Add(PrmFldDetRow)
             End If
             PrmFldDetRow = dsFlds.Tables("FAS_tTaskPrmEntity").Rows(0)
-            PrmFldDetRow.Item("PrmName") = VLBPrmName.Text.ToString
-            PrmFldDetRow.Item("PrmType") = VLBPrmType.Text.ToString
+            PrmFldDetRow.Item("PrmName") = VLBPrmName.Text
+            PrmFldDetRow.Item("PrmType") = VLBPrmType.Text
             ' The checkbox state goes into a String column through FnRtnBlnValue and is read back
             ' through FnSetBlnValue.
             PrmFldDetRow.Item("OptionalPrm") = FnRtnBlnValue(CHKOptionalPrm)
             PrmFldDetRow.Item("OutputPrm") = FnRtnBlnValue(CHKOutputPrm)
-            PrmFldDetRow.Item("PrmId") = HDNPrmId.Value.ToString
+            PrmFldDetRow.Item("PrmId") = HDNPrmId.Value
             PrmFldDetRow = Nothing
             If dsFlds.Tables("TBLCONTROLDEF").Rows.Count <= 0 Then
                 TblFldHdrRow = dsFlds.Tables("TBLCONTROLDEF").NewRow() : dsFlds.Tables("TBLCONTROLDEF").Rows.Add(TblFldHdrRow)
             End If
             TblFldHdrRow = dsFlds.Tables("TBLCONTROLDEF").Rows(0)
-            TblFldHdrRow.Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
+            TblFldHdrRow.Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
             TblFldHdrRow = Nothing
             If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then
                 ColPrmDetRow = dsFlds.Tables("TBLOMTASK").NewRow() : dsFlds.Tables("TBLOMTASK").Rows.Add(ColPrmDetRow)
@@ -309,7 +309,7 @@ Partial Public Class UL_TaskEntity_View
             Row = dsFlds.Tables("FAS_tTaskEntity").Rows(0)
             ' FnChkDBNull turns DBNull into a value of the named type, so a newly created row can
             ' still be shown.
-            CType(TXTTaskId, TextBox).Text = FnChkDBNull(Row.Item("TaskId"), "String")
+            TXTTaskId.Text = FnChkDBNull(Row.Item("TaskId"), "String")
             VLBTaskName.Text = FnChkDBNull(Row.Item("TaskName"), "String")
             VLBTaskType.Text = FnChkDBNull(Row.Item("TaskType"), "String")
             VLBQryTxt.Text = FnChkDBNull(Row.Item("QryTxt"), "String")
@@ -414,7 +414,7 @@ Partial Public Class UL_TaskEntity_View
     Public Function FnClearKeyCtls()
         'Place all ClearKeyCtls here
         Try
-            CType(TXTTaskId, TextBox).Text = ""
+            TXTTaskId.Text = ""
         Catch
             Throw
         End Try
@@ -498,7 +498,7 @@ Partial Public Class UL_TaskEntity_View
         Try
             ' The cast to WebControl is what gives access to Enabled. It throws if TXTTaskId is
             ' not a WebControl.
-            CType(TXTTaskId, WebControl).Enabled = Enabled
+            TXTTaskId.Enabled = Enabled
         Catch
             Throw
         End Try

@@ -198,7 +198,7 @@ Partial Public Class UL_ViewEODStatus_Add
 
             With dsFlds.Tables("TBLCONTROLDEF").Rows(0)
                 ' HDU_PK_ID is the only page value copied into the request.
-                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value.ToString
+                .Item("HDU_PK_ID") = HDN_HDU_PK_ID.Value
 
             End With
 

@@ -16,7 +16,7 @@ Namespace WELNONO
         Protected WithEvents DIVRows As HtmlGenericControl
 
         Private Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-            Dim StrScr As String = CStr(Request.QueryString("SCR"))
+            Dim StrScr As String = Request.QueryString("SCR")
             Dim StrErr As String = ""
             If New SAM.ClsSecurity().FuncisMnuValid(Session.SessionID, CStr(Session("evUsrId")), StrScr, CStr(Session("evDateTime")), CStr(Session("evBrId")), CStr(Session("evJobRole")), StrErr)(0) <> "-1" Then
                 Dim xmlErr As New XmlDocument
