@@ -5,13 +5,12 @@ Namespace TTtext.FRW
     '---------------------------------------------------------------------------
     '	CLASS: 	TTtext
     '   DESCRIPTION : Text box of the screens (TXT... text fields, TTN.../TTC... amount and number
-    '                 fields). It is a TextBox (through TTClientControls.TextBox, which screens
-    '                 cast it to): Text, Enabled and the rest come from it, and the posted value
-    '                 is read back under the control's UniqueID like any TextBox.
+    '                 fields). It is a TextBox: Text, Enabled and the rest come from it, and the
+    '                 posted value is read back under the control's UniqueID like any TextBox.
     '---------------------------------------------------------------------------
     <ToolboxData("<{0}:TTtext runat=server></{0}:TTtext>")> _
     Public Class TTtext
-        Inherits TTClientControls.TextBox
+        Inherits System.Web.UI.WebControls.TextBox
 
         '---------------------------------------------------------------------------
         '	PROPERTY: 	NumericValue
