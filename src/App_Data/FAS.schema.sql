@@ -100,12 +100,12 @@ CREATE TABLE FAS_tTaskPrmLinkDet (BrId TEXT, ExecTime TEXT, TaskId TEXT, SlNo IN
 -- Its vouchers are kept in INT_tMiscTxnHdr / INT_tMiscTxnDet above, VchType CRVSO.
 
 -- OM: UL_MiscTrans_Add_TDSCredit
--- TDS credit vouchers are kept in INT_tMiscTxnHdr / INT_tMiscTxnDet above, VchType TDS; INT_tMiscTxnHdr.Attach (added to
--- its CREATE above) is the file name of the office note attached to the voucher (in the folder OfficeNoteAttach).
+-- TDS credit vouchers are kept in INT_tMiscTxnHdr / INT_tMiscTxnDet above, VchType TDS; INT_tMiscTxnHdr.Attach is the
+-- file name of the office note attached to the voucher (in the folder OfficeNoteAttach).
 -- OM: UL_MiscTrans_Add, UL_MiscTrans_Add_BPV, UL_MiscTrans_Add_BPVRO, UL_MiscTrans_View
 -- They keep their vouchers in INT_tMiscTxnHdr/INT_tMiscTxnDet above (VchType MTV, BPV, BPVRO); the header's
 -- Attach (the office note of UL_MiscTrans_Add) and the cheque columns TXTtrBrID..TXTInFavour (the bank payment
--- vouchers) were added to its CREATE above.
+-- vouchers) are among its columns above.
 -- OM: UL_GLHeadCode_Add
 -- GL heads (key GLHeadId as typed; TopLvlHeadId the head it sits under; flags Y/N; CatgId and BALCATGID its category
 -- and balance sheet category of FAS_tGLCatgMst) and the category master.
@@ -126,4 +126,4 @@ CREATE TABLE INT_tBOEntryDet (InsGrpID TEXT REFERENCES INT_tBOEntry(InsGrpID), S
 
 -- OM: UL_IBTMiscTran_Add, UL_IBTMiscTran_View
 -- They keep their vouchers in INT_tMiscTxnHdr/INT_tMiscTxnDet above (VchType IBT); the header's IBTNo (the IBT
--- number) was added to its CREATE above.
+-- number) is among its columns above.

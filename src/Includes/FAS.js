@@ -353,7 +353,7 @@ var objTB = {
 var objFASGrids = {};
 
 function FnGrdInit(id) {
-    var div = FnGetEl(id), g, doc, rows, i, j, row, child, btn, f, ctr;
+    var div = FnGetEl(id), g, doc, rows, i, j, row, child, btn, f, idPrefix;
     if (!div) return null;
     g = {
         id: id,
@@ -381,11 +381,11 @@ function FnGrdInit(id) {
     }
     // Entry field of each column: the Fields attribute, else found by the usual prefixes
     // (inside a user control, with the same id prefix as the grid's).
-    ctr = id.substr(0, id.lastIndexOf('GRD') < 0 ? 0 : id.lastIndexOf('GRD'));
+    idPrefix = id.substr(0, id.lastIndexOf('GRD') < 0 ? 0 : id.lastIndexOf('GRD'));
     for (i = 0; i < g.cols.length; i++) {
         if (!g.fields[i]) {
             f = null;
-            for (j = 1; j < arrFASPrefixes.length - 1 && !f; j++) f = FnGetEl(ctr + arrFASPrefixes[j] + g.cols[i]);
+            for (j = 1; j < arrFASPrefixes.length - 1 && !f; j++) f = FnGetEl(idPrefix + arrFASPrefixes[j] + g.cols[i]);
             g.fields[i] = f ? f.id : '';
         }
     }
