@@ -47,16 +47,16 @@ Partial Public Class UL_LedgerEnquiry_Add
             dsFlds.Tables.Add("TBLCONTROL")
             '-- Create only one row in the Control Table, this row object is used For assigning values to row(s) and 
             '   adding the Row to the rows collection.
-            Dim rowADUWORK As DataRow = dsFlds.Tables("TBLCONTROL").NewRow
+            Dim rowControl As DataRow = dsFlds.Tables("TBLCONTROL").NewRow
             ' The row is added before its columns exist. Columns added afterwards give this row
             ' DBNull, which is why the retrieve code passes every value through FnChkDBNull.
-            dsFlds.Tables("TBLCONTROL").Rows.Add(rowADUWORK)
-            Dim dcStockColln As System.Data.DataColumnCollection ' Used to access the table
+            dsFlds.Tables("TBLCONTROL").Rows.Add(rowControl)
+            Dim dcColumns As System.Data.DataColumnCollection ' Used to access the table
             '-- To Access the Table columns Object.
-            dcStockColln = dsFlds.Tables("TBLCONTROL").Columns
+            dcColumns = dsFlds.Tables("TBLCONTROL").Columns
 
             '-- Add fields For the DataTypes
-            With dcStockColln
+            With dcColumns
                 ' The single option value taken from CBOOption. It is stored as a string, like
                 ' every other column in this dataset.
                 .Add("Option", System.Type.GetType("System.String"))
@@ -70,10 +70,10 @@ Partial Public Class UL_LedgerEnquiry_Add
             Dim rowFAS_tYearTrans As DataRow = dsFlds.Tables("FAS_tYearTrans").NewRow
             dsFlds.Tables("FAS_tYearTrans").Rows.Add(rowFAS_tYearTrans)
             '-- To Access the Table columns Object.
-            dcStockColln = dsFlds.Tables("FAS_tYearTrans").Columns
+            dcColumns = dsFlds.Tables("FAS_tYearTrans").Columns
 
             '-- Add fields For the DataTypes
-            With dcStockColln
+            With dcColumns
 
                 ' Each plain column has a D-prefixed partner. The two are always written, read and
                 ' cleared together, from a DTXT box and a TXT box of the same name.
@@ -98,8 +98,8 @@ Partial Public Class UL_LedgerEnquiry_Add
             Dim rowNonCtlFields As DataRow = dsFlds.Tables("TBLCONTROLDEF").NewRow
             dsFlds.Tables("TBLCONTROLDEF").Rows.Add(rowNonCtlFields)
             '-- To Access the Table columns Object.
-            dcStockColln = dsFlds.Tables("TBLCONTROLDEF").Columns
-            With dcStockColln
+            dcColumns = dsFlds.Tables("TBLCONTROLDEF").Columns
+            With dcColumns
                 .Add("HDU_PK_ID", System.Type.GetType("System.String"))
                 .Add("URL", System.Type.GetType("System.String"))
                 .Add("DynTlBrChange", System.Type.GetType("System.String"))
@@ -113,9 +113,9 @@ Partial Public Class UL_LedgerEnquiry_Add
             Dim rowOMT As DataRow = dsFlds.Tables("TBLOMTASK").NewRow
             dsFlds.Tables("TBLOMTASK").Rows.Add(rowOMT)
             'To Access the Table Structure's Columns.
-            dcStockColln = dsFlds.Tables("TBLOMTASK").Columns
+            dcColumns = dsFlds.Tables("TBLOMTASK").Columns
             'Add Field's & Relative Data Types Information.
-            With dcStockColln
+            With dcColumns
                 .Add("CTLID", System.Type.GetType("System.String"))
                 .Add("ENABLE", System.Type.GetType("System.String"))
                 .Add("VISIBLE", System.Type.GetType("System.String"))
@@ -146,8 +146,8 @@ Partial Public Class UL_LedgerEnquiry_Add
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
                 ' The guard keeps the Rows(0) access below from throwing IndexOutOfRange on an
                 ' empty table.
-                Dim rowADUWORK As DataRow = dsFlds.Tables("TBLCONTROL").NewRow
-                dsFlds.Tables("TBLCONTROL").Rows.Add(rowADUWORK)
+                Dim rowControl As DataRow = dsFlds.Tables("TBLCONTROL").NewRow
+                dsFlds.Tables("TBLCONTROL").Rows.Add(rowControl)
             End If
             '--To set the row object with the newly added row from the rows collection.
             Dim rwControl As DataRow = dsFlds.Tables("TBLCONTROL").Rows(0)
@@ -234,8 +234,8 @@ Partial Public Class UL_LedgerEnquiry_Add
 
             'If No rows added previously. Create One New Row.
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
-                Dim rowADUWORK As DataRow = dsFlds.Tables("TBLCONTROL").NewRow
-                dsFlds.Tables("TBLCONTROL").Rows.Add(rowADUWORK)
+                Dim rowControl As DataRow = dsFlds.Tables("TBLCONTROL").NewRow
+                dsFlds.Tables("TBLCONTROL").Rows.Add(rowControl)
             End If
             '--To set the row object with the newly added row from the rows collection.
             Dim rwControl As DataRow = dsFlds.Tables("TBLCONTROL").Rows(0)
@@ -607,8 +607,8 @@ Partial Public Class UL_LedgerEnquiry_Add
 
             'If No rows added previously. Create One New Row.
             If dsFlds.Tables("TBLCONTROL").Rows.Count <= 0 Then
-                Dim rowADUWORK As DataRow = dsFlds.Tables("TBLCONTROL").NewRow
-                dsFlds.Tables("TBLCONTROL").Rows.Add(rowADUWORK)
+                Dim rowControl As DataRow = dsFlds.Tables("TBLCONTROL").NewRow
+                dsFlds.Tables("TBLCONTROL").Rows.Add(rowControl)
             End If
             '--To set the row object with the newly added row from the rows collection.
             Dim rwControl As DataRow = dsFlds.Tables("TBLCONTROL").Rows(0)

@@ -22,7 +22,7 @@ Partial Public Class UL_MiscTrans_Add_CPV
         Try
             Dim strMenuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim strMppah As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            Dim strMnuPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
             Dim strRights As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
             If ToolTxt.Value.Trim() = "G" Then
                 If Not blnFrmShowMsg Then      'Audit Trail Insert
@@ -34,9 +34,9 @@ Partial Public Class UL_MiscTrans_Add_CPV
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMppah & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMppah & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "G")
@@ -54,9 +54,9 @@ Partial Public Class UL_MiscTrans_Add_CPV
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMppah & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMppah & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "H")
@@ -74,9 +74,9 @@ Partial Public Class UL_MiscTrans_Add_CPV
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMppah & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMppah & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strRights & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U")
@@ -219,39 +219,39 @@ Partial Public Class UL_MiscTrans_Add_CPV
             Dim Nod As XmlNode
             Dim strTemp As String
             Dim strScript As String
-            Dim StrBtnType, StrDefFocus, StrCancelDefault As String
+            Dim StrBtnType, StrDefEvent, StrDefFocus As String
             XDoc.XmlResolver = Nothing
             XDoc.LoadXml(StrRtnErrMsg)
             Nod = XDoc.SelectSingleNode("ERRMSG")
             If Nod.SelectNodes("MSGBOXSET").Count > 0 Then
-                FnMsgBoxSettings(XDoc, StrBtnType, StrCancelDefault, StrDefFocus)
+                FnMsgBoxSettings(XDoc, StrBtnType, StrDefFocus, StrDefEvent)
             Else
                 Select Case Action
                     Case "F", "V", "D", "N", "M", "R", "H", "G", "U", "PB", "Z", "AP", "P"
                         StrBtnType = "ok"
-                        StrCancelDefault = "ok"
                         StrDefFocus = "ok"
+                        StrDefEvent = "ok"
                     Case "C", "A", "E"
                         If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) = True Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             StrBtnType = "yesno"
-                            StrCancelDefault = "yes"
-                            StrDefFocus = "no"
+                            StrDefFocus = "yes"
+                            StrDefEvent = "no"
                         Else
                             StrBtnType = "ok"
-                            StrCancelDefault = "ok"
                             StrDefFocus = "ok"
+                            StrDefEvent = "ok"
                         End If
                     Case "CN"
                         If blnHasChildPage = True Then
                             strTemp = objTdll.FNReadResource("P039", strlang, "MSG")
                             StrBtnType = "yesno"
-                            StrCancelDefault = "yes"
                             StrDefFocus = "yes"
+                            StrDefEvent = "yes"
                         Else
                             StrBtnType = "ok"
-                            StrCancelDefault = "ok"
                             StrDefFocus = "ok"
+                            StrDefEvent = "ok"
                         End If
                 End Select
             End If
@@ -260,7 +260,7 @@ Partial Public Class UL_MiscTrans_Add_CPV
                 Exit Function
             Else
                 strScript = "<SCRIPT language='javascript'>" & _
-                               "FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrCancelDefault & "','" & StrDefFocus & "','" & HttpUtility.JavaScriptStringEncode(strTemp) & "');"
+                               "FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & HttpUtility.JavaScriptStringEncode(strTemp) & "');"
             End If
             Dim ScrType As String
             If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) = True Then

@@ -209,7 +209,7 @@ Partial Public Class UL_MiscTrans_Add_CPV
             sbModifiedDate.InnerText = FnRtnColValue("evModifiedDate")
             Dim drTBLCONTROL As DataRow
             Dim drTBLCONTROLDEF As DataRow
-            Dim drFT_TLGDStkFAS_Dtl As DataRow
+            Dim drTBLOMTASK As DataRow
             Dim drINT_tMiscTxnHdr As DataRow
             Dim drINT_tMiscTxnDet As DataRow
 
@@ -286,8 +286,8 @@ Partial Public Class UL_MiscTrans_Add_CPV
             drTBLCONTROLDEF = Nothing
             ' A row is added if missing before the dataset is handed to FnGetOMTaskGroup.
             If dsFlds.Tables("TBLOMTASK").Rows.Count <= 0 Then
-                drFT_TLGDStkFAS_Dtl = dsFlds.Tables("TBLOMTASK").NewRow()
-                dsFlds.Tables("TBLOMTASK").Rows.Add(drFT_TLGDStkFAS_Dtl)
+                drTBLOMTASK = dsFlds.Tables("TBLOMTASK").NewRow()
+                dsFlds.Tables("TBLOMTASK").Rows.Add(drTBLOMTASK)
             End If
             FnGetOMTaskGroup(dsFlds)
         Catch ex As Exception

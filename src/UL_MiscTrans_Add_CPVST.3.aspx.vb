@@ -262,7 +262,7 @@ Partial Public Class UL_MiscTrans_Add_CPVST
         Try
             Dim dsMenuDetl As New DataSet
             Dim strlink, StrMnuType As String
-            Dim strAplNo As String
+            Dim strLinkUrl As String
             Dim strScript As String
             Dim StrTemp As String
 
@@ -279,14 +279,14 @@ Partial Public Class UL_MiscTrans_Add_CPVST
                     StrMnuType = FnChkDBNull(.Item("MnuType"), "String").Trim
 
                     If StrMnuType = "M" Then
-                        strAplNo = strlink
+                        strLinkUrl = strlink
                     Else
-                        strAplNo = strlink & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                        strLinkUrl = strlink & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
                     End If
                     HdnPageQryStrVal.Value = StrTemp
                 End With
 
-                strScript = "<SCRIPT language='javascript'>FnLinkUp('" & strAplNo & "')</SCRIPT>"
+                strScript = "<SCRIPT language='javascript'>FnLinkUp('" & strLinkUrl & "')</SCRIPT>"
                 RegisterStartupScript("UpMenu", strScript)
             End If
         Catch ex As Exception
@@ -304,7 +304,7 @@ Partial Public Class UL_MiscTrans_Add_CPVST
         Try
             Dim dsMenuDetl As New DataSet
             Dim strlink, StrMnuType As String
-            Dim strAplNo As String
+            Dim strLinkUrl As String
             Dim strScript As String
             Dim StrTemp As String
 
@@ -321,14 +321,14 @@ Partial Public Class UL_MiscTrans_Add_CPVST
                     StrMnuType = FnChkDBNull(.Item("MnuType"), "String").Trim
 
                     If StrMnuType = "M" Then
-                        strAplNo = strlink
+                        strLinkUrl = strlink
                     Else
-                        strAplNo = strlink & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                        strLinkUrl = strlink & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
                     End If
                     HdnPageQryStrVal.Value = StrTemp
                 End With
 
-                strScript = "<SCRIPT language='javascript'>FnLinkUp('" & strAplNo & "')</SCRIPT>"
+                strScript = "<SCRIPT language='javascript'>FnLinkUp('" & strLinkUrl & "')</SCRIPT>"
                 RegisterStartupScript("CloseMenu", strScript)
             End If
         Catch ex As Exception

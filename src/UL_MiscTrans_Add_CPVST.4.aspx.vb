@@ -536,7 +536,7 @@ Partial Public Class UL_MiscTrans_Add_CPVST
         Dim obj_ds_Child As DataSet
         Dim dr_Child As DataRelation
 
-        Dim SqAryInt As Integer
+        Dim intLastTblIdx As Integer
         Dim lRelCntr As Integer
         Dim MnId As String
         Dim strquery As String
@@ -584,10 +584,10 @@ Partial Public Class UL_MiscTrans_Add_CPVST
 
                 'find no of lenght of extra tables except first(1) = req loop ( 2 tables -> 1 loop) 
             End If
-            SqAryInt = obj_ds_Child.Tables.Count - 1
+            intLastTblIdx = obj_ds_Child.Tables.Count - 1
             ' Every table after the first is renamed items1, items2 and so on. Column 1 of each
             ' table links to column 0 of the next one, giving one nesting level per table.
-            For lRelCntr = 1 To SqAryInt
+            For lRelCntr = 1 To intLastTblIdx
                 obj_ds_Child.Tables(lRelCntr).TableName = "items" & lRelCntr
 
                 If lRelCntr + 1 <= obj_ds_Child.Tables.Count - 1 Then
@@ -600,8 +600,8 @@ Partial Public Class UL_MiscTrans_Add_CPVST
             strquery = obj_ds_Child.GetXml()
             'eliminate relation's tablename 
             If obj_ds_Child.Tables.Count > 1 Then
-                SqAryInt = obj_ds_Child.Tables.Count - 1
-                For lRelCntr = 1 To SqAryInt
+                intLastTblIdx = obj_ds_Child.Tables.Count - 1
+                For lRelCntr = 1 To intLastTblIdx
                     ' Start 1 replaces every occurrence. The closing ">" keeps "<items1>" from
                     ' matching "<items10>". All levels end up as <items> elements, for example
                     ' <items2> becomes <items>.

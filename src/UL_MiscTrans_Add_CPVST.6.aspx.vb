@@ -108,46 +108,46 @@ Partial Public Class UL_MiscTrans_Add_CPVST
     Private Function FnGetIt()
         Try
             Dim ReqText As String = Request.Form("txtGetIt").ToUpper
-            Dim ItemType As Collection
-            ItemType = New Collection
-            ItemType = objUIFunctions.FnGetItCommon(ReqText, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session.Item("evUsrId"), Session.Item("evJobRole"))
+            Dim CollGetIt As Collection
+            CollGetIt = New Collection
+            CollGetIt = objUIFunctions.FnGetItCommon(ReqText, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session.Item("evUsrId"), Session.Item("evJobRole"))
             ' Nothing means the typed code did not resolve, so focus goes back to the input box.
-            If IsNothing(ItemType) Then
+            If IsNothing(CollGetIt) Then
                 SetFocus("txtGetIt")
             Else
                 Session.Item("BtnTriggered") = "btnGetIt"
                 ' -1 is the integer value of True in Visual Basic.
-                If ItemType("HasValues") = -1 Then
+                If CollGetIt("HasValues") = -1 Then
                     ' The hidden value is briefly overwritten with the target screen's fields and
                     ' restored at the end. That restore still runs after Response.Redirect because
                     ' the redirect is called with False.
-                    Dim LocalVariable As String = HdnPageQryStrVal.Value
-                    HdnPageQryStrVal.Value = ItemType("MnuId") + "|"
-                    HdnPageQryStrVal.Value += ItemType("ScreenId") + "|"
-                    HdnPageQryStrVal.Value += ItemType("MenuPath") + "|"
-                    HdnPageQryStrVal.Value += ItemType("AccessRights")
+                    Dim StrPrvQryStrVal As String = HdnPageQryStrVal.Value
+                    HdnPageQryStrVal.Value = CollGetIt("MnuId") + "|"
+                    HdnPageQryStrVal.Value += CollGetIt("ScreenId") + "|"
+                    HdnPageQryStrVal.Value += CollGetIt("MenuPath") + "|"
+                    HdnPageQryStrVal.Value += CollGetIt("AccessRights")
                     ' The CALLED entry joins acronym, screen type, mode and key fields with
                     ' StrSeperator. With "~", the values AB, N, V and K1 give "AB~N~V~K1".
-                    Session.Item(ItemType("ScreenId") & "CALLED") = ItemType("ScrAcronym") + StrSeperator
-                    Session.Item(ItemType("ScreenId") & "CALLED") += ItemType("ScrType") + StrSeperator
-                    Session.Item(ItemType("ScreenId") & "CALLED") += ItemType("Mode") + StrSeperator
-                    Session.Item(ItemType("ScreenId") & "CALLED") += ItemType("KeyFields")
-                    Session.Item(ItemType("ScreenId") & "PrntTlBarAXN") = ItemType("Mode")
+                    Session.Item(CollGetIt("ScreenId") & "CALLED") = CollGetIt("ScrAcronym") + StrSeperator
+                    Session.Item(CollGetIt("ScreenId") & "CALLED") += CollGetIt("ScrType") + StrSeperator
+                    Session.Item(CollGetIt("ScreenId") & "CALLED") += CollGetIt("Mode") + StrSeperator
+                    Session.Item(CollGetIt("ScreenId") & "CALLED") += CollGetIt("KeyFields")
+                    Session.Item(CollGetIt("ScreenId") & "PrntTlBarAXN") = CollGetIt("Mode")
                     ' Screen types EV and N open in a new window through a startup script; all
                     ' others redirect. Only EV also sets evScrType in session.
-                    If ItemType("SplitLength") > 1 Then
-                        If UCase(ItemType("ScrType")) = "EV" Then
+                    If CollGetIt("SplitLength") > 1 Then
+                        If UCase(CollGetIt("ScrType")) = "EV" Then
                             Session.Item("evScrType") = "EV"
-                            RegisterStartupScript("OpenNewWindow", ItemType("PageType"))
-                        ElseIf UCase(ItemType("ScrType")) = "N" Then
-                            RegisterStartupScript("OpenNewWindow", ItemType("PageType"))
+                            RegisterStartupScript("OpenNewWindow", CollGetIt("PageType"))
+                        ElseIf UCase(CollGetIt("ScrType")) = "N" Then
+                            RegisterStartupScript("OpenNewWindow", CollGetIt("PageType"))
                         Else
-                            Response.Redirect(ItemType("PageType"), False)
+                            Response.Redirect(CollGetIt("PageType"), False)
                         End If
                     Else
-                        Response.Redirect(ItemType("PageType"), False)
+                        Response.Redirect(CollGetIt("PageType"), False)
                     End If
-                    HdnPageQryStrVal.Value = LocalVariable
+                    HdnPageQryStrVal.Value = StrPrvQryStrVal
                 End If
             End If
         Catch
@@ -246,7 +246,7 @@ Partial Public Class UL_MiscTrans_Add_CPVST
         Dim StrMsgBox As String
         Dim StrBtnStyl As String
         Dim StrExeFun As String
-        Dim StrErrTyp As String
+        Dim StrBtnType As String
         Dim StrDefFocus As String
         Dim StrDefEvent As String
         Dim StrPH As String
@@ -260,14 +260,14 @@ Partial Public Class UL_MiscTrans_Add_CPVST
 
             ' Settings sent in the message itself take priority over the defaults for each action.
             If xmlNde.SelectNodes("MSGBOXSET").Count > 0 Then
-                FnMsgBoxSettings(xmlDoc, StrErrTyp, StrDefFocus, StrDefEvent)
+                FnMsgBoxSettings(xmlDoc, StrBtnType, StrDefFocus, StrDefEvent)
             Else
                 Select Case Action
                     ' For these actions the box settings stay unset unless the message supplies
                     ' MSGBOXSET.
                     Case "F", "V", "D"
                     Case "N", "M", "R", "H", "G", "U", "PB", "Z", "AP", "P"
-                        StrErrTyp = "ok"
+                        StrBtnType = "ok"
                         StrDefFocus = "ok"
                         StrDefEvent = "ok"
                     Case "C", "A", "E"
@@ -277,11 +277,11 @@ Partial Public Class UL_MiscTrans_Add_CPVST
                         _IsBRExceptionExist = FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions"))
                         If _IsBRExceptionExist Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTDLL.FNReadResource("P038", strlang, "MSG"))
-                            StrErrTyp = "yesno"
+                            StrBtnType = "yesno"
                             StrDefFocus = "yes"
                             StrDefEvent = "no"
                         Else
-                            StrErrTyp = "ok"
+                            StrBtnType = "ok"
                             StrDefFocus = "ok"
                             StrDefEvent = "ok"
                         End If
@@ -290,11 +290,11 @@ Partial Public Class UL_MiscTrans_Add_CPVST
                         ' as the placeholder text.
                         If blnHasChildPage Then
                             StrPH = objTDLL.FNReadResource("P039", strlang, "MSG")
-                            StrErrTyp = "yesno"
+                            StrBtnType = "yesno"
                             StrDefFocus = "yes"
                             StrDefEvent = "yes"
                         Else
-                            StrErrTyp = "ok"
+                            StrBtnType = "ok"
                             StrDefFocus = "ok"
                             StrDefEvent = "ok"
                         End If
@@ -307,7 +307,7 @@ Partial Public Class UL_MiscTrans_Add_CPVST
             If Action = "E" And (FnGetTagValue(StrRtnErrMsg, "MSGVALUE") = "") Then
                 FnRetriveFromDs()
             Else
-                StrMsgBox = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrErrTyp & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & HttpUtility.JavaScriptStringEncode(StrPH) & "');"
+                StrMsgBox = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & HttpUtility.JavaScriptStringEncode(StrPH) & "');"
 
                 Dim strTB As String
                 ' After a toolbar action that returns a Process message, the client hook gets the

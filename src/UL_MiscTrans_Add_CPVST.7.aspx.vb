@@ -251,21 +251,21 @@ Partial Public Class UL_MiscTrans_Add_CPVST
     ''''<remarks></remarks>
     Private Function FnAsgnCaptn(ByRef xmlDoc As Xml.XmlDocument, ByVal strCaptn As String, ByVal StrName As String, ByVal ResValue As String) As String
         Dim blnChk As Boolean
-        Dim strBuilder As String
-        Dim NodeList As Xml.XmlNode
+        Dim strXPath As String
+        Dim xmlCtlNode As Xml.XmlNode
         Dim ua As String
         Try
             blnChk = False
             'Code added on 21-Apr-2011 to fix the issue in labels are not assigned with controls.
             If ResValue <> Nothing Then
-                strBuilder = "DETAIL/Table[PageCtlName='" & StrName & "']/PageCtlName"
-                NodeList = xmlDoc.SelectSingleNode(strBuilder)
-                If Not IsNothing(NodeList) Then
+                strXPath = "DETAIL/Table[PageCtlName='" & StrName & "']/PageCtlName"
+                xmlCtlNode = xmlDoc.SelectSingleNode(strXPath)
+                If Not IsNothing(xmlCtlNode) Then
                     ' Only the first PageCtlCaption under the matching Table node is overwritten.
                     ' xmlDoc itself is changed, so the caller sees the new caption.
-                    Dim Lstans As Xml.XmlNodeList = NodeList.ParentNode.SelectNodes("PageCtlCaption")
-                    If Lstans.Count > 0 Then
-                        Lstans.Item(0).InnerText = ResValue
+                    Dim xmlCaptionList As Xml.XmlNodeList = xmlCtlNode.ParentNode.SelectNodes("PageCtlCaption")
+                    If xmlCaptionList.Count > 0 Then
+                        xmlCaptionList.Item(0).InnerText = ResValue
                         blnChk = True
                     End If
                 End If

@@ -123,8 +123,8 @@ Partial Public Class UL_MiscTrans_BRV_AddRO
             Session("BtnTriggered") = "btnGetIt"
             If Collection("HasValues") = -1 Then
                 'Save the current screen values in query string
-                Dim StrBkPagareValues As String
-                StrBkPagareValues = HdnPageQryStrVal.Value
+                Dim StrBkPageQryStrVal As String
+                StrBkPageQryStrVal = HdnPageQryStrVal.Value
                 HdnPageQryStrVal.Value = Collection("MnuId") + "|"
                 HdnPageQryStrVal.Value += Collection("ScreenId") + "|"
                 HdnPageQryStrVal.Value += Collection("MenuPath") + "|"
@@ -150,7 +150,7 @@ Partial Public Class UL_MiscTrans_BRV_AddRO
                     Response.Redirect(Collection("PageType"), False)
                 End If
 
-                HdnPageQryStrVal.Value = StrBkPagareValues
+                HdnPageQryStrVal.Value = StrBkPageQryStrVal
             End If
         Catch
             Throw
@@ -253,9 +253,9 @@ Partial Public Class UL_MiscTrans_BRV_AddRO
         ' AfterTbAction=true ::::: dont call tb_build if action comes from showmsgbox in a process from tb_click()
         'AfterTbAction=false ::::: call tb_build  if action comes from showmsgbox after tb_build event (TB action)
         Try
+            Dim StrDefEvent As String
             Dim StrBtnType As String
             Dim StrDefFocus As String
-            Dim StrDefEvent As String
             Dim xdoc As New XmlDocument
             Dim xElement As Xml.XmlNode
             Dim StrMsgFC As String
@@ -266,40 +266,40 @@ Partial Public Class UL_MiscTrans_BRV_AddRO
 
             'If msgboxsettings file exist in xml then Call fnMsgBoxSettings  
             If xElement.SelectNodes("MSGBOXSET").Count > 0 Then
-                FnMsgBoxSettings(xdoc, StrDefFocus, StrDefEvent, StrBtnType)
+                FnMsgBoxSettings(xdoc, StrBtnType, StrDefFocus, StrDefEvent)
             Else
                 'If msgboxsettins file does not present in xml then set default msgbox settings 
                 'This will be followed in sp_GetMsgDescription_Set Procedure
                 Select Case Action
                     Case "F", "V", "D", "N", "M", "R", "H", "G", "U", "PB", "Z", "AP", "P"
+                        StrBtnType = "ok"
                         StrDefFocus = "ok"
                         StrDefEvent = "ok"
-                        StrBtnType = "ok"
                     Case "C", "A", "E"
                         'If type of message is BRExceptions then showbox with yesno
                         Dim blnBRExp As Boolean
                         blnBRExp = fnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions"))
                         If blnBRExp = True Then
                             StrRtnErrMsg = fnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
-                            StrDefFocus = "yesno"
-                            StrDefEvent = "yes"
-                            StrBtnType = "no"
+                            StrBtnType = "yesno"
+                            StrDefFocus = "yes"
+                            StrDefEvent = "no"
                         Else
+                            StrBtnType = "ok"
                             StrDefFocus = "ok"
                             StrDefEvent = "ok"
-                            StrBtnType = "ok"
                         End If
                     Case "CN"
                         If blnHasChildPage = True Then
                             StrMsgFC = objTdll.FNReadResource("P039", strlang, "MSG")
 
-                            StrDefFocus = "yesno"
+                            StrBtnType = "yesno"
+                            StrDefFocus = "yes"
                             StrDefEvent = "yes"
-                            StrBtnType = "yes"
                         Else
+                            StrBtnType = "ok"
                             StrDefFocus = "ok"
                             StrDefEvent = "ok"
-                            StrBtnType = "ok"
                         End If
 
                 End Select
@@ -312,7 +312,7 @@ Partial Public Class UL_MiscTrans_BRV_AddRO
             Else
                 Dim StrMsg As String
 
-                StrMsg = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrDefFocus & "', 'Alert',true,'" & StrDefEvent & "','" & StrBtnType & "','" & HttpUtility.JavaScriptStringEncode(StrMsgFC) & "');"
+                StrMsg = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & HttpUtility.JavaScriptStringEncode(StrMsgFC) & "');"
 
                 If AfterTbAction = True And fnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) = True Then
                     Dim ScrType As String

@@ -171,12 +171,12 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
             Dim strModId As String
             Dim StrMenuCode As String
             Dim StrScrId As String
-            Dim StrPrntMan As String
+            Dim StrMnuPath As String
 
             ' HdnPageQryStrVal segments 1 to 4 carry MID, SCR, MPT and ACR for the redirect below.
             strModId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            StrPrntMan = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            StrMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
             StrMenuCode = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
             Dim StrRetVal As Object
@@ -201,9 +201,9 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
                 ' Passing False does not end the response, so no ThreadAbortException is raised
                 ' and the rest of this request still runs. CHILD=YES is added only when this page
                 ' is itself a child.
-                Response.Redirect(StrOpenPageName & "?ACR=" & StrMenuCode & "&MID=" & strModId & "&SCR=" & StrScrId & "&MPT=" & StrPrntMan & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                Response.Redirect(StrOpenPageName & "?ACR=" & StrMenuCode & "&MID=" & strModId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
             Else
-                Response.Redirect(StrOpenPageName & "?ACR=" & StrMenuCode & "&MID=" & strModId & "&SCR=" & StrScrId & "&MPT=" & StrPrntMan & "&SCRTYP=" & StrScrType, False)
+                Response.Redirect(StrOpenPageName & "?ACR=" & StrMenuCode & "&MID=" & strModId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
             End If
 
         Catch

@@ -223,7 +223,7 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
     Private Function FnShowMsgPage(ByVal Action As String, Optional ByVal AfterTbAction As Boolean = False)
         Try
             Dim Xnod As System.Xml.XmlNode
-            Dim StrYes, StrNo, StrCancel As String
+            Dim StrDefFocus, StrDefEvent, StrCancel As String
             Dim StrMsg, StrBtnType As String
             Dim Xdoc As New System.Xml.XmlDocument
             Dim TbAction As String
@@ -231,7 +231,7 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
             Xnod = Xdoc.SelectSingleNode("ERRMSG")
             ' Settings sent in the message XML override the defaults chosen from the action code.
             If Xnod.SelectNodes("MSGBOXSET").Count > 0 Then
-                FnMsgBoxSettings(Xdoc, StrBtnType, StrYes, StrNo)
+                FnMsgBoxSettings(Xdoc, StrBtnType, StrDefFocus, StrDefEvent)
             Else
                 Select Case Action
                     Case "F", "V", "D", _
@@ -244,8 +244,8 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
                          "P"
 
                         StrBtnType = "ok"
-                        StrYes = "ok"
-                        StrNo = "ok"
+                        StrDefFocus = "ok"
+                        StrDefEvent = "ok"
 
                     Case "C", "A", "E"
 
@@ -254,13 +254,13 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
                         If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
                             StrBtnType = "yesno"
-                            StrYes = "yes"
-                            StrNo = "no"
+                            StrDefFocus = "yes"
+                            StrDefEvent = "no"
 
                         Else
                             StrBtnType = "ok"
-                            StrYes = "ok"
-                            StrNo = "ok"
+                            StrDefFocus = "ok"
+                            StrDefEvent = "ok"
 
                         End If
 
@@ -270,13 +270,13 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
                         If blnHasChildPage Then
                             StrCancel = objTdll.FNReadResource("P039", strlang, "MSG")
                             StrBtnType = "yesno"
-                            StrYes = "yes"
-                            StrNo = "yes"
+                            StrDefFocus = "yes"
+                            StrDefEvent = "yes"
 
                         Else
                             StrBtnType = "ok"
-                            StrYes = "ok"
-                            StrNo = "ok"
+                            StrDefFocus = "ok"
+                            StrDefEvent = "ok"
 
                         End If
                 End Select
@@ -289,7 +289,7 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
             End If
 
             StrMsg = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & _
-                    StrBtnType & "', 'Alert',true,'" & StrYes & "','" & StrNo & "','" & HttpUtility.JavaScriptStringEncode(StrCancel) & "');"
+                    StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & HttpUtility.JavaScriptStringEncode(StrCancel) & "');"
             If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                 ' The screen type comes from ViewState first, then "Y" if there is a child page,
                 ' otherwise "N".

@@ -270,12 +270,12 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
     Private Function FnAssgnSessValFrmOM()
         Try
             If FnRtnColValue("evOMSessionValue") <> "" Then ' Getting the Session Values from OM.
-                Dim strNewNObjArray() As String = FnSplit(FnRtnColValue("evOMSessionValue"), ",")
+                Dim strSessPairs() As String = FnSplit(FnRtnColValue("evOMSessionValue"), ",")
                 Dim iCntr As Integer
-                For iCntr = 0 To strNewNObjArray.Length - 1
-                    If strNewNObjArray(iCntr) <> "" Then
+                For iCntr = 0 To strSessPairs.Length - 1
+                    If strSessPairs(iCntr) <> "" Then
                         Dim strSessions(2) As String
-                        strSessions = FnSplit(strNewNObjArray(iCntr), "|")
+                        strSessions = FnSplit(strSessPairs(iCntr), "|")
                         If strSessions.Length > 1 AndAlso strSessions(0) <> "" Then
                             Session(strSessions(0)) = strSessions(1)
                         End If

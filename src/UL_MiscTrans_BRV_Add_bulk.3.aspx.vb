@@ -336,15 +336,15 @@ Partial Public Class UL_MiscTrans_BRV_Add_bulk
             Dim xmlNode As System.Xml.XmlNode
             Dim iMax As Integer
             Dim iRow As Integer
-            Dim StrNI As String
+            Dim StrXPath As String
 
             StrPgPrefix = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             iMax = DView.Count - 1
 
             For iRow = 0 To iMax
 
-                StrNI = "DETAIL/Table[PageCtlName='" & Mid(DView(iRow)("Name"), StrPgPrefix.Length + 2) & "']/PageCtlName"
-                xmlNode = xmlDoc.SelectSingleNode(StrNI)
+                StrXPath = "DETAIL/Table[PageCtlName='" & Mid(DView(iRow)("Name"), StrPgPrefix.Length + 2) & "']/PageCtlName"
+                xmlNode = xmlDoc.SelectSingleNode(StrXPath)
                 If IsNothing(xmlNode) = False Then
                     xnlCollection = xmlNode.ParentNode.SelectNodes("PageCtlCaption")
                     If xnlCollection.Count > 0 Then

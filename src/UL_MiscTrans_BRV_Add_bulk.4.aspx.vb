@@ -143,41 +143,41 @@ NoFileCntnAdd:
     End Function
     Private Function FnMsgBoxSettings(ByVal XDoc As System.Xml.XmlDocument, ByRef StrBtnType As String, ByRef StrDefFocus As String, ByRef StrDefEvent As String)
         Try
-            Dim StrXMlErrMsg As System.Xml.XmlNode = XDoc.SelectSingleNode("ERRMSG")
-            Dim StrXMlErrMsgSet As System.Xml.XmlElement = StrXMlErrMsg("MSGBOXSET")
-            StrBtnType = StrXMlErrMsgSet("BTNTYPE").InnerText
-            StrDefFocus = StrXMlErrMsgSet("DEFFOCUS").InnerText
-            StrDefEvent = StrXMlErrMsgSet("DEFEVENT").InnerText
-            StrXMlErrMsgSet = Nothing
+            Dim xmlErrMsg As System.Xml.XmlNode = XDoc.SelectSingleNode("ERRMSG")
+            Dim xmlMsgBoxSet As System.Xml.XmlElement = xmlErrMsg("MSGBOXSET")
+            StrBtnType = xmlMsgBoxSet("BTNTYPE").InnerText
+            StrDefFocus = xmlMsgBoxSet("DEFFOCUS").InnerText
+            StrDefEvent = xmlMsgBoxSet("DEFEVENT").InnerText
+            xmlMsgBoxSet = Nothing
         Catch
             Throw
         End Try
     End Function
     Private Function FnShowMsgPage(ByVal Action As String, Optional ByVal AfterTbAction As Boolean = False)
         Try
-            Dim StrScript As String, BtnType As String, DefFoc As String, DefAction As String, CntnScrType As String
+            Dim StrScript As String, StrDefEvent As String, StrDefFocus As String, StrBtnType As String, CntnScrType As String
             Dim Xdoc As New System.Xml.XmlDocument
             Xdoc.LoadXml(StrRtnErrMsg)
             Dim ErrMsg As System.Xml.XmlNode = Xdoc.SelectSingleNode("ERRMSG")
             If ErrMsg.SelectNodes("MSGBOXSET").Count > 0 Then
-                FnMsgBoxSettings(Xdoc, DefAction, DefFoc, BtnType)
+                FnMsgBoxSettings(Xdoc, StrBtnType, StrDefFocus, StrDefEvent)
             Else
                 Select Case Action
                     Case "F", "V", "D", "N", "M", "R", "H", "G", "U", "PB", "Z", "AP", "P"
-                        DefAction = "ok" : DefFoc = "ok" : BtnType = "ok"
+                        StrBtnType = "ok" : StrDefFocus = "ok" : StrDefEvent = "ok"
                     Case "C", "A", "E" 'FOR COMMIT, AUTHORISE & DELETE
                         If FnIsMsgTypeExist(StrRtnErrMsg, UCase("BRExceptions")) Then
                             StrRtnErrMsg = FnSetTagValue(StrRtnErrMsg, "MSGVALUE", objTdll.FNReadResource("P038", strlang, "MSG"))
-                            DefAction = "yesno" : DefFoc = "yes" : BtnType = "no"
+                            StrBtnType = "yesno" : StrDefFocus = "yes" : StrDefEvent = "no"
                         Else
-                            DefAction = "ok" : DefFoc = "ok" : BtnType = "ok"
+                            StrBtnType = "ok" : StrDefFocus = "ok" : StrDefEvent = "ok"
                         End If
                     Case "CN" '' for close and new
                         If blnHasChildPage Then
                             CntnScrType = objTdll.FNReadResource("P039", strlang, "MSG")
-                            DefAction = "yesno" : DefFoc = "yes" : BtnType = "yes"
+                            StrBtnType = "yesno" : StrDefFocus = "yes" : StrDefEvent = "yes"
                         Else
-                            DefAction = "ok" : DefFoc = "ok" : BtnType = "ok"
+                            StrBtnType = "ok" : StrDefFocus = "ok" : StrDefEvent = "ok"
                         End If
                 End Select
             End If
@@ -186,7 +186,7 @@ NoFileCntnAdd:
                 FnRetriveFromDs()
                 Exit Function
             End If
-            StrScript = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & DefAction & "', 'Alert',true,'" & DefFoc & "','" & BtnType & "','" & HttpUtility.JavaScriptStringEncode(CntnScrType) & "');"
+            StrScript = "<SCRIPT language='javascript'>FnDispMsg('" & HttpUtility.JavaScriptStringEncode(StrRtnErrMsg) & "','','','" & StrBtnType & "', 'Alert',true,'" & StrDefFocus & "','" & StrDefEvent & "','" & HttpUtility.JavaScriptStringEncode(CntnScrType) & "');"
             Dim TBScrType As String '' purpose -To Retriving changed Screen Type Then it setvalue in screen Type hidden field
             If AfterTbAction And FnIsMsgTypeExist(StrRtnErrMsg, UCase("Process")) Then
                 If Not (Me.ViewState("ScrType")) = Nothing Then
@@ -238,10 +238,10 @@ NoFileCntnAdd:
         Try
             Dim Xdoc As New System.Xml.XmlDocument
             Xdoc.LoadXml(Str)
-            Dim XDStr As System.Xml.XmlNodeList
-            XDStr = Xdoc.GetElementsByTagName(TagName)
-            If XDStr.Count > 0 Then
-                Return (XDStr.Item(0).InnerXml)
+            Dim XNodList As System.Xml.XmlNodeList
+            XNodList = Xdoc.GetElementsByTagName(TagName)
+            If XNodList.Count > 0 Then
+                Return (XNodList.Item(0).InnerXml)
             Else
                 Return ""
             End If
