@@ -37,8 +37,7 @@ Partial Public Class UL_LedgerEnquiry_Add
             Dim StrScrID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
             Dim strMPT As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
             Dim StrAccRouteKey As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
-            Dim strTBargs As String = Action
-            Select Case strTBargs
+            Select Case Action
                 Case "F" 'For Draft Option
                     If blnFrmShowMsg = False Then
                         ' Only the date part of Now is logged, in the application-wide date

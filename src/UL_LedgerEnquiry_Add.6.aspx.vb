@@ -435,13 +435,9 @@ Partial Public Class UL_LedgerEnquiry_Add : Inherits System.Web.UI.Page
         End Try
     End Function
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
-        Dim StrUnQId As String
-        Dim StrGetUnAuthorizedId(2) As String
         Try
 
-            StrUnQId = Session("UNQID")
-            StrGetUnAuthorizedId = objUIFunctions.FnGetUnAuthorizedId(StrUnQId, ScrId, KeyFields)
-            Return StrGetUnAuthorizedId
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
 
         Catch
             Throw

@@ -347,11 +347,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
 #Region "UnAuth Id"
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim StrArr(2) As String
-            Dim StrUnqId As String
-            StrUnqId = Session("UNQID")
-            StrArr = objUIFunctions.FnGetUnAuthorizedId(StrUnqId, ScrId, KeyFields)
-            FnGetUnAuthorizedId = StrArr
+            FnGetUnAuthorizedId = objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try

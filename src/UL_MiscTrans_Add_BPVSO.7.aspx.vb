@@ -337,10 +337,7 @@ Partial Public Class UL_MiscTrans_Add_BPVSO
     Private Function FnSplit(ByVal Value As String, ByVal Splitter As String) As String()
         Try
 
-            Dim ConSplit() As String
-
-            ConSplit = Split(Value, Splitter)
-            Return ConSplit
+            Return Split(Value, Splitter)
         Catch
             Throw
         End Try

@@ -338,10 +338,7 @@ Partial Public Class UL_MiscTrans_Add_CPV
 
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim StrUnAuthId(2) As String
-            Dim uId As String = Session("UNQID")
-            StrUnAuthId = objUIFunctions.FnGetUnAuthorizedId(uId, ScrId, KeyFields)
-            Return (StrUnAuthId)
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try

@@ -370,9 +370,7 @@ Partial Public Class UL_MiscTrans_Add_CPVSO
 
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim arr(2) As String
-            arr = objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
-            Return arr
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try

@@ -251,9 +251,7 @@ Partial Public Class UL_MiscTrans_Add_CPVSO
     End Function
     Private Function FnSplit(ByVal Value As String, ByVal Splitter As String) As String()
         Try
-            Dim StrArr() As String
-            StrArr = Split(Value, Splitter)
-            Return StrArr
+            Return Split(Value, Splitter)
         Catch
             Throw
         End Try

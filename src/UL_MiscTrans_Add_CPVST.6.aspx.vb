@@ -410,11 +410,7 @@ Partial Public Class UL_MiscTrans_Add_CPVST
     ''' </summary>
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim arrstr(2) As String
-            Dim UNQID As String
-            UNQID = Session.Item("UNQID")
-            arrstr = objUIFunctions.FnGetUnAuthorizedId(UNQID, ScrId, KeyFields)
-            Return arrstr
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try

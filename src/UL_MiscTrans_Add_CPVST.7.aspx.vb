@@ -315,10 +315,8 @@ Partial Public Class UL_MiscTrans_Add_CPVST
 
     Private Function FnSplit(ByVal Value As String, ByVal Splitter As String) As String()
         Try
-            Dim arrStr() As String
             ' Split returns one empty element for an empty Value, never an empty array.
-            arrStr = Split(Value, Splitter)
-            Return arrStr
+            Return Split(Value, Splitter)
         Catch
             Throw
         End Try

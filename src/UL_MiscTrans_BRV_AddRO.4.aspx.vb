@@ -404,10 +404,7 @@ Partial Public Class UL_MiscTrans_BRV_AddRO
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
             'ByVal Value As String 
-            Dim strval() As String = New String(2) {}
-            Dim unqId As String = Session("UNQID")
-            strval = objUIFunctions.FnGetUnAuthorizedId(unqId, ScrId, KeyFields)
-            Return strval
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try

@@ -385,13 +385,9 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
 #Region "History/Unauthorised"
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim strUnAuthVals(2) As String
-            Dim StrSessionId As String
             ' The session's UNQID is passed along with the screen and key fields, and the result
             ' is returned unchanged.
-            StrSessionId = Session("UNQID")
-            strUnAuthVals = objUIFunctions.FnGetUnAuthorizedId(StrSessionId, ScrId, KeyFields)
-            Return strUnAuthVals
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try

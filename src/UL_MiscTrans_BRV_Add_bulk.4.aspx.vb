@@ -260,10 +260,7 @@ NoFileCntnAdd:
     End Function
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim StrRtn(2) As String
-            Dim ExcludeKey As String = Session("UNQID")
-            StrRtn = objUIFunctions.FnGetUnAuthorizedId(ExcludeKey, ScrId, KeyFields)
-            Return StrRtn
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try

@@ -272,8 +272,7 @@ Partial Public Class UL_MiscTrans_BRV_Add_bulk
 
     Private Function FnSplit(ByVal Value As String, ByVal Splitter As String) As String()
         Try
-            Dim PairArr() As String = Split(Value, Splitter)
-            Return PairArr
+            Return Split(Value, Splitter)
         Catch
             Throw
         End Try
