@@ -27,13 +27,13 @@ Partial Public Class UL_MiscTrans_BRV_AddSO
     ''' Each new page instance builds its own set of helper objects below, and Web Forms makes a new
     ''' page instance for every request, so none of these fields keep a value across postbacks.
     ''' </summary>
-    Private objUIFunctions As clsUIFunctions = New clsUIFunctions    '' SEC-UNIFY-NONAF-042014-09
+    Private objUIFunctions As clsUIFunctions = New clsUIFunctions
     ''' <summary>
     ''' This must stay below objUIFunctions: field initializers run in declaration order, and moving
     ''' this line above it would call FnGetDelimiter on Nothing and throw while the page is being
     ''' built.
     ''' </summary>
-    Dim StrSeperator As String = objUIFunctions.FnGetDelimiter("GetIt") '' SEC-UNIFY-NONAF-042014-09
+    Dim StrSeperator As String = objUIFunctions.FnGetDelimiter("GetIt")
 
     Private strlang As String
     ''' <summary>
