@@ -22,7 +22,7 @@ Partial Public Class UL_GLEnquiryFT_Add
         Try
 
             'Preset any button actions
-            Dim strCurrPgNo, strLnkScr, strPrevAcn, strLnkPgMd As String
+            Dim strMnuId, strScrId, strMnuPath, strAcr As String
 
             If Not blnFrmShowMsg And Right(Me.FnRtnColValue("evOprtnTag"), 1) = Action Then
             End If
@@ -32,13 +32,13 @@ Partial Public Class UL_GLEnquiryFT_Add
             Me.ViewState("PreTBAction") = Right(Me.FnRtnColValue("evOprtnTag"), 1)
 
             'Get the toolbar actions
-            strCurrPgNo = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            ' Items 2 to 4 of the hidden query-string value are the linked screen, the previous
-            ' action and the link page mode. They go into the redirect as SCR, MPT and ACR. Item
-            ' 1, the current page number, goes in as MID.
-            strLnkScr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            strPrevAcn = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            strLnkPgMd = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            strMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            ' Items 2 to 4 of the hidden query-string value are the screen id, the menu path and
+            ' the access rights. They go into the redirect as SCR, MPT and ACR. Item 1, the menu
+            ' id, goes in as MID.
+            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            strAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
             ' A code matching no case writes no audit row and changes no tag. Only the ViewState
             ' save above and the storage calls at the end run for it.
@@ -57,7 +57,7 @@ Partial Public Class UL_GLEnquiryFT_Add
                         ' The session key is the linked screen name followed by "CALLED". For a
                         ' linked screen "ABC" the key is "ABCCALLED" with value "F". Session.Add
                         ' replaces any earlier value under the same key.
-                        Session.Add(strLnkScr & "CALLED", "F")
+                        Session.Add(strScrId & "CALLED", "F")
                         Me.FnChangeColValues("evOprtnTag", Action)
                         ' Saves the new tag and field values before redirecting, so the state is
                         ' written before the request moves on.
@@ -68,11 +68,11 @@ Partial Public Class UL_GLEnquiryFT_Add
                             ' Execution leaves the Select and runs the storage calls at the end of
                             ' the method a second time. Child pages get the extra "&CHILD=YES"
                             ' parameter.
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         'List of Function keys
@@ -103,16 +103,16 @@ Partial Public Class UL_GLEnquiryFT_Add
                     End If
                     'To hide Called by Coded For Mc copy Ends Here For Mc copy
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strLnkScr & "CALLED", "D")
+                        Session.Add(strScrId & "CALLED", "D")
                         Me.FnChangeColValues("evOprtnTag", Action)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         'List of Function keys
@@ -130,16 +130,16 @@ Partial Public Class UL_GLEnquiryFT_Add
                     End If
                     'To hide Called by Coded For Mc copy Ends Here For Mc copy
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strLnkScr & "CALLED", "N")
+                        Session.Add(strScrId & "CALLED", "N")
                         Me.FnChangeColValues("evOprtnTag", Action)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         'List of Function keys
@@ -157,16 +157,16 @@ Partial Public Class UL_GLEnquiryFT_Add
                     End If
                     'To hide Called by Coded For Mc copy Ends Here For Mc copy
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strLnkScr & "CALLED", "M")
+                        Session.Add(strScrId & "CALLED", "M")
                         Me.FnChangeColValues("evOprtnTag", Action)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         'List of Function keys
@@ -190,7 +190,7 @@ Partial Public Class UL_GLEnquiryFT_Add
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
                         ' In view mode the "CALLED" key is set for cancel on both child and
                         ' non-child pages. Only non-child pages redirect here.
-                        Session.Add(strLnkScr & "CALLED", "Z")
+                        Session.Add(strScrId & "CALLED", "Z")
                         Me.FnChangeColValues("evOprtnTag", Action)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
@@ -198,7 +198,7 @@ Partial Public Class UL_GLEnquiryFT_Add
                             ' Exit Function is needed here because, unlike the other redirect
                             ' branches, the code below would otherwise go on to cancel on this
                             ' page.
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                             ' Leaving here skips the storage calls at the end of the method. They
                             ' already ran just above.
                             Exit Function
@@ -227,16 +227,16 @@ Partial Public Class UL_GLEnquiryFT_Add
                     End If
                     'To hide Called by Coded For Mc copy Ends Here For Mc copy
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strLnkScr & "CALLED", "C")
+                        Session.Add(strScrId & "CALLED", "C")
                         Me.FnChangeColValues("evOprtnTag", Action)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         'List of Function keys
@@ -255,16 +255,16 @@ Partial Public Class UL_GLEnquiryFT_Add
                     End If
                     'To hide Called by Coded For Mc copy Ends Here For Mc copy
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strLnkScr & "CALLED", "A")
+                        Session.Add(strScrId & "CALLED", "A")
                         Me.FnChangeColValues("evOprtnTag", Action)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         'List of Function keys
@@ -282,16 +282,16 @@ Partial Public Class UL_GLEnquiryFT_Add
                     End If
                     'To hide Called by Coded For Mc copy Ends Here For Mc copy
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strLnkScr & "CALLED", "R")
+                        Session.Add(strScrId & "CALLED", "R")
                         Me.FnChangeColValues("evOprtnTag", Action)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         'List of Function keys
@@ -309,16 +309,16 @@ Partial Public Class UL_GLEnquiryFT_Add
                     End If
                     'To hide Called by Coded For Mc copy Ends Here For Mc copy
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strLnkScr & "CALLED", "L")
+                        Session.Add(strScrId & "CALLED", "L")
                         Me.FnChangeColValues("evOprtnTag", Action)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         ' Clear outside view mode does not change the operation tag. The previous
@@ -346,16 +346,16 @@ Partial Public Class UL_GLEnquiryFT_Add
                     End If
                     'To hide Called by Coded For Mc copy Ends Here For Mc copy
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strLnkScr & "CALLED", "H")
+                        Session.Add(strScrId & "CALLED", "H")
                         Me.FnChangeColValues("evOprtnTag", Action)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         'List of Function keys
@@ -373,16 +373,16 @@ Partial Public Class UL_GLEnquiryFT_Add
                     End If
                     'To hide Called by Coded For Mc copy Ends Here For Mc copy
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strLnkScr & "CALLED", "G")
+                        Session.Add(strScrId & "CALLED", "G")
                         Me.FnChangeColValues("evOprtnTag", Action)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         'List of Function keys
@@ -400,16 +400,16 @@ Partial Public Class UL_GLEnquiryFT_Add
                     End If
                     'To hide Called by Coded For Mc copy Ends Here For Mc copy
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strLnkScr & "CALLED", "U")
+                        Session.Add(strScrId & "CALLED", "U")
                         Me.FnChangeColValues("evOprtnTag", Action)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         'List of Function keys
@@ -427,16 +427,16 @@ Partial Public Class UL_GLEnquiryFT_Add
                     End If
                     'To hide Called by Coded For Mc copy Ends Here For Mc copy
                     If Me.FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strLnkScr & "CALLED", "E")
+                        Session.Add(strScrId & "CALLED", "E")
                         Me.FnChangeColValues("evOprtnTag", Action)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strLnkPgMd & "&MID=" & strCurrPgNo & _
-                                        "&SCR=" & strLnkScr & "&MPT=" & strPrevAcn, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & _
+                                        "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         'List of Function keys

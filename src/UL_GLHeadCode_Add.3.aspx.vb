@@ -369,7 +369,7 @@ Partial Public Class UL_GLHeadCode_Add
 #Region "Code for GHUpdate on error messages"
     Private Sub btnHdnErrMsg_ServerClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHdnErrMsg.ServerClick
         Dim disablectrl As Boolean
-        Dim MapPath As String
+        Dim StrScrId As String
         Dim ScrOpenFlg As String
         Dim arrSplitVar() As String
         Try
@@ -392,9 +392,9 @@ Partial Public Class UL_GLHeadCode_Add
                         Session("BtnTriggered") = "BtnUp"
                     End If
                     ViewState("IsFromPostBack") = "False"
-                    MapPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-                    Session(MapPath + "EntColl") = Nothing
-                    Session(MapPath + "Dsflds") = Nothing
+                    StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                    Session(StrScrId + "EntColl") = Nothing
+                    Session(StrScrId + "Dsflds") = Nothing
                     Exit Sub
                 ElseIf Not IsNothing(ViewState("IsFromEvent")) Then
                     ' "True#CHKMultiCyId" splits into "True" and "CHKMultiCyId". The flag becomes

@@ -23,17 +23,17 @@ Partial Public Class UL_GLHeadCode_Add
         Try
             Dim StrMenuId As String
             Dim StrScrId As String
-            Dim StrScrType As String
-            Dim StrPath As String
+            Dim StrMnuPath As String
+            Dim StrAcr As String
 
-            'Retrive Menu Id, Screen Id, Screen Type And PagePath
+            'Retrive Menu Id, Screen Id, Menu Path And Access Rights
             StrMenuId = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1)
             StrScrId = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2)
-            StrScrType = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 3)
-            StrPath = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4)
+            StrMnuPath = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 3)
+            StrAcr = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4)
 
             ' The hidden value is split by FnRetPageHdnVal as 1 = menu id, 2 = screen id, 3 =
-            ' screen type, 4 = path. The local StrScrType goes into MPT, and the field
+            ' menu path, 4 = access rights. The local StrMnuPath goes into MPT, and the field
             ' Me.StrScrType goes into SCRTYP.
             If Me.ToolTxt.Value.Trim = "G" Then
                 If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
@@ -52,9 +52,9 @@ Partial Public Class UL_GLHeadCode_Add
                     If IsChildPage = True Then
                         ' Redirect with False does not end the request, so the rest of this method
                         ' and the page lifecycle still run.
-                        Response.Redirect(StrAddPageName & "?ACR=" + StrPath + "&MID=" + StrMenuId + "&SCR=" + StrScrId + "&MPT=" + StrScrType + "&SCRTYP=" + Me.StrScrType + "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" + StrAcr + "&MID=" + StrMenuId + "&SCR=" + StrScrId + "&MPT=" + StrMnuPath + "&SCRTYP=" + Me.StrScrType + "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" + StrPath + "&MID=" + StrMenuId + "&SCR=" + StrScrId + "&MPT=" + StrScrType + "&SCRTYP=" + Me.StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" + StrAcr + "&MID=" + StrMenuId + "&SCR=" + StrScrId + "&MPT=" + StrMnuPath + "&SCRTYP=" + Me.StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "G")
@@ -73,9 +73,9 @@ Partial Public Class UL_GLHeadCode_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName & "?ACR=" + StrPath + "&MID=" + StrMenuId + "&SCR=" + StrScrId + "&MPT=" + StrScrType + "&SCRTYP=" + Me.StrScrType + "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" + StrAcr + "&MID=" + StrMenuId + "&SCR=" + StrScrId + "&MPT=" + StrMnuPath + "&SCRTYP=" + Me.StrScrType + "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" + StrPath + "&MID=" + StrMenuId + "&SCR=" + StrScrId + "&MPT=" + StrScrType + "&SCRTYP=" + Me.StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" + StrAcr + "&MID=" + StrMenuId + "&SCR=" + StrScrId + "&MPT=" + StrMnuPath + "&SCRTYP=" + Me.StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "H")
@@ -94,9 +94,9 @@ Partial Public Class UL_GLHeadCode_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName & "?ACR=" + StrPath + "&MID=" + StrMenuId + "&SCR=" + StrScrId + "&MPT=" + StrScrType + "&SCRTYP=" + Me.StrScrType + "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" + StrAcr + "&MID=" + StrMenuId + "&SCR=" + StrScrId + "&MPT=" + StrMnuPath + "&SCRTYP=" + Me.StrScrType + "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" + StrPath + "&MID=" + StrMenuId + "&SCR=" + StrScrId + "&MPT=" + StrScrType + "&SCRTYP=" + Me.StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" + StrAcr + "&MID=" + StrMenuId + "&SCR=" + StrScrId + "&MPT=" + StrMnuPath + "&SCRTYP=" + Me.StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U")

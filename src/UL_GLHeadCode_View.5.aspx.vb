@@ -31,10 +31,10 @@ Partial Public Class UL_GLHeadCode_View
             ' Execute restore it afterwards, so the screen stays in its earlier mode.
             Me.ViewState("PreTBAction") = Right(FnRtnColValue("evOprtnTag"), 1)
 
-            ' The hidden query-string value is read by position: 1 is the document number, 2 the
+            ' The hidden query-string value is read by position: 1 is the menu id, 2 the
             ' screen number, 3 the MPT value and 4 the menu acronym. These map to MID, SCR, MPT
             ' and ACR in every redirect below.
-            Dim strDocNo = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Dim strMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Dim strScrNo = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
             Dim strMPTVal = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
             Dim strMnuAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
@@ -63,9 +63,9 @@ Partial Public Class UL_GLHeadCode_View
                         If IsChildPage Then
                             ' Passing False to Redirect does not end the response. Execution
                             ' continues past the Select, so the storage calls at the end also run.
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         ' Only Draft and Confirm pass True as the third argument when changing the
@@ -93,9 +93,9 @@ Partial Public Class UL_GLHeadCode_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -114,9 +114,9 @@ Partial Public Class UL_GLHeadCode_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -133,9 +133,9 @@ Partial Public Class UL_GLHeadCode_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -157,7 +157,7 @@ Partial Public Class UL_GLHeadCode_View
                         ' Only a non-child page is redirected for Cancel. A child page never
                         ' leaves this screen and falls through to the child handling below.
                         If Not IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
                             ' Leaving here skips the storage calls at the end of the function,
                             ' which were already made just above.
                             Exit Function
@@ -187,9 +187,9 @@ Partial Public Class UL_GLHeadCode_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, True)
@@ -206,9 +206,9 @@ Partial Public Class UL_GLHeadCode_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -225,9 +225,9 @@ Partial Public Class UL_GLHeadCode_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -244,9 +244,9 @@ Partial Public Class UL_GLHeadCode_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         ' Unlike the other in-place branches, Clear does not change the operation
@@ -275,9 +275,9 @@ Partial Public Class UL_GLHeadCode_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -295,9 +295,9 @@ Partial Public Class UL_GLHeadCode_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -314,9 +314,9 @@ Partial Public Class UL_GLHeadCode_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -333,9 +333,9 @@ Partial Public Class UL_GLHeadCode_View
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strDocNo & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strMnuAcr & "&MID=" & strMnuId & "&SCR=" & strScrNo & "&MPT=" & strMPTVal & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)

@@ -30,7 +30,7 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
     ''' </summary>
     Private Function FnToolbarActions(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False) As Object
 
-        Dim strmodid, strscr, strmenupath, evAction, strHiddenActionVal As String
+        Dim strmodid, strscr, strmenupath, evAction, strAcr As String
 
         Try
             'CHECK IF ACTION IS RETRIEVED FROM GETHISTORY GETDRAFT
@@ -50,7 +50,7 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
             strmodid = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             strscr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
             strmenupath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            strHiddenActionVal = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            strAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
             evAction = Action
 
@@ -78,9 +78,9 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                             ' Child pages add CHILD=YES. Redirect with False does not end the
                             ' request, so this method keeps going and the storage after the Select
                             ' runs again.
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -108,9 +108,9 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                         AsgnDsfldsintoSession()
 
                         If (IsChildPage) Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -128,9 +128,9 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If (IsChildPage) Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -150,9 +150,9 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If (IsChildPage) Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -174,7 +174,7 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If (Not IsChildPage) Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
                             ' Leaving here skips the storage at the end, which already ran just
                             ' above.
                             Exit Function
@@ -208,9 +208,9 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If (IsChildPage) Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -233,9 +233,9 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If (IsChildPage) Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -255,9 +255,9 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If (IsChildPage) Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -278,9 +278,9 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If (IsChildPage) Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -312,9 +312,9 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                         AsgnDsfldsintoSession()
 
                         If (IsChildPage) Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -334,9 +334,9 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If (IsChildPage) Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -357,9 +357,9 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If (IsChildPage) Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -380,9 +380,9 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If (IsChildPage) Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strHiddenActionVal & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strmodid & "&SCR=" & strscr & "&MPT=" & strmenupath & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else

@@ -21,14 +21,14 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
         ' Handles toolbar actions G, H and U the same way: audit, set evOprtnTag, fetch, then
         ' store. Any other ToolTxt value does nothing.
         Try
-            Dim ScrId As String
-            Dim forScreen As String
-            Dim forPath As String
-            Dim Actionstr As String
-            ScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value(), 1)
-            forScreen = FnRetPageHdnVal(HdnPageQryStrVal.Value(), 2)
-            forPath = FnRetPageHdnVal(HdnPageQryStrVal.Value(), 3)
-            Actionstr = FnRetPageHdnVal(HdnPageQryStrVal.Value(), 4)
+            Dim StrMnuId As String
+            Dim StrScrId As String
+            Dim StrMnuPath As String
+            Dim StrAcr As String
+            StrMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value(), 1)
+            StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value(), 2)
+            StrMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value(), 3)
+            StrAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value(), 4)
             Select Case ToolTxt.Value.Trim()
                 ''Get Draft
                 Case "G"
@@ -39,16 +39,16 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                     ' page is opened instead of fetching here. The tag is changed before storage
                     ' so the stored collection carries the new mode.
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(forScreen & "CALLED", "G")
+                        Session.Add(StrScrId & "CALLED", "G")
                         FnChangeColValues("evOprtnTag", "G")
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
                             ' Redirect with False lets the rest of the method and page lifecycle
                             ' run after this call.
-                            Response.Redirect(StrAddPageName & "?ACR=" & Actionstr & "&MID=" & ScrId & "&SCR=" & forScreen & "&MPT=" & forPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & Actionstr & "&MID=" & ScrId & "&SCR=" & forScreen & "&MPT=" & forPath & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         ' The tag is set before the fetch and before the collection is stored.
@@ -62,14 +62,14 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                     If Not blnFrmShowMsg Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
                     'Audit ends here
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(forScreen & "CALLED", "H")
+                        Session.Add(StrScrId & "CALLED", "H")
                         FnChangeColValues("evOprtnTag", "H")
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & Actionstr & "&MID=" & ScrId & "&SCR=" & forScreen & "&MPT=" & forPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & Actionstr & "&MID=" & ScrId & "&SCR=" & forScreen & "&MPT=" & forPath & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", "H")
@@ -83,14 +83,14 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
                     'Audit ends here
 
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(forScreen & "CALLED", "U")
+                        Session.Add(StrScrId & "CALLED", "U")
                         FnChangeColValues("evOprtnTag", "U")
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & Actionstr & "&MID=" & ScrId & "&SCR=" & forScreen & "&MPT=" & forPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & Actionstr & "&MID=" & ScrId & "&SCR=" & forScreen & "&MPT=" & forPath & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", "U")

@@ -395,12 +395,12 @@ Partial Public Class UL_MiscTrans_Add_bulk
 
     Private Sub ProcMainPgOpenAction()
         Try
-            Dim SrcPgUrl As String
+            Dim StrAcr As String
             Dim StrMenuPath As String
             Dim strMnuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
             StrMenuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            SrcPgUrl = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            StrAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
             Dim chkcnt
             chkcnt = FnRetValues()
             If (chkcnt <> "-1") Then
@@ -417,9 +417,9 @@ Partial Public Class UL_MiscTrans_Add_bulk
                     ' Passing False to Redirect does not end the response with a
                     ' ThreadAbortException, and the rest of this request still runs. CHILD=YES is
                     ' added only for child pages.
-                    Response.Redirect(StrOpenPageName & "?ACR=" & SrcPgUrl & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & StrMenuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                    Response.Redirect(StrOpenPageName & "?ACR=" & StrAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & StrMenuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                 Else
-                    Response.Redirect(StrOpenPageName & "?ACR=" & SrcPgUrl & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & StrMenuPath & "&SCRTYP=" & StrScrType, False)
+                    Response.Redirect(StrOpenPageName & "?ACR=" & StrAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & StrMenuPath & "&SCRTYP=" & StrScrType, False)
                 End If
             End If
 

@@ -38,9 +38,9 @@ Partial Public Class UL_MiscTrans_BRV_Add
             ' Positions 1 to 4 of the hidden query-string value are carried into the redirect URLs
             ' as MID, SCR, MPT and ACR. Position 1 is also the id written to the audit trail, and
             ' SCR prefixes the session key that records which action caused a redirect.
-            Dim strIndexPageMnuIdPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            Dim strIndexPageSrcIdPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim strIndexPageMpgIdPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            Dim StrMnuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Dim StrScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim StrMnuPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
             Dim StrAcr As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
             Select Case Action
@@ -60,7 +60,7 @@ Partial Public Class UL_MiscTrans_BRV_Add
                         ' under SCR & "CALLED", and Session.Add replaces any earlier value. The
                         ' mode is then set, page state is saved, and the browser is sent to
                         ' StrAddPageName with the same query values.
-                        Session.Add(strIndexPageSrcIdPrefix & "CALLED", "F")
+                        Session.Add(StrScrId & "CALLED", "F")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
@@ -68,9 +68,9 @@ Partial Public Class UL_MiscTrans_BRV_Add
                             ' Redirect is called with endResponse False, so no
                             ' ThreadAbortException is raised. Execution continues past the Select
                             ' and runs the save at the end a second time.
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                         End If
                         'End of Change as on 20/07/2013
                     Else
@@ -103,14 +103,14 @@ Partial Public Class UL_MiscTrans_BRV_Add
                     'Change as on 20/07/2013
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         ' Same view-mode redirect as Draft, recording "D" as the called action.
-                        Session.Add(strIndexPageSrcIdPrefix & "CALLED", "D")
+                        Session.Add(StrScrId & "CALLED", "D")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                         End If
                         'End of Change as on 20/07/2013
                     Else
@@ -127,16 +127,16 @@ Partial Public Class UL_MiscTrans_BRV_Add
 
                     'Change as on 20/07/2013
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strIndexPageSrcIdPrefix & "CALLED", "N")
+                        Session.Add(StrScrId & "CALLED", "N")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         ' CHILD=YES is appended only for child pages, so the reopened page keeps
                         ' its child status.
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                         End If
                         'End of Change as on 20/07/2013
                     Else
@@ -153,14 +153,14 @@ Partial Public Class UL_MiscTrans_BRV_Add
 
                     'Change as on 20/07/2013
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strIndexPageSrcIdPrefix & "CALLED", "M")
+                        Session.Add(StrScrId & "CALLED", "M")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                         End If
                         'End of Change as on 20/07/2013
                     Else
@@ -178,14 +178,14 @@ Partial Public Class UL_MiscTrans_BRV_Add
                     ' Cancel differs from the other actions: in view mode it redirects only a
                     ' top-level page.
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strIndexPageSrcIdPrefix & "CALLED", "Z")
+                        Session.Add(StrScrId & "CALLED", "Z")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         ' A child page in view mode does not redirect. Its mode is already set to
                         ' "Z" and saved, and it falls through to ProcBtnUp below.
                         If IsChildPage = False Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                             ' Exit Function skips the save at the end of the function; the state
                             ' was already saved just above.
                             Exit Function
@@ -213,14 +213,14 @@ Partial Public Class UL_MiscTrans_BRV_Add
 
                     'Change as on 20/07/2013
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strIndexPageSrcIdPrefix & "CALLED", "C")
+                        Session.Add(StrScrId & "CALLED", "C")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                         End If
                         'End of Change as on 20/07/2013
                     Else
@@ -239,14 +239,14 @@ Partial Public Class UL_MiscTrans_BRV_Add
 
                     'Change as on 20/07/2013
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strIndexPageSrcIdPrefix & "CALLED", "A")
+                        Session.Add(StrScrId & "CALLED", "A")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                         End If
                         'End of Change as on 20/07/2013
                     Else
@@ -264,14 +264,14 @@ Partial Public Class UL_MiscTrans_BRV_Add
 
                     'Change as on 20/07/2013
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strIndexPageSrcIdPrefix & "CALLED", "R")
+                        Session.Add(StrScrId & "CALLED", "R")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                         End If
                         'End of Change as on 20/07/2013
                     Else
@@ -289,14 +289,14 @@ Partial Public Class UL_MiscTrans_BRV_Add
 
                     'Change as on 20/07/2013
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strIndexPageSrcIdPrefix & "CALLED", "L")
+                        Session.Add(StrScrId & "CALLED", "L")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                         End If
                         'End of Change as on 20/07/2013
                     Else
@@ -329,14 +329,14 @@ Partial Public Class UL_MiscTrans_BRV_Add
                     ' History follows the same view-mode redirect as the other actions, recording
                     ' "H".
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strIndexPageSrcIdPrefix & "CALLED", "H")
+                        Session.Add(StrScrId & "CALLED", "H")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                         End If
                         'End of Change as on 20/07/2013
                     Else
@@ -354,14 +354,14 @@ Partial Public Class UL_MiscTrans_BRV_Add
 
                     'Change as on 20/07/2013
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strIndexPageSrcIdPrefix & "CALLED", "G")
+                        Session.Add(StrScrId & "CALLED", "G")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                         End If
                         'End of Change as on 20/07/2013
                     Else
@@ -378,14 +378,14 @@ Partial Public Class UL_MiscTrans_BRV_Add
 
                     'Change as on 20/07/2013
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strIndexPageSrcIdPrefix & "CALLED", "U")
+                        Session.Add(StrScrId & "CALLED", "U")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                         End If
                         'End of Change as on 20/07/2013
                     Else
@@ -402,14 +402,14 @@ Partial Public Class UL_MiscTrans_BRV_Add
 
                     'Change as on 20/07/2013
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strIndexPageSrcIdPrefix & "CALLED", "E")
+                        Session.Add(StrScrId & "CALLED", "E")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & strIndexPageMnuIdPrefix & "&SCR=" & strIndexPageSrcIdPrefix & "&MPT=" & strIndexPageMpgIdPrefix & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                         End If
                         'End of Change as on 20/07/2013
                     Else

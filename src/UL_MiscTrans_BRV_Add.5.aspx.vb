@@ -12,12 +12,12 @@ Partial Public Class UL_MiscTrans_BRV_Add
 
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False)
         Try
-            Dim PageId As String
+            Dim MenuId As String
             Dim ScreenID As String
             Dim MenuPath As String
             Dim AccessRight As String
 
-            PageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            MenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             ScreenID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
             MenuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
             AccessRight = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
@@ -34,9 +34,9 @@ Partial Public Class UL_MiscTrans_BRV_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName + "?ACR=" + AccessRight + "&MID=" + PageId + "&SCR=" + ScreenID + "&MPT=" + MenuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + AccessRight + "&MID=" + MenuId + "&SCR=" + ScreenID + "&MPT=" + MenuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName + "?ACR=" + AccessRight + "&MID=" + PageId + "&SCR=" + ScreenID + "&MPT=" + MenuPath + "&SCRTYP=" + StrScrType, False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + AccessRight + "&MID=" + MenuId + "&SCR=" + ScreenID + "&MPT=" + MenuPath + "&SCRTYP=" + StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "G")
@@ -55,9 +55,9 @@ Partial Public Class UL_MiscTrans_BRV_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName + "?ACR=" + AccessRight + "&MID=" + PageId + "&SCR=" + ScreenID + "&MPT=" + MenuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + AccessRight + "&MID=" + MenuId + "&SCR=" + ScreenID + "&MPT=" + MenuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName + "?ACR=" + AccessRight + "&MID=" + PageId + "&SCR=" + ScreenID + "&MPT=" + MenuPath + "&SCRTYP=" + StrScrType, False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + AccessRight + "&MID=" + MenuId + "&SCR=" + ScreenID + "&MPT=" + MenuPath + "&SCRTYP=" + StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "H")
@@ -77,9 +77,9 @@ Partial Public Class UL_MiscTrans_BRV_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName + "?ACR=" + AccessRight + "&MID=" + PageId + "&SCR=" + ScreenID + "&MPT=" + MenuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + AccessRight + "&MID=" + MenuId + "&SCR=" + ScreenID + "&MPT=" + MenuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName + "?ACR=" + AccessRight + "&MID=" + PageId + "&SCR=" + ScreenID + "&MPT=" + MenuPath + "&SCRTYP=" + StrScrType, False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + AccessRight + "&MID=" + MenuId + "&SCR=" + ScreenID + "&MPT=" + MenuPath + "&SCRTYP=" + StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U")

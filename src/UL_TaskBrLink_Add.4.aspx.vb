@@ -33,9 +33,9 @@ Partial Public Class UL_TaskBrLink_Add
             ' Parts 1 to 4 of the hidden query-string value are passed on unchanged as MID, SCR,
             ' MPT and ACR when a redirect opens the add page.
             Dim strModuleID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            Dim strPreviousPage As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim strModRetPageName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            Dim strAclRecPK As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strMnuPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            Dim strAcr As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
 
             'Select/Case each standard button (action)
@@ -48,21 +48,21 @@ Partial Public Class UL_TaskBrLink_Add
                     End If
                     ' In view mode the action does not run on this page. The tag is set, the page
                     ' state is saved to session, and the add page is opened. The action letter is
-                    ' stored under the previous page's key plus "CALLED", so the add page can see
+                    ' stored under the screen id plus "CALLED", so the add page can see
                     ' which button was pressed.
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         ' Session.Add replaces any value already stored under this key, so only
                         ' the most recent action is kept.
-                        Session.Add(strPreviousPage & "CALLED", "F")
+                        Session.Add(strScrId & "CALLED", "F")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
                             ' Passing False means the response is not ended, so execution carries
                             ' on after the Select and saves the state to session once more.
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         ' Only Draft and Confirm pass True as the third argument. Every other
@@ -84,14 +84,14 @@ Partial Public Class UL_TaskBrLink_Add
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Delete")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strPreviousPage & "CALLED", "D")
+                        Session.Add(strScrId & "CALLED", "D")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -102,14 +102,14 @@ Partial Public Class UL_TaskBrLink_Add
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Add")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strPreviousPage & "CALLED", "N")
+                        Session.Add(strScrId & "CALLED", "N")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -120,14 +120,14 @@ Partial Public Class UL_TaskBrLink_Add
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Modify")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strPreviousPage & "CALLED", "M")
+                        Session.Add(strScrId & "CALLED", "M")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -141,12 +141,12 @@ Partial Public Class UL_TaskBrLink_Add
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Cancel")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strPreviousPage & "CALLED", "Z")
+                        Session.Add(strScrId & "CALLED", "Z")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If Not IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                             Exit Function
                         End If
                     End If
@@ -167,14 +167,14 @@ Partial Public Class UL_TaskBrLink_Add
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Confirm")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strPreviousPage & "CALLED", "C")
+                        Session.Add(strScrId & "CALLED", "C")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, True)
@@ -185,14 +185,14 @@ Partial Public Class UL_TaskBrLink_Add
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Approval")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strPreviousPage & "CALLED", "A")
+                        Session.Add(strScrId & "CALLED", "A")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -203,14 +203,14 @@ Partial Public Class UL_TaskBrLink_Add
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Reject")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strPreviousPage & "CALLED", "R")
+                        Session.Add(strScrId & "CALLED", "R")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -221,14 +221,14 @@ Partial Public Class UL_TaskBrLink_Add
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Clear")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strPreviousPage & "CALLED", "L")
+                        Session.Add(strScrId & "CALLED", "L")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         ' Outside view mode, Clear leaves the tag unchanged, so the page keeps the
@@ -248,14 +248,14 @@ Partial Public Class UL_TaskBrLink_Add
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strPreviousPage & "CALLED", "H")
+                        Session.Add(strScrId & "CALLED", "H")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -266,14 +266,14 @@ Partial Public Class UL_TaskBrLink_Add
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strPreviousPage & "CALLED", "G")
+                        Session.Add(strScrId & "CALLED", "G")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -284,14 +284,14 @@ Partial Public Class UL_TaskBrLink_Add
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strPreviousPage & "CALLED", "U")
+                        Session.Add(strScrId & "CALLED", "U")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -302,14 +302,14 @@ Partial Public Class UL_TaskBrLink_Add
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Execute")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(strPreviousPage & "CALLED", "E")
+                        Session.Add(strScrId & "CALLED", "E")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAclRecPK & "&MID=" & strModuleID & "&SCR=" & strPreviousPage & "&MPT=" & strModRetPageName, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strModuleID & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)

@@ -203,7 +203,7 @@ Partial Public Class UL_TaskBrLink_Add
     Private Sub ProcMainPgOpenAction()
         Dim ModuleId As String
         Dim ScrId As String
-        Dim MsgPurpose As String
+        Dim StrMnuPath As String
         Dim ScrAcr As String
         Dim skipForm As Object
 
@@ -213,7 +213,7 @@ Partial Public Class UL_TaskBrLink_Add
             ' and ACR.
             ModuleId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             ScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            MsgPurpose = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            StrMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
             ScrAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
             skipForm = FnRetValues()
@@ -234,9 +234,9 @@ Partial Public Class UL_TaskBrLink_Add
             If IsChildPage Then
                 ' Passing False to Response.Redirect does not end the request, so any code after
                 ' this call still runs.
-                Response.Redirect(StrOpenPageName & "?ACR=" & ScrAcr & "&MID=" & ModuleId & "&SCR=" & ScrId & "&MPT=" & MsgPurpose & "&CHILD=YES", False)
+                Response.Redirect(StrOpenPageName & "?ACR=" & ScrAcr & "&MID=" & ModuleId & "&SCR=" & ScrId & "&MPT=" & StrMnuPath & "&CHILD=YES", False)
             Else
-                Response.Redirect(StrOpenPageName & "?ACR=" & ScrAcr & "&MID=" & ModuleId & "&SCR=" & ScrId & "&MPT=" & MsgPurpose, False)
+                Response.Redirect(StrOpenPageName & "?ACR=" & ScrAcr & "&MID=" & ModuleId & "&SCR=" & ScrId & "&MPT=" & StrMnuPath, False)
             End If
         Catch
             Throw
@@ -381,12 +381,12 @@ Partial Public Class UL_TaskBrLink_Add
         Try
             Dim ModuleId As String
             Dim ScrId As String
-            Dim MsgPurpose As String
+            Dim StrMnuPath As String
             Dim ScrAcr As String
 
             ModuleId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             ScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            MsgPurpose = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            StrMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
             ScrAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
 
@@ -406,9 +406,9 @@ Partial Public Class UL_TaskBrLink_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & ScrAcr & "&MID=" & ModuleId & "&SCR=" & ScrId & "&MPT=" & MsgPurpose & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & ScrAcr & "&MID=" & ModuleId & "&SCR=" & ScrId & "&MPT=" & StrMnuPath & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & ScrAcr & "&MID=" & ModuleId & "&SCR=" & ScrId & "&MPT=" & MsgPurpose, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & ScrAcr & "&MID=" & ModuleId & "&SCR=" & ScrId & "&MPT=" & StrMnuPath, False)
                     End If
 
                 Else
@@ -430,9 +430,9 @@ Partial Public Class UL_TaskBrLink_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & ScrAcr & "&MID=" & ModuleId & "&SCR=" & ScrId & "&MPT=" & MsgPurpose & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & ScrAcr & "&MID=" & ModuleId & "&SCR=" & ScrId & "&MPT=" & StrMnuPath & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & ScrAcr & "&MID=" & ModuleId & "&SCR=" & ScrId & "&MPT=" & MsgPurpose, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & ScrAcr & "&MID=" & ModuleId & "&SCR=" & ScrId & "&MPT=" & StrMnuPath, False)
                     End If
 
                 Else
@@ -452,9 +452,9 @@ Partial Public Class UL_TaskBrLink_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & ScrAcr & "&MID=" & ModuleId & "&SCR=" & ScrId & "&MPT=" & MsgPurpose & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & ScrAcr & "&MID=" & ModuleId & "&SCR=" & ScrId & "&MPT=" & StrMnuPath & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & ScrAcr & "&MID=" & ModuleId & "&SCR=" & ScrId & "&MPT=" & MsgPurpose, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & ScrAcr & "&MID=" & ModuleId & "&SCR=" & ScrId & "&MPT=" & StrMnuPath, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U", False)

@@ -284,17 +284,17 @@ Partial Public Class UL_TaskBrLink_View
     Private Sub Page_PreRender(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.PreRender
         Try
             Dim StrScript As String
-            Dim StrOprnTag As String
+            Dim StrScrId As String
 
             ' Index 2 of the hidden query value is the session key prefix that Page_Load uses for
             ' the parent handoff keys.
-            StrOprnTag = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) ''SP_BTN_ATTV
+            StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) ''SP_BTN_ATTV
             ''''*****SP_BTN_ATTV*****
             If Not IsPostBack Then
                 ' On first render the parent handoff keys are removed, after Page_Load has read
                 ' them, so a later load does not act on them again.
-                If Session(StrOprnTag & "PrntTlBarAXN") IsNot Nothing Then Session.Remove(StrOprnTag & "PrntTlBarAXN")
-                If Session(StrOprnTag & "CALLED") IsNot Nothing Then Session.Remove(StrOprnTag & "CALLED")
+                If Session(StrScrId & "PrntTlBarAXN") IsNot Nothing Then Session.Remove(StrScrId & "PrntTlBarAXN")
+                If Session(StrScrId & "CALLED") IsNot Nothing Then Session.Remove(StrScrId & "CALLED")
             End If
             ''''*****Call To Execute Task*****        
             If Not IsStartupScriptRegistered("ExecuteTask") Then

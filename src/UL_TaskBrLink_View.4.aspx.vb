@@ -31,17 +31,17 @@ Partial Public Class UL_TaskBrLink_View
             ' Last character of the current tag, saved before any case changes it; the Execute
             ' case restores the tag from this value.
             ViewState("PreTBAction") = Right(FnRtnColValue("evOprtnTag"), 1)
-            Dim pri_id As String
-            Dim sec_id As String
-            Dim mas_psd As String
-            Dim acr_id As String
+            Dim strMnuId As String
+            Dim strScrId As String
+            Dim strMnuPath As String
+            Dim strAcr As String
 
             ' Positions 1 to 4 of the hidden query-string value. They are passed on in the
             ' redirect as MID, SCR, MPT and ACR respectively.
-            pri_id = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            sec_id = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            mas_psd = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            acr_id = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            strMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            strAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
             ' Each case writes its audit row first, keyed on position 1 and dated with today's
             ' date only, formatted with Global_asax.DateFormat. When blnFrmShowMsg is True, no
@@ -55,7 +55,7 @@ Partial Public Class UL_TaskBrLink_View
                         ' The session key is the SCR value followed by "CALLED"; for example, SCR
                         ' "12" gives "12CALLED". Session.Add replaces any earlier value under that
                         ' key, so only the latest action letter is kept.
-                        Session.Add(sec_id & "CALLED", "F")
+                        Session.Add(strScrId & "CALLED", "F")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
@@ -63,9 +63,9 @@ Partial Public Class UL_TaskBrLink_View
                             ' Redirect with False does not end the response, so execution carries
                             ' on after this call and the storage calls at the end of the function
                             ' run a second time before the redirect is sent.
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         ' Draft passes True here, as Confirm does; every other action passes
@@ -88,14 +88,14 @@ Partial Public Class UL_TaskBrLink_View
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Delete")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(sec_id & "CALLED", "D")
+                        Session.Add(strScrId & "CALLED", "D")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -107,14 +107,14 @@ Partial Public Class UL_TaskBrLink_View
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Add")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(sec_id & "CALLED", "N")
+                        Session.Add(strScrId & "CALLED", "N")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -126,14 +126,14 @@ Partial Public Class UL_TaskBrLink_View
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Modify")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(sec_id & "CALLED", "M")
+                        Session.Add(strScrId & "CALLED", "M")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -150,12 +150,12 @@ Partial Public Class UL_TaskBrLink_View
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         ' On a child page in view mode, the tag is changed and stored here but no
                         ' redirect follows; control falls through to ProcBtnUp below.
-                        Session.Add(sec_id & "CALLED", "Z")
+                        Session.Add(strScrId & "CALLED", "Z")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = False Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                             Exit Function
                         End If
                     End If
@@ -175,14 +175,14 @@ Partial Public Class UL_TaskBrLink_View
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Confirm")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(sec_id & "CALLED", "C")
+                        Session.Add(strScrId & "CALLED", "C")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         ' Confirm passes True, like Draft.
@@ -195,14 +195,14 @@ Partial Public Class UL_TaskBrLink_View
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Approval")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(sec_id & "CALLED", "A")
+                        Session.Add(strScrId & "CALLED", "A")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -214,14 +214,14 @@ Partial Public Class UL_TaskBrLink_View
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Reject")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(sec_id & "CALLED", "R")
+                        Session.Add(strScrId & "CALLED", "R")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -233,14 +233,14 @@ Partial Public Class UL_TaskBrLink_View
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Clear")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(sec_id & "CALLED", "L")
+                        Session.Add(strScrId & "CALLED", "L")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         ' Clear outside view mode leaves the tag as it was.
@@ -260,14 +260,14 @@ Partial Public Class UL_TaskBrLink_View
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(sec_id & "CALLED", "H")
+                        Session.Add(strScrId & "CALLED", "H")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -279,14 +279,14 @@ Partial Public Class UL_TaskBrLink_View
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(sec_id & "CALLED", "G")
+                        Session.Add(strScrId & "CALLED", "G")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -298,14 +298,14 @@ Partial Public Class UL_TaskBrLink_View
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(sec_id & "CALLED", "U")
+                        Session.Add(strScrId & "CALLED", "U")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -317,14 +317,14 @@ Partial Public Class UL_TaskBrLink_View
                         objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Execute")
                     End If
                     If FnRtnColValue("evOprtnTag") = "V" Then
-                        Session.Add(sec_id & "CALLED", "E")
+                        Session.Add(strScrId & "CALLED", "E")
                         FnChangeColValues("evOprtnTag", Action, False)
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & acr_id & "&MID=" & pri_id & "&SCR=" & sec_id & "&MPT=" & mas_psd, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & strMnuId & "&SCR=" & strScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)

@@ -222,16 +222,16 @@ Partial Public Class UL_TaskEntity_Add
     Private Sub Page_PreRender(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.PreRender
         Try
             Dim strScript As String
-            Dim UNQCBarID As String
-            UNQCBarID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim StrScrId As String
+            StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
             If Not Page.IsPostBack Then
                 ' Page_Load has already used these keyed values on the first request, so they are
                 ' dropped here to keep a later return from replaying a stale action.
-                If Not Session(UNQCBarID & "PrntTlBarAXN") Is Nothing Then
-                    Session.Remove(UNQCBarID & "PrntTlBarAXN")
+                If Not Session(StrScrId & "PrntTlBarAXN") Is Nothing Then
+                    Session.Remove(StrScrId & "PrntTlBarAXN")
                 End If
-                If Not Session(UNQCBarID & "CALLED") Is Nothing Then
-                    Session.Remove(UNQCBarID & "CALLED")
+                If Not Session(StrScrId & "CALLED") Is Nothing Then
+                    Session.Remove(StrScrId & "CALLED")
                 End If
 
             End If

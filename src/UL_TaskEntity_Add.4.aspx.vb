@@ -41,13 +41,13 @@ Partial Class UL_TaskEntity_Add
             ' the last character is kept. For example, a tag ending in "M" stores "M".
             Me.ViewState.Item("PreTBAction") = Right(FnRtnColValue("evOprtnTag"), 1)
 
-            ' The hidden query value holds, in order, the module, screen, parent and ACR ids. The
+            ' The hidden query value holds, in order, the module id, screen id, menu path and ACR. The
             ' redirects rebuild the query string from positions 1 to 4, so this order must match
             ' how HdnPageQryStrVal is filled.
             Dim strModuleId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
 
             Dim strEvScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim strPrntId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            Dim strMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
             Dim strAcrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
             ' Every redirecting case follows the same order: set the CALLED flag, change the tag,
@@ -78,9 +78,9 @@ Partial Class UL_TaskEntity_Add
                             ' carries on to the storage calls after the Select, which store
                             ' everything a second time. CHILD=YES is added only for child pages,
                             ' so the reloaded page keeps its child status.
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath, False)
                         End If
 
                     Else
@@ -111,9 +111,9 @@ Partial Class UL_TaskEntity_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath, False)
                         End If
 
                     Else
@@ -132,9 +132,9 @@ Partial Class UL_TaskEntity_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath, False)
                         End If
 
                     Else
@@ -155,9 +155,9 @@ Partial Class UL_TaskEntity_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath, False)
                         End If
 
                     Else
@@ -178,7 +178,7 @@ Partial Class UL_TaskEntity_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = False Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath, False)
                             ' This exit skips the storage calls after the Select. Storage was
                             ' already saved just above, before the redirect.
                             Exit Function
@@ -211,9 +211,9 @@ Partial Class UL_TaskEntity_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath, False)
                         End If
 
                     Else
@@ -232,9 +232,9 @@ Partial Class UL_TaskEntity_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath, False)
                         End If
 
                     Else
@@ -253,9 +253,9 @@ Partial Class UL_TaskEntity_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath, False)
                         End If
 
                     Else
@@ -274,9 +274,9 @@ Partial Class UL_TaskEntity_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath, False)
                         End If
                     Else
                         ' Clear outside view mode leaves the tag unchanged. The page stays in its
@@ -305,9 +305,9 @@ Partial Class UL_TaskEntity_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath, False)
                         End If
 
                     Else
@@ -327,9 +327,9 @@ Partial Class UL_TaskEntity_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath, False)
                         End If
 
                     Else
@@ -349,9 +349,9 @@ Partial Class UL_TaskEntity_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath, False)
                         End If
 
                     Else
@@ -369,9 +369,9 @@ Partial Class UL_TaskEntity_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strPrntId, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strAcrId & "&MID=" & strModuleId & "&SCR=" & strEvScrId & "&MPT=" & strMnuPath, False)
                         End If
 
                     Else

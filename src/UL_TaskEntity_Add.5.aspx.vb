@@ -321,11 +321,11 @@ Namespace WELNONO
         Private Sub AsgnEntColintoStorage()
 
             Dim StrSesnName As String
-            Dim StrMnuId As String
+            Dim StrScrId As String
 
             Try
-                StrMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-                StrSesnName = StrMnuId & "EntColl"
+                StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                StrSesnName = StrScrId & "EntColl"
 
                 'Check to see whether the session entry Exists
                 If Session(StrSesnName) Is Nothing Then
@@ -342,11 +342,11 @@ Namespace WELNONO
         Private Sub GetEntColFrmStorage()
 
             Dim StrStorName As String
-            Dim StrMnuId As String
+            Dim StrScrId As String
 
             Try
-                StrMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-                StrStorName = StrMnuId & "EntColl"
+                StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                StrStorName = StrScrId & "EntColl"
 
                 'Check to see whether the session entry Exists
                 If Not Session(StrStorName) Is Nothing Then
@@ -365,11 +365,11 @@ Namespace WELNONO
         Private Sub AsgnDsfldsintoSession()
 
             Dim StrDsName As String
-            Dim StrMnuId As String
+            Dim StrScrId As String
 
             Try
-                StrMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-                StrDsName = StrMnuId & "Dsflds"
+                StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                StrDsName = StrScrId & "Dsflds"
 
                 'Check to see whether the session entry Exists
                 If Session(StrDsName) Is Nothing Then
@@ -386,11 +386,11 @@ Namespace WELNONO
         Private Sub GetDsfldsFrmSession()
 
             Dim StrDsName As String
-            Dim StrMnuId As String
+            Dim StrScrId As String
 
             Try
-                StrMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-                StrDsName = StrMnuId & "Dsflds"
+                StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                StrDsName = StrScrId & "Dsflds"
 
                 'Check to see whether the session entry Exists
                 If Not Session(StrDsName) Is Nothing Then

@@ -198,14 +198,14 @@ Partial Public Class UL_TaskEntity_Add
     Private Sub ProcMainPgOpenAction()
         Try
 
-            Dim strActRowId As String
-            Dim StrMenuId, StrScrId, StrMultipletab As String
-            ' Hidden query value positions: 1 menu id, 2 screen id, 3 multiple tab, 4 active row
-            ' id.
+            Dim strAcr As String
+            Dim StrMenuId, StrScrId, StrMnuPath As String
+            ' Hidden query value positions: 1 menu id, 2 screen id, 3 menu path, 4 access rights
+            ' (ACR).
             StrMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            StrMultipletab = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            strActRowId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            StrMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            strAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
             Dim objReturnedValue
             objReturnedValue = FnRetValues()
             If objReturnedValue <> "-1" Then
@@ -225,9 +225,9 @@ Partial Public Class UL_TaskEntity_Add
                     ' Passing False to Response.Redirect lets the request run to completion
                     ' instead of aborting the thread, so the code after this call and the rest of
                     ' the page lifecycle still execute.
-                    Response.Redirect(StrOpenPageName & "?ACR=" & strActRowId & "&MID=" & StrMenuId & "&SCR=" & StrScrId & "&MPT=" & StrMultipletab & "&CHILD=YES", False)
+                    Response.Redirect(StrOpenPageName & "?ACR=" & strAcr & "&MID=" & StrMenuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&CHILD=YES", False)
                 Else
-                    Response.Redirect(StrOpenPageName & "?ACR=" & strActRowId & "&MID=" & StrMenuId & "&SCR=" & StrScrId & "&MPT=" & StrMultipletab & "", False)
+                    Response.Redirect(StrOpenPageName & "?ACR=" & strAcr & "&MID=" & StrMenuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "", False)
                 End If
             End If
 
@@ -402,12 +402,12 @@ Partial Public Class UL_TaskEntity_Add
 
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False)
         Try
-            Dim StrMenuId, StrScrId, StrMultipletab As String
-            Dim strActRowId As String
+            Dim StrMenuId, StrScrId, StrMnuPath As String
+            Dim strAcr As String
             StrMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            StrMultipletab = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            strActRowId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            StrMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            strAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
             ' Only G, H and U are handled; any other ToolTxt value leaves the page unchanged.
             If ToolTxt.Value.Trim = "G" Then
 
@@ -432,9 +432,9 @@ Partial Public Class UL_TaskEntity_Add
                     AsgnDsfldsintoSession()
 
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & strActRowId & "&MID=" & StrMenuId & "&SCR=" & StrScrId & "&MPT=" & StrMultipletab & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMenuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strActRowId & "&MID=" & StrMenuId & "&SCR=" & StrScrId & "&MPT=" & StrMultipletab & "", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMenuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "", False)
                     End If
 
                 Else
@@ -456,9 +456,9 @@ Partial Public Class UL_TaskEntity_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & strActRowId & "&MID=" & StrMenuId & "&SCR=" & StrScrId & "&MPT=" & StrMultipletab & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMenuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strActRowId & "&MID=" & StrMenuId & "&SCR=" & StrScrId & "&MPT=" & StrMultipletab & "", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMenuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "", False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "H")
@@ -477,9 +477,9 @@ Partial Public Class UL_TaskEntity_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & strActRowId & "&MID=" & StrMenuId & "&SCR=" & StrScrId & "&MPT=" & StrMultipletab & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMenuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & strActRowId & "&MID=" & StrMenuId & "&SCR=" & StrScrId & "&MPT=" & StrMultipletab & "", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & strAcr & "&MID=" & StrMenuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "", False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U")
