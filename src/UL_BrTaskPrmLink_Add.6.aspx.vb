@@ -218,12 +218,8 @@ Partial Public Class UL_BrTaskPrmLink_Add
     End Function
 
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
-        Dim ArrVal(2) As String
-        Dim strUnqId As String
         Try
-            strUnqId = CStr(Session("UNQID"))
-            ArrVal = objUIFunctions.FnGetUnAuthorizedId(strUnqId, ScrId, KeyFields)
-            Return ArrVal
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try

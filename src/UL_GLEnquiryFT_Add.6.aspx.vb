@@ -378,11 +378,8 @@ Partial Public Class UL_GLEnquiryFT_Add
 #Region "FnGetUnAuthorizedId"
 
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
-        Dim StrUnAuthInfo(2) As String
         Try
-            Dim StrUniqueID As String = Session.Item("UNQID")
-            StrUnAuthInfo = objUIFunctions.FnGetUnAuthorizedId(StrUniqueID, ScrId, KeyFields)
-            Return StrUnAuthInfo
+            Return objUIFunctions.FnGetUnAuthorizedId(Session.Item("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try

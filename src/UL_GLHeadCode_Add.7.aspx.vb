@@ -413,11 +413,7 @@ Partial Public Class UL_GLHeadCode_Add
 
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim StrUnAuthorizedId(2) As String
-            Dim UNQID As String
-            UNQID = Session("UNQID")
-            StrUnAuthorizedId = objUIFunctions.FnGetUnAuthorizedId(UNQID, ScrId, KeyFields)
-            Return StrUnAuthorizedId
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try

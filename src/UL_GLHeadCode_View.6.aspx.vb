@@ -373,9 +373,7 @@ Partial Public Class UL_GLHeadCode_View
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
 
-            Dim CollAuth = New String(2) {}
-            CollAuth = objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
-            Return CollAuth
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try

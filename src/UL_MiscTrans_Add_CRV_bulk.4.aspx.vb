@@ -30,7 +30,7 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
     ''' </summary>
     Private Function FnToolbarActions(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False) As Object
 
-        Dim strmodid, strscr, strmenupath, evAction, strAcr As String
+        Dim strmodid, strscr, strmenupath, strAcr As String
 
         Try
             'CHECK IF ACTION IS RETRIEVED FROM GETHISTORY GETDRAFT
@@ -52,11 +52,9 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
             strmenupath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
             strAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
-            evAction = Action
-
             ' A code that matches no case does nothing except the storage calls after the Select,
             ' which still run.
-            Select Case evAction
+            Select Case Action
                 Case "F" 'Follow up  
                     If (Not blnFrmShowMsg) Then
                         ' The module id is read again from position 1, the same value as strmodid.

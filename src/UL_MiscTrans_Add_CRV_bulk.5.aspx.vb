@@ -403,15 +403,12 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
     End Function
 
     ''' <summary>
-    ''' Returns the array produced by objUIFunctions. The array declared here is replaced by that
-    ''' result.
+    ''' Returns the array produced by objUIFunctions.
     ''' </summary>
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
             '----- this function is used to get the unauthorized-id
-            Dim arrUnAuth(2) As String
-            arrUnAuth = objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
-            Return arrUnAuth
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch ex As Exception
             Throw
         End Try

@@ -286,9 +286,7 @@ Partial Public Class UL_MiscTrans_Add_CRV_bulk
 
     Private Function FnSplit(ByVal Value As String, ByVal Splitter As String) As String()
         Try
-            Dim ArrStr() As String
-            ArrStr = Split(Value, Splitter)
-            Return ArrStr
+            Return Split(Value, Splitter)
         Catch
             Throw
         End Try

@@ -356,10 +356,7 @@ Partial Public Class UL_MiscTrans_Add_bulk
     End Function
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim StrId As String() = New String(2) {}
-            Dim UnqId As String = Session.Item("UNQID")
-            StrId = objUIFunctions.FnGetUnAuthorizedId(UnqId, ScrId, KeyFields)
-            Return StrId
+            Return objUIFunctions.FnGetUnAuthorizedId(Session.Item("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try

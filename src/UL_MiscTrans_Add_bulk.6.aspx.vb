@@ -291,8 +291,7 @@ Partial Public Class UL_MiscTrans_Add_bulk
 
     Private Function FnSplit(ByVal Value As String, ByVal Splitter As String) As String()
         Try
-            Dim strValues() As String = Split(Value, Splitter)
-            Return strValues
+            Return Split(Value, Splitter)
         Catch ex As Exception
             Throw
         End Try

@@ -368,11 +368,7 @@ Partial Public Class UL_MiscTrans_BRV_Add
 #Region " Code added to show the UnAuthorized Screen "
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim StrUnAuthId(2) As String
-            Dim SessionId As String
-            SessionId = Session("UNQID")
-            StrUnAuthId = objUIFunctions.FnGetUnAuthorizedId(SessionId, ScrId, KeyFields)
-            Return (StrUnAuthId)
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try

@@ -250,9 +250,7 @@ Partial Public Class UL_MiscTrans_BRV_Add
     End Function
     Private Function FnSplit(ByVal Value As String, ByVal Splitter As String) As String()
         Try
-            Dim StrArTblsFlds() As String
-            StrArTblsFlds = Split(Value, Splitter)
-            Return StrArTblsFlds
+            Return Split(Value, Splitter)
         Catch
             Throw
         End Try

@@ -268,13 +268,7 @@ Partial Public Class UL_TaskBrLink_Add
 
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim strArrTmp(2) As String
-
-            Dim StrUniqId As String = Session("UNQID")
-
-            strArrTmp = objUIFunctions.FnGetUnAuthorizedId(StrUniqId, ScrId, KeyFields)
-
-            Return strArrTmp
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch ex As Exception
             Throw
         End Try
@@ -560,11 +554,7 @@ Partial Public Class UL_TaskBrLink_Add
 
     Private Function FnSplit(ByVal Value As String, ByVal Splitter As String) As String()
         Try
-            Dim arrTmp() As String
-
-            arrTmp = Split(Value, Splitter)
-
-            Return (arrTmp)
+            Return Split(Value, Splitter)
 
         Catch ex As Exception
             Throw

@@ -330,12 +330,8 @@ Partial Public Class UL_TaskBrLink_View
     ''Created: 
     ''*******************************************************************************
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
-        Dim ArrRecId(2) As String
-        Dim UserId As String
         Try
-            UserId = Session("UNQID")
-            ArrRecId = objUIFunctions.FnGetUnAuthorizedId(UserId, ScrId, KeyFields)
-            Return ArrRecId
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try
@@ -615,9 +611,7 @@ Partial Public Class UL_TaskBrLink_View
 
     Private Function FnSplit(ByVal Value As String, ByVal Splitter As String) As String()
         Try
-            Dim Arr() As String
-            Arr = Split(Value, Splitter)
-            Return Arr
+            Return Split(Value, Splitter)
         Catch
             Throw
         End Try

@@ -275,10 +275,7 @@ Partial Public Class UL_TaskEntity_Add
 
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim StrUnAuthAcnt(2) As String
-            Dim StrUnqid As String = Session("UNQID")
-            StrUnAuthAcnt = objUIFunctions.FnGetUnAuthorizedId(StrUnqid, ScrId, KeyFields)
-            Return StrUnAuthAcnt
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try
