@@ -162,7 +162,7 @@ Partial Public Class UL_MiscTrans_Add_bulk
     ''' </summary>
     Dim blnHasChildPage As Boolean = False
     Dim StrOpenPageName As String = "UL_MiscTrans_View.aspx"
-    Dim StrAddPageName As String = "UL_MiscTrans_Add.aspx" 'SSS-60
+    Dim StrAddPageName As String = "UL_MiscTrans_Add.aspx"
 
 
 #End Region

@@ -538,7 +538,7 @@ Partial Class UL_MiscTrans_BRV_Add
             Else
                 FnRetriveFromDs()
                 HdnDynTlBrChange.Value = ToolTxt.Value & "#" & HdnDynTlBrChange.Value
-                HdnErrMsgTxt.Value = "-1"  ' Defect POS2_TFI151111
+                HdnErrMsgTxt.Value = "-1"
                 FnShowMsgPage("D", True)
             End If
 
