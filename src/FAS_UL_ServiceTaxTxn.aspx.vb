@@ -52,8 +52,8 @@ Partial Class UL_ServiceTaxTxn
             ViewState("PreTBAction") = Right(FnRtnColValue("evOprtnTag"), 1)
 
             ' These four values are sent back on the add-page URL, so the add page gets the same
-            ' branch, screen, menu path and ACR code as this page.
-            Dim qsBrnCode As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)    'To get Branch Code
+            ' menu, screen, menu path and ACR code as this page.
+            Dim qsMnuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)    'To get Menu Id
             Dim qsScrCode As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)    'To get Screen Code
             Dim qsMPT As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)        'To get Menu Path 
             Dim qsACR As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)        'To get ACR code
@@ -90,12 +90,12 @@ Partial Class UL_ServiceTaxTxn
                         If IsChildPage = True Then
                             ' Child pages add CHILD=YES to the URL. Every other part of the URL is
                             ' the same for child and non-child pages.
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
                             ' With False as the second argument, Redirect does not end the
                             ' request. Execution goes on past End Select, and the state is saved
                             ' again at the end.
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         ' Draft passes True as the third argument, as Confirm does. All other
@@ -130,9 +130,9 @@ Partial Class UL_ServiceTaxTxn
                         Call AsgnEntColintoStorage()
                         Call AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         Call FnChangeColValues("evOprtnTag", Action, False)
@@ -151,9 +151,9 @@ Partial Class UL_ServiceTaxTxn
                         Call AsgnEntColintoStorage()
                         Call AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         Call FnChangeColValues("evOprtnTag", Action, False)
@@ -171,9 +171,9 @@ Partial Class UL_ServiceTaxTxn
                         Call AsgnEntColintoStorage()
                         Call AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         Call FnChangeColValues("evOprtnTag", Action, False)
@@ -195,7 +195,7 @@ Partial Class UL_ServiceTaxTxn
                         Call AsgnEntColintoStorage()
                         Call AsgnDsfldsintoSession()
                         If IsChildPage = False Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
                             Exit Function
                         End If
                     End If
@@ -222,9 +222,9 @@ Partial Class UL_ServiceTaxTxn
                         Call AsgnEntColintoStorage()
                         Call AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         ' Confirm passes True as the third argument, like Draft.
@@ -245,9 +245,9 @@ Partial Class UL_ServiceTaxTxn
                         Call AsgnEntColintoStorage()
                         Call AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         Call FnChangeColValues("evOprtnTag", Action, False)
@@ -267,9 +267,9 @@ Partial Class UL_ServiceTaxTxn
                         Call AsgnEntColintoStorage()
                         Call AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         Call FnChangeColValues("evOprtnTag", Action, False)
@@ -291,9 +291,9 @@ Partial Class UL_ServiceTaxTxn
                         Call AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         ' Outside view mode, Clear runs without changing the tag, so the tag keeps
@@ -332,9 +332,9 @@ Partial Class UL_ServiceTaxTxn
                         Call AsgnEntColintoStorage()
                         Call AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         Call FnChangeColValues("evOprtnTag", Action, False)
@@ -356,9 +356,9 @@ Partial Class UL_ServiceTaxTxn
                         Call AsgnEntColintoStorage()
                         Call AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         Call FnChangeColValues("evOprtnTag", Action, False)
@@ -377,9 +377,9 @@ Partial Class UL_ServiceTaxTxn
                         Call AsgnEntColintoStorage()
                         Call AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         Call FnChangeColValues("evOprtnTag", Action, False)
@@ -399,9 +399,9 @@ Partial Class UL_ServiceTaxTxn
                         Call AsgnEntColintoStorage()
                         Call AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsBrnCode & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & qsACR & "&MID=" & qsMnuId & "&SCR=" & qsScrCode & "&MPT=" & qsMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         ' Execute sets "E" only while ProcExecuteAction runs, then restores the

@@ -22,13 +22,13 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
             ' Capture the mode before any case changes it. Print and Execute restore evOprtnTag
             ' from this ViewState value once they finish, so it must be saved first.
             Me.ViewState("PreTBAction") = Right(FnRtnColValue("evOprtnTag"), 1)
-            Dim strBtnTrig, strMenuId, strScrId, strTDNo, strRTVal As String
+            Dim strBtnTrig, strMenuId, strScrId, strMPT, strACR As String
             ' Fields 1 to 4 of the hidden query value are the menu id, screen id, MPT value and
             ' ACR value. Their positions must match the order the page builds them in.
             strMenuId = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1)
             strScrId = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2)
-            strTDNo = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 3)
-            strRTVal = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4)
+            strMPT = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 3)
+            strACR = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4)
             strBtnTrig = Action
             Select Case strBtnTrig
                 Case "F"
@@ -54,9 +54,9 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                             ' Only child pages get "&CHILD=YES". The other query values come from
                             ' fields 1 to 4 of HdnPageQryStrVal, so both URLs must keep the same
                             ' ACR, MID, SCR, MPT and SCRTYP names the entry page reads.
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
 
@@ -83,9 +83,9 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -102,9 +102,9 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -122,9 +122,9 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -147,7 +147,7 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                         ' the forwarded action, then falls through to ProcBtnUp below without
                         ' redirecting.
                         If IsChildPage = False Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                             Exit Function
                         End If
 
@@ -175,9 +175,9 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
 
 
@@ -195,9 +195,9 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -225,9 +225,9 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -244,9 +244,9 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         ' Clear is the only local action that does not set evOprtnTag, so the page
@@ -274,9 +274,9 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -293,9 +293,9 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
 
@@ -312,9 +312,9 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
 
@@ -331,9 +331,9 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strRTVal & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strTDNo & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMenuId & "&SCR=" & strScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
 

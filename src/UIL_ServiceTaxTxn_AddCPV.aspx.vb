@@ -18,10 +18,10 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False)
 
         Try
-            Dim CurrVoucherId As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1)
-            Dim CurrId As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2)
+            Dim StrMnuId As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1)
+            Dim StrScrId As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2)
             Dim MPT As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 3)
-            Dim SchAcr As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4)
+            Dim StrAcr As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4)
 
             If ToolTxt.Value.Trim = "G" Then
 
@@ -30,7 +30,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                 End If
 
                 If FnRtnColValue("evOprtnTag") = "V" Then
-                    Session.Add(CurrId & "CALLED", "G")
+                    Session.Add(StrScrId & "CALLED", "G")
 
                     FnChangeColValues("evOprtnTag", "G")
 
@@ -38,9 +38,9 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                     AsgnDsfldsintoSession()
 
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & SchAcr & "&MID=" & CurrVoucherId & "&SCR=" & CurrId & "&MPT=" & MPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & MPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & SchAcr & "&MID=" & CurrVoucherId & "&SCR=" & CurrId & "&MPT=" & MPT & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & MPT & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "G")
@@ -58,16 +58,16 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                 End If
 
                 If FnRtnColValue("evOprtnTag") = "V" Then
-                    Session.Add(CurrId & "CALLED", "H")
+                    Session.Add(StrScrId & "CALLED", "H")
 
                     FnChangeColValues("evOprtnTag", "H")
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
 
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & SchAcr & "&MID=" & CurrVoucherId & "&SCR=" & CurrId & "&MPT=" & MPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & MPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & SchAcr & "&MID=" & CurrVoucherId & "&SCR=" & CurrId & "&MPT=" & MPT & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & MPT & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "H")
@@ -85,7 +85,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                 End If
 
                 If FnRtnColValue("evOprtnTag") = "V" Then
-                    Session.Add(CurrId & "CALLED", "U")
+                    Session.Add(StrScrId & "CALLED", "U")
 
                     FnChangeColValues("evOprtnTag", "U")
 
@@ -93,9 +93,9 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                     AsgnDsfldsintoSession()
 
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & SchAcr & "&MID=" & CurrVoucherId & "&SCR=" & CurrId & "&MPT=" & MPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & MPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & SchAcr & "&MID=" & CurrVoucherId & "&SCR=" & CurrId & "&MPT=" & MPT & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & MPT & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U")

@@ -518,12 +518,12 @@ Partial Public Class UL_MiscTrans_Add_CRV
     Private Sub ProcMainPgOpenAction()
 
         Try
-            Dim Strmenucode, StrScript, StrACr, StrMPt As String
+            Dim Strmenucode, StrScrId, StrACr, StrMPt As String
             Dim ReturnValue As Object
 
             Dim StrPageQry = HdnPageQryStrVal.Value
             Strmenucode = FnRetPageHdnVal(StrPageQry, 1)
-            StrScript = FnRetPageHdnVal(StrPageQry, 2)
+            StrScrId = FnRetPageHdnVal(StrPageQry, 2)
             StrMPt = FnRetPageHdnVal(StrPageQry, 3)
             StrACr = FnRetPageHdnVal(StrPageQry, 4)
 
@@ -544,9 +544,9 @@ Partial Public Class UL_MiscTrans_Add_CRV
             If IsChildPage Then
                 ' Redirect with False does not end the response, so the rest of the page lifecycle
                 ' still runs after this call. CHILD=YES is added only for a child page.
-                Response.Redirect(StrOpenPageName & "?ACR=" & StrACr & "&MID=" & Strmenucode & "&SCR=" & StrScript & "&MPT=" & StrMPt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                Response.Redirect(StrOpenPageName & "?ACR=" & StrACr & "&MID=" & Strmenucode & "&SCR=" & StrScrId & "&MPT=" & StrMPt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
             Else
-                Response.Redirect(StrOpenPageName & "?ACR=" & StrACr & "&MID=" & Strmenucode & "&SCR=" & StrScript & "&MPT=" & StrMPt & "&SCRTYP=" & StrScrType, False)
+                Response.Redirect(StrOpenPageName & "?ACR=" & StrACr & "&MID=" & Strmenucode & "&SCR=" & StrScrId & "&MPT=" & StrMPt & "&SCRTYP=" & StrScrType, False)
             End If
 
         Catch

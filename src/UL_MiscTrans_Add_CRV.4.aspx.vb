@@ -30,14 +30,14 @@ Partial Public Class UL_MiscTrans_Add_CRV
             ' they run. Only the last character of the tag is kept.
             ViewState("PreTBAction") = Right(FnRtnColValue("evOprtnTag"), 1)
 
-            ' The hidden field holds the page's query-string values by position. 1 is the master
-            ' screen id, which is also the screen id written to the audit trail. 2 is the detail
-            ' screen id, which also prefixes the "CALLED" session key. 3 is the map name and 4 is
+            ' The hidden field holds the page's query-string values by position. 1 is the menu
+            ' id, which is also the screen id written to the audit trail. 2 is the detail
+            ' screen id, which also prefixes the "CALLED" session key. 3 is the menu path and 4 is
             ' the ACR value. The redirects rebuild the URL from them: part 4 goes to ACR, 1 to
             ' MID, 2 to SCR and 3 to MPT.
-            Dim strMstScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Dim strMnuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Dim strDtlScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim ArrScrMapName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            Dim strMPT As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
             Dim strACR As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
             Select Case Action
@@ -71,9 +71,9 @@ Partial Public Class UL_MiscTrans_Add_CRV
                             ' Passing False means Response.Redirect does not end the request.
                             ' Execution carries on past the Select Case, and the storage step at
                             ' the end of the function runs again.
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
 
@@ -113,9 +113,9 @@ Partial Public Class UL_MiscTrans_Add_CRV
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -144,9 +144,9 @@ Partial Public Class UL_MiscTrans_Add_CRV
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -174,9 +174,9 @@ Partial Public Class UL_MiscTrans_Add_CRV
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -208,7 +208,7 @@ Partial Public Class UL_MiscTrans_Add_CRV
                         ' step does not run again. A child page falls through to the ProcBtnUp
                         ' branch below with the tag already set to Z.
                         If IsChildPage <> True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                             Exit Function
                         End If
 
@@ -245,9 +245,9 @@ Partial Public Class UL_MiscTrans_Add_CRV
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -275,9 +275,9 @@ Partial Public Class UL_MiscTrans_Add_CRV
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -305,9 +305,9 @@ Partial Public Class UL_MiscTrans_Add_CRV
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -336,9 +336,9 @@ Partial Public Class UL_MiscTrans_Add_CRV
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -381,9 +381,9 @@ Partial Public Class UL_MiscTrans_Add_CRV
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -411,9 +411,9 @@ Partial Public Class UL_MiscTrans_Add_CRV
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -441,9 +441,9 @@ Partial Public Class UL_MiscTrans_Add_CRV
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -471,9 +471,9 @@ Partial Public Class UL_MiscTrans_Add_CRV
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMstScrId & "&SCR=" & strDtlScrId & "&MPT=" & ArrScrMapName & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMnuId & "&SCR=" & strDtlScrId & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else

@@ -9,28 +9,28 @@ Partial Public Class UL_MiscTrans_Add_CRV
         Try
             ' The posted value is copied before the hidden field is rebuilt, so each fallback
             ' below reads the previous value rather than the partly rebuilt one.
-            Dim StrPgUrl As String = HdnPageQryStrVal.Value
+            Dim StrOldQryStrVal As String = HdnPageQryStrVal.Value
             If Request.QueryString("MID") <> "" Then
                 HdnPageQryStrVal.Value = Request.QueryString("MID") & "|"
             Else
-                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrPgUrl, 1) & "|"
+                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrOldQryStrVal, 1) & "|"
             End If
             If Request.QueryString("SCR") <> "" Then
                 HdnPageQryStrVal.Value += Request.QueryString("SCR") & "|"
             Else
-                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrPgUrl, 2) & "|"
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrOldQryStrVal, 2) & "|"
             End If
             If Request.QueryString("MPT") <> "" Then
                 HdnPageQryStrVal.Value += Request.QueryString("MPT") & "|"
             Else
-                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrPgUrl, 3) & "|"
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrOldQryStrVal, 3) & "|"
             End If
             If Request.QueryString("ACR") <> "" Then
                 ' The fourth part gets no trailing separator. For example, MID=A, SCR=B, MPT=C and
                 ' ACR=D give "A|B|C|D".
                 HdnPageQryStrVal.Value += Request.QueryString("ACR")
             Else
-                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrPgUrl, 4)
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrOldQryStrVal, 4)
             End If
             ' HdnStrTag is only overwritten when the fourth part is non-empty. Otherwise it keeps
             ' whatever it held before.
@@ -109,13 +109,13 @@ Partial Public Class UL_MiscTrans_Add_CRV
 
     Private Function FnGetItAction()
         Try
-            Dim StrPgUrl As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim StrScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
             ' The parent action is restored only when both session entries for this screen, keyed
             ' by the SCR part, are present.
-            If Not Session(StrPgUrl & "PrntTlBarAXN") Is Nothing Then
-                If Not Session(StrPgUrl & "CALLED") Is Nothing Then
-                    FnChangeColValues("evOprtnTag", Session(StrPgUrl & "PrntTlBarAXN"), False)
-                    ProcRetKeyFldValFrmSes(Session(StrPgUrl & "CALLED"))
+            If Not Session(StrScrId & "PrntTlBarAXN") Is Nothing Then
+                If Not Session(StrScrId & "CALLED") Is Nothing Then
+                    FnChangeColValues("evOprtnTag", Session(StrScrId & "PrntTlBarAXN"), False)
+                    ProcRetKeyFldValFrmSes(Session(StrScrId & "CALLED"))
                 End If
             End If
         Catch

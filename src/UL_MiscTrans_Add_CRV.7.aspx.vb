@@ -263,16 +263,16 @@ Partial Public Class UL_MiscTrans_Add_CRV
     Private Function FnSplitTaskGrp(ByVal Value As String, ByVal FnName As String) As String
         Dim StrScript As String
         Try
-            Dim GrdVic() As String
+            Dim arrTaskName() As String
             Dim intCnt, intUB As Integer
-            GrdVic = Split(Value, "|")
-            intUB = GrdVic.Length - 1
+            arrTaskName = Split(Value, "|")
+            intUB = arrTaskName.Length - 1
 
             For intCnt = 0 To intUB
                 If FnName <> "" Then
-                    StrScript &= FnName & "('" & GrdVic(intCnt) & "');"
+                    StrScript &= FnName & "('" & arrTaskName(intCnt) & "');"
                 Else
-                    FnExeCuteServerTasks(GrdVic(intCnt))
+                    FnExeCuteServerTasks(arrTaskName(intCnt))
                 End If
             Next
 

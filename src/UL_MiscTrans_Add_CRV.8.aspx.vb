@@ -652,37 +652,37 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
 
 	Private Sub ProcAsgnValToCaptn(ByRef xmlDoc As XmlDocument)
 		'''Declaring Variables for Status and Business Date Captions 
-		Dim strCaption, strScreenName As String
+		Dim strCaption, strMenuId As String
 
-		' The screen name comes from slot 1 of HdnPageQryStrVal, the same slot
+		' The menu ID comes from slot 1 of HdnPageQryStrVal, the same slot
 		' ProcMainPgOpenAction reads as the parent menu ID. Each resource key is that value plus a
 		' suffix such as _BrID.
 		Try
-			''Get Screen name from query string.
-			strScreenName = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+			''Get Menu ID from query string.
+			strMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
 			'' Label Captions in Page are overridden in according to the XML Caption Dictionary
 			''To retrieve the value of Table Caption defined in the XML 
-			strCaption = FnAsgnCaptn(xmlDoc, "", "PGCaption", objTdll.FNReadResource(strScreenName + "_PGCaption", strlang, "CAPTION"))
+			strCaption = FnAsgnCaptn(xmlDoc, "", "PGCaption", objTdll.FNReadResource(strMenuId + "_PGCaption", strlang, "CAPTION"))
 			' An empty caption falls back to the product name looked up for the screen.
 			If strCaption = "" Then
-				LTXTPGCaption.Text = ObjDAL.FnGetPrdName(strScreenName)
+				LTXTPGCaption.Text = ObjDAL.FnGetPrdName(strMenuId)
 			Else
 				LTXTPGCaption.Text = strCaption
 			End If
 
-			LLBLBusnDt.Text = FnAsgnCaptn(xmlDoc, "Business Date", "BusnDt", objTdll.FNReadResource(strScreenName + "_BusnDt", strlang, "CAPTION"))
-			LTXTFASTxnID.Text = FnAsgnCaptn(xmlDoc, "Transaction ID", "FASTxnID", objTdll.FNReadResource(strScreenName + "_FASTxnID", strlang, "CAPTION"))
-			LTXTBrID.Text = FnAsgnCaptn(xmlDoc, "Branch ID", "BrID", objTdll.FNReadResource(strScreenName + "_BrID", strlang, "CAPTION"))
-			LTXTPrdID.Text = FnAsgnCaptn(xmlDoc, "Product ID", "PrdID", objTdll.FNReadResource(strScreenName + "_PrdID", strlang, "CAPTION"))
-			LTXTAcctID.Text = FnAsgnCaptn(xmlDoc, "Account ID", "AcctID", objTdll.FNReadResource(strScreenName + "_AcctID", strlang, "CAPTION"))
-			LTXTGlHeadID.Text = FnAsgnCaptn(xmlDoc, "GL Head ID", "GlHeadID", objTdll.FNReadResource(strScreenName + "_GlHeadID", strlang, "CAPTION"))
-			LCBOTxnType.Text = FnAsgnCaptn(xmlDoc, "Transaction Type", "TxnType", objTdll.FNReadResource(strScreenName + "_TxnType", strlang, "CAPTION"))
-			LCBOTxnCyID.Text = FnAsgnCaptn(xmlDoc, "Currency ID", "TxnCyID", objTdll.FNReadResource(strScreenName + "_TxnCyID", strlang, "CAPTION"))
-			LMULNarration.Text = FnAsgnCaptn(xmlDoc, "Narration", "Narration", objTdll.FNReadResource(strScreenName + "_Narration", strlang, "CAPTION"))
-			LTTNDrAmt.Text = FnAsgnCaptn(xmlDoc, "Debit Txn. Amount", "DrAmt", objTdll.FNReadResource(strScreenName + "_DrAmt", strlang, "CAPTION"))
-			LTTNCrAmt.Text = FnAsgnCaptn(xmlDoc, "Credit Txn. Amount", "CrAmt", objTdll.FNReadResource(strScreenName + "_CrAmt", strlang, "CAPTION"))
-			LTTDValueDt_TEXT.Text = FnAsgnCaptn(xmlDoc, "Value Date", "ValueDt", objTdll.FNReadResource(strScreenName + "_ValueDt", strlang, "CAPTION"))
-			LCHKIsRvrsl.Text = FnAsgnCaptn(xmlDoc, "Reversal", "IsRvrsl", objTdll.FNReadResource(strScreenName + "_IsRvrsl", strlang, "CAPTION"))
+			LLBLBusnDt.Text = FnAsgnCaptn(xmlDoc, "Business Date", "BusnDt", objTdll.FNReadResource(strMenuId + "_BusnDt", strlang, "CAPTION"))
+			LTXTFASTxnID.Text = FnAsgnCaptn(xmlDoc, "Transaction ID", "FASTxnID", objTdll.FNReadResource(strMenuId + "_FASTxnID", strlang, "CAPTION"))
+			LTXTBrID.Text = FnAsgnCaptn(xmlDoc, "Branch ID", "BrID", objTdll.FNReadResource(strMenuId + "_BrID", strlang, "CAPTION"))
+			LTXTPrdID.Text = FnAsgnCaptn(xmlDoc, "Product ID", "PrdID", objTdll.FNReadResource(strMenuId + "_PrdID", strlang, "CAPTION"))
+			LTXTAcctID.Text = FnAsgnCaptn(xmlDoc, "Account ID", "AcctID", objTdll.FNReadResource(strMenuId + "_AcctID", strlang, "CAPTION"))
+			LTXTGlHeadID.Text = FnAsgnCaptn(xmlDoc, "GL Head ID", "GlHeadID", objTdll.FNReadResource(strMenuId + "_GlHeadID", strlang, "CAPTION"))
+			LCBOTxnType.Text = FnAsgnCaptn(xmlDoc, "Transaction Type", "TxnType", objTdll.FNReadResource(strMenuId + "_TxnType", strlang, "CAPTION"))
+			LCBOTxnCyID.Text = FnAsgnCaptn(xmlDoc, "Currency ID", "TxnCyID", objTdll.FNReadResource(strMenuId + "_TxnCyID", strlang, "CAPTION"))
+			LMULNarration.Text = FnAsgnCaptn(xmlDoc, "Narration", "Narration", objTdll.FNReadResource(strMenuId + "_Narration", strlang, "CAPTION"))
+			LTTNDrAmt.Text = FnAsgnCaptn(xmlDoc, "Debit Txn. Amount", "DrAmt", objTdll.FNReadResource(strMenuId + "_DrAmt", strlang, "CAPTION"))
+			LTTNCrAmt.Text = FnAsgnCaptn(xmlDoc, "Credit Txn. Amount", "CrAmt", objTdll.FNReadResource(strMenuId + "_CrAmt", strlang, "CAPTION"))
+			LTTDValueDt_TEXT.Text = FnAsgnCaptn(xmlDoc, "Value Date", "ValueDt", objTdll.FNReadResource(strMenuId + "_ValueDt", strlang, "CAPTION"))
+			LCHKIsRvrsl.Text = FnAsgnCaptn(xmlDoc, "Reversal", "IsRvrsl", objTdll.FNReadResource(strMenuId + "_IsRvrsl", strlang, "CAPTION"))
 
 
 		Catch

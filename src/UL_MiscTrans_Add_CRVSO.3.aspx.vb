@@ -33,15 +33,15 @@ Partial Public Class UL_MiscTrans_Add_CRVSO
                     Exit Sub
                 End If
                 If Not IsNothing(ViewState("IsFromEvent")) Then
-                    Dim dtmStamp() As String = ViewState("IsFromEvent").Split("#") 'Get the Ctrl All to Post event
-                    Select Case dtmStamp.Length
+                    Dim arrFromEvent() As String = ViewState("IsFromEvent").Split("#") 'Get the Ctrl All to Post event
+                    Select Case arrFromEvent.Length
                         Case 0
                             ViewState("IsFromEvent") = "False"
                         Case 1
-                            ViewState("IsFromEvent") = dtmStamp(0)
+                            ViewState("IsFromEvent") = arrFromEvent(0)
                         Case 2
-                            ViewState("IsFromEvent") = dtmStamp(0)
-                            SetFocus(dtmStamp(1))
+                            ViewState("IsFromEvent") = arrFromEvent(0)
+                            SetFocus(arrFromEvent(1))
                     End Select
                 End If
                 If ViewState("IsFromEvent") <> "True" Then

@@ -48,7 +48,7 @@ Namespace WELNONO
                 ViewState("PreTBAction") = Right(FnRtnColValue("evOprtnTag"), 1)
                 ' Positions 1 to 4 of the hidden query string value are read once here and passed
                 ' back unchanged in every redirect to the add page.
-                Dim StrOrgId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+                Dim StrMnuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
                 Dim StrPgId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
                 Dim StrMnuPrt As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
                 Dim StrACR As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
@@ -78,9 +78,9 @@ Namespace WELNONO
                                 ' Redirect is called with endResponse False, so the request is not
                                 ' aborted. Execution continues past the Select and runs the
                                 ' storage calls at the end a second time.
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             ' Draft and Confirm are the only actions that pass True as the third
@@ -109,9 +109,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage = True Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action, False)
@@ -131,9 +131,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage = True Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action, False)
@@ -152,9 +152,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage = True Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action, False)
@@ -179,7 +179,7 @@ Namespace WELNONO
                             ' A child page in view mode has already stored its state and set the
                             ' tag to "Z" at this point. It still goes on to ProcBtnUp below.
                             If IsChildPage = False Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
                                 ' This exit skips the storage calls at the end. That is safe only
                                 ' because storage and session were filled just above.
                                 Exit Function
@@ -213,9 +213,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage = True Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action, True)
@@ -233,9 +233,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage = True Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action, False)
@@ -253,9 +253,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage = True Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action, False)
@@ -273,9 +273,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage = True Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             ' Clear is the only action whose normal branch leaves evOprtnTag
@@ -309,9 +309,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage = True Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action, False)
@@ -330,9 +330,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage = True Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action, False)
@@ -351,9 +351,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage = True Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
                             FnChangeColValues("evOprtnTag", Action, False)
@@ -371,9 +371,9 @@ Namespace WELNONO
                             AsgnDsfldsintoSession()
 
                             If IsChildPage = True Then
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                             Else
-                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrOrgId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
+                                Response.Redirect(StrAddPageName & "?ACR=" & StrACR & "&MID=" & StrMnuId & "&SCR=" & StrPgId & "&MPT=" & StrMnuPrt & "&SCRTYP=" & StrScrType, False)
                             End If
                         Else
 

@@ -339,11 +339,11 @@ Namespace WELNONO
         Private Sub AsgnEntColintoStorage()
             Try
 
-                Dim intPgeLevelHdn As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-                If Session(intPgeLevelHdn & "EntColl") Is Nothing Then
-                    Session.Add(intPgeLevelHdn & "EntColl", ColnEntVar)
+                Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                If Session(strScrId & "EntColl") Is Nothing Then
+                    Session.Add(strScrId & "EntColl", ColnEntVar)
                 Else
-                    Session(intPgeLevelHdn & "EntColl") = ColnEntVar
+                    Session(strScrId & "EntColl") = ColnEntVar
                 End If
 
             Catch Exp As Exception
@@ -359,9 +359,9 @@ Namespace WELNONO
         Private Sub GetEntColFrmStorage()
             Try
 
-                Dim intPgeLevelHdn As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-                If Session(intPgeLevelHdn & "EntColl") IsNot Nothing Then
-                    ColnEntVar = Session(intPgeLevelHdn & "EntColl")
+                Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                If Session(strScrId & "EntColl") IsNot Nothing Then
+                    ColnEntVar = Session(strScrId & "EntColl")
                 Else
                     procInitEntVar()
                 End If
@@ -374,11 +374,11 @@ Namespace WELNONO
         Private Sub AsgnDsfldsintoSession()
 
             Try
-                Dim intPgeLevelHdn As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-                If Session(intPgeLevelHdn & "Dsflds") Is Nothing Then
-                    Session.Add(intPgeLevelHdn & "Dsflds", dsFlds)
+                Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                If Session(strScrId & "Dsflds") Is Nothing Then
+                    Session.Add(strScrId & "Dsflds", dsFlds)
                 Else
-                    Session(intPgeLevelHdn & "Dsflds") = dsFlds
+                    Session(strScrId & "Dsflds") = dsFlds
                 End If
 
             Catch Exp As Exception
@@ -389,9 +389,9 @@ Namespace WELNONO
         Private Sub GetDsfldsFrmSession()
 
             Try
-                Dim intPgeLevelHdn As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-                If Session(intPgeLevelHdn & "Dsflds") IsNot Nothing Then
-                    dsFlds = Session(intPgeLevelHdn & "Dsflds")
+                Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                If Session(strScrId & "Dsflds") IsNot Nothing Then
+                    dsFlds = Session(strScrId & "Dsflds")
                 End If
 
             Catch Exp As Exception

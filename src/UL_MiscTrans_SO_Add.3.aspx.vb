@@ -597,14 +597,14 @@ Partial Public Class UL_MiscTrans_SO_Add
 
         Try
 
-            Dim StrModId, StrScrCode, StrMnuPg, StrToolTxt As String
+            Dim StrModId, StrScrCode, StrMnuPg, StrAcr As String
 
             ' The hidden value is read as parts 1 to 4: module id, screen code, menu page and
-            ' toolbar text. These become MID, SCR, MPT and ACR in the query string.
+            ' access rights. These become MID, SCR, MPT and ACR in the query string.
             StrModId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             StrScrCode = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
             StrMnuPg = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            StrToolTxt = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            StrAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
             Select Case FnRetValues()
                 Case "-1"
@@ -617,9 +617,9 @@ Partial Public Class UL_MiscTrans_SO_Add
                         ' Passing False to Response.Redirect does not end the response, so the
                         ' rest of the page lifecycle still runs after this call. Only child pages
                         ' add CHILD=YES.
-                        Response.Redirect(StrOpenPageName & "?ACR=" & StrToolTxt & "&MID=" & StrModId & "&SCR=" & StrScrCode & "&MPT=" & StrMnuPg & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrOpenPageName & "?ACR=" & StrAcr & "&MID=" & StrModId & "&SCR=" & StrScrCode & "&MPT=" & StrMnuPg & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrOpenPageName & "?ACR=" & StrToolTxt & "&MID=" & StrModId & "&SCR=" & StrScrCode & "&MPT=" & StrMnuPg & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrOpenPageName & "?ACR=" & StrAcr & "&MID=" & StrModId & "&SCR=" & StrScrCode & "&MPT=" & StrMnuPg & "&SCRTYP=" & StrScrType, False)
                     End If
 
                 Case Else
@@ -804,9 +804,9 @@ Partial Public Class UL_MiscTrans_SO_Add
     '''  
     ''' </remarks>
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As System.Xml.XmlDocument, ByVal DView As DataView)
-        Dim StrScrNm As String
+        Dim StrPrefix As String
         Try
-            StrScrNm = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            StrPrefix = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Dim StrPutId As String
             Dim strXPath As String
             Dim nodeTbro As XmlNode
@@ -814,7 +814,7 @@ Partial Public Class UL_MiscTrans_SO_Add
             Dim i As Integer
 
             For i = 0 To DView.Count - 1
-                StrPutId = Mid(DView(i)("Name"), StrScrNm.Length + 2)
+                StrPutId = Mid(DView(i)("Name"), StrPrefix.Length + 2)
                 strXPath = "DETAIL/Table[PageCtlName='" & StrPutId & "']/PageCtlName"
                 nodeTbro = xmlDoc.SelectSingleNode(strXPath)
 
@@ -843,17 +843,17 @@ Partial Public Class UL_MiscTrans_SO_Add
 
             Dim dsOMenu As New DataSet
             Dim dr As DataRelation
-            Dim i As Integer, StrScrNm As String, menuXmlName As String
+            Dim i As Integer, StrMnuId As String, menuXmlName As String
             Dim xmlDoc As New System.Xml.XmlDocument
 
             If Request.QueryString("MID") <> "" Then
-                StrScrNm = Request.QueryString("MID")
+                StrMnuId = Request.QueryString("MID")
             Else
-                StrScrNm = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+                StrMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             End If
             'passed value in String is built as: UserId+ScrCode+Date+Time
             dsOMenu = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Format(Now.Date, Global_asax.DateFormat) + "  " _
-                            + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), StrScrNm, Session("evJobRole"))
+                            + Now.TimeOfDay.ToString, StrToolTxt, Session("evUsrId"), StrMnuId, Session("evJobRole"))
 
             dsOMenu.DataSetName = "menubars"
             'Code added to handle null values

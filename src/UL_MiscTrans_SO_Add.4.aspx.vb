@@ -30,17 +30,17 @@ Partial Public Class UL_MiscTrans_SO_Add
 
             Dim strMID As String
             Dim strScreenID As String
-            Dim strTxnNameID As String
-            Dim strActionID As String
+            Dim strMPT As String
+            Dim strACR As String
             Dim strOprtnState As String
 
             ' The hidden field holds values by position: 1 is MID, 2 the screen ID, 3 the
-            ' transaction name ID and 4 the action ID. Every redirect below rebuilds its query
+            ' menu path (MPT) and 4 the access rights (ACR). Every redirect below rebuilds its query
             ' string from these four values, so their order must not change.
             strMID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             strScreenID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            strTxnNameID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            strActionID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            strMPT = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            strACR = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
             strOprtnState = Action
 
             Select Case strOprtnState
@@ -64,9 +64,9 @@ Partial Public Class UL_MiscTrans_SO_Add
                             ' past End Select, so the storage calls at the end run again after the
                             ' redirect is issued. The query string carries CHILD=YES only when
                             ' this is a child page.
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -94,9 +94,9 @@ Partial Public Class UL_MiscTrans_SO_Add
                         AsgnDsfldsintoSession()
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -114,9 +114,9 @@ Partial Public Class UL_MiscTrans_SO_Add
 
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -134,9 +134,9 @@ Partial Public Class UL_MiscTrans_SO_Add
 
 
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -161,7 +161,7 @@ Partial Public Class UL_MiscTrans_SO_Add
                         ' On a child page in view mode there is no redirect. Control falls through
                         ' to the child-page handling below, with values already stored.
                         If Not IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                             Exit Function
                         End If
                     End If
@@ -186,9 +186,9 @@ Partial Public Class UL_MiscTrans_SO_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, True)
@@ -204,9 +204,9 @@ Partial Public Class UL_MiscTrans_SO_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         ' When lblfilename holds text, fnrenamefile runs before approval. With an
@@ -234,9 +234,9 @@ Partial Public Class UL_MiscTrans_SO_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -252,9 +252,9 @@ Partial Public Class UL_MiscTrans_SO_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         ' Clear outside view mode leaves evOprtnTag unchanged, unlike every other
@@ -281,9 +281,9 @@ Partial Public Class UL_MiscTrans_SO_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -300,9 +300,9 @@ Partial Public Class UL_MiscTrans_SO_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -318,9 +318,9 @@ Partial Public Class UL_MiscTrans_SO_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)
@@ -337,9 +337,9 @@ Partial Public Class UL_MiscTrans_SO_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & strActionID & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strTxnNameID & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & strACR & "&MID=" & strMID & "&SCR=" & strScreenID & "&MPT=" & strMPT & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action)

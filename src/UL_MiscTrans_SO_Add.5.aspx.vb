@@ -28,9 +28,9 @@ Partial Public Class UL_MiscTrans_SO_Add
         Try
             ' The hidden value is built as MnuId|ScreenId|MenuPath|AccessRights, so position 3 is
             ' the menu path sent as MPT.
-            Dim strSource As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Dim StrMnuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Dim StrScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim StrScrMode As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            Dim StrMnuPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
             Dim StrAccRights As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
             If ToolTxt.Value.Trim = "G" Then
@@ -47,10 +47,10 @@ Partial Public Class UL_MiscTrans_SO_Add
                     If IsChildPage = True Then
                         ' Passing False to Redirect does not end the response, so the rest of the
                         ' method and the page still run.
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & strSource & "&SCR=" & StrScrId & "&MPT=" & StrScrMode & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
 
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & strSource & "&SCR=" & StrScrId & "&MPT=" & StrScrMode & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
 
                     End If
                 Else
@@ -69,10 +69,10 @@ Partial Public Class UL_MiscTrans_SO_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & strSource & "&SCR=" & StrScrId & "&MPT=" & StrScrMode & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
 
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & strSource & "&SCR=" & StrScrId & "&MPT=" & StrScrMode & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "H")
@@ -90,10 +90,10 @@ Partial Public Class UL_MiscTrans_SO_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & strSource & "&SCR=" & StrScrId & "&MPT=" & StrScrMode & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
 
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & strSource & "&SCR=" & StrScrId & "&MPT=" & StrScrMode & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U")
@@ -119,9 +119,9 @@ Partial Public Class UL_MiscTrans_SO_Add
     Private Function FnGetIt()
         Try
 
-            Dim StrScrDtl As String = Request.Form("txtGetIt").ToUpper
+            Dim StrTxtGetIt As String = Request.Form("txtGetIt").ToUpper
             Dim colMnu As New Collection
-            colMnu = objUIFunctions.FnGetItCommon(StrScrDtl, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+            colMnu = objUIFunctions.FnGetItCommon(StrTxtGetIt, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
             If IsNothing(colMnu) Then
                 SetFocus("txtGetIt")
                 Exit Function

@@ -96,9 +96,9 @@ Partial Public Class UL_ServiceTaxTxn
                         Session("BtnTriggered") = "BtnUp"
                     End If
                     ViewState("IsFromPostBack") = "False"
-                    Dim strPrntWindowId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-                    Session(strPrntWindowId & "EntColl") = Nothing
-                    Session(strPrntWindowId & "Dsflds") = Nothing
+                    Dim strScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                    Session(strScrId & "EntColl") = Nothing
+                    Session(strScrId & "Dsflds") = Nothing
                     Exit Sub
 
                 ElseIf Not IsNothing(ViewState("IsFromEvent")) Then

@@ -396,8 +396,8 @@ Partial Public Class UL_ServiceTaxTxn
         Try
             Dim StrMnuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Dim StrScrID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim StrMnuName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            Dim StrActRecID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            Dim StrMnuPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            Dim StrAcr As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
             Dim ErrNode As Object
             ErrNode = FnRetValues()
@@ -416,10 +416,10 @@ Partial Public Class UL_ServiceTaxTxn
             If (IsChildPage) Then
                 ' Passing False to Redirect does not end the response, so the ViewState flag set
                 ' above still applies. Hidden value positions are 1 menu id, 2 screen id, 3 menu
-                ' name and 4 active record id.
-                Response.Redirect(StrOpenPageName & "?ACR=" & StrActRecID & "&MID=" & StrMnuId & "&SCR=" & StrScrID & "&MPT=" & StrMnuName & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                ' path and 4 access rights.
+                Response.Redirect(StrOpenPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrID & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
             Else
-                Response.Redirect(StrOpenPageName & "?ACR=" & StrActRecID & "&MID=" & StrMnuId & "&SCR=" & StrScrID & "&MPT=" & StrMnuName & "&SCRTYP=" & StrScrType, False)
+                Response.Redirect(StrOpenPageName & "?ACR=" & StrAcr & "&MID=" & StrMnuId & "&SCR=" & StrScrID & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
             End If
 
 

@@ -21,7 +21,7 @@ Partial Public Class UL_ServiceTaxTxn
             ' AccessRights; missing positions come back as "".
             Dim PageMnuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Dim PageScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim PageMode As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            Dim PageMnuPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
             Dim PageAcr As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
             If ToolTxt.Value.Trim = "G" Then
@@ -40,9 +40,9 @@ Partial Public Class UL_ServiceTaxTxn
                     If IsChildPage = True Then
                         ' Redirect with False does not end the response, so the Exit Function
                         ' below is what stops further processing.
-                        Response.Redirect(StrAddPageName + "?ACR=" + PageAcr + "&MID=" + PageMnuId + "&SCR=" + PageScrId + "&MPT=" + PageMode + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + PageAcr + "&MID=" + PageMnuId + "&SCR=" + PageScrId + "&MPT=" + PageMnuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName + "?ACR=" + PageAcr + "&MID=" + PageMnuId + "&SCR=" + PageScrId + "&MPT=" + PageMode + "&SCRTYP=" + StrScrType, False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + PageAcr + "&MID=" + PageMnuId + "&SCR=" + PageScrId + "&MPT=" + PageMnuPath + "&SCRTYP=" + StrScrType, False)
                     End If
                     Exit Function
                 Else
@@ -63,9 +63,9 @@ Partial Public Class UL_ServiceTaxTxn
                     Call AsgnEntColintoStorage()
                     Call AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName + "?ACR=" + PageAcr + "&MID=" + PageMnuId + "&SCR=" + PageScrId + "&MPT=" + PageMode + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + PageAcr + "&MID=" + PageMnuId + "&SCR=" + PageScrId + "&MPT=" + PageMnuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName + "?ACR=" + PageAcr + "&MID=" + PageMnuId + "&SCR=" + PageScrId + "&MPT=" + PageMode + "&SCRTYP=" + StrScrType, False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + PageAcr + "&MID=" + PageMnuId + "&SCR=" + PageScrId + "&MPT=" + PageMnuPath + "&SCRTYP=" + StrScrType, False)
                     End If
                     Exit Function
                 Else
@@ -87,9 +87,9 @@ Partial Public Class UL_ServiceTaxTxn
                     Call AsgnEntColintoStorage()
                     Call AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName + "?ACR=" + PageAcr + "&MID=" + PageMnuId + "&SCR=" + PageScrId + "&MPT=" + PageMode + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + PageAcr + "&MID=" + PageMnuId + "&SCR=" + PageScrId + "&MPT=" + PageMnuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName + "?ACR=" + PageAcr + "&MID=" + PageMnuId + "&SCR=" + PageScrId + "&MPT=" + PageMode + "&SCRTYP=" + StrScrType, False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + PageAcr + "&MID=" + PageMnuId + "&SCR=" + PageScrId + "&MPT=" + PageMnuPath + "&SCRTYP=" + StrScrType, False)
                     End If
 
                     Exit Function

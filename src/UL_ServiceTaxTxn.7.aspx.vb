@@ -323,8 +323,8 @@ Partial Public Class UL_ServiceTaxTxn
         Try
             ' The current selection is read before Items.Clear so that a refill keeps what the
             ' user picked. With nothing selected, the empty value picks "<Select>" again.
-            Dim StrSesCalled As String = "<Select>"
-            Dim StrSesCalledVal As String = ""
+            Dim StrSelText As String = "<Select>"
+            Dim StrSelValue As String = ""
             Dim DsLokup As DataSet
             Dim I, J As Integer
             ' The time stamp goes into the collection before FuncSetXMLString builds the request,
@@ -333,8 +333,8 @@ Partial Public Class UL_ServiceTaxTxn
             FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, False)
             DsLokup = objTdll.FnXMLToDS(objOMan.FnRtnListItem(strPurpose, objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), False), "")
             If Not IsNothing(ctrlName.SelectedItem) Then
-                StrSesCalled = ctrlName.SelectedItem.Text
-                StrSesCalledVal = ctrlName.SelectedItem.Value
+                StrSelText = ctrlName.SelectedItem.Text
+                StrSelValue = ctrlName.SelectedItem.Value
             End If
             ctrlName.Items.Clear()
             ctrlName.Items.Add(New ListItem("<Select>", ""))
@@ -357,7 +357,7 @@ Partial Public Class UL_ServiceTaxTxn
             End If
             ' A value kept above that is not among the new items leaves nothing selected. On
             ' a first fill the kept value is "", which matches the "<Select>" entry added above.
-            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(StrSesCalledVal, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(StrSesCalledVal, "String")).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(FnChkDBNull(StrSelValue, "String"))) Then ctrlName.Items.FindByValue(FnChkDBNull(StrSelValue, "String")).Selected = True
         Catch
             Throw
         End Try

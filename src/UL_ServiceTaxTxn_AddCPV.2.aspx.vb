@@ -89,17 +89,17 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             'Call the method and pass the requied values for checking
             'a menu rule when the form loads			
             '**********************************************************
-            Dim MnuId As String
+            Dim StrScrId As String
             Dim Result() As String
 
-            ' Field 2 of the hidden query-string value is the menu id, and field 1 is the audit
-            ' screen id. Several session keys below are prefixed with this menu id.
-            MnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            ' Field 2 of the hidden query-string value is the screen id, and field 1 is the menu
+            ' id. Several session keys below are prefixed with this screen id.
+            StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
 
             'Here the date should in a specific format
             'in Calling Function(Check the Code)...
 
-            Result = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), MnuId, _
+            Result = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), StrScrId, _
                   Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString, Session("evBrId"), _
                     Session("evJobRole"), StrErrMsg)
 
@@ -292,17 +292,17 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
         'are covered here.
         '------------------------------------------------------------
         Dim strOnProcessEndfn As String
-        Dim CurMnuId As String
+        Dim StrScrId As String
         Try
-            CurMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
             ' PreRender runs after Load has read these per-menu parent keys. Removing them on the
             ' first load makes them apply to that one load only.
             If Not IsPostBack Then
-                If Not Session(CurMnuId & "PrntTlBarAXN") Is Nothing Then
-                    Session.Remove(CurMnuId & "PrntTlBarAXN")
+                If Not Session(StrScrId & "PrntTlBarAXN") Is Nothing Then
+                    Session.Remove(StrScrId & "PrntTlBarAXN")
                 End If
-                If Not Session(CurMnuId & "CALLED") Is Nothing Then
-                    Session.Remove(CurMnuId & "CALLED")
+                If Not Session(StrScrId & "CALLED") Is Nothing Then
+                    Session.Remove(StrScrId & "CALLED")
                 End If
 
             End If

@@ -335,14 +335,14 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             Dim strVarRetValues As Object
             Dim strMenuID As String
             Dim strScreenName As String
-            Dim strModuleParent As String
-            Dim strAction As String
-            ' Fields 1 to 4 of the hidden query value are menu id, screen name, module parent and
-            ' action. They are passed on unchanged in the redirect.
+            Dim strMenuPath As String
+            Dim strAccessRights As String
+            ' Fields 1 to 4 of the hidden query value are menu id, screen name, menu path and
+            ' access rights. They are passed on unchanged in the redirect.
             strMenuID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             strScreenName = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            strModuleParent = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            strAction = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            strMenuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            strAccessRights = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
             strVarRetValues = FnRetValues()
             If strVarRetValues <> "-1" Then
                 FnShowMsgPage(ToolTxt.Value.Trim, False)
@@ -358,9 +358,9 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             If IsChildPage Then
                 ' endResponse is False, so no ThreadAbortException is raised. The Catch below
                 ' would otherwise rethrow it.
-                Response.Redirect(StrOpenPageName + "?ACR=" + strAction + "&MID=" + strMenuID + "&SCR=" + strScreenName + "&MPT=" + strModuleParent + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                Response.Redirect(StrOpenPageName + "?ACR=" + strAccessRights + "&MID=" + strMenuID + "&SCR=" + strScreenName + "&MPT=" + strMenuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
             Else
-                Response.Redirect(StrOpenPageName + "?ACR=" + strAction + "&MID=" + strMenuID + "&SCR=" + strScreenName + "&MPT=" + strModuleParent + "&SCRTYP=" + StrScrType, False)
+                Response.Redirect(StrOpenPageName + "?ACR=" + strAccessRights + "&MID=" + strMenuID + "&SCR=" + strScreenName + "&MPT=" + strMenuPath + "&SCRTYP=" + StrScrType, False)
             End If
 
         Catch
@@ -471,14 +471,14 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
         End Try
     End Sub
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As Xml.XmlDocument, ByVal DView As DataView)
-        Dim strCtlName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+        Dim strPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
         Try
             Dim iCnt As Integer
             Dim NodeName As String
             Dim nodelist As Xml.XmlNodeList
             Dim node As Xml.XmlNode
             For iCnt = 0 To DView.Count - 1
-                NodeName = "DETAIL/Table[PageCtlName='" & Mid(DView(iCnt).Item("Name"), strCtlName.Length + 2) & "']/PageCtlName"
+                NodeName = "DETAIL/Table[PageCtlName='" & Mid(DView(iCnt).Item("Name"), strPrefix.Length + 2) & "']/PageCtlName"
                 ' Looks for the Table element under DETAIL with a matching PageCtlName. A missing
                 ' node or caption leaves the document unchanged, and only the first PageCtlCaption
                 ' is set.

@@ -108,18 +108,18 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
     End Function
     Private Function FnGetItAction()
         Try
-            Dim StrTxnSrc As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2)
+            Dim StrScrId As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2)
             ' Session keys are prefixed with the SCR segment so each screen keeps its own action
             ' and key values. Nothing happens unless both keys are set.
-            If Session(StrTxnSrc & "PrntTlBarAXN") IsNot Nothing Then
-                If Session(StrTxnSrc & "CALLED") IsNot Nothing Then 'C We will enter here first time only
+            If Session(StrScrId & "PrntTlBarAXN") IsNot Nothing Then
+                If Session(StrScrId & "CALLED") IsNot Nothing Then 'C We will enter here first time only
                     '===========================================
                     'V THIS CODE PULLS THE LATEST RECORD ACTION 
                     'V AND RECORD UNIQUE PRIMARY FIELDS VALUES 
                     'V FROM THE SESSIONS.
                     '===========================================
-                    FnChangeColValues("evOprtnTag", Session(StrTxnSrc & "PrntTlBarAXN"), False)
-                    ProcRetKeyFldValFrmSes(Session(StrTxnSrc & "CALLED"))
+                    FnChangeColValues("evOprtnTag", Session(StrScrId & "PrntTlBarAXN"), False)
+                    ProcRetKeyFldValFrmSes(Session(StrScrId & "CALLED"))
                 End If
             End If
         Catch

@@ -227,18 +227,18 @@ Partial Public Class UL_ServiceTaxTxn_SO
 
     Private Sub Page_PreRender(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.PreRender
         Dim strScript As String
-        Dim strBtnAction As String
+        Dim strScrId As String
         Try
-            strBtnAction = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
             ''FOR EXPANDED VIEW CONSIDER THE LIST FUNCTION TO BE CALLED AND .SET VALUE IN SESSION COLLECTION
             If Not IsPostBack Then
                 ' Clearing these page-keyed values on first load keeps a parent action from one
                 ' visit from reaching a later one.
-                If Not (Session(strBtnAction + "PrntTlBarAXN") Is Nothing) Then
-                    Session.Remove(strBtnAction + "PrntTlBarAXN")
+                If Not (Session(strScrId + "PrntTlBarAXN") Is Nothing) Then
+                    Session.Remove(strScrId + "PrntTlBarAXN")
                 End If
-                If Not Session(strBtnAction + "CALLED") Is Nothing Then
-                    Session.Remove(strBtnAction + "CALLED")
+                If Not Session(strScrId + "CALLED") Is Nothing Then
+                    Session.Remove(strScrId + "CALLED")
                 End If
             End If
             ' Skipped when a startup script with key "ExecuteTask" was already registered in this

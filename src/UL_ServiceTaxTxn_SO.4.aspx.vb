@@ -612,45 +612,45 @@ Partial Class UL_ServiceTaxTxn_SO
 
     Private Sub ProcAsgnValToCaptn(ByRef xmlDoc As XmlDocument)
         Try
-            Dim CtlName, strCaptionXmlDoc As String
-            CtlName = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            strCaptionXmlDoc = FnAsgnCaptn(xmlDoc, "", "PGCaption", objTdll.FNReadResource(CtlName + "_PGCaption", strlang, "CAPTION"))
+            Dim strMenuId, strPgCaption As String
+            strMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            strPgCaption = FnAsgnCaptn(xmlDoc, "", "PGCaption", objTdll.FNReadResource(strMenuId + "_PGCaption", strlang, "CAPTION"))
             ' An empty page caption falls back to the product name for this module.
-            If strCaptionXmlDoc = "" Then
-                LTXTPGCaption.Text = ObjDAL.FnGetPrdName(CtlName)
+            If strPgCaption = "" Then
+                LTXTPGCaption.Text = ObjDAL.FnGetPrdName(strMenuId)
             Else
-                LTXTPGCaption.Text = strCaptionXmlDoc
+                LTXTPGCaption.Text = strPgCaption
             End If
 
-            LLBLBusnDt.Text = FnAsgnCaptn(xmlDoc, "Business Date", "BusnDt", objTdll.FNReadResource(CtlName + "_BusnDt", strlang, "CAPTION"))
-            LTXTFASTxnID.Text = FnAsgnCaptn(xmlDoc, "Transaction ID", "FASTxnID", objTdll.FNReadResource(CtlName + "_FASTxnID", strlang, "CAPTION"))
-            LTXTBrID.Text = FnAsgnCaptn(xmlDoc, "Branch ID", "BrID", objTdll.FNReadResource(CtlName + "_BrID", strlang, "CAPTION"))
-            LTXTPrdID.Text = FnAsgnCaptn(xmlDoc, "Product ID", "PrdID", objTdll.FNReadResource(CtlName + "_PrdID", strlang, "CAPTION"))
-            LTXTAcctID.Text = FnAsgnCaptn(xmlDoc, "Account ID", "AcctID", objTdll.FNReadResource(CtlName + "_AcctID", strlang, "CAPTION"))
-            LTXTGlHeadID.Text = FnAsgnCaptn(xmlDoc, "GL Head ID", "GlHeadID", objTdll.FNReadResource(CtlName + "_GlHeadID", strlang, "CAPTION"))
-            LTXTBrID1.Text = FnAsgnCaptn(xmlDoc, "Branch ID", "BrID1", objTdll.FNReadResource(CtlName + "_BrID1", strlang, "CAPTION"))
-            LTXTPrdID1.Text = FnAsgnCaptn(xmlDoc, "Product ID", "PrdID1", objTdll.FNReadResource(CtlName + "_PrdID1", strlang, "CAPTION"))
-            LTXTGLHeadID1.Text = FnAsgnCaptn(xmlDoc, "Gl Head ID", "GlHeadID1", objTdll.FNReadResource(CtlName + "_GlHeadID1", strlang, "CAPTION"))
-            LTXTAcctID1.Text = FnAsgnCaptn(xmlDoc, "Account ID", "AcctID1", objTdll.FNReadResource(CtlName + "_AcctID1", strlang, "CAPTION"))
-            LTXTSTApp.Text = FnAsgnCaptn(xmlDoc, "ST Applicable", "STApp", objTdll.FNReadResource(CtlName + "_STApp", strlang, "CAPTION"))
-            LTXTSTRegNo.Text = FnAsgnCaptn(xmlDoc, "ST RegNo", "STRegNo", objTdll.FNReadResource(CtlName + "_STRegNo", strlang, "CAPTION"))
-            LTXTSTPercent.Text = FnAsgnCaptn(xmlDoc, "ST Percentage", "STPercent", objTdll.FNReadResource(CtlName + "_STPercent", strlang, "CAPTION"))
-            LTXTSTAmt.Text = FnAsgnCaptn(xmlDoc, "ST Amount", "STAmt", objTdll.FNReadResource(CtlName + "_STAmt", strlang, "CAPTION"))
-            LTXTSTEligiblePercentage.Text = FnAsgnCaptn(xmlDoc, "ST Eligible Percentage", "STEligiblePercentage", objTdll.FNReadResource(CtlName + "_STEligiblePercentage", strlang, "CAPTION"))
-            LTXTSTGrossAmt.Text = FnAsgnCaptn(xmlDoc, "ST Gross Amount", "STGrossAmt", objTdll.FNReadResource(CtlName + "_STGrossAmt", strlang, "CAPTION"))
-            LTXTTDSApp.Text = FnAsgnCaptn(xmlDoc, "TDS Applicable", "TDSApp", objTdll.FNReadResource(CtlName + "_TDSApp", strlang, "CAPTION"))
-            LTXTTDSPanNo.Text = FnAsgnCaptn(xmlDoc, "TDS PAN No", "TDSPanNo", objTdll.FNReadResource(CtlName + "_TDSPanNo", strlang, "CAPTION"))
-            LTXTTDSPercent.Text = FnAsgnCaptn(xmlDoc, "TDS Percentage", "TDSPercent", objTdll.FNReadResource(CtlName + "_TDSPercent", strlang, "CAPTION"))
-            LTXTTDSAmt.Text = FnAsgnCaptn(xmlDoc, "TDS Amount", "TDSAmt", objTdll.FNReadResource(CtlName + "_TDSAmt", strlang, "CAPTION"))
-            LCBOTxnType.Text = FnAsgnCaptn(xmlDoc, "Transaction Type", "TxnType", objTdll.FNReadResource(CtlName + "_TxnType", strlang, "CAPTION"))
-            LCBOTxnCyID.Text = FnAsgnCaptn(xmlDoc, "Currency ID", "TxnCyID", objTdll.FNReadResource(CtlName + "_TxnCyID", strlang, "CAPTION"))
-            LMULNarration.Text = FnAsgnCaptn(xmlDoc, "Narration", "Narration", objTdll.FNReadResource(CtlName + "_Narration", strlang, "CAPTION"))
+            LLBLBusnDt.Text = FnAsgnCaptn(xmlDoc, "Business Date", "BusnDt", objTdll.FNReadResource(strMenuId + "_BusnDt", strlang, "CAPTION"))
+            LTXTFASTxnID.Text = FnAsgnCaptn(xmlDoc, "Transaction ID", "FASTxnID", objTdll.FNReadResource(strMenuId + "_FASTxnID", strlang, "CAPTION"))
+            LTXTBrID.Text = FnAsgnCaptn(xmlDoc, "Branch ID", "BrID", objTdll.FNReadResource(strMenuId + "_BrID", strlang, "CAPTION"))
+            LTXTPrdID.Text = FnAsgnCaptn(xmlDoc, "Product ID", "PrdID", objTdll.FNReadResource(strMenuId + "_PrdID", strlang, "CAPTION"))
+            LTXTAcctID.Text = FnAsgnCaptn(xmlDoc, "Account ID", "AcctID", objTdll.FNReadResource(strMenuId + "_AcctID", strlang, "CAPTION"))
+            LTXTGlHeadID.Text = FnAsgnCaptn(xmlDoc, "GL Head ID", "GlHeadID", objTdll.FNReadResource(strMenuId + "_GlHeadID", strlang, "CAPTION"))
+            LTXTBrID1.Text = FnAsgnCaptn(xmlDoc, "Branch ID", "BrID1", objTdll.FNReadResource(strMenuId + "_BrID1", strlang, "CAPTION"))
+            LTXTPrdID1.Text = FnAsgnCaptn(xmlDoc, "Product ID", "PrdID1", objTdll.FNReadResource(strMenuId + "_PrdID1", strlang, "CAPTION"))
+            LTXTGLHeadID1.Text = FnAsgnCaptn(xmlDoc, "Gl Head ID", "GlHeadID1", objTdll.FNReadResource(strMenuId + "_GlHeadID1", strlang, "CAPTION"))
+            LTXTAcctID1.Text = FnAsgnCaptn(xmlDoc, "Account ID", "AcctID1", objTdll.FNReadResource(strMenuId + "_AcctID1", strlang, "CAPTION"))
+            LTXTSTApp.Text = FnAsgnCaptn(xmlDoc, "ST Applicable", "STApp", objTdll.FNReadResource(strMenuId + "_STApp", strlang, "CAPTION"))
+            LTXTSTRegNo.Text = FnAsgnCaptn(xmlDoc, "ST RegNo", "STRegNo", objTdll.FNReadResource(strMenuId + "_STRegNo", strlang, "CAPTION"))
+            LTXTSTPercent.Text = FnAsgnCaptn(xmlDoc, "ST Percentage", "STPercent", objTdll.FNReadResource(strMenuId + "_STPercent", strlang, "CAPTION"))
+            LTXTSTAmt.Text = FnAsgnCaptn(xmlDoc, "ST Amount", "STAmt", objTdll.FNReadResource(strMenuId + "_STAmt", strlang, "CAPTION"))
+            LTXTSTEligiblePercentage.Text = FnAsgnCaptn(xmlDoc, "ST Eligible Percentage", "STEligiblePercentage", objTdll.FNReadResource(strMenuId + "_STEligiblePercentage", strlang, "CAPTION"))
+            LTXTSTGrossAmt.Text = FnAsgnCaptn(xmlDoc, "ST Gross Amount", "STGrossAmt", objTdll.FNReadResource(strMenuId + "_STGrossAmt", strlang, "CAPTION"))
+            LTXTTDSApp.Text = FnAsgnCaptn(xmlDoc, "TDS Applicable", "TDSApp", objTdll.FNReadResource(strMenuId + "_TDSApp", strlang, "CAPTION"))
+            LTXTTDSPanNo.Text = FnAsgnCaptn(xmlDoc, "TDS PAN No", "TDSPanNo", objTdll.FNReadResource(strMenuId + "_TDSPanNo", strlang, "CAPTION"))
+            LTXTTDSPercent.Text = FnAsgnCaptn(xmlDoc, "TDS Percentage", "TDSPercent", objTdll.FNReadResource(strMenuId + "_TDSPercent", strlang, "CAPTION"))
+            LTXTTDSAmt.Text = FnAsgnCaptn(xmlDoc, "TDS Amount", "TDSAmt", objTdll.FNReadResource(strMenuId + "_TDSAmt", strlang, "CAPTION"))
+            LCBOTxnType.Text = FnAsgnCaptn(xmlDoc, "Transaction Type", "TxnType", objTdll.FNReadResource(strMenuId + "_TxnType", strlang, "CAPTION"))
+            LCBOTxnCyID.Text = FnAsgnCaptn(xmlDoc, "Currency ID", "TxnCyID", objTdll.FNReadResource(strMenuId + "_TxnCyID", strlang, "CAPTION"))
+            LMULNarration.Text = FnAsgnCaptn(xmlDoc, "Narration", "Narration", objTdll.FNReadResource(strMenuId + "_Narration", strlang, "CAPTION"))
             ' Both narration labels read the same Narration caption, so they always show the same
             ' text.
-            LMULNarration1.Text = FnAsgnCaptn(xmlDoc, "Narration", "Narration", objTdll.FNReadResource(CtlName + "_Narration", strlang, "CAPTION"))
-            LTTNDrAmt.Text = FnAsgnCaptn(xmlDoc, "Debit Txn. Amount", "DrAmt", objTdll.FNReadResource(CtlName + "_DrAmt", strlang, "CAPTION"))
-            LTTNCrAmt.Text = FnAsgnCaptn(xmlDoc, "Credit Txn. Amount", "CrAmt", objTdll.FNReadResource(CtlName + "_CrAmt", strlang, "CAPTION"))
-            LTTDValueDt_TEXT.Text = FnAsgnCaptn(xmlDoc, "Value Date", "ValueDt", objTdll.FNReadResource(CtlName + "_ValueDt", strlang, "CAPTION"))
+            LMULNarration1.Text = FnAsgnCaptn(xmlDoc, "Narration", "Narration", objTdll.FNReadResource(strMenuId + "_Narration", strlang, "CAPTION"))
+            LTTNDrAmt.Text = FnAsgnCaptn(xmlDoc, "Debit Txn. Amount", "DrAmt", objTdll.FNReadResource(strMenuId + "_DrAmt", strlang, "CAPTION"))
+            LTTNCrAmt.Text = FnAsgnCaptn(xmlDoc, "Credit Txn. Amount", "CrAmt", objTdll.FNReadResource(strMenuId + "_CrAmt", strlang, "CAPTION"))
+            LTTDValueDt_TEXT.Text = FnAsgnCaptn(xmlDoc, "Value Date", "ValueDt", objTdll.FNReadResource(strMenuId + "_ValueDt", strlang, "CAPTION"))
         Catch ex As Exception
             Throw
 

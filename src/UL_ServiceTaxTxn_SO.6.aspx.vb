@@ -25,9 +25,9 @@ Partial Public Class UL_ServiceTaxTxn_SO
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False)
 
         Try
-            Dim NavigateUnqId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            Dim ScreenKeyFields As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim ScreenId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            Dim StrMnuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Dim StrScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim StrMnuPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
             Dim ACR As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
             If (ToolTxt.Value.Trim = "G") Then
@@ -47,7 +47,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
                 If (FnRtnColValue("evOprtnTag") = "V") Then
                     ' The key prefix is field 2 of HdnPageQryStrVal, the same screen id FnGetIt
                     ' uses for its "CALLED" keys.
-                    Session.Add(ScreenKeyFields & "CALLED", "G")
+                    Session.Add(StrScrId & "CALLED", "G")
                     FnChangeColValues("evOprtnTag", "G")
                     Call AsgnEntColintoStorage()
                     Call AsgnDsfldsintoSession()
@@ -55,12 +55,12 @@ Partial Public Class UL_ServiceTaxTxn_SO
                     If IsChildPage Then
                         ' Passing False lets the request finish normally rather than aborting the
                         ' thread, so any code after this still runs.
-                        Response.Redirect(StrAddPageName & "?ACR=" & ACR & "&MID=" & NavigateUnqId & _
-                                                   "&SCR=" & ScreenKeyFields & "&MPT=" & ScreenId & "&SCRTYP=" & _
+                        Response.Redirect(StrAddPageName & "?ACR=" & ACR & "&MID=" & StrMnuId & _
+                                                   "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & _
                                                    StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & ACR & "&MID=" & NavigateUnqId & _
-                                                  "&SCR=" & ScreenKeyFields & "&MPT=" & ScreenId & "&SCRTYP=" & _
+                        Response.Redirect(StrAddPageName & "?ACR=" & ACR & "&MID=" & StrMnuId & _
+                                                  "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & _
                                                   StrScrType, False)
                     End If
 
@@ -81,17 +81,17 @@ Partial Public Class UL_ServiceTaxTxn_SO
                                                          "History")
                 End If
                 If (FnRtnColValue("evOprtnTag") = "V") Then
-                    Session.Add(ScreenKeyFields & "CALLED", "H")
+                    Session.Add(StrScrId & "CALLED", "H")
                     FnChangeColValues("evOprtnTag", "H")
                     Call AsgnEntColintoStorage()
                     Call AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & ACR & "&MID=" & NavigateUnqId & _
-                                                   "&SCR=" & ScreenKeyFields & "&MPT=" & ScreenId & "&SCRTYP=" & _
+                        Response.Redirect(StrAddPageName & "?ACR=" & ACR & "&MID=" & StrMnuId & _
+                                                   "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & _
                                                    StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & ACR & "&MID=" & NavigateUnqId & _
-                                                  "&SCR=" & ScreenKeyFields & "&MPT=" & ScreenId & "&SCRTYP=" & _
+                        Response.Redirect(StrAddPageName & "?ACR=" & ACR & "&MID=" & StrMnuId & _
+                                                  "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & _
                                                   StrScrType, False)
                     End If
                 Else
@@ -111,17 +111,17 @@ Partial Public Class UL_ServiceTaxTxn_SO
                                                          "GetUnauthorised")
                 End If
                 If (FnRtnColValue("evOprtnTag") = "V") Then
-                    Session.Add(ScreenKeyFields & "CALLED", "U")
+                    Session.Add(StrScrId & "CALLED", "U")
                     FnChangeColValues("evOprtnTag", "U")
                     Call AsgnEntColintoStorage()
                     Call AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & ACR & "&MID=" & NavigateUnqId & _
-                                                   "&SCR=" & ScreenKeyFields & "&MPT=" & ScreenId & "&SCRTYP=" & _
+                        Response.Redirect(StrAddPageName & "?ACR=" & ACR & "&MID=" & StrMnuId & _
+                                                   "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & _
                                                    StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & ACR & "&MID=" & NavigateUnqId & _
-                                                  "&SCR=" & ScreenKeyFields & "&MPT=" & ScreenId & "&SCRTYP=" & _
+                        Response.Redirect(StrAddPageName & "?ACR=" & ACR & "&MID=" & StrMnuId & _
+                                                  "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & _
                                                   StrScrType, False)
                     End If
                 Else
