@@ -373,11 +373,7 @@ Partial Public Class UL_MiscTrans_Add_CRV
     '---------------------------------------------------------------------------
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim AryUnauthorizedKey(2) As String
-            Dim StrUnqID As String
-            StrUnqID = Session("UNQID")
-            AryUnauthorizedKey = objUIFunctions.FnGetUnAuthorizedId(StrUnqID, ScrId, KeyFields)
-            Return AryUnauthorizedKey
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try

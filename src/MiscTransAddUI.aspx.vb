@@ -22,15 +22,14 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
             ' Capture the mode before any case changes it. Print and Execute restore evOprtnTag
             ' from this ViewState value once they finish, so it must be saved first.
             Me.ViewState("PreTBAction") = Right(FnRtnColValue("evOprtnTag"), 1)
-            Dim strBtnTrig, strMenuId, strScrId, strMPT, strACR As String
+            Dim strMenuId, strScrId, strMPT, strACR As String
             ' Fields 1 to 4 of the hidden query value are the menu id, screen id, MPT value and
             ' ACR value. Their positions must match the order the page builds them in.
             strMenuId = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1)
             strScrId = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2)
             strMPT = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 3)
             strACR = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4)
-            strBtnTrig = Action
-            Select Case strBtnTrig
+            Select Case Action
                 Case "F"
                     If blnFrmShowMsg = False Then
                         ' The audit row is written before the action runs, whether the action is

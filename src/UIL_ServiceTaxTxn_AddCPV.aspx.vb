@@ -387,11 +387,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
 
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim strAccArray(2) As String
-            Dim UnqSsnId As String
-            UnqSsnId = Session("UNQID")
-            strAccArray = objUIFunctions.FnGetUnAuthorizedId(UnqSsnId, ScrId, KeyFields)
-            Return strAccArray 'Send back the result
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields) 'Send back the result
         Catch
             Throw
         End Try

@@ -445,11 +445,7 @@ Partial Public Class UL_MiscTrans_Add_TDSCredit
 
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim UnAuthRecId(2) As String
-            Dim UNQID As String = Session.Item("UNQID")
-
-            UnAuthRecId = objUIFunctions.FnGetUnAuthorizedId(UNQID, ScrId, KeyFields)
-            Return UnAuthRecId
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch ex As Exception
             Throw
         End Try

@@ -32,7 +32,6 @@ Partial Public Class UL_MiscTrans_SO_Add
             Dim strScreenID As String
             Dim strMPT As String
             Dim strACR As String
-            Dim strOprtnState As String
 
             ' The hidden field holds values by position: 1 is MID, 2 the screen ID, 3 the
             ' menu path (MPT) and 4 the access rights (ACR). Every redirect below rebuilds its query
@@ -41,9 +40,8 @@ Partial Public Class UL_MiscTrans_SO_Add
             strScreenID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
             strMPT = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
             strACR = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
-            strOprtnState = Action
 
-            Select Case strOprtnState
+            Select Case Action
 
                 Case "F"
                     ' The audit entry is written before the mode check, so it is recorded whether

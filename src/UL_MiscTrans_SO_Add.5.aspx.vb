@@ -481,10 +481,7 @@ Partial Public Class UL_MiscTrans_SO_Add
     ''' </summary>
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim UnAuthIds(2) As String
-            Dim UserId As String = Session("UNQID")
-            UnAuthIds = objUIFunctions.FnGetUnAuthorizedId(UserId, ScrId, KeyFields)
-            Return UnAuthIds
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try

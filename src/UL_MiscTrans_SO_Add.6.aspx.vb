@@ -252,9 +252,7 @@ Partial Public Class UL_MiscTrans_SO_Add
     End Function
     Private Function FnSplit(ByVal Value As String, ByVal Splitter As String) As String()
         Try
-            Dim StrRetValue() As String
-            StrRetValue = Split(Value, Splitter)
-            Return StrRetValue
+            Return Split(Value, Splitter)
         Catch
             Throw
         End Try

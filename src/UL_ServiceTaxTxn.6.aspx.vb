@@ -507,11 +507,7 @@ Partial Public Class UL_ServiceTaxTxn
 
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim strUnAuthId(2) As String
-            Dim StrUnquid As String
-            StrUnquid = Session("UNQID")
-            strUnAuthId = objUIFunctions.FnGetUnAuthorizedId(StrUnquid, ScrId, KeyFields)
-            Return strUnAuthId
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try

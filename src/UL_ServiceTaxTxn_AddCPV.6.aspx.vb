@@ -225,8 +225,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
     End Function
     Private Function FnSplit(ByVal Value As String, ByVal Splitter As String) As String()
         Try
-            Dim SpltArr() As String = Split(Value, Splitter)
-            Return SpltArr
+            Return Split(Value, Splitter)
         Catch
             Throw
         End Try

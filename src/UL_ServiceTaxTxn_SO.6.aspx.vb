@@ -439,10 +439,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
     ''' </summary>
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim StrUnAuthVal() As String = New String(2) {}
-            Dim UnqId As String = Session("UNQID")
-            StrUnAuthVal = objUIFunctions.FnGetUnAuthorizedId(UnqId, ScrId, KeyFields)
-            Return StrUnAuthVal
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try

@@ -283,9 +283,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
     ''' </summary>
     Private Function FnSplit(ByVal Value As String, ByVal Splitter As String) As String()
         Try
-            Dim arrList() As String
-            arrList = Split(Value, Splitter)
-            FnSplit = arrList
+            Return Split(Value, Splitter)
         Catch
             Throw
         End Try
