@@ -18,15 +18,15 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False)
 
         Try
-            Dim StrMnuId As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 1)
-            Dim StrScrId As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2)
-            Dim MPT As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 3)
-            Dim StrAcr As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4)
+            Dim StrMnuId As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, eHdnQryStr.MenuId)
+            Dim StrScrId As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, eHdnQryStr.ScreenID)
+            Dim MPT As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, eHdnQryStr.MenuPath)
+            Dim StrAcr As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, eHdnQryStr.AccessRights)
 
             If ToolTxt.Value.Trim = "G" Then
 
                 If blnFrmShowMsg = False Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                 End If
 
                 If FnRtnColValue("evOprtnTag") = "V" Then
@@ -54,7 +54,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             ElseIf ToolTxt.Value.Trim = "H" Then
 
                 If blnFrmShowMsg = False Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId), Format(Now.Date, Global_asax.DateFormat), "History")
                 End If
 
                 If FnRtnColValue("evOprtnTag") = "V" Then
@@ -81,7 +81,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             ElseIf ToolTxt.Value.Trim = "U" Then
 
                 If blnFrmShowMsg = False Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 End If
 
                 If FnRtnColValue("evOprtnTag") = "V" Then
@@ -124,7 +124,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
 
             strGetId = Request.Form("txtGetIt").ToUpper
             colGetValues = New Collection
-            colGetValues = objUIFunctions.FnGetItCommon(strGetId, FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+            colGetValues = objUIFunctions.FnGetItCommon(strGetId, FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, eHdnQryStr.ScreenID), Session("evUsrId"), Session("evJobRole"))
 
             If IsNothing(colGetValues) Then
                 SetFocus("txtGetIt")

@@ -94,7 +94,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
 
             ' Field 2 of the hidden query-string value is the screen id, and field 1 is the menu
             ' id. Several session keys below are prefixed with this screen id.
-            StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.ScreenID)
 
             'Here the date should in a specific format
             'in Calling Function(Check the Code)...
@@ -169,7 +169,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
 
                 '---Inserting Audit records through dll---
                 objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), _
-                        FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
+                        FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
 
                 '*********************************************************		
                 'Fn for filling the combo boxese
@@ -198,7 +198,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                         Dim OprTag As String
                         ' This is the parent's toolbar action saved under the menu id. If it is
                         ' empty, loading stops here without saving the entities and dataset.
-                        OprTag = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        OprTag = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.ScreenID) & "PrntTlBarAXN")
                         If OprTag = "" Then
                             Exit Sub
                         End If
@@ -209,10 +209,10 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
                         ' the task and toolbar actions run. It is then put back into dsFlds and
                         ' the key is removed. FnRetriveFromDs runs again so the fields show the
                         ' restored dataset.
-                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.ScreenID) & "Dsflds")
                         FnExecuteTask(False)
                         FnRetriveFromDs()
-                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.ScreenID) & "PrntTlBarAXN")
                         FnToolbarActions(ToolTxt.Value, True)
                         dsFlds = Session("Dsflds")
                         Session.Remove("Dsflds")
@@ -294,7 +294,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
         Dim strOnProcessEndfn As String
         Dim StrScrId As String
         Try
-            StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.ScreenID)
             ' PreRender runs after Load has read these per-menu parent keys. Removing them on the
             ' first load makes them apply to that one load only.
             If Not IsPostBack Then

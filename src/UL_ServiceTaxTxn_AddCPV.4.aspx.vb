@@ -230,7 +230,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             ViewState("FocusToCtrl") = Nothing
             ' The toolbar-action key is per screen, made from the screen name plus "PrntTlBarAXN".
             ' Only this screen's entry is removed.
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.ScreenID) + "PrntTlBarAXN") = Nothing
             ViewState("OMTaskGroup") = Nothing
             FnChangeColValues("evTaskName", "", False)
             FnClearCtls()
@@ -339,10 +339,10 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             Dim strAccessRights As String
             ' Fields 1 to 4 of the hidden query value are menu id, screen name, menu path and
             ' access rights. They are passed on unchanged in the redirect.
-            strMenuID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            strScreenName = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            strMenuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            strAccessRights = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            strMenuID = FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId)
+            strScreenName = FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.ScreenID)
+            strMenuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuPath)
+            strAccessRights = FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.AccessRights)
             strVarRetValues = FnRetValues()
             If strVarRetValues <> "-1" Then
                 FnShowMsgPage(ToolTxt.Value.Trim, False)
@@ -471,7 +471,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
         End Try
     End Sub
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As Xml.XmlDocument, ByVal DView As DataView)
-        Dim strPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+        Dim strPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId)
         Try
             Dim iCnt As Integer
             Dim NodeName As String
@@ -509,10 +509,10 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             If Request.QueryString.Item("MID") <> "" Then
                 strMenuID = Request.QueryString.Item("MID")
             Else
-                strMenuID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+                strMenuID = FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId)
             End If
 
-            dsChildMnu = ObjOmMgr.FnGetChildMnuDetl(CType(System.Web.HttpContext.Current.Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Format(Now().Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, String), StrToolTxt, CType(Session("evUsrId"), String), strMenuID, CType(Session("evJobRole"), String))
+            dsChildMnu = ObjOmMgr.FnGetChildMnuDetl(CType(System.Web.HttpContext.Current.Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.ScreenID) + Format(Now().Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString, String), StrToolTxt, CType(Session("evUsrId"), String), strMenuID, CType(Session("evJobRole"), String))
 
             dsChildMnu.DataSetName = "menubars"
             If dsChildMnu.Tables.Count > 0 Then
@@ -596,7 +596,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
         Dim strPrdCap As String
         Dim strMenuId As String
         Try
-            strMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            strMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId)
 
             ' The page caption has no default text. An empty result falls back to the product name
             ' for this menu id.

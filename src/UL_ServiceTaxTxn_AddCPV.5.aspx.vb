@@ -30,10 +30,10 @@ Partial Class UL_ServiceTaxTxn_AddCPV
             ' Positions 1 to 4 of the hidden query-string value are passed back as MID, SCR, MPT
             ' and ACR when redirecting to the add page. Keep this order in step with
             ' FnRetPageHdnVal.
-            strPgMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            strPgScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            strUltimateMnuPgTag = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            strCurrentPgAcsDRCd = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            strPgMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId)
+            strPgScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.ScreenID)
+            strUltimateMnuPgTag = FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuPath)
+            strCurrentPgAcsDRCd = FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.AccessRights)
             ' The audit labels give the meaning of each letter: F Draft, V View, D Delete, N Add,
             ' M Modify, Z Cancel, C Confirm, A Approval, R Reject, L Clear, P Print, H History, G
             ' GetDraft, U GetUnauthorised, E Execute. Any other letter matches no case, so only
@@ -45,7 +45,7 @@ Partial Class UL_ServiceTaxTxn_AddCPV
                         ' if the handler then throws. The date is today's date in
                         ' Global_asax.DateFormat, and the screen is identified by query-string
                         ' position 1.
-                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Draft")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId), Format(Now.Date, Global_asax.DateFormat), "Draft")
                     End If
                     ' In view mode the action is not run here. The letter is stored in Session
                     ' under the screen id plus "CALLED", the new mode and field values are saved,
@@ -76,7 +76,7 @@ Partial Class UL_ServiceTaxTxn_AddCPV
                     End If
                 Case "V"
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "View")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId), Format(Now.Date, Global_asax.DateFormat), "View")
                     End If
                     ' View is never redirected. It switches to view mode and reopens the main page
                     ' whatever the current mode is.
@@ -84,7 +84,7 @@ Partial Class UL_ServiceTaxTxn_AddCPV
                     ProcMainPgOpenAction()
                 Case "D"
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Delete")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId), Format(Now.Date, Global_asax.DateFormat), "Delete")
                     End If
                     If (Me.FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strPgScrId & "CALLED", "D")
@@ -102,7 +102,7 @@ Partial Class UL_ServiceTaxTxn_AddCPV
                     End If
                 Case "N"
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Add")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId), Format(Now.Date, Global_asax.DateFormat), "Add")
                     End If
                     If (Me.FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strPgScrId & "CALLED", "N")
@@ -120,7 +120,7 @@ Partial Class UL_ServiceTaxTxn_AddCPV
                     End If
                 Case "M"
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Modify")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId), Format(Now.Date, Global_asax.DateFormat), "Modify")
                     End If
                     If (Me.FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strPgScrId & "CALLED", "M")
@@ -140,7 +140,7 @@ Partial Class UL_ServiceTaxTxn_AddCPV
                 ' closing save, except the path that falls through to ProcCancelAction.
                 Case "Z"
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Cancel")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId), Format(Now.Date, Global_asax.DateFormat), "Cancel")
                     End If
                     If (Me.FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strPgScrId & "CALLED", "Z")
@@ -174,7 +174,7 @@ Partial Class UL_ServiceTaxTxn_AddCPV
                     End If
                 Case "C"
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Confirm")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId), Format(Now.Date, Global_asax.DateFormat), "Confirm")
                     End If
                     If (Me.FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strPgScrId & "CALLED", "C")
@@ -192,7 +192,7 @@ Partial Class UL_ServiceTaxTxn_AddCPV
                     End If
                 Case "A"
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Approval")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId), Format(Now.Date, Global_asax.DateFormat), "Approval")
                     End If
                     If (Me.FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strPgScrId & "CALLED", "A")
@@ -210,7 +210,7 @@ Partial Class UL_ServiceTaxTxn_AddCPV
                     End If
                 Case "R"
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Reject")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId), Format(Now.Date, Global_asax.DateFormat), "Reject")
                     End If
                     If (Me.FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strPgScrId & "CALLED", "R")
@@ -228,7 +228,7 @@ Partial Class UL_ServiceTaxTxn_AddCPV
                     End If
                 Case "L"
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Clear")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId), Format(Now.Date, Global_asax.DateFormat), "Clear")
                     End If
                     If (Me.FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strPgScrId & "CALLED", "L")
@@ -247,7 +247,7 @@ Partial Class UL_ServiceTaxTxn_AddCPV
                     End If
                 Case "P"
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Print")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId), Format(Now.Date, Global_asax.DateFormat), "Print")
                     End If
                     ' Print never redirects, even from view mode. The mode is set to "P" only
                     ' while ProcPrintAction runs.
@@ -258,7 +258,7 @@ Partial Class UL_ServiceTaxTxn_AddCPV
                     Me.FnChangeColValues("evOprtnTag", ViewState("PreTBAction"), False)
                 Case "H"
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId), Format(Now.Date, Global_asax.DateFormat), "History")
                     End If
                     If (Me.FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strPgScrId & "CALLED", "H")
@@ -276,7 +276,7 @@ Partial Class UL_ServiceTaxTxn_AddCPV
                     End If
                 Case "G"
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                     End If
                     If (Me.FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strPgScrId & "CALLED", "G")
@@ -294,7 +294,7 @@ Partial Class UL_ServiceTaxTxn_AddCPV
                     End If
                 Case "U"
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                     End If
                     If (Me.FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strPgScrId & "CALLED", "U")
@@ -312,7 +312,7 @@ Partial Class UL_ServiceTaxTxn_AddCPV
                     End If
                 Case "E"
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Execute")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session.Item("UNQID"), "Screen", Session.Item("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, eHdnQryStr.MenuId), Format(Now.Date, Global_asax.DateFormat), "Execute")
                     End If
                     If (Me.FnRtnColValue("evOprtnTag") = "V") Then
                         Session.Add(strPgScrId & "CALLED", "E")

@@ -20,28 +20,28 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
             If Request.QueryString("MID") <> "" Then
                 Me.HdnPageQryStrVal.Value = Request.QueryString("MID") & "|"
             Else
-                Me.HdnPageQryStrVal.Value = FnRetPageHdnVal(StrTmp, 1) & "|"
+                Me.HdnPageQryStrVal.Value = FnRetPageHdnVal(StrTmp, eHdnQryStr.MenuId) & "|"
             End If
             If Request.QueryString("SCR") <> "" Then
                 Me.HdnPageQryStrVal.Value = Me.HdnPageQryStrVal.Value & Request.QueryString("SCR") & "|"
             Else
-                Me.HdnPageQryStrVal.Value = Me.HdnPageQryStrVal.Value & FnRetPageHdnVal(StrTmp, 2) & "|"
+                Me.HdnPageQryStrVal.Value = Me.HdnPageQryStrVal.Value & FnRetPageHdnVal(StrTmp, eHdnQryStr.ScreenID) & "|"
             End If
             If Request.QueryString("MPT") <> "" Then
                 Me.HdnPageQryStrVal.Value = Me.HdnPageQryStrVal.Value & Request.QueryString("MPT") & "|"
             Else
-                Me.HdnPageQryStrVal.Value = Me.HdnPageQryStrVal.Value & FnRetPageHdnVal(StrTmp, 3) & "|"
+                Me.HdnPageQryStrVal.Value = Me.HdnPageQryStrVal.Value & FnRetPageHdnVal(StrTmp, eHdnQryStr.MenuPath) & "|"
             End If
             If Request.QueryString("ACR") <> "" Then
                 ' The last segment has no trailing "|".
                 Me.HdnPageQryStrVal.Value = Me.HdnPageQryStrVal.Value & Request.QueryString("ACR")
             Else
-                Me.HdnPageQryStrVal.Value = Me.HdnPageQryStrVal.Value & FnRetPageHdnVal(StrTmp, 4)
+                Me.HdnPageQryStrVal.Value = Me.HdnPageQryStrVal.Value & FnRetPageHdnVal(StrTmp, eHdnQryStr.AccessRights)
             End If
             ' HdnStrTag changes only when the acronym segment is non-empty. Otherwise it keeps its
             ' previous value.
-            If FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4) <> "" Then
-                Me.HdnStrTag.Value = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 4)
+            If FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, eHdnQryStr.AccessRights) <> "" Then
+                Me.HdnStrTag.Value = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, eHdnQryStr.AccessRights)
             End If
         Catch
             Throw
@@ -108,7 +108,7 @@ Partial Public Class UL_ServiceTaxTxn_AddCPV
     End Function
     Private Function FnGetItAction()
         Try
-            Dim StrScrId As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, 2)
+            Dim StrScrId As String = FnRetPageHdnVal(Me.HdnPageQryStrVal.Value, eHdnQryStr.ScreenID)
             ' Session keys are prefixed with the SCR segment so each screen keeps its own action
             ' and key values. Nothing happens unless both keys are set.
             If Session(StrScrId & "PrntTlBarAXN") IsNot Nothing Then

@@ -67,7 +67,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
                 Session("UNQID") = Session.SessionID
                 ' The rights check gets the session, user, page id (element 2), current date and
                 ' time, branch and job role.
-                strValidMnu = objSecurity.FuncisMnuValid(CType(Session("UNQID"), String), CType(Session("evUsrId"), String), FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Format(Now.Date, Global_asax.DateFormat) & Space(2) & Now.TimeOfDay.ToString, CType(Session("evBrId"), String), CType(Session("evJobRole"), String), StrErrMsg)
+                strValidMnu = objSecurity.FuncisMnuValid(CType(Session("UNQID"), String), CType(Session("evUsrId"), String), FnRetPageHdnVal(HdnPageQryStrVal.Value, ScrId), Format(Now.Date, Global_asax.DateFormat) & Space(2) & Now.TimeOfDay.ToString, CType(Session("evBrId"), String), CType(Session("evJobRole"), String), StrErrMsg)
 
                 ' A first element of "-1" means the menu right is valid. Any other value lands
                 ' here, and the page shows the message from element (1) instead of doing its work.
@@ -124,7 +124,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
                         Me.ViewState("StrDetXmlSchema") = StrDetXmlSchema
                         ' The audit entry uses element 1 of the page value and the date only, and
                         ' is written only on the first load.
-                        objAudTrl.FnCallFrmUIInsertAudit(CType(Session("UNQID"), String), "Screen", CType(Session("evUsrId"), String), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
+                        objAudTrl.FnCallFrmUIInsertAudit(CType(Session("UNQID"), String), "Screen", CType(Session("evUsrId"), String), FnRetPageHdnVal(HdnPageQryStrVal.Value, MnuId), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
                         FnFillcombo(CBOTxnType, "TXNTYP")
                         FnFillcombo(CBOTxnCyID, "CY")
                         Format(TTDValueDt.Text, Global_asax.DateFormat)
@@ -147,7 +147,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
                                 ' each page keeps its own parent toolbar action. Page_PreRender
                                 ' removes this key on first load, so it must be read here in
                                 ' Page_Load, before PreRender runs.
-                                Dim strBtnAction As String = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "PrntTlBarAXN")
+                                Dim strBtnAction As String = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, ScrId) + "PrntTlBarAXN")
                                 ' With no stored parent action, this leaves Page_Load early. The
                                 ' dataset and entity columns are then not stored back at the end
                                 ' of the load.
@@ -160,10 +160,10 @@ Partial Public Class UL_ServiceTaxTxn_SO
                                 ' The page-keyed dataset is staged in Session("Dsflds") for the
                                 ' task run. It is copied back into dsFlds and removed after the
                                 ' toolbar action, so it is used for one request only.
-                                Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "Dsflds")
+                                Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, ScrId) + "Dsflds")
                                 FnExecuteTask(False)
                                 FnRetriveFromDs()
-                                ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "PrntTlBarAXN")
+                                ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, ScrId) + "PrntTlBarAXN")
                                 FnToolbarActions(ToolTxt.Value, True)
                                 dsFlds = CType(Session("Dsflds"), DataSet)
                                 Session.Remove("Dsflds")
@@ -229,7 +229,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
         Dim strScript As String
         Dim strScrId As String
         Try
-            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, ScrId)
             ''FOR EXPANDED VIEW CONSIDER THE LIST FUNCTION TO BE CALLED AND .SET VALUE IN SESSION COLLECTION
             If Not IsPostBack Then
                 ' Clearing these page-keyed values on first load keeps a parent action from one

@@ -257,7 +257,7 @@ Partial Class UL_ServiceTaxTxn_SO
             ViewState("FocusToCtrl") = Nothing
             ' The parent toolbar action is stored per screen, keyed by the screen id from position
             ' 2 of the hidden value, so only this screen's entry is dropped.
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, ScrId) + "PrntTlBarAXN") = Nothing
             ViewState("OMTaskGroup") = Nothing
             FnChangeColValues("evTaskName", "", False)
             FnClearCtls()
@@ -365,10 +365,10 @@ Partial Class UL_ServiceTaxTxn_SO
         Try
             Dim strScrId, strMPTxt, ACR, strModId As String
             Dim ObjVal As Object
-            strModId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            strMPTxt = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            ACR = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            strModId = FnRetPageHdnVal(HdnPageQryStrVal.Value, MnuId)
+            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, ScrId)
+            strMPTxt = FnRetPageHdnVal(HdnPageQryStrVal.Value, MenuPath)
+            ACR = FnRetPageHdnVal(HdnPageQryStrVal.Value, AccessRights)
             ObjVal = FnRetValues()
             If ObjVal <> "-1" Then
                 FnShowMsgPage(ToolTxt.Value.Trim(), False)
@@ -488,7 +488,7 @@ Partial Class UL_ServiceTaxTxn_SO
     End Sub
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim strPageNm As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+        Dim strPageNm As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, MnuId)
         Try
             Dim i As Integer
             Dim xmlNdListCtl As System.Xml.XmlNodeList
@@ -525,9 +525,9 @@ Partial Class UL_ServiceTaxTxn_SO
             If Request.QueryString("MID") <> "" Then
                 ParenMenu = Request.QueryString("MID")
             Else
-                ParenMenu = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+                ParenMenu = FnRetPageHdnVal(HdnPageQryStrVal.Value, MnuId)
             End If
-            ds = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString(), StrToolTxt, Session("evUsrId"), ParenMenu, Session("evJobRole"))
+            ds = ObjOmMgr.FnGetChildMnuDetl(Session("evUsrId") + FnRetPageHdnVal(HdnPageQryStrVal.Value, ScrId) + Format(Now.Date, Global_asax.DateFormat) + "  " + Now.TimeOfDay.ToString(), StrToolTxt, Session("evUsrId"), ParenMenu, Session("evJobRole"))
             ds.DataSetName = "menubars"
             If ds.Tables.Count > 0 Then
                 ds.Tables(0).TableName = "menus"
@@ -613,7 +613,7 @@ Partial Class UL_ServiceTaxTxn_SO
     Private Sub ProcAsgnValToCaptn(ByRef xmlDoc As XmlDocument)
         Try
             Dim strMenuId, strPgCaption As String
-            strMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            strMenuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, MnuId)
             strPgCaption = FnAsgnCaptn(xmlDoc, "", "PGCaption", objTdll.FNReadResource(strMenuId + "_PGCaption", strlang, "CAPTION"))
             ' An empty page caption falls back to the product name for this module.
             If strPgCaption = "" Then

@@ -25,10 +25,10 @@ Partial Public Class UL_ServiceTaxTxn_SO
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False)
 
         Try
-            Dim StrMnuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            Dim StrScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim StrMnuPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            Dim ACR As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            Dim StrMnuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, MnuId)
+            Dim StrScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, ScrId)
+            Dim StrMnuPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, MenuPath)
+            Dim ACR As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, AccessRights)
 
             If (ToolTxt.Value.Trim = "G") Then
                 ' The audit row is skipped when this runs again from a message box, so one user
@@ -37,7 +37,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
 
                     objAudTrl.FnCallFrmUIInsertAudit(CType(Session("UNQID"), String), "Screen", _
                                                            CType(Session("evUsrId"), String), _
-                                                              FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), _
+                                                              FnRetPageHdnVal(HdnPageQryStrVal.Value, MnuId), _
                                                               Format(Now.Date, Global_asax.DateFormat), _
                                                          "GetDraft")
                 End If
@@ -76,7 +76,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
                 If Not (blnFrmShowMsg) Then
                     objAudTrl.FnCallFrmUIInsertAudit(CType(Session("UNQID"), String), "Screen", _
                                                            CType(Session("evUsrId"), String), _
-                                                              FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), _
+                                                              FnRetPageHdnVal(HdnPageQryStrVal.Value, MnuId), _
                                                               Format(Now.Date, Global_asax.DateFormat), _
                                                          "History")
                 End If
@@ -106,7 +106,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
                 If Not (blnFrmShowMsg) Then
                     objAudTrl.FnCallFrmUIInsertAudit(CType(Session("UNQID"), String), "Screen", _
                                                            CType(Session("evUsrId"), String), _
-                                                              FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), _
+                                                              FnRetPageHdnVal(HdnPageQryStrVal.Value, MnuId), _
                                                               Format(Now.Date, Global_asax.DateFormat), _
                                                          "GetUnauthorised")
                 End If
@@ -141,7 +141,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
             ' Throws if the form did not post a txtGetIt field.
             Dim StrTxtGetIt As String = Request.Form("txtGetIt").ToUpper
             Dim ColVals As New Collection
-            ColVals = objUIFunctions.FnGetItCommon(StrTxtGetIt, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), CType(Session("evUsrId"), String), CType(Session("evJobRole"), String))
+            ColVals = objUIFunctions.FnGetItCommon(StrTxtGetIt, FnRetPageHdnVal(HdnPageQryStrVal.Value, ScrId), CType(Session("evUsrId"), String), CType(Session("evJobRole"), String))
             ' No match for the typed code: focus goes back to the box and nothing else changes.
             If IsNothing(ColVals) Then
                 SetFocus("txtGetIt")

@@ -26,27 +26,27 @@ Partial Public Class UL_ServiceTaxTxn_SO
             If Request.QueryString("MID") <> "" Then
                 HdnPageQryStrVal.Value = Request.QueryString("MID") & "|"
             Else
-                HdnPageQryStrVal.Value = FnRetPageHdnVal(strOldKeyTag, 1) & "|"
+                HdnPageQryStrVal.Value = FnRetPageHdnVal(strOldKeyTag, MnuId) & "|"
             End If
             If Request.QueryString("SCR") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("SCR") & "|"
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(strOldKeyTag, 2) & "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(strOldKeyTag, ScrId) & "|"
             End If
             If Request.QueryString("MPT") <> "" Then
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("MPT") & "|"
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(strOldKeyTag, 3) & "|"
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(strOldKeyTag, MenuPath) & "|"
             End If
             If Request.QueryString("ACR") <> "" Then
                 ' The last part has no trailing "|", so the value always has exactly four parts.
                 HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & Request.QueryString("ACR")
             Else
-                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(strOldKeyTag, 4)
+                HdnPageQryStrVal.Value = HdnPageQryStrVal.Value & FnRetPageHdnVal(strOldKeyTag, AccessRights)
             End If
             ' HdnStrTag keeps its earlier value when the fourth part is empty.
-            If FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) <> "" Then
-                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            If FnRetPageHdnVal(HdnPageQryStrVal.Value, AccessRights) <> "" Then
+                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, AccessRights)
 
             End If
 
@@ -137,7 +137,7 @@ Partial Public Class UL_ServiceTaxTxn_SO
 
         Try
             Dim strPageID As String
-            strPageID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strPageID = FnRetPageHdnVal(HdnPageQryStrVal.Value, ScrId)
             ' Both entries are keyed by the screen ID (part 2 of HdnPageQryStrVal), and both must
             ' exist before anything is restored.
             If Not Session(strPageID & "PrntTlBarAXN") Is Nothing Then
