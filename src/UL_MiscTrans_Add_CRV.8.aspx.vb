@@ -19,7 +19,7 @@ Namespace WELNONO
 Partial Public Class UL_MiscTrans_Add_CRVSO
 	Inherits System.Web.UI.Page
 	Dim strlang As String
-	Dim dsFlds As DataSet ''#5  
+	Dim dsFlds As DataSet
 	Dim StrScrType As String
 	Dim IsChildPage As Boolean
 

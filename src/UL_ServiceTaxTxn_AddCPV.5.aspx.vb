@@ -161,9 +161,7 @@ Partial Class UL_ServiceTaxTxn_AddCPV
                     ' records "BtnUp" in Session.Item("BtnTriggered"), and does not change the
                     ' mode letter unless it was view.
                     If IsChildPage Then
-                        '#### START 20121031-0000755 CANCEL IMPACT CHANGE 
                         ProcBtnUp()
-                        '#### END 20121031-0000755 CANCEL IMPACT CHANGE
                         Session.Item("BtnTriggered") = "BtnUp"
                         ' This exit skips the closing AsgnEntColintoStorage and
                         ' AsgnDsfldsintoSession.
