@@ -229,8 +229,8 @@ Partial Public Class UL_ReadyForEOD_Add
             ' nodes are upper case, as the OM writes them, and callers upper-case the name.
             xmlNode = XmlDoc.SelectSingleNode("ERRMSG")
 
-            Dim int As Integer = xmlNode.SelectNodes(MsgType).Count
-            If int > 0 Then
+            Dim intMsgCnt As Integer = xmlNode.SelectNodes(MsgType).Count
+            If intMsgCnt > 0 Then
                 Return True
             Else
                 Return False

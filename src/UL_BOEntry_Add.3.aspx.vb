@@ -143,7 +143,7 @@ Partial Public Class UL_BOEntry_Add
     End Sub
     Private Sub ProcBtnUp()
         Dim dsFlds As New Data.DataSet
-        Dim strCntSynCmbLnkUrl As String
+        Dim strLnkUrl As String
         Dim MnuType As String
         Dim LinkUrl As String
         Dim strScript As String
@@ -160,13 +160,13 @@ Partial Public Class UL_BOEntry_Add
                     LinkUrl = FnChkDBNull(.Item("link"), "String").Trim
                     MnuType = FnChkDBNull(.Item("MnuType"), "String").Trim
                     If MnuType = "M" Then
-                        strCntSynCmbLnkUrl = LinkUrl
+                        strLnkUrl = LinkUrl
                     Else
-                        strCntSynCmbLnkUrl = LinkUrl & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                        strLnkUrl = LinkUrl & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
                     End If
                     HdnPageQryStrVal.Value = strPageQryStrVal
                 End With
-                strScript = "<SCRIPT language='javascript'>FnLinkUp('" + strCntSynCmbLnkUrl + "')</SCRIPT>"
+                strScript = "<SCRIPT language='javascript'>FnLinkUp('" + strLnkUrl + "')</SCRIPT>"
                 RegisterStartupScript("UpMenu", strScript)
             End If
         Catch ex As Exception

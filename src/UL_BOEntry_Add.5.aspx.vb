@@ -20,14 +20,14 @@ Partial Public Class UL_BOEntry_Add
             ' to restore the mode after their handler runs, so this line must stay ahead of every
             ' FnChangeColValues call.
             Me.ViewState("PreTBAction") = Right(FnRtnColValue("evOprtnTag"), 1)
-            Dim strUIPPgCde, StrScrCde, strCbrnch, StrMtrty, PnlAudTrlCde As String
+            Dim StrMnuId, StrScrCde, StrMnuPath, StrAcr, PnlAudTrlCde As String
             ' These are fields 1 to 4 of the hidden query-string value. They are sent back as MID,
             ' SCR, MPT and ACR when the page reopens, so the order here must match the order
             ' FnRetPageHdnVal reads.
-            strUIPPgCde = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            StrMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             StrScrCde = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            strCbrnch = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            StrMtrty = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            StrMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            StrAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
             PnlAudTrlCde = Action
 
             ' Most branches share one pattern. The audit row is written first, so it is logged
@@ -53,9 +53,9 @@ Partial Public Class UL_BOEntry_Add
                             ' Passing False lets the request continue, so the lines after the
                             ' Select still run. Child pages add CHILD=YES so the reopened page
                             ' stays a child page.
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, True)
@@ -75,9 +75,9 @@ Partial Public Class UL_BOEntry_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -91,9 +91,9 @@ Partial Public Class UL_BOEntry_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -107,9 +107,9 @@ Partial Public Class UL_BOEntry_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -125,7 +125,7 @@ Partial Public Class UL_BOEntry_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = False Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType, False)
                             ' Exiting here skips the final storage calls. That is acceptable only
                             ' because the same two calls already ran just above.
                             Exit Function
@@ -150,9 +150,9 @@ Partial Public Class UL_BOEntry_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         ' Confirm and Draft are the only branches that pass True as the third
@@ -168,9 +168,9 @@ Partial Public Class UL_BOEntry_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -184,9 +184,9 @@ Partial Public Class UL_BOEntry_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -201,9 +201,9 @@ Partial Public Class UL_BOEntry_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         ' Clear is the only action that runs its handler without first writing its
@@ -226,9 +226,9 @@ Partial Public Class UL_BOEntry_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -242,9 +242,9 @@ Partial Public Class UL_BOEntry_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -258,9 +258,9 @@ Partial Public Class UL_BOEntry_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -274,9 +274,9 @@ Partial Public Class UL_BOEntry_Add
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage = True Then
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType + "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName + "?ACR=" + StrMtrty + "&MID=" + strUIPPgCde + "&SCR=" + StrScrCde + "&MPT=" + strCbrnch + "&SCRTYP=" + StrScrType, False)
+                            Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + StrScrCde + "&MPT=" + StrMnuPath + "&SCRTYP=" + StrScrType, False)
                         End If
                     Else
                         ' Execute restores the earlier mode in the same way as Print, but only on

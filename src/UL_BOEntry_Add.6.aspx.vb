@@ -17,12 +17,12 @@ Partial Public Class UL_BOEntry_Add
 #Region "GHU"
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False)
         Try
-            Dim StrMenu, StrScreen, StrMode, StrPath As String
+            Dim StrMenu, StrScreen, StrMnuPath, StrAcr As String
 
             StrMenu = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             StrScreen = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            StrMode = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            StrPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            StrMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            StrAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
             If ToolTxt.Value.Trim = "G" Then
                 If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
@@ -32,9 +32,9 @@ Partial Public Class UL_BOEntry_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrPath & "&MID=" & StrMenu & "&SCR=" & StrScreen & "&MPT=" & StrMode & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMenu & "&SCR=" & StrScreen & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrPath & "&MID=" & StrMenu & "&SCR=" & StrScreen & "&MPT=" & StrMode & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMenu & "&SCR=" & StrScreen & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "G")
@@ -51,9 +51,9 @@ Partial Public Class UL_BOEntry_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrPath & "&MID=" & StrMenu & "&SCR=" & StrScreen & "&MPT=" & StrMode & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMenu & "&SCR=" & StrScreen & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrPath & "&MID=" & StrMenu & "&SCR=" & StrScreen & "&MPT=" & StrMode & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMenu & "&SCR=" & StrScreen & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "H")
@@ -70,9 +70,9 @@ Partial Public Class UL_BOEntry_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrPath & "&MID=" & StrMenu & "&SCR=" & StrScreen & "&MPT=" & StrMode & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMenu & "&SCR=" & StrScreen & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrPath & "&MID=" & StrMenu & "&SCR=" & StrScreen & "&MPT=" & StrMode & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & StrMenu & "&SCR=" & StrScreen & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U")

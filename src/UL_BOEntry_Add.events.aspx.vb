@@ -378,26 +378,26 @@ Partial Public Class UL_BOEntry_Add
 
     Private Function FnInitScrSessions()
         Try
-            Dim StrPgUrl As String = HdnPageQryStrVal.Value
+            Dim StrOldQryVal As String = HdnPageQryStrVal.Value
             If Request.QueryString("MID") <> "" Then
                 HdnPageQryStrVal.Value = Request.QueryString("MID") & "|"
             Else
-                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrPgUrl, 1) & "|"
+                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrOldQryVal, 1) & "|"
             End If
             If Request.QueryString("SCR") <> "" Then
                 HdnPageQryStrVal.Value += Request.QueryString("SCR") & "|"
             Else
-                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrPgUrl, 2) & "|"
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrOldQryVal, 2) & "|"
             End If
             If Request.QueryString("MPT") <> "" Then
                 HdnPageQryStrVal.Value += Request.QueryString("MPT") & "|"
             Else
-                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrPgUrl, 3) & "|"
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrOldQryVal, 3) & "|"
             End If
             If Request.QueryString("ACR") <> "" Then
                 HdnPageQryStrVal.Value += Request.QueryString("ACR")
             Else
-                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrPgUrl, 4)
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrOldQryVal, 4)
             End If
             If FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) <> "" Then
                 HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
@@ -441,11 +441,11 @@ Partial Public Class UL_BOEntry_Add
 
     Private Function FnGetItAction()
         Try
-            Dim StrPgUrl As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            If Not Session(StrPgUrl & "PrntTlBarAXN") Is Nothing Then
-                If Not Session(StrPgUrl & "CALLED") Is Nothing Then
-                    FnChangeColValues("evOprtnTag", Session(StrPgUrl & "PrntTlBarAXN"), False)
-                    ProcRetKeyFldValFrmSes(Session(StrPgUrl & "CALLED"))
+            Dim StrScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            If Not Session(StrScrId & "PrntTlBarAXN") Is Nothing Then
+                If Not Session(StrScrId & "CALLED") Is Nothing Then
+                    FnChangeColValues("evOprtnTag", Session(StrScrId & "PrntTlBarAXN"), False)
+                    ProcRetKeyFldValFrmSes(Session(StrScrId & "CALLED"))
                 End If
             End If
         Catch

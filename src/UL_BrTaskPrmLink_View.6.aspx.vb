@@ -316,10 +316,10 @@ Partial Public Class UL_BrTaskPrmLink_View
 
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False)
         Try
-            Dim ScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Dim StrMnuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Dim ScrCode As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim Mode As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            Dim ScrAcronym As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            Dim StrMnuPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            Dim StrAcr As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
             If ToolTxt.Value.Trim() = "G" Then   'get draft
                 ' An audit row is written only when the call does not come with blnFrmShowMsg set.
@@ -338,9 +338,9 @@ Partial Public Class UL_BrTaskPrmLink_View
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName + "?ACR=" + ScrAcronym + "&MID=" + ScrId + "&SCR=" + ScrCode + "&MPT=" + Mode + "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + ScrCode + "&MPT=" + StrMnuPath + "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName + "?ACR=" + ScrAcronym + "&MID=" + ScrId + "&SCR=" + ScrCode + "&MPT=" + Mode, False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + ScrCode + "&MPT=" + StrMnuPath, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "G")
@@ -358,9 +358,9 @@ Partial Public Class UL_BrTaskPrmLink_View
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName + "?ACR=" + ScrAcronym + "&MID=" + ScrId + "&SCR=" + ScrCode + "&MPT=" + Mode + "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + ScrCode + "&MPT=" + StrMnuPath + "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName + "?ACR=" + ScrAcronym + "&MID=" + ScrId + "&SCR=" + ScrCode + "&MPT=" + Mode, False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + ScrCode + "&MPT=" + StrMnuPath, False)
                     End If
 
                 Else
@@ -379,9 +379,9 @@ Partial Public Class UL_BrTaskPrmLink_View
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName + "?ACR=" + ScrAcronym + "&MID=" + ScrId + "&SCR=" + ScrCode + "&MPT=" + Mode + "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + ScrCode + "&MPT=" + StrMnuPath + "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName + "?ACR=" + ScrAcronym + "&MID=" + ScrId + "&SCR=" + ScrCode + "&MPT=" + Mode, False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + ScrCode + "&MPT=" + StrMnuPath, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U")

@@ -262,8 +262,8 @@ Partial Public Class UL_EODLog_Add
         Try
             Dim ModuleID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Dim ScreenID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim PageModeID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            Dim MenuID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            Dim StrMnuPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            Dim StrAcr As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
             If ToolTxt.Value.Trim() = "G" Then
                 ' Calls with blnFrmShowMsg True write no audit row. The row is dated with today's
                 ' date in Global_asax.DateFormat.
@@ -279,11 +279,11 @@ Partial Public Class UL_EODLog_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & MenuID & "&MID=" & ModuleID & "&SCR=" & ScreenID & "&MPT=" & _
-                                       PageModeID & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & ModuleID & "&SCR=" & ScreenID & "&MPT=" & _
+                                       StrMnuPath & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & MenuID & "&MID=" & ModuleID & "&SCR=" & ScreenID & "&MPT=" & _
-                                       PageModeID, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & ModuleID & "&SCR=" & ScreenID & "&MPT=" & _
+                                       StrMnuPath, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "G")
@@ -301,11 +301,11 @@ Partial Public Class UL_EODLog_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & MenuID & "&MID=" & ModuleID & "&SCR=" & ScreenID & "&MPT=" & _
-                                       PageModeID & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & ModuleID & "&SCR=" & ScreenID & "&MPT=" & _
+                                       StrMnuPath & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & MenuID & "&MID=" & ModuleID & "&SCR=" & ScreenID & "&MPT=" & _
-                                       PageModeID, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & ModuleID & "&SCR=" & ScreenID & "&MPT=" & _
+                                       StrMnuPath, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "H")
@@ -323,11 +323,11 @@ Partial Public Class UL_EODLog_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & MenuID & "&MID=" & ModuleID & "&SCR=" & ScreenID & "&MPT=" & _
-                                       PageModeID & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & ModuleID & "&SCR=" & ScreenID & "&MPT=" & _
+                                       StrMnuPath & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & MenuID & "&MID=" & ModuleID & "&SCR=" & ScreenID & "&MPT=" & _
-                                       PageModeID, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrAcr & "&MID=" & ModuleID & "&SCR=" & ScreenID & "&MPT=" & _
+                                       StrMnuPath, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U")

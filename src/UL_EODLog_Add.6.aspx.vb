@@ -196,8 +196,8 @@ Partial Public Class UL_EODLog_Add
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
             Dim UnAuthId(2) As String
-            Dim UnAuthStr As String = Session("UNQID")
-            UnAuthId = objUIFunctions.FnGetUnAuthorizedId(UnAuthStr, ScrId, KeyFields)
+            Dim StrUnqId As String = Session("UNQID")
+            UnAuthId = objUIFunctions.FnGetUnAuthorizedId(StrUnqId, ScrId, KeyFields)
             Return UnAuthId
         Catch ex As Exception
             Throw

@@ -243,14 +243,14 @@ Partial Public Class UL_IBTMiscTran_View
     End Sub
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As XmlDocument, ByVal DView As DataView)
-        Dim LENPREFIX As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ModuleId)
+        Dim strPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ModuleId)
         Try
             Dim intCnt As Integer
             Dim XMLNodelist As XmlNodeList
             Dim XMLNode As XmlNode
             Dim XPATH As String
             For intCnt = 0 To DView.Count - 1
-                XPATH = "DETAIL/Table[PageCtlName='" & Mid(DView(intCnt).Item("Name"), LENPREFIX.Length + 2) & "']/PageCtlName"
+                XPATH = "DETAIL/Table[PageCtlName='" & Mid(DView(intCnt).Item("Name"), strPrefix.Length + 2) & "']/PageCtlName"
                 XMLNode = xmlDoc.SelectSingleNode(XPATH)
                 If Not IsNothing(XMLNode) Then
                     XMLNodelist = XMLNode.ParentNode.SelectNodes("PageCtlCaption")

@@ -19,10 +19,10 @@ Namespace WELNONO
 #Region "Functions for GetIt and AdvancedSearch Activities"
         Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False)
             Try
-                Dim StrMnuId, StrMnuPath, StrScrId, StrAccRights, StrMnuIdAR As String
+                Dim StrMnuId, StrMnuPath, StrScrId, StrAccRights As String
                 StrMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
                 StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-                StrMnuIdAR = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                StrMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
                 StrAccRights = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
                 If ToolTxt.Value.Trim = "G" Then
@@ -36,9 +36,9 @@ Namespace WELNONO
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuIdAR & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuIdAR & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                         End If
                     Else
                         FnChangeColValues("evOprtnTag", "G")
@@ -57,9 +57,9 @@ Namespace WELNONO
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuIdAR & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuIdAR & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -79,9 +79,9 @@ Namespace WELNONO
                         AsgnEntColintoStorage()
                         AsgnDsfldsintoSession()
                         If IsChildPage Then
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuIdAR & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                         Else
-                            Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuIdAR & "&SCRTYP=" & StrScrType, False)
+                            Response.Redirect(StrAddPageName & "?ACR=" & StrAccRights & "&MID=" & StrMnuId & "&SCR=" & StrScrId & "&MPT=" & StrMnuPath & "&SCRTYP=" & StrScrType, False)
                         End If
 
                     Else
@@ -99,38 +99,38 @@ Namespace WELNONO
         Private Function FnGetIt()
             Try
                 Dim StrGetIt As String = Request.Form("txtGetIt").ToUpper
-                Dim NdCOLN_MNUSCSG As New Collection
-                NdCOLN_MNUSCSG = objUIFunctions.FnGetItCommon(StrGetIt, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
-                If IsNothing(NdCOLN_MNUSCSG) Then
+                Dim colGetIt As New Collection
+                colGetIt = objUIFunctions.FnGetItCommon(StrGetIt, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+                If IsNothing(colGetIt) Then
                     SetFocus("txtGetIt")
                     GoTo FinallyBlock
                 Else
                     Session("BtnTriggered") = "btnGetIt"
-                    If NdCOLN_MNUSCSG("HasValues") = -1 Then 'SUCCESS
+                    If colGetIt("HasValues") = -1 Then 'SUCCESS
                         Dim strTempPageQryStrval As String = HdnPageQryStrVal.Value
-                        HdnPageQryStrVal.Value = NdCOLN_MNUSCSG("MnuId") + "|"
-                        HdnPageQryStrVal.Value += NdCOLN_MNUSCSG("ScreenId") + "|"
-                        HdnPageQryStrVal.Value += NdCOLN_MNUSCSG("MenuPath") + "|"
-                        HdnPageQryStrVal.Value += NdCOLN_MNUSCSG("AccessRights")
+                        HdnPageQryStrVal.Value = colGetIt("MnuId") + "|"
+                        HdnPageQryStrVal.Value += colGetIt("ScreenId") + "|"
+                        HdnPageQryStrVal.Value += colGetIt("MenuPath") + "|"
+                        HdnPageQryStrVal.Value += colGetIt("AccessRights")
 
-                        Session.Item(NdCOLN_MNUSCSG("ScreenId") & "CALLED") = NdCOLN_MNUSCSG("ScrAcronym") + StrSeperator
+                        Session.Item(colGetIt("ScreenId") & "CALLED") = colGetIt("ScrAcronym") + StrSeperator
 
-                        Session.Item(NdCOLN_MNUSCSG("ScreenId") & "CALLED") += NdCOLN_MNUSCSG("ScrType") + StrSeperator
-                        Session.Item(NdCOLN_MNUSCSG("ScreenId") & "CALLED") += NdCOLN_MNUSCSG("Mode") + StrSeperator
-                        Session.Item(NdCOLN_MNUSCSG("ScreenId") & "CALLED") += NdCOLN_MNUSCSG("KeyFields")
-                        Session.Item(NdCOLN_MNUSCSG("ScreenId") & "PrntTlBarAXN") = NdCOLN_MNUSCSG("Mode")
+                        Session.Item(colGetIt("ScreenId") & "CALLED") += colGetIt("ScrType") + StrSeperator
+                        Session.Item(colGetIt("ScreenId") & "CALLED") += colGetIt("Mode") + StrSeperator
+                        Session.Item(colGetIt("ScreenId") & "CALLED") += colGetIt("KeyFields")
+                        Session.Item(colGetIt("ScreenId") & "PrntTlBarAXN") = colGetIt("Mode")
 
-                        If NdCOLN_MNUSCSG("SplitLength") > 1 Then 'Navigate to Caller Screen and raise single input 
-                            If UCase(NdCOLN_MNUSCSG("ScrType")) = "EV" Then
+                        If colGetIt("SplitLength") > 1 Then 'Navigate to Caller Screen and raise single input 
+                            If UCase(colGetIt("ScrType")) = "EV" Then
                                 Session("evScrType") = "EV"
-                                RegisterStartupScript("OpenNewWindow", NdCOLN_MNUSCSG("PageType"))
-                            ElseIf UCase(NdCOLN_MNUSCSG("ScrType")) = "N" Then
-                                RegisterStartupScript("OpenNewWindow", NdCOLN_MNUSCSG("PageType"))
+                                RegisterStartupScript("OpenNewWindow", colGetIt("PageType"))
+                            ElseIf UCase(colGetIt("ScrType")) = "N" Then
+                                RegisterStartupScript("OpenNewWindow", colGetIt("PageType"))
                             Else
-                                Response.Redirect(NdCOLN_MNUSCSG("PageType"), False)
+                                Response.Redirect(colGetIt("PageType"), False)
                             End If
                         Else
-                            Response.Redirect(NdCOLN_MNUSCSG("PageType"), False)
+                            Response.Redirect(colGetIt("PageType"), False)
                         End If
                         HdnPageQryStrVal.Value = strTempPageQryStrval
                     End If

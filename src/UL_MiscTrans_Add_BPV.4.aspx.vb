@@ -152,7 +152,7 @@ Partial Public Class UL_MiscTrans_Add_BPV
                 Dim dRow As DataRow
                 Dim ClearCntrl As String
                 Dim strCntrls As String
-                Dim StAction As String
+                Dim StrFocusCtrl As String
                 dRow = dsFlds.Tables("TBLOMTASK").Rows(intLoopCtr)
                 strCntrls = ""
                 strCntrls = Trim(CStr(FnChkDBNull(dRow.Item("CTLID"), "String")))
@@ -161,12 +161,12 @@ Partial Public Class UL_MiscTrans_Add_BPV
                 Dim StrReadOnly As String = LCase(Trim(CStr(FnChkDBNull(dRow.Item("READONLY"), "String"))))
                 Dim StrRowHide As String = LCase(Trim(CStr(FnChkDBNull(dRow.Item("ROWHIDE"), "String"))))
                 ClearCntrl = LCase(Trim(CStr(FnChkDBNull(dRow.Item("CLEARCTL"), "String"))))
-                StAction = Trim(CStr(FnChkDBNull(dRow.Item("FOCUSTOCTRL"), "String")))
+                StrFocusCtrl = Trim(CStr(FnChkDBNull(dRow.Item("FOCUSTOCTRL"), "String")))
                 If strCntrls <> "" Then
                     FnOMTaskGroupsProp = FnOMTaskGroupsProp & "FnTaskGroupsProp('" & strCntrls & "','" & StrEnable & "','" & StrVisible & "','" & StrReadOnly & "','" & StrRowHide & "','" & ClearCntrl & "')" & ControlChars.NewLine
-                    If StAction <> "" Then
-                        Me.ViewState("FocusToCtrl") = StAction 'When Ever Focus Is To Come On Hlp Button
-                        SetFocus(StAction)
+                    If StrFocusCtrl <> "" Then
+                        Me.ViewState("FocusToCtrl") = StrFocusCtrl 'When Ever Focus Is To Come On Hlp Button
+                        SetFocus(StrFocusCtrl)
                     End If
                 End If
                 dRow = Nothing
@@ -311,8 +311,8 @@ Partial Public Class UL_MiscTrans_Add_BPV
 
     Private Function FnFillcombo(ByVal ctrlName As DropDownList, ByVal strPurpose As String)
         Try
-            Dim Changed1 As String = "<Select>"
-            Dim deptVal1 As String = ""
+            Dim strPrevText As String = "<Select>"
+            Dim strPrevValue As String = ""
             Dim dsLstItems As DataSet
             Dim rwCount As Integer
             Dim rwLoop As Integer
@@ -322,8 +322,8 @@ Partial Public Class UL_MiscTrans_Add_BPV
             ' from the entered values at that moment.
             dsLstItems = objTdll.FnXMLToDS(objOMan.FnRtnListItem(strPurpose, objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), False), "")
             If Not IsNothing(ctrlName.SelectedItem) Then
-                Changed1 = ctrlName.SelectedItem.Text
-                deptVal1 = ctrlName.SelectedItem.Value
+                strPrevText = ctrlName.SelectedItem.Text
+                strPrevValue = ctrlName.SelectedItem.Value
             End If
             ' The earlier selection is saved above because Clear drops it. With nothing selected
             ' before, the saved value "" selects the "<Select>" entry added next.
@@ -346,8 +346,8 @@ Partial Public Class UL_MiscTrans_Add_BPV
                 dtLstItems = Nothing
             End If
             ' An earlier value that is not in the new list leaves the first item selected.
-            If Not IsNothing(ctrlName.Items.FindByValue(CStr(FnChkDBNull(deptVal1, "String")))) Then
-                ctrlName.Items.FindByValue(CStr(FnChkDBNull(deptVal1, "String"))).Selected = True
+            If Not IsNothing(ctrlName.Items.FindByValue(CStr(FnChkDBNull(strPrevValue, "String")))) Then
+                ctrlName.Items.FindByValue(CStr(FnChkDBNull(strPrevValue, "String"))).Selected = True
             End If
         Catch
             Throw

@@ -10,11 +10,11 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
 #Region "FUNCTION: FnGHUToolBarAction"
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False)
         Try
-            Dim StrNxtAcr, StrNxtScrId, StrNxtScrTyp, StrMnuPath As String
-            StrNxtAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Dim StrNxtMnuId, StrNxtScrId, StrNxtMnuPath, StrNxtAcr As String
+            StrNxtMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             StrNxtScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            StrNxtScrTyp = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            StrMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            StrNxtMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            StrNxtAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
             If ToolTxt.Value.Trim = "G" Then
                 If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
@@ -26,9 +26,9 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                     AsgnDsfldsintoSession()
 
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrMnuPath & "&MID=" & StrNxtAcr & "&SCR=" & StrNxtScrId & "&MPT=" & StrNxtScrTyp & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrNxtAcr & "&MID=" & StrNxtMnuId & "&SCR=" & StrNxtScrId & "&MPT=" & StrNxtMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrMnuPath & "&MID=" & StrNxtAcr & "&SCR=" & StrNxtScrId & "&MPT=" & StrNxtScrTyp & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrNxtAcr & "&MID=" & StrNxtMnuId & "&SCR=" & StrNxtScrId & "&MPT=" & StrNxtMnuPath & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "G")
@@ -47,9 +47,9 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                     AsgnDsfldsintoSession()
 
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrMnuPath & "&MID=" & StrNxtAcr & "&SCR=" & StrNxtScrId & "&MPT=" & StrNxtScrTyp & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrNxtAcr & "&MID=" & StrNxtMnuId & "&SCR=" & StrNxtScrId & "&MPT=" & StrNxtMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrMnuPath & "&MID=" & StrNxtAcr & "&SCR=" & StrNxtScrId & "&MPT=" & StrNxtScrTyp & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrNxtAcr & "&MID=" & StrNxtMnuId & "&SCR=" & StrNxtScrId & "&MPT=" & StrNxtMnuPath & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "H")
@@ -66,9 +66,9 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage Then
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrMnuPath & "&MID=" & StrNxtAcr & "&SCR=" & StrNxtScrId & "&MPT=" & StrNxtScrTyp & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrNxtAcr & "&MID=" & StrNxtMnuId & "&SCR=" & StrNxtScrId & "&MPT=" & StrNxtMnuPath & "&SCRTYP=" & StrScrType & "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName & "?ACR=" & StrMnuPath & "&MID=" & StrNxtAcr & "&SCR=" & StrNxtScrId & "&MPT=" & StrNxtScrTyp & "&SCRTYP=" & StrScrType, False)
+                        Response.Redirect(StrAddPageName & "?ACR=" & StrNxtAcr & "&MID=" & StrNxtMnuId & "&SCR=" & StrNxtScrId & "&MPT=" & StrNxtMnuPath & "&SCRTYP=" & StrScrType, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U")
@@ -338,8 +338,8 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
             Dim StrUnAuth(2) As String
-            Dim LngunqId As String = Session("UNQID")
-            StrUnAuth = objUIFunctions.FnGetUnAuthorizedId(LngunqId, ScrId, KeyFields)
+            Dim StrUnqId As String = Session("UNQID")
+            StrUnAuth = objUIFunctions.FnGetUnAuthorizedId(StrUnqId, ScrId, KeyFields)
             Return StrUnAuth
         Catch
             Throw

@@ -378,7 +378,7 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
 		Dim fi As System.IO.FileInfo
 		Dim str As String = lblfilename.Text
 		fi = New System.IO.FileInfo(str)
-		Dim temp2 As String = fi.Extension
+		Dim strExtension As String = fi.Extension
 
 
 		' GetValues returns Nothing when the OfficeNoteAttach key is absent, so indexing it
@@ -387,10 +387,10 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
 		Dim path As String = System.Configuration.ConfigurationSettings.AppSettings.GetValues("OfficeNoteAttach")(0)
 		Dim baseDir As String = Server.MapPath(path)
 		Dim oldname As String = Server.MapPath(path & lblfilename.Text)
-		Dim newfilename As String = Server.MapPath(path & TXTBrID.Text & "_" & LBLBusnDt.Text.Replace("/", "-") & "_" & TXTFASTxnID.Text & temp2)
+		Dim newfilename As String = Server.MapPath(path & TXTBrID.Text & "_" & LBLBusnDt.Text.Replace("/", "-") & "_" & TXTFASTxnID.Text & strExtension)
 		' The label takes the new name even when the move below is skipped, so it can name a file
 		' that was never renamed.
-		lblfilename.Text = TXTBrID.Text & "_" & LBLBusnDt.Text.Replace("/", "-") & "_" & TXTFASTxnID.Text & temp2
+		lblfilename.Text = TXTBrID.Text & "_" & LBLBusnDt.Text.Replace("/", "-") & "_" & TXTFASTxnID.Text & strExtension
 		' Both paths have to resolve inside the attachment folder, and the source has to exist.
 		' Otherwise nothing moves and no error is raised.
 		If FnIsInFolder(baseDir, oldname) AndAlso FnIsInFolder(baseDir, newfilename) AndAlso System.IO.File.Exists(oldname) = True Then

@@ -410,13 +410,13 @@ Partial Public Class UL_ReadyForEOD_Add
     ''' </summary>
     Public Function FnSaveValues()
         Try
-            Dim sNames(1) As String
+            Dim arrRtn(1) As String
             FnAssignToDataset()
             ' evDateTime is the date in Global_asax.DateFormat, two spaces, then the time of day.
             FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString(), False)
-            sNames = objOMan.FnSetToDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), blnAllowOverride)
-            objXmlMsg.FuncGetXMLString(sNames(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
-            FnSaveValues = sNames(0)
+            arrRtn = objOMan.FnSetToDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), blnAllowOverride)
+            objXmlMsg.FuncGetXMLString(arrRtn(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
+            FnSaveValues = arrRtn(0)
             FnExecuteTask(False)
         Catch
             Throw
@@ -429,26 +429,26 @@ Partial Public Class UL_ReadyForEOD_Add
     ''' tag already set.
     ''' </summary>
     Public Function FnRetValues() As String
-        Dim sNames(1) As String
+        Dim arrRtn(1) As String
         Try
             FnAssignToDataset()
             FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString(), False)
-            sNames = objOMan.FnFetchFrmDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), blnAllowOverride)
-            objXmlMsg.FuncGetXMLString(sNames(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
-            FnRetValues = sNames(0)
+            arrRtn = objOMan.FnFetchFrmDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), blnAllowOverride)
+            objXmlMsg.FuncGetXMLString(arrRtn(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
+            FnRetValues = arrRtn(0)
             FnExecuteTask(False)
         Catch
             Throw
         End Try
     End Function
     Public Function FnGetUnauthorised() As String
-        Dim sNames(1) As String
+        Dim arrRtn(1) As String
         Try
             FnAssignToDataset()
             FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString(), False)
-            sNames = objOMan.FnFetchFrmDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), blnAllowOverride)
-            objXmlMsg.FuncGetXMLString(sNames(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
-            FnGetUnauthorised = sNames(0)
+            arrRtn = objOMan.FnFetchFrmDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), blnAllowOverride)
+            objXmlMsg.FuncGetXMLString(arrRtn(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
+            FnGetUnauthorised = arrRtn(0)
             FnExecuteTask(False)
         Catch
             Throw
@@ -456,26 +456,26 @@ Partial Public Class UL_ReadyForEOD_Add
     End Function
 
     Public Function FnGetHistoryValues() As String
-        Dim sNames(1) As String
+        Dim arrRtn(1) As String
         Try
             FnAssignToDataset()
             FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString(), False)
-            sNames = objOMan.FnFetchFrmDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), blnAllowOverride)
-            objXmlMsg.FuncGetXMLString(sNames(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
-            FnGetHistoryValues = sNames(0)
+            arrRtn = objOMan.FnFetchFrmDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), blnAllowOverride)
+            objXmlMsg.FuncGetXMLString(arrRtn(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
+            FnGetHistoryValues = arrRtn(0)
             FnExecuteTask(False)
         Catch
             Throw
         End Try
     End Function
     Public Function FnGetDraftValues() As String
-        Dim sNames(1) As String
+        Dim arrRtn(1) As String
         Try
             FnAssignToDataset()
             FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString(), False)
-            sNames = objOMan.FnFetchFrmDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), blnAllowOverride)
-            objXmlMsg.FuncGetXMLString(sNames(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
-            FnGetDraftValues = sNames(0)
+            arrRtn = objOMan.FnFetchFrmDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), blnAllowOverride)
+            objXmlMsg.FuncGetXMLString(arrRtn(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
+            FnGetDraftValues = arrRtn(0)
             FnExecuteTask(False)
         Catch
             Throw
@@ -486,13 +486,13 @@ Partial Public Class UL_ReadyForEOD_Add
     ''' Same steps as FnSaveValues but through FnDeleteFrmDB.
     ''' </summary>
     Public Function FnDeleteValues() As String
-        Dim sNames(1) As String
+        Dim arrRtn(1) As String
         Try
             FnAssignToDataset()
             FnChangeColValues("evDateTime", Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString(), False)
-            sNames = objOMan.FnDeleteFrmDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), blnAllowOverride)
-            objXmlMsg.FuncGetXMLString(sNames(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
-            FnDeleteValues = sNames(0)
+            arrRtn = objOMan.FnDeleteFrmDB(objXmlMsg.FuncSetXMLString(ColnEntVar, dsFlds, StrErrMsg), blnAllowOverride)
+            objXmlMsg.FuncGetXMLString(arrRtn(1), ColnEntVar, dsFlds, StrRtnErrMsg, StrDetXmlSchema)
+            FnDeleteValues = arrRtn(0)
             FnExecuteTask(False)
         Catch
             Throw

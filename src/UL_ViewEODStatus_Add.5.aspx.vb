@@ -171,7 +171,7 @@ Partial Public Class UL_ViewEODStatus_Add
 #Region "Button Procedures"
     Private Sub ProcBtnUp()
         Dim LinkPath As String
-        Dim strHdvVal As String
+        Dim strScript As String
         Dim PgLinkPath As String
         Dim LnkMnType As String
         Dim tmpQStr As String
@@ -198,8 +198,8 @@ Partial Public Class UL_ViewEODStatus_Add
                 End If
                 HdnPageQryStrVal.Value = tmpQStr
                 drPrevRows = Nothing
-                strHdvVal = "<SCRIPT language='javascript'>FnLinkUp('" & tmpActualPath & "')</SCRIPT>"
-                RegisterStartupScript("UpMenu", strHdvVal)
+                strScript = "<SCRIPT language='javascript'>FnLinkUp('" & tmpActualPath & "')</SCRIPT>"
+                RegisterStartupScript("UpMenu", strScript)
                 Exit Sub
             Else
                 Exit Sub
@@ -212,7 +212,7 @@ Partial Public Class UL_ViewEODStatus_Add
 
     Private Sub ProcBtnClose()
         Dim LinkPath As String
-        Dim strHdvVal As String
+        Dim strScript As String
         Dim PgLinkPath As String
         Dim LnkMnType As String
         Dim tmpQStr As String
@@ -244,8 +244,8 @@ Partial Public Class UL_ViewEODStatus_Add
                 End If
                 HdnPageQryStrVal.Value = tmpQStr
                 drTopRows = Nothing
-                strHdvVal = "<SCRIPT language='javascript'>FnLinkUp('" & tmpActualPath & "')</SCRIPT>"
-                RegisterStartupScript("CloseMenu", strHdvVal)
+                strScript = "<SCRIPT language='javascript'>FnLinkUp('" & tmpActualPath & "')</SCRIPT>"
+                RegisterStartupScript("CloseMenu", strScript)
             End If
         Catch ex As Exception
             Throw

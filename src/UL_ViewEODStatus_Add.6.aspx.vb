@@ -126,12 +126,12 @@ Partial Public Class UL_ViewEODStatus_Add
 
     Private Sub ProcMainPgOpenAction()
         Dim strMsgType As Object
-        Dim StrpageModuleId, StrpageScrId, StrpageScrType, StrpageMnuPath As String
+        Dim StrpageModuleId, StrpageScrId, StrpageMnuPath, StrpageAcr As String
         Try
             StrpageModuleId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             StrpageScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            StrpageScrType = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            StrpageMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            StrpageMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            StrpageAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
             strMsgType = FnRetValues()
 
             If strMsgType <> "-1" Then
@@ -147,9 +147,9 @@ Partial Public Class UL_ViewEODStatus_Add
             If IsChildPage = True Then
                 ' Redirect with False lets the request finish without ending the response here.
                 ' Segments 1 to 4 feed MID, SCR, MPT and ACR.
-                Response.Redirect(StrOpenPageName + "?ACR=" + StrpageMnuPath + "&MID=" + StrpageModuleId + "&SCR=" + StrpageScrId + "&MPT=" + StrpageScrType + "&CHILD=YES", False)
+                Response.Redirect(StrOpenPageName + "?ACR=" + StrpageAcr + "&MID=" + StrpageModuleId + "&SCR=" + StrpageScrId + "&MPT=" + StrpageMnuPath + "&CHILD=YES", False)
             Else
-                Response.Redirect(StrOpenPageName + "?ACR=" + StrpageMnuPath + "&MID=" + StrpageModuleId + "&SCR=" + StrpageScrId + "&MPT=" + StrpageScrType, False)
+                Response.Redirect(StrOpenPageName + "?ACR=" + StrpageAcr + "&MID=" + StrpageModuleId + "&SCR=" + StrpageScrId + "&MPT=" + StrpageMnuPath, False)
             End If
         Catch
             Throw
@@ -281,11 +281,11 @@ Partial Public Class UL_ViewEODStatus_Add
 
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False) As Object
         Try
-            Dim StrpageModuleId, StrpageScrId, StrpageScrType, StrpageMnuPath As String
+            Dim StrpageModuleId, StrpageScrId, StrpageMnuPath, StrpageAcr As String
             StrpageModuleId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             StrpageScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            StrpageScrType = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            StrpageMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            StrpageMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            StrpageAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
             If ToolTxt.Value.Trim = "G" Then
                 ' The audit row is written only when the action does not come back from the
@@ -303,9 +303,9 @@ Partial Public Class UL_ViewEODStatus_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName + "?ACR=" + StrpageMnuPath + "&MID=" + StrpageModuleId + "&SCR=" + StrpageScrId + "&MPT=" + StrpageScrType + "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + StrpageAcr + "&MID=" + StrpageModuleId + "&SCR=" + StrpageScrId + "&MPT=" + StrpageMnuPath + "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName + "?ACR=" + StrpageMnuPath + "&MID=" + StrpageModuleId + "&SCR=" + StrpageScrId + "&MPT=" + StrpageScrType, False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + StrpageAcr + "&MID=" + StrpageModuleId + "&SCR=" + StrpageScrId + "&MPT=" + StrpageMnuPath, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "G")
@@ -323,9 +323,9 @@ Partial Public Class UL_ViewEODStatus_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName + "?ACR=" + StrpageMnuPath + "&MID=" + StrpageModuleId + "&SCR=" + StrpageScrId + "&MPT=" + StrpageScrType + "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + StrpageAcr + "&MID=" + StrpageModuleId + "&SCR=" + StrpageScrId + "&MPT=" + StrpageMnuPath + "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName + "?ACR=" + StrpageMnuPath + "&MID=" + StrpageModuleId + "&SCR=" + StrpageScrId + "&MPT=" + StrpageScrType, False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + StrpageAcr + "&MID=" + StrpageModuleId + "&SCR=" + StrpageScrId + "&MPT=" + StrpageMnuPath, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "H")
@@ -343,9 +343,9 @@ Partial Public Class UL_ViewEODStatus_Add
                     AsgnEntColintoStorage()
                     AsgnDsfldsintoSession()
                     If IsChildPage = True Then
-                        Response.Redirect(StrAddPageName + "?ACR=" + StrpageMnuPath + "&MID=" + StrpageModuleId + "&SCR=" + StrpageScrId + "&MPT=" + StrpageScrType + "&CHILD=YES", False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + StrpageAcr + "&MID=" + StrpageModuleId + "&SCR=" + StrpageScrId + "&MPT=" + StrpageMnuPath + "&CHILD=YES", False)
                     Else
-                        Response.Redirect(StrAddPageName + "?ACR=" + StrpageMnuPath + "&MID=" + StrpageModuleId + "&SCR=" + StrpageScrId + "&MPT=" + StrpageScrType, False)
+                        Response.Redirect(StrAddPageName + "?ACR=" + StrpageAcr + "&MID=" + StrpageModuleId + "&SCR=" + StrpageScrId + "&MPT=" + StrpageMnuPath, False)
                     End If
                 Else
                     FnChangeColValues("evOprtnTag", "U")

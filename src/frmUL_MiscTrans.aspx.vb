@@ -320,9 +320,9 @@ Partial Class UL_MiscTrans_View
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
             Dim StrUnAuthId(2) As String
-            Dim UnqScrId As String
-            UnqScrId = Session("UNQID")
-            StrUnAuthId = objUIFunctions.FnGetUnAuthorizedId(UnqScrId, ScrId, KeyFields)
+            Dim StrUnqId As String
+            StrUnqId = Session("UNQID")
+            StrUnAuthId = objUIFunctions.FnGetUnAuthorizedId(StrUnqId, ScrId, KeyFields)
             Return StrUnAuthId
         Catch
             Throw
