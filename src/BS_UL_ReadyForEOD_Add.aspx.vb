@@ -437,10 +437,7 @@ Partial Public Class UL_ReadyForEOD_Add
 #Region "To find whether the record is being pended or newly addedd and accordin0g to that returns the ID and stagecode of the record"
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim StrArrIdNStgCode(2) As String
-            Dim StrUnqId As String = Session("UNQID")
-            StrArrIdNStgCode = objUIFunctions.FnGetUnAuthorizedId(StrUnqId, ScrId, KeyFields)
-            Return StrArrIdNStgCode
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try

@@ -265,12 +265,8 @@ Partial Public Class UL_TaskEntity_View
     ''' <param name="KeyFields"> Keys Fields with pipe (|) seperator,
     ''' Here the key field should be separated by "|"</param>
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
-        Dim StrUnqId As String
-        Dim StrNewKeys(2) As String
         Try
-            StrUnqId = Session("UNQID")
-            StrNewKeys = objUIFunctions.FnGetUnAuthorizedId(StrUnqId, ScrId, KeyFields)
-            Return StrNewKeys
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch ex As Exception
             Throw
         End Try

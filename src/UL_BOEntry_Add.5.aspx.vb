@@ -20,7 +20,7 @@ Partial Public Class UL_BOEntry_Add
             ' to restore the mode after their handler runs, so this line must stay ahead of every
             ' FnChangeColValues call.
             Me.ViewState("PreTBAction") = Right(FnRtnColValue("evOprtnTag"), 1)
-            Dim StrMnuId, StrScrCde, StrMnuPath, StrAcr, PnlAudTrlCde As String
+            Dim StrMnuId, StrScrCde, StrMnuPath, StrAcr As String
             ' These are fields 1 to 4 of the hidden query-string value. They are sent back as MID,
             ' SCR, MPT and ACR when the page reopens, so the order here must match the order
             ' FnRetPageHdnVal reads.
@@ -28,14 +28,13 @@ Partial Public Class UL_BOEntry_Add
             StrScrCde = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
             StrMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
             StrAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
-            PnlAudTrlCde = Action
 
             ' Most branches share one pattern. The audit row is written first, so it is logged
             ' whether the action runs here or on the reopened page. If the screen is in view mode
             ' ("V"), the action is stored in Session under the screen code plus "CALLED", and the
             ' page redirects to StrAddPageName. Otherwise the mode is set and the action's handler
             ' runs here.
-            Select Case PnlAudTrlCde
+            Select Case Action
                 Case "F"
                     ' The audit row records only the date, with no time, in the format from
                     ' Global_asax.DateFormat.

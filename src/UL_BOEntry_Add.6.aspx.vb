@@ -358,10 +358,7 @@ Partial Public Class UL_BOEntry_Add
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
 
-            Dim StrUnQId(2) As String
-            Dim StrUserId As String = Session("UNQID")
-            StrUnQId = objUIFunctions.FnGetUnAuthorizedId(StrUserId, ScrId, KeyFields)
-            FnGetUnAuthorizedId = StrUnQId
+            FnGetUnAuthorizedId = objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
 
             Throw

@@ -194,11 +194,7 @@ Namespace WELNONO
         'Check whether record is available in unauthorized state
         Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
             Try
-                Dim StrUnQIdList(2) As String
-                Dim StrUNQID As String
-                StrUNQID = Session("UNQID")
-                StrUnQIdList = objUIFunctions.FnGetUnAuthorizedId(StrUNQID, ScrId, KeyFields)
-                Return StrUnQIdList
+                Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
             Catch ex As Exception
                 Throw
             End Try
@@ -430,9 +426,7 @@ Namespace WELNONO
 
         Private Function FnSplit(ByVal Value As String, ByVal Splitter As String) As String()
             Try
-                Dim StrReturnSplit() As String
-                StrReturnSplit = Split(Value, Splitter)
-                Return StrReturnSplit
+                Return Split(Value, Splitter)
             Catch ex As Exception
                 Throw
 

@@ -195,10 +195,7 @@ Partial Public Class UL_EODLog_Add
     End Function
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim UnAuthId(2) As String
-            Dim StrUnqId As String = Session("UNQID")
-            UnAuthId = objUIFunctions.FnGetUnAuthorizedId(StrUnqId, ScrId, KeyFields)
-            Return UnAuthId
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch ex As Exception
             Throw
         End Try
@@ -449,9 +446,7 @@ Partial Public Class UL_EODLog_Add
 
     Private Function FnSplit(ByVal Value As String, ByVal Splitter As String) As String()
         Try
-            Dim FnSpl() As String
-            FnSpl = Split(Value, Splitter)
-            Return FnSpl
+            Return Split(Value, Splitter)
         Catch ex As Exception
             Throw
         End Try

@@ -363,10 +363,7 @@ Partial Public Class UL_IBTMiscTran_Add
 #Region "Get corresponding Unauthorised id for the given screen id and keyfields"
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim StrRtnUnqInfo() As String = New String(2) {}
-            Dim StrUnqId As String = Session("UNQID")
-            StrRtnUnqInfo = objUIFunctions.FnGetUnAuthorizedId(StrUnqId, ScrId, KeyFields)
-            Return StrRtnUnqInfo
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try

@@ -351,11 +351,7 @@ FinallyBlock:
 
         Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
             Try
-                Dim NdCOLN_MUNACC(2) As String
-                Dim StrUnqId As String
-                StrUnqId = Session("UNQID")
-                NdCOLN_MUNACC = objUIFunctions.FnGetUnAuthorizedId(StrUnqId, ScrId, KeyFields)
-                Return NdCOLN_MUNACC
+                Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
             Catch
                 Throw
             End Try

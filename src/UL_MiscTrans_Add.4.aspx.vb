@@ -442,13 +442,7 @@ Namespace WELNONO
         ''' </summary>
         Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
             Try
-                Dim StrId(2) As String
-                Dim unqID As String
-                unqID = Session("UNQID")
-
-                StrId = objUIFunctions.FnGetUnAuthorizedId(unqID, ScrId, KeyFields)
-
-                Return StrId
+                Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
             Catch
                 Throw
 

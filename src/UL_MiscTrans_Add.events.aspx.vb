@@ -1208,9 +1208,7 @@ Partial Public Class UL_MiscTrans_Add
 
     Private Function FnSplit(ByVal Value As String, ByVal Splitter As String) As String()
         Try
-            Dim strSplit() As String
-            strSplit = Split(Value, Splitter)
-            Return strSplit
+            Return Split(Value, Splitter)
         Catch
             Throw
         End Try

@@ -328,15 +328,10 @@ Partial Public Class UL_MiscTrans_Add_BPV
 #Region "UnAuthorization"
 
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
-        'will return an empty string in intunqid[0] if there is no unauthorized
+        'will return an empty string in element 0 if there is no unauthorized
         ' record.
         Try
-            Dim intunqid() As String
-            ReDim intunqid(2)
-            Dim cUnqid As String
-            cUnqid = Session("UNQID")
-            intunqid = objUIFunctions.FnGetUnAuthorizedId(cUnqid, ScrId, KeyFields)
-            Return intunqid
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try

@@ -256,10 +256,8 @@ Partial Public Class UL_MiscTrans_Add_BPV
 
     Private Function FnSplit(ByVal Value As String, ByVal Splitter As String) As String()
         Try
-            Dim SplitArr() As String
             ' An empty or Nothing value gives a single empty element, not an empty array.
-            SplitArr = Split(Value, Splitter)
-            Return SplitArr
+            Return Split(Value, Splitter)
         Catch
             Throw
         End Try

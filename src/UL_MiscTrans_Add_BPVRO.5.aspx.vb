@@ -337,10 +337,7 @@ Partial Public Class UL_MiscTrans_Add_BPVRO
 #Region "Function : FnGetUnAuthorizedId"
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim StrUnAuth(2) As String
-            Dim StrUnqId As String = Session("UNQID")
-            StrUnAuth = objUIFunctions.FnGetUnAuthorizedId(StrUnqId, ScrId, KeyFields)
-            Return StrUnAuth
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch
             Throw
         End Try

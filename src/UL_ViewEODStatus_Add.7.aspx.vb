@@ -201,11 +201,7 @@ Partial Class UL_ViewEODStatus_Add
 
     Private Function FnGetUnAuthorizedId(ByVal ScrId As String, ByVal KeyFields As String)
         Try
-            Dim StrVal(2) As String
-            Dim strUserId As String
-            strUserId = Session("UNQID")
-            StrVal = objUIFunctions.FnGetUnAuthorizedId(strUserId, ScrId, KeyFields)
-            Return StrVal
+            Return objUIFunctions.FnGetUnAuthorizedId(Session("UNQID"), ScrId, KeyFields)
         Catch Ex As Exception
             Throw
         End Try
@@ -488,9 +484,7 @@ Partial Class UL_ViewEODStatus_Add
 
     Private Function FnSplit(ByVal Value As String, ByVal Splitter As String) As String()
         Try
-            Dim StrSplitVal() As String
-            StrSplitVal = Split(Value, Splitter)
-            Return StrSplitVal
+            Return Split(Value, Splitter)
         Catch Ex As Exception
             Throw
         End Try
