@@ -39,12 +39,12 @@ Partial Public Class UL_BOEntry_Add
 
             'MenuId
             ColnEntVar(4) = New Collection
-            ColnEntVar(4).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT")
+            ColnEntVar(4).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), "INNERTEXT")
             ColnEntVar(4).Add("evMnuId", "NAME")
 
             'ScreenID
             ColnEntVar(5) = New Collection
-            ColnEntVar(5).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT")
+            ColnEntVar(5).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrScr), "INNERTEXT")
             ColnEntVar(5).Add("evScrId", "NAME")
 
             'OperateTageId
@@ -89,7 +89,7 @@ Partial Public Class UL_BOEntry_Add
 
             'Access Rights
             ColnEntVar(14) = New Collection
-            ColnEntVar(14).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT")
+            ColnEntVar(14).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrAcr), "INNERTEXT")
             ColnEntVar(14).Add("evAccessRights", "NAME")
 
             'Date Time
@@ -149,7 +149,7 @@ Partial Public Class UL_BOEntry_Add
         Dim strScript As String
         Dim strPageQryStrVal As String
         Try
-            dsFlds = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            dsFlds = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrScr) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), Session("evUsrId"), Session("evJobRole"))
             If dsFlds.Tables.Count > 0 Then
                 With dsFlds.Tables(0).Rows(0)
                     strPageQryStrVal = HdnPageQryStrVal.Value
@@ -162,7 +162,7 @@ Partial Public Class UL_BOEntry_Add
                     If MnuType = "M" Then
                         strLnkUrl = LinkUrl
                     Else
-                        strLnkUrl = LinkUrl & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                        strLnkUrl = LinkUrl & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrAcr) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrScr) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrMpt)
                     End If
                     HdnPageQryStrVal.Value = strPageQryStrVal
                 End With
@@ -182,7 +182,7 @@ Partial Public Class UL_BOEntry_Add
         Dim strScript As String
         Dim strPageQryStrVal As String
         Try
-            dsFlds = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            dsFlds = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrScr) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), Session("evUsrId"), Session("evJobRole"))
             If dsFlds.Tables.Count > 0 Then
                 With dsFlds.Tables(0).Rows(0)
                     strPageQryStrVal = HdnPageQryStrVal.Value
@@ -195,7 +195,7 @@ Partial Public Class UL_BOEntry_Add
                     If MnuType = "M" Then
                         strLnkUrl = LinkUrl
                     Else
-                        strLnkUrl = LinkUrl & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                        strLnkUrl = LinkUrl & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrAcr) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrScr) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrMpt)
                     End If
                     HdnPageQryStrVal.Value = strPageQryStrVal
                 End With
@@ -208,7 +208,7 @@ Partial Public Class UL_BOEntry_Add
     End Sub
     Private Sub AsgnEntColintoStorage()
         Try
-            Dim strStorageName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strStorageName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrScr)
 
             If Session(strStorageName & "EntColl") Is Nothing Then
                 Session.Add(strStorageName & "EntColl", ColnEntVar)
@@ -221,7 +221,7 @@ Partial Public Class UL_BOEntry_Add
     End Sub
     Private Sub GetEntColFrmStorage()
         Try
-            Dim strStorageName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strStorageName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrScr)
 
             If Session(strStorageName & "EntColl") IsNot Nothing Then
                 ColnEntVar = Session(strStorageName & "EntColl")
@@ -234,7 +234,7 @@ Partial Public Class UL_BOEntry_Add
     End Sub
     Private Sub AsgnDsfldsintoSession()
         Try
-            Dim strStorageName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strStorageName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrScr)
 
             If Session(strStorageName & "Dsflds") Is Nothing Then
                 Session.Add(strStorageName & "Dsflds", dsFlds)
@@ -247,7 +247,7 @@ Partial Public Class UL_BOEntry_Add
     End Sub
     Private Sub GetDsfldsFrmSession()
         Try
-            Dim strStorageName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strStorageName As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrScr)
 
             If Session(strStorageName & "Dsflds") IsNot Nothing Then
                 dsFlds = Session(strStorageName & "Dsflds")
@@ -274,9 +274,9 @@ Partial Public Class UL_BOEntry_Add
     Private Sub ProcAsgnEntValues() 'Assigns Session Values to Hidden Fields 
         Try
             'For Multilingual
-            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrScr)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrMpt)
             tdBankName.InnerText = Session("evBnkName") & "-" & Session("evBrName")
             LBLCmpName.Text = Session("evCmpName")
             tdPrdDesc.InnerText = Session("evPrdDesc")

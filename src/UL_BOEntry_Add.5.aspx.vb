@@ -24,10 +24,10 @@ Partial Public Class UL_BOEntry_Add
             ' These are fields 1 to 4 of the hidden query-string value. They are sent back as MID,
             ' SCR, MPT and ACR when the page reopens, so the order here must match the order
             ' FnRetPageHdnVal reads.
-            StrMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            StrScrCde = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            StrMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            StrAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            StrMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId)
+            StrScrCde = FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrScr)
+            StrMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrMpt)
+            StrAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrAcr)
 
             ' Most branches share one pattern. The audit row is written first, so it is logged
             ' whether the action runs here or on the reopened page. If the screen is in view mode
@@ -38,7 +38,7 @@ Partial Public Class UL_BOEntry_Add
                 Case "F"
                     ' The audit row records only the date, with no time, in the format from
                     ' Global_asax.DateFormat.
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Date.Now.Date, Global_asax.DateFormat), "Draft")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), Format(Date.Now.Date, Global_asax.DateFormat), "Draft")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         ' Session.Add replaces an existing item with the same key, so only the
                         ' latest action chosen from view mode is kept for this screen.
@@ -63,11 +63,11 @@ Partial Public Class UL_BOEntry_Add
                 ' View has no redirect branch; it always sets the mode to "V" and reopens the main
                 ' page.
                 Case "V"
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Date.Now.Date, Global_asax.DateFormat), "View")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), Format(Date.Now.Date, Global_asax.DateFormat), "View")
                     FnChangeColValues("evOprtnTag", Action, False)
                     ProcMainPgOpenAction()
                 Case "D"
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Date.Now.Date, Global_asax.DateFormat), "Delete")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), Format(Date.Now.Date, Global_asax.DateFormat), "Delete")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(StrScrCde + "CALLED", "D")
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -83,7 +83,7 @@ Partial Public Class UL_BOEntry_Add
                         ProcDeleteAction()
                     End If
                 Case "N"
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Date.Now.Date, Global_asax.DateFormat), "Add")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), Format(Date.Now.Date, Global_asax.DateFormat), "Add")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(StrScrCde + "CALLED", "N")
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -99,7 +99,7 @@ Partial Public Class UL_BOEntry_Add
                         ProcAddAction()
                     End If
                 Case "M"
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Date.Now.Date, Global_asax.DateFormat), "Modify")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), Format(Date.Now.Date, Global_asax.DateFormat), "Modify")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(StrScrCde + "CALLED", "M")
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -117,7 +117,7 @@ Partial Public Class UL_BOEntry_Add
                 ' Cancel is the only action where child pages in view mode do not redirect, and
                 ' the only one that can leave through Exit Function.
                 Case "Z"
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Date.Now.Date, Global_asax.DateFormat), "Cancel")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), Format(Date.Now.Date, Global_asax.DateFormat), "Cancel")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(StrScrCde + "CALLED", "Z")
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -142,7 +142,7 @@ Partial Public Class UL_BOEntry_Add
                         ProcCancelAction()
                     End If
                 Case "C"
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Date.Now.Date, Global_asax.DateFormat), "Confirm")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), Format(Date.Now.Date, Global_asax.DateFormat), "Confirm")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(StrScrCde + "CALLED", "C")
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -160,7 +160,7 @@ Partial Public Class UL_BOEntry_Add
                         ProcConfirmAction()
                     End If
                 Case "A"
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Date.Now.Date, Global_asax.DateFormat), "Approval")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), Format(Date.Now.Date, Global_asax.DateFormat), "Approval")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(StrScrCde + "CALLED", "A")
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -176,7 +176,7 @@ Partial Public Class UL_BOEntry_Add
                         ProcApprovalAction()
                     End If
                 Case "R"
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Date.Now.Date, Global_asax.DateFormat), "Reject")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), Format(Date.Now.Date, Global_asax.DateFormat), "Reject")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(StrScrCde + "CALLED", "R")
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -193,7 +193,7 @@ Partial Public Class UL_BOEntry_Add
                     End If
 
                 Case "L"
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Date.Now.Date, Global_asax.DateFormat), "Clear")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), Format(Date.Now.Date, Global_asax.DateFormat), "Clear")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(StrScrCde + "CALLED", "L")
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -210,7 +210,7 @@ Partial Public Class UL_BOEntry_Add
                         ProcClearAction()
                     End If
                 Case "P"
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Date.Now.Date, Global_asax.DateFormat), "Print")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), Format(Date.Now.Date, Global_asax.DateFormat), "Print")
                     ' Print switches the mode to "P" only while ProcPrintAction runs, then puts
                     ' back the mode saved in ViewState. Print never redirects, even from view
                     ' mode.
@@ -218,7 +218,7 @@ Partial Public Class UL_BOEntry_Add
                     ProcPrintAction()
                     FnChangeColValues("evOprtnTag", Me.ViewState("PreTBAction"), False)
                 Case "H"
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Date.Now.Date, Global_asax.DateFormat), "History")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), Format(Date.Now.Date, Global_asax.DateFormat), "History")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(StrScrCde + "CALLED", "H")
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -234,7 +234,7 @@ Partial Public Class UL_BOEntry_Add
                         ProcGetHistoryAction()
                     End If
                 Case "G"
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Date.Now.Date, Global_asax.DateFormat), "GetDraft")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), Format(Date.Now.Date, Global_asax.DateFormat), "GetDraft")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(StrScrCde + "CALLED", "G")
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -250,7 +250,7 @@ Partial Public Class UL_BOEntry_Add
                         ProcGetDraftAction()
                     End If
                 Case "U"
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Date.Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), Format(Date.Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(StrScrCde + "CALLED", "U")
                         FnChangeColValues("evOprtnTag", Action, False)
@@ -266,7 +266,7 @@ Partial Public Class UL_BOEntry_Add
                         ProcGetUnauthorised()
                     End If
                 Case "E"
-                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Date.Now.Date, Global_asax.DateFormat), "Execute")
+                    If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), Format(Date.Now.Date, Global_asax.DateFormat), "Execute")
                     If FnRtnColValue("evOprtnTag") = "V" Then
                         Session.Add(StrScrCde + "CALLED", "E")
                         FnChangeColValues("evOprtnTag", Action, False)

@@ -19,13 +19,13 @@ Partial Public Class UL_BOEntry_Add
         Try
             Dim StrMenu, StrScreen, StrMnuPath, StrAcr As String
 
-            StrMenu = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            StrScreen = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            StrMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            StrAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            StrMenu = FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId)
+            StrScreen = FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrScr)
+            StrMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrMpt)
+            StrAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrAcr)
 
             If ToolTxt.Value.Trim = "G" Then
-                If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(StrScreen & "CALLED", "G")
                     FnChangeColValues("evOprtnTag", "G")
@@ -44,7 +44,7 @@ Partial Public Class UL_BOEntry_Add
                 End If
 
             ElseIf ToolTxt.Value.Trim = "H" Then
-                If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), Format(Now.Date, Global_asax.DateFormat), "History")
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(StrScreen & "CALLED", "H")
                     FnChangeColValues("evOprtnTag", "H")
@@ -63,7 +63,7 @@ Partial Public Class UL_BOEntry_Add
                 End If
 
             ElseIf ToolTxt.Value.Trim = "U" Then
-                If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                If blnFrmShowMsg = False Then objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(StrScreen & "CALLED", "U")
                     FnChangeColValues("evOprtnTag", "U")
@@ -91,7 +91,7 @@ Partial Public Class UL_BOEntry_Add
             Dim OutDs As Collection
             Dim StrValue As String = Request.Form("txtGetIt").ToUpper
             OutDs = New Collection
-            OutDs = objUIFunctions.FnGetItCommon(StrValue, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+            OutDs = objUIFunctions.FnGetItCommon(StrValue, FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrScr), Session("evUsrId"), Session("evJobRole"))
             If IsNothing(OutDs) Then
                 SetFocus("txtGetIt")
                 Exit Function

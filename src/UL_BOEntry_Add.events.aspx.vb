@@ -47,7 +47,7 @@ Partial Public Class UL_BOEntry_Add
 
             Session("UNQID") = Session.SessionID
 
-            arrMnuValid = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString(), Session("evBrId"), Session("evJobRole"), StrErrMsg)
+            arrMnuValid = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrScr), Format(Now.Date, Global_asax.DateFormat) & "  " & Now.TimeOfDay.ToString(), Session("evBrId"), Session("evJobRole"), StrErrMsg)
             If arrMnuValid(0) <> "-1" Then
                 If Me.ViewState("IsFromPostBack") = "True" Then
                     ProcBtnUp()
@@ -91,7 +91,7 @@ Partial Public Class UL_BOEntry_Add
                 objOMan.ScrXmlSchema = StrDetXmlSchema
                 Me.ViewState("StrDetXmlSchema") = StrDetXmlSchema
 
-                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
+                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrIntMId), Format(Now.Date, Global_asax.DateFormat), "PageLoad")
 
                 FnFillcombo(CBOHeadType, "TXNTYP")
 
@@ -104,17 +104,17 @@ Partial Public Class UL_BOEntry_Add
                     ElseIf Session("BtnTriggered") = "BtnParent" Or Session("BtnTriggered") = "BtnUp" Then
                         Session.Remove("BtnTriggered")
                         Session.Remove("PrntIDs")
-                        strPrntAxn = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        strPrntAxn = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrScr) & "PrntTlBarAXN")
                         If strPrntAxn = "" Then
                             Exit Sub
                         End If
                         FnChangeColValues("evOprtnTag", strPrntAxn, False)
                         GetEntColFrmStorage()
                         GetDsfldsFrmSession()
-                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrScr) & "Dsflds")
                         FnExecuteTask(False)
                         FnRetriveFromDs()
-                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrScr) & "PrntTlBarAXN")
                         FnToolbarActions(ToolTxt.Value, True)
                         dsFlds = CType(Session("Dsflds"), DataSet)
                         Session.Remove("Dsflds")
@@ -162,7 +162,7 @@ Partial Public Class UL_BOEntry_Add
     Private Sub Page_PreRender(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.PreRender
         Dim strScript, strPageId As String
         Try
-            strPageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strPageId = FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrScr)
             If Not IsPostBack Then
                 If Not Session(strPageId & "PrntTlBarAXN") Is Nothing Then Session.Remove(strPageId & "PrntTlBarAXN")
                 If Not Session(strPageId & "CALLED") Is Nothing Then Session.Remove(strPageId & "CALLED")
@@ -318,7 +318,7 @@ Partial Public Class UL_BOEntry_Add
                         Session("BtnTriggered") = "BtnUp"
                     End If
                     ViewState("IsFromPostBack") = "False"
-                    Dim ScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+                    Dim ScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrScr)
                     Session(ScrId & "EntColl") = Nothing
                     Session(ScrId & "Dsflds") = Nothing
                     Exit Sub
@@ -382,25 +382,25 @@ Partial Public Class UL_BOEntry_Add
             If Request.QueryString("MID") <> "" Then
                 HdnPageQryStrVal.Value = Request.QueryString("MID") & "|"
             Else
-                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrOldQryVal, 1) & "|"
+                HdnPageQryStrVal.Value = FnRetPageHdnVal(StrOldQryVal, enumQueryValues.AttrIntMId) & "|"
             End If
             If Request.QueryString("SCR") <> "" Then
                 HdnPageQryStrVal.Value += Request.QueryString("SCR") & "|"
             Else
-                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrOldQryVal, 2) & "|"
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrOldQryVal, enumQueryValues.AttrScr) & "|"
             End If
             If Request.QueryString("MPT") <> "" Then
                 HdnPageQryStrVal.Value += Request.QueryString("MPT") & "|"
             Else
-                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrOldQryVal, 3) & "|"
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrOldQryVal, enumQueryValues.AttrMpt) & "|"
             End If
             If Request.QueryString("ACR") <> "" Then
                 HdnPageQryStrVal.Value += Request.QueryString("ACR")
             Else
-                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrOldQryVal, 4)
+                HdnPageQryStrVal.Value += FnRetPageHdnVal(StrOldQryVal, enumQueryValues.AttrAcr)
             End If
-            If FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) <> "" Then
-                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            If FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrAcr) <> "" Then
+                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrAcr)
             End If
         Catch
             Throw
@@ -441,7 +441,7 @@ Partial Public Class UL_BOEntry_Add
 
     Private Function FnGetItAction()
         Try
-            Dim StrScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim StrScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, enumQueryValues.AttrScr)
             If Not Session(StrScrId & "PrntTlBarAXN") Is Nothing Then
                 If Not Session(StrScrId & "CALLED") Is Nothing Then
                     FnChangeColValues("evOprtnTag", Session(StrScrId & "PrntTlBarAXN"), False)

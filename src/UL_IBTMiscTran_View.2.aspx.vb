@@ -43,12 +43,12 @@ Partial Public Class UL_IBTMiscTran_View
 
             '  Menu Id - Type your user code here
             ColnEntVar(4) = New Collection
-            ColnEntVar(4).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(4).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ModuleId), "INNERTEXT", Nothing, Nothing)
             ColnEntVar(4).Add("evMnuId", "NAME", Nothing, Nothing)
 
             '  Screen Id - Type your user code here
             ColnEntVar(5) = New Collection
-            ColnEntVar(5).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(5).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ScreenId), "INNERTEXT", Nothing, Nothing)
             ColnEntVar(5).Add("evScrId", "NAME", Nothing, Nothing)
 
             '  OPRTN_TAG - Type your user code here
@@ -93,7 +93,7 @@ Partial Public Class UL_IBTMiscTran_View
 
             '  Access Rights - Type your user code here
             ColnEntVar(14) = New Collection
-            ColnEntVar(14).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT", Nothing, Nothing)
+            ColnEntVar(14).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ACR), "INNERTEXT", Nothing, Nothing)
             ColnEntVar(14).Add("evAccessRights", "NAME", Nothing, Nothing)
 
             '  Date Time - Type your user code here
@@ -158,7 +158,7 @@ Partial Public Class UL_IBTMiscTran_View
             Dim StrMnuTyp As String
             Dim StrUpMnu As String
             Dim StrOldQryStr As String
-            dsUpMnu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Session("evUsrId")), CStr(Session("evJobRole")))
+            dsUpMnu = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ScreenId) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ModuleId), CStr(Session("evUsrId")), CStr(Session("evJobRole")))
             If dsUpMnu.Tables.Count > 0 Then
                 With dsUpMnu.Tables(0).Rows(0)
                     StrOldQryStr = HdnPageQryStrVal.Value
@@ -171,8 +171,8 @@ Partial Public Class UL_IBTMiscTran_View
                     If StrMnuTyp = "M" Then
                         StrUpLnk = sLnk
                     Else
-                        StrUpLnk = sLnk & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) _
-                       & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                        StrUpLnk = sLnk & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ACR) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ModuleId) _
+                       & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ScreenId) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.MenuPosition)
                     End If
                     HdnPageQryStrVal.Value = StrOldQryStr
                 End With
@@ -194,7 +194,7 @@ Partial Public Class UL_IBTMiscTran_View
             Dim StrMnuTyp As String
             Dim StrUpMnu As String
             Dim StrOldQryStr As String
-            dsUpMnu = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), CStr(Session("evUsrId")), CStr(Session("evJobRole")))
+            dsUpMnu = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ScreenId) + Session("evUsrId") + Now.TimeOfDay.ToString, FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ModuleId), CStr(Session("evUsrId")), CStr(Session("evJobRole")))
             If dsUpMnu.Tables.Count > 0 Then
                 With dsUpMnu.Tables(0).Rows(0)
                     StrOldQryStr = HdnPageQryStrVal.Value
@@ -207,8 +207,8 @@ Partial Public Class UL_IBTMiscTran_View
                     If StrMnuTyp = "M" Then
                         StrUpLnk = sLnk
                     Else
-                        StrUpLnk = sLnk & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) _
-                       & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                        StrUpLnk = sLnk & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ACR) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ModuleId) _
+                       & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ScreenId) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.MenuPosition)
                     End If
                     HdnPageQryStrVal.Value = StrOldQryStr
                 End With
@@ -224,7 +224,7 @@ Partial Public Class UL_IBTMiscTran_View
 #Region " AsgnEntColintoStorage "
     Private Sub AsgnEntColintoStorage()
         Try
-            Dim StrEWSCRID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim StrEWSCRID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ScreenId)
             If Session(StrEWSCRID + "EntColl") Is Nothing Then
                 Session.Add(StrEWSCRID + "EntColl", ColnEntVar)
             Else
@@ -239,7 +239,7 @@ Partial Public Class UL_IBTMiscTran_View
 #Region " GetEntColFrmStorage "
     Private Sub GetEntColFrmStorage()
         Try
-            Dim StrEWSCRID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim StrEWSCRID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ScreenId)
             If Not Session(StrEWSCRID + "EntColl") Is Nothing Then
                 ColnEntVar = Session(StrEWSCRID + "EntColl")
             Else
@@ -255,7 +255,7 @@ Partial Public Class UL_IBTMiscTran_View
 #Region " AsgnDsfldsintoSession "
     Private Sub AsgnDsfldsintoSession()
         Try
-            Dim StrEWSCRID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim StrEWSCRID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ScreenId)
             If Session(StrEWSCRID + "Dsflds") Is Nothing Then
                 Session.Add(StrEWSCRID + "Dsflds", dsFlds)
             Else
@@ -270,7 +270,7 @@ Partial Public Class UL_IBTMiscTran_View
 #Region " GetDsfldsFrmSession "
     Private Sub GetDsfldsFrmSession()
         Try
-            Dim StrEWSCRID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim StrEWSCRID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ScreenId)
             If Not Session(StrEWSCRID + "Dsflds") Is Nothing Then
                 dsFlds = Session(StrEWSCRID + "Dsflds")
             End If
@@ -301,9 +301,9 @@ Partial Public Class UL_IBTMiscTran_View
 #Region " ProcAsgnEntValues "
     Private Sub ProcAsgnEntValues()
         Try
-            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ModuleId)
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ScreenId)
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.MenuPosition)
             tdBankName.InnerText = CStr(Session("evBnkName") & "-" & Session("evBrName"))
             LBLCmpName.Text = CStr(Session("evCmpName"))
             tdPrdDesc.InnerText = CStr(Session("evPrdDesc"))

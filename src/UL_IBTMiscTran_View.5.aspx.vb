@@ -42,29 +42,29 @@ Partial Public Class UL_IBTMiscTran_View
             If Me.Request.QueryString("MID") <> "" Then
                 HdnPageQryStrVal.Value = Me.Request.QueryString("MID") & "|"
             Else
-                HdnPageQryStrVal.Value = FnRetPageHdnVal(HdnPageQryStrVal_OLD_Value, 1) & "|"
+                HdnPageQryStrVal.Value = FnRetPageHdnVal(HdnPageQryStrVal_OLD_Value, Enumerations.PgQStrEntity.ModuleId) & "|"
             End If
             If Me.Request.QueryString("SCR") <> "" Then
                 HdnPageQryStrVal.Value &= Me.Request.QueryString("SCR") & "|"
             Else
-                HdnPageQryStrVal.Value &= FnRetPageHdnVal(HdnPageQryStrVal_OLD_Value, 2) & "|"
+                HdnPageQryStrVal.Value &= FnRetPageHdnVal(HdnPageQryStrVal_OLD_Value, Enumerations.PgQStrEntity.ScreenId) & "|"
             End If
             If Me.Request.QueryString("MPT") <> "" Then
                 HdnPageQryStrVal.Value &= Me.Request.QueryString("MPT") & "|"
             Else
-                HdnPageQryStrVal.Value &= FnRetPageHdnVal(HdnPageQryStrVal_OLD_Value, 3) & "|"
+                HdnPageQryStrVal.Value &= FnRetPageHdnVal(HdnPageQryStrVal_OLD_Value, Enumerations.PgQStrEntity.MenuPosition) & "|"
             End If
             If Me.Request.QueryString("ACR") <> "" Then
                 ' The last part has no trailing "|".
                 HdnPageQryStrVal.Value &= Me.Request.QueryString("ACR")
             Else
-                HdnPageQryStrVal.Value &= FnRetPageHdnVal(HdnPageQryStrVal_OLD_Value, 4)
+                HdnPageQryStrVal.Value &= FnRetPageHdnVal(HdnPageQryStrVal_OLD_Value, Enumerations.PgQStrEntity.ACR)
 
             End If
             ' HdnStrTag is overwritten only when the fourth part is non-empty; otherwise it keeps
             ' its earlier value.
-            If FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) <> "" Then
-                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            If FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ACR) <> "" Then
+                HdnStrTag.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ACR)
             End If
         Catch
             Throw
@@ -147,7 +147,7 @@ Partial Public Class UL_IBTMiscTran_View
     ''' </summary>
     Private Function FnGetItAction()
         Try
-            Dim strScrCode As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            Dim strScrCode As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enumerations.PgQStrEntity.ScreenId)
             If Session(strScrCode & "PrntTlBarAXN") IsNot Nothing Then
                 If Session(strScrCode & "CALLED") IsNot Nothing Then
                     ' Nothing happens unless both session entries keyed by the screen code exist.

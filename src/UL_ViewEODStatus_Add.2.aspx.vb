@@ -63,7 +63,7 @@ Partial Public Class UL_ViewEODStatus_Add
             Session("UNQID") = Session.SessionID
             ' The timestamp is the date in Global_asax.DateFormat, then two spaces, then the time
             ' of day.
-            StrArr = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(System.DateTime.Now.Date, Global_asax.DateFormat) & "  " & System.DateTime.Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
+            StrArr = objSecurity.FuncisMnuValid(Session("UNQID"), Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Format(System.DateTime.Now.Date, Global_asax.DateFormat) & "  " & System.DateTime.Now.TimeOfDay.ToString, Session("evBrId"), Session("evJobRole"), StrErrMsg)
             ' "-1" lets the load go on; any other value stops it. The first time, the message in
             ' StrArr(1) is shown, and once the flag is set, later requests go up to the parent
             ' instead.
@@ -116,7 +116,7 @@ Partial Public Class UL_ViewEODStatus_Add
                 objOMan.ScrXmlSchema = StrDetXmlSchema
                 Me.ViewState("StrDetXmlSchema") = StrDetXmlSchema
                 ' The audit entry is written only on the first load, not on every postback.
-                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "PageLoad")
+                objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Format(System.DateTime.Now.Date, Global_asax.DateFormat), "PageLoad")
                 If Left(FnRtnColValue("evOprtnTag"), 1) = "V" Then
                     ProcViewPgOpenAction()
                 End If
@@ -132,15 +132,15 @@ Partial Public Class UL_ViewEODStatus_Add
                         ' The toolbar action saved under the previous page ID plus "PrntTlBarAXN"
                         ' becomes this page's operation tag; PreRender removes that key
                         ' afterwards.
-                        FnChangeColValues("evOprtnTag", Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN"), False)
+                        FnChangeColValues("evOprtnTag", Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.SCR) & "PrntTlBarAXN"), False)
                         GetEntColFrmStorage()
                         GetDsfldsFrmSession()
                         ' Session("Dsflds") holds the previous page's field data set only until it
                         ' is copied into dsFlds and removed below.
-                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "Dsflds")
+                        Session("Dsflds") = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.SCR) & "Dsflds")
                         FnExecuteTask(False)
                         FnRetriveFromDs()
-                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "PrntTlBarAXN")
+                        ToolTxt.Value = Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.SCR) & "PrntTlBarAXN")
                         FnToolbarActions(ToolTxt.Value, True)
                         dsFlds = Session("Dsflds")
                         Session.Remove("Dsflds")
@@ -253,7 +253,7 @@ Partial Public Class UL_ViewEODStatus_Add
     Private Sub Page_PreRender(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.PreRender
         Try
             Dim StrScrName, StrPrevPgId As String
-            StrPrevPgId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            StrPrevPgId = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.SCR)
             If Not IsPostBack Then
                 ' These keys are consumed during the first load, so they are removed here, after
                 ' Page_Load has read them.

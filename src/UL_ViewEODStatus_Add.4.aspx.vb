@@ -45,10 +45,10 @@ Partial Class UL_ViewEODStatus_Add
             ' Positions 1 to 4 of the hidden value supply the MID, SCR, MPT and ACR parameters of
             ' every redirect below. The target page therefore opens with the same values this page
             ' had.
-            strMenuID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            strMasterPage = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            strACR = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            strMenuID = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID)
+            strScrID = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.SCR)
+            strMasterPage = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MPT)
+            strACR = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.ACR)
 
             ' An action code that matches no case does nothing here but still reaches the storage
             ' calls after End Select.
@@ -60,7 +60,7 @@ Partial Class UL_ViewEODStatus_Add
                         ' call comes from a message box OK click, and every branch below skips the
                         ' audit. Only the date is logged, with the time dropped, in the
                         ' Global_asax.DateFormat pattern.
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Draft")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Format(Now.Date, Global_asax.DateFormat), "Draft")
                     End If
                     'EOC ADD Details of Form Level Added to Audit Trail Table
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -87,7 +87,7 @@ Partial Class UL_ViewEODStatus_Add
                 Case "V"
                     'ADD Details of Form Level Added to Audit Trail Table
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "View")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Format(Now.Date, Global_asax.DateFormat), "View")
                     End If
                     'EOC ADD Details of Form Level Added to Audit Trail Table
                     FnChangeColValues("evOprtnTag", Action, False)
@@ -96,7 +96,7 @@ Partial Class UL_ViewEODStatus_Add
                 Case "D"
                     'ADD Details of Form Level Added to Audit Trail Table
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Delete")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Format(Now.Date, Global_asax.DateFormat), "Delete")
                     End If
                     'EOC ADD Details of Form Level Added to Audit Trail Table
                     If FnRtnColValue("evOprtnTag") = "V" Then
@@ -117,7 +117,7 @@ Partial Class UL_ViewEODStatus_Add
 
                     'ADD Details of Form Level Added to Audit Trail Table
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Add")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Format(Now.Date, Global_asax.DateFormat), "Add")
                     End If
                     'EOC ADD Details of Form Level Added to Audit Trail Table
                     'To Check if the operation is called from View when click on Add Button
@@ -138,7 +138,7 @@ Partial Class UL_ViewEODStatus_Add
                 Case "M"
                     'ADD Details of Form Level Added to Audit Trail Table
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Modify")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Format(Now.Date, Global_asax.DateFormat), "Modify")
                     End If
                     'EOC ADD Details of Form Level Added to Audit Trail Table
                     'To Check if the operation is called from View when click on Modify Button
@@ -160,7 +160,7 @@ Partial Class UL_ViewEODStatus_Add
                 Case "Z"
                     'ADD Details of Form Level Added to Audit Trail Table
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Cancel")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Format(Now.Date, Global_asax.DateFormat), "Cancel")
                     End If
                     'EOC ADD Details of Form Level Added to Audit Trail Table
                     'To Check if the operation is called from View when click on Cancel Button
@@ -195,7 +195,7 @@ Partial Class UL_ViewEODStatus_Add
                 Case "C"
                     'ADD Details of Form Level Added to Audit Trail Table
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Confirm")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Format(Now.Date, Global_asax.DateFormat), "Confirm")
                     End If
                     'EOC ADD Details of Form Level Added to Audit Trail Table
                     'To Check if the operation is called from View when click on Confirm Button
@@ -220,7 +220,7 @@ Partial Class UL_ViewEODStatus_Add
                 Case "A"
                     'ADD Details of Form Level Added to Audit Trail Table
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Approval")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Format(Now.Date, Global_asax.DateFormat), "Approval")
                     End If
                     'EOC ADD Details of Form Level Added to Audit Trail Table
                     'To Check if the operation is called from View when click on Approval Button 
@@ -241,7 +241,7 @@ Partial Class UL_ViewEODStatus_Add
                 Case "R"
                     'ADD Details of Form Level Added to Audit Trail Table
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Reject")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Format(Now.Date, Global_asax.DateFormat), "Reject")
                     End If
                     'EOC ADD Details of Form Level Added to Audit Trail Table
                     'To Check if the operation is called from View when click on Reject Button  
@@ -262,7 +262,7 @@ Partial Class UL_ViewEODStatus_Add
                 Case "L"
                     'ADD Details of Form Level Added to Audit Trail Table
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Clear")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Format(Now.Date, Global_asax.DateFormat), "Clear")
                     End If
                     'EOC ADD Details of Form Level Added to Audit Trail Table
                     'To Check if the operation is called from View when click on Clear Button
@@ -287,7 +287,7 @@ Partial Class UL_ViewEODStatus_Add
                 Case "P"
                     'ADD Details of Form Level Added to Audit Trail Table
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Print")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Format(Now.Date, Global_asax.DateFormat), "Print")
                     End If
                     'EOC ADD Details of Form Level Added to Audit Trail Table
                     FnChangeColValues("evOprtnTag", Action, False)
@@ -295,7 +295,7 @@ Partial Class UL_ViewEODStatus_Add
                 Case "H"
                     'ADD Details of Form Level Added to Audit Trail Table
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Format(Now.Date, Global_asax.DateFormat), "History")
                     End If
                     'EOC ADD Details of Form Level Added to Audit Trail Table
                     'To Check if the operation is called from View when click on History Button 
@@ -318,7 +318,7 @@ Partial Class UL_ViewEODStatus_Add
                 Case "G"
                     'ADD Details of Form Level Added to Audit Trail Table
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                     End If
                     'EOC ADD Details of Form Level Added to Audit Trail Table
                     'To Check if the operation is called from View when click on GetDraft Button                
@@ -340,7 +340,7 @@ Partial Class UL_ViewEODStatus_Add
                 Case "U"
                     'ADD Details of Form Level Added to Audit Trail Table
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                     End If
                     'EOC ADD Details of Form Level Added to Audit Trail Table
                     'To Check if the operation is called from View when click on GetUnauthorised Button
@@ -362,7 +362,7 @@ Partial Class UL_ViewEODStatus_Add
 
                     'ADD Details of Form Level Added to Audit Trail Table
                     If blnFrmShowMsg = False Then
-                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "Execute")
+                        objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Format(Now.Date, Global_asax.DateFormat), "Execute")
                     End If
                     'EOC ADD Details of Form Level Added to Audit Trail Table
                     'To Check if the operation is called from View when click on Execute Button

@@ -84,11 +84,11 @@ Partial Public Class UL_ViewEODStatus_Add
             ColnEntVar(3).Add("evLogTime", "NAME")
 
             ColnEntVar(4) = New Collection
-            ColnEntVar(4).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), "INNERTEXT")
+            ColnEntVar(4).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), "INNERTEXT")
             ColnEntVar(4).Add("evMnuId", "NAME")
 
             ColnEntVar(5) = New Collection
-            ColnEntVar(5).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), "INNERTEXT")
+            ColnEntVar(5).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.SCR), "INNERTEXT")
             ColnEntVar(5).Add("evScrId", "NAME")
 
             ColnEntVar(6) = New Collection
@@ -124,7 +124,7 @@ Partial Public Class UL_ViewEODStatus_Add
             ColnEntVar(13).Add("evBrDefLangId", "NAME")
 
             ColnEntVar(14) = New Collection
-            ColnEntVar(14).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, 4), "INNERTEXT")
+            ColnEntVar(14).Add(FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.ACR), "INNERTEXT")
             ColnEntVar(14).Add("evAccessRights", "NAME")
 
             ColnEntVar(15) = New Collection
@@ -180,7 +180,7 @@ Partial Public Class UL_ViewEODStatus_Add
         Dim drPrevRows As DataRow
         Try
             dsUpDetl = New DataSet
-            dsUpDetl = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + (Now.TimeOfDay.ToString), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            dsUpDetl = ObjOmMgr.FnGetUpMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.SCR) + Session("evUsrId") + (Now.TimeOfDay.ToString), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Session("evUsrId"), Session("evJobRole"))
             If dsUpDetl.Tables.Count > 0 Then
                 drPrevRows = dsUpDetl.Tables(0).Rows(0)
                 tmpQStr = HdnPageQryStrVal.Value
@@ -194,7 +194,7 @@ Partial Public Class UL_ViewEODStatus_Add
                 If LnkMnType = "M" Then
                     tmpActualPath = LinkPath
                 Else
-                    tmpActualPath = LinkPath & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    tmpActualPath = LinkPath & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.ACR) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.SCR) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MPT)
                 End If
                 HdnPageQryStrVal.Value = tmpQStr
                 drPrevRows = Nothing
@@ -223,7 +223,7 @@ Partial Public Class UL_ViewEODStatus_Add
         Try
             dsCloseDetl = New DataSet
 
-            dsCloseDetl = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + Session("evUsrId") + (Now.TimeOfDay.ToString), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Session("evUsrId"), Session("evJobRole"))
+            dsCloseDetl = ObjOmMgr.FnGetTopMenuDetl(FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.SCR) + Session("evUsrId") + (Now.TimeOfDay.ToString), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Session("evUsrId"), Session("evJobRole"))
 
             If dsCloseDetl.Tables.Count > 0 Then
                 drTopRows = dsCloseDetl.Tables(0).Rows(0)
@@ -240,7 +240,7 @@ Partial Public Class UL_ViewEODStatus_Add
                 If LnkMnType = "M" Then
                     tmpActualPath = LinkPath
                 Else
-                    tmpActualPath = LinkPath & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 4) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+                    tmpActualPath = LinkPath & "?ACR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.ACR) & "&MID=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID) & "&SCR=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.SCR) & "&MPT=" & FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MPT)
                 End If
                 HdnPageQryStrVal.Value = tmpQStr
                 drTopRows = Nothing
@@ -258,7 +258,7 @@ Partial Public Class UL_ViewEODStatus_Add
     Private Sub AsgnEntColintoStorage()
         Dim strScrId As String
         Try
-            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.SCR)
             If (Session(strScrId & "EntColl") Is Nothing) Then
                 Session.Add(strScrId & "EntColl", ColnEntVar)
             Else
@@ -273,7 +273,7 @@ Partial Public Class UL_ViewEODStatus_Add
     Private Sub GetEntColFrmStorage()
         Dim strScrId As String
         Try
-            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.SCR)
 
             If (Session(strScrId & "EntColl") IsNot Nothing) Then
                 ColnEntVar = Session(strScrId & "EntColl")
@@ -291,7 +291,7 @@ Partial Public Class UL_ViewEODStatus_Add
     Private Sub AsgnDsfldsintoSession()
         Dim strScrId As String
         Try
-            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.SCR)
             If (Session(strScrId & "Dsflds") Is Nothing) Then
                 Session.Add(strScrId & "Dsflds", dsFlds)
             Else
@@ -305,7 +305,7 @@ Partial Public Class UL_ViewEODStatus_Add
     Private Sub GetDsfldsFrmSession()
         Dim strScrId As String
         Try
-            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
+            strScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.SCR)
             If (Session(strScrId & "Dsflds") IsNot Nothing) Then
                 dsFlds = Session(strScrId & "Dsflds")
             End If
@@ -337,9 +337,9 @@ Partial Public Class UL_ViewEODStatus_Add
         Dim lsAppName As String
         Dim lsPrdDesc As String
         Try
-            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1) 'MID
-            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) 'SCRNID
-            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3) 'MPATH
+            HdnMenuID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID) 'MID
+            HdnScreenID.Value = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.SCR) 'SCRNID
+            tdMenuPath.InnerText = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MPT) 'MPATH
             tdBankName.InnerText = Session("evBnkName") & "-" & Session("evBrName")
             LBLCmpName.Text = Session("evCmpName")
             tdPrdDesc.InnerText = Session("evPrdDesc")

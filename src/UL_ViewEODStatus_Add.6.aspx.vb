@@ -35,7 +35,7 @@ Partial Public Class UL_ViewEODStatus_Add
             ViewState("FocusToCtrl") = Nothing
             ' The key is built from segment 2 of HdnPageQryStrVal plus "PrntTlBarAXN", the same
             ' form FnGetIt writes for a target screen.
-            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, 2) + "PrntTlBarAXN") = Nothing
+            Session(FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.SCR) + "PrntTlBarAXN") = Nothing
             ViewState("OMTaskGroup") = ViewState("DefaultOMTask")
             ' Under late binding an empty string compares equal to Nothing, so an empty task group
             ' registers no script either.
@@ -128,10 +128,10 @@ Partial Public Class UL_ViewEODStatus_Add
         Dim strMsgType As Object
         Dim StrpageModuleId, StrpageScrId, StrpageMnuPath, StrpageAcr As String
         Try
-            StrpageModuleId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            StrpageScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            StrpageMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            StrpageAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            StrpageModuleId = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID)
+            StrpageScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.SCR)
+            StrpageMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MPT)
+            StrpageAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.ACR)
             strMsgType = FnRetValues()
 
             If strMsgType <> "-1" Then
@@ -244,7 +244,7 @@ Partial Public Class UL_ViewEODStatus_Add
     End Sub
 
     Private Sub ProcAsgnCaptn(ByRef xmlDoc As Xml.XmlDocument, ByVal DView As DataView)
-        Dim strTblPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+        Dim strTblPrefix As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID)
         Dim NewXmlNode As Xml.XmlNode
         Dim TmpXmlNodeLst As Xml.XmlNodeList
         Dim StrFldId As String
@@ -270,7 +270,7 @@ Partial Public Class UL_ViewEODStatus_Add
     Private Sub ProcAsgnValToCaptn(ByRef xmlDoc As Xml.XmlDocument)
         Dim StrScrId As String
         Try
-            StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            StrScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID)
             ' The resource key is segment 1 of HdnPageQryStrVal plus "_PGCaption", read for the
             ' current language.
             LTXTPGCaption.Text = FnAsgnCaptn(xmlDoc, "Viewing EOD Status", "PGCaption", objTdll.FNReadResource(StrScrId & "_PGCaption", strlang, "CAPTION"))
@@ -282,16 +282,16 @@ Partial Public Class UL_ViewEODStatus_Add
     Private Function FnGHUToolBarAction(ByVal Action As String, Optional ByVal blnFrmShowMsg As Boolean = False) As Object
         Try
             Dim StrpageModuleId, StrpageScrId, StrpageMnuPath, StrpageAcr As String
-            StrpageModuleId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
-            StrpageScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            StrpageMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            StrpageAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            StrpageModuleId = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID)
+            StrpageScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.SCR)
+            StrpageMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MPT)
+            StrpageAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.ACR)
 
             If ToolTxt.Value.Trim = "G" Then
                 ' The audit row is written only when the action does not come back from the
                 ' message page.
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Format(Now.Date, Global_asax.DateFormat), "GetDraft")
                 End If
                 ' In view mode the action is recorded under "<ScrId>CALLED" and state is saved to
                 ' session before redirecting to the add page. Otherwise the action runs in place
@@ -315,7 +315,7 @@ Partial Public Class UL_ViewEODStatus_Add
                 End If
             ElseIf ToolTxt.Value.Trim = "H" Then
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "History")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Format(Now.Date, Global_asax.DateFormat), "History")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(StrpageScrId + "CALLED", "H")
@@ -335,7 +335,7 @@ Partial Public Class UL_ViewEODStatus_Add
                 End If
             ElseIf ToolTxt.Value.Trim = "U" Then
                 If Not blnFrmShowMsg Then
-                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, 1), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
+                    objAudTrl.FnCallFrmUIInsertAudit(Session("UNQID"), "Screen", Session("evUsrId"), FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.MID), Format(Now.Date, Global_asax.DateFormat), "GetUnauthorised")
                 End If
                 If FnRtnColValue("evOprtnTag") = "V" Then
                     Session.Add(StrpageScrId + "CALLED", "U")
@@ -364,7 +364,7 @@ Partial Public Class UL_ViewEODStatus_Add
             Dim colGetIt As Collection
             Dim strGetIt As String = Request.Form("txtGetIt").ToUpper
             colGetIt = New Collection
-            colGetIt = objUIFunctions.FnGetItCommon(strGetIt, FnRetPageHdnVal(HdnPageQryStrVal.Value, 2), Session("evUsrId"), Session("evJobRole"))
+            colGetIt = objUIFunctions.FnGetItCommon(strGetIt, FnRetPageHdnVal(HdnPageQryStrVal.Value, Enu_HQSTRS.SCR), Session("evUsrId"), Session("evJobRole"))
             Dim strPrevQryStr As String
             ' No match returns Nothing, and focus goes back to the quick-code box.
             If IsNothing(colGetIt) Then
