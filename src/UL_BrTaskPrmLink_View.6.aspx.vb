@@ -135,14 +135,14 @@ Partial Public Class UL_BrTaskPrmLink_View
     'This function is used to change the authorisation mode to savepgm when user clicks main pg
     Private Sub ProcMainPgOpenAction()
         Try
-            Dim ScrAcronam As String
+            Dim StrAcr As String
             Dim RetVal As Object
-            Dim ScrId As String
-            Dim Mode As String
-            ScrId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Dim StrMnuId As String
+            Dim StrMnuPath As String
+            StrMnuId = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Dim ScrCode As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Mode = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            ScrAcronam = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            StrMnuPath = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            StrAcr = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
 
 
             RetVal = FnRetValues()          'Common code between Edit, Add, Open pgms
@@ -162,10 +162,10 @@ Partial Public Class UL_BrTaskPrmLink_View
 
                 ' Redirecting with False does not end the response. Code after this call still
                 ' runs for this request.
-                Response.Redirect(StrOpenPageName + "?ACR=" + ScrAcronam + "&MID=" + ScrId + "&SCR=" + ScrCode + "&MPT=" + Mode + "&CHILD=YES", False)
+                Response.Redirect(StrOpenPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + ScrCode + "&MPT=" + StrMnuPath + "&CHILD=YES", False)
 
             Else
-                Response.Redirect(StrOpenPageName + "?ACR=" + ScrAcronam + "&MID=" + ScrId + "&SCR=" + ScrCode + "&MPT=" + Mode, False)
+                Response.Redirect(StrOpenPageName + "?ACR=" + StrAcr + "&MID=" + StrMnuId + "&SCR=" + ScrCode + "&MPT=" + StrMnuPath, False)
             End If
         Catch
             Throw
@@ -294,18 +294,18 @@ Partial Public Class UL_BrTaskPrmLink_View
     'This function is used to fill the values in the Panel Legend Caption.
     Private Sub ProcAsgnValToCaptn(ByRef XmlDoc As XmlDocument)
         Try
-            Dim ScrId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
+            Dim StrMnuId As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             ' Each caption comes from FnAsgnCaptn. It is given the English default, the control
             ' key and the resource text for the screen id plus that key in the current language.
-            LTXTPGCaption.Text = FnAsgnCaptn(XmlDoc, "Branch Task Parameter Link", "PGCaption", objTdll.FNReadResource(ScrId + "_" + "PGCaption", strlang, "CAPTION"))
-            LVLBOptionalPrm.Text = FnAsgnCaptn(XmlDoc, "Optional Parameter", "OptionalPrm", objTdll.FNReadResource(ScrId + "_" + "OptionalPrm", strlang, "CAPTION"))
-            LVLBOutputPrm.Text = FnAsgnCaptn(XmlDoc, "Output Parameter", "OutputPrm", objTdll.FNReadResource(ScrId + "_" + "OutputPrm", strlang, "CAPTION"))
-            LVLBPrmId.Text = FnAsgnCaptn(XmlDoc, "Parameter Id", "PrmId", objTdll.FNReadResource(ScrId + "_" + "PrmId", strlang, "CAPTION"))
-            LVLBPrmvalue.Text = FnAsgnCaptn(XmlDoc, "Parameter Value", "Prmvalue", objTdll.FNReadResource(ScrId + "_" + "Prmvalue", strlang, "CAPTION"))
-            LVLBPrmName.Text = FnAsgnCaptn(XmlDoc, "Parameter Name", "PrmName", objTdll.FNReadResource(ScrId + "_" + "PrmName", strlang, "CAPTION"))
-            LTXTBrId.Text = FnAsgnCaptn(XmlDoc, "Branch Id", "BrId", objTdll.FNReadResource(ScrId + "_" + "BrId", strlang, "CAPTION"))
-            LTXTTaskId.Text = FnAsgnCaptn(XmlDoc, "Task Id", "TaskId", objTdll.FNReadResource(ScrId + "_" + "TaskId", strlang, "CAPTION"))
-            LCBOExecTime.Text = FnAsgnCaptn(XmlDoc, "Execute Time", "ExecTime", objTdll.FNReadResource(ScrId + "_" + "ExecTime", strlang, "CAPTION"))
+            LTXTPGCaption.Text = FnAsgnCaptn(XmlDoc, "Branch Task Parameter Link", "PGCaption", objTdll.FNReadResource(StrMnuId + "_" + "PGCaption", strlang, "CAPTION"))
+            LVLBOptionalPrm.Text = FnAsgnCaptn(XmlDoc, "Optional Parameter", "OptionalPrm", objTdll.FNReadResource(StrMnuId + "_" + "OptionalPrm", strlang, "CAPTION"))
+            LVLBOutputPrm.Text = FnAsgnCaptn(XmlDoc, "Output Parameter", "OutputPrm", objTdll.FNReadResource(StrMnuId + "_" + "OutputPrm", strlang, "CAPTION"))
+            LVLBPrmId.Text = FnAsgnCaptn(XmlDoc, "Parameter Id", "PrmId", objTdll.FNReadResource(StrMnuId + "_" + "PrmId", strlang, "CAPTION"))
+            LVLBPrmvalue.Text = FnAsgnCaptn(XmlDoc, "Parameter Value", "Prmvalue", objTdll.FNReadResource(StrMnuId + "_" + "Prmvalue", strlang, "CAPTION"))
+            LVLBPrmName.Text = FnAsgnCaptn(XmlDoc, "Parameter Name", "PrmName", objTdll.FNReadResource(StrMnuId + "_" + "PrmName", strlang, "CAPTION"))
+            LTXTBrId.Text = FnAsgnCaptn(XmlDoc, "Branch Id", "BrId", objTdll.FNReadResource(StrMnuId + "_" + "BrId", strlang, "CAPTION"))
+            LTXTTaskId.Text = FnAsgnCaptn(XmlDoc, "Task Id", "TaskId", objTdll.FNReadResource(StrMnuId + "_" + "TaskId", strlang, "CAPTION"))
+            LCBOExecTime.Text = FnAsgnCaptn(XmlDoc, "Execute Time", "ExecTime", objTdll.FNReadResource(StrMnuId + "_" + "ExecTime", strlang, "CAPTION"))
         Catch
             Throw
 

@@ -113,8 +113,8 @@ Partial Public Class UL_EODLog_Add
         Try
             Dim ModuleID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 1)
             Dim ScreenID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 2)
-            Dim PageModeID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
-            Dim MenuID As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
+            Dim StrMnuPath As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 3)
+            Dim StrAcr As String = FnRetPageHdnVal(HdnPageQryStrVal.Value, 4)
             Dim Result As Object = FnRetValues()
             If Result <> "-1" Then
                 FnShowMsgPage(ToolTxt.Value.Trim())
@@ -129,11 +129,11 @@ Partial Public Class UL_EODLog_Add
                 If IsChildPage = True Then
                     ' Segments 1 to 4 of HdnPageQryStrVal are sent as MID, SCR, MPT and ACR.
                     ' CHILD=YES is added only for child pages.
-                    Response.Redirect(StrOpenPageName & "?ACR=" & MenuID & "&MID=" & ModuleID & "&SCR=" & ScreenID & "&MPT=" & _
-                                   PageModeID & "&CHILD=YES", False)
+                    Response.Redirect(StrOpenPageName & "?ACR=" & StrAcr & "&MID=" & ModuleID & "&SCR=" & ScreenID & "&MPT=" & _
+                                   StrMnuPath & "&CHILD=YES", False)
                 Else
-                    Response.Redirect(StrOpenPageName & "?ACR=" & MenuID & "&MID=" & ModuleID & "&SCR=" & ScreenID & "&MPT=" & _
-                                   PageModeID, False)
+                    Response.Redirect(StrOpenPageName & "?ACR=" & StrAcr & "&MID=" & ModuleID & "&SCR=" & ScreenID & "&MPT=" & _
+                                   StrMnuPath, False)
                 End If
             End If
         Catch
