@@ -24,7 +24,7 @@ Public Class Attachment
         If Txt_fileupload.HasFile Then
             Try
                 If Txt_fileupload.PostedFile.ContentType = "application/pdf" AndAlso String.Equals(System.IO.Path.GetExtension(System.IO.Path.GetFileName(Txt_fileupload.FileName)), ".pdf", StringComparison.OrdinalIgnoreCase) Then
-                    Dim filename As String = System.IO.Path.GetFileName(Txt_fileupload.FileName)
+                    Dim filename As String = Guid.NewGuid().ToString("N") & "_" & System.IO.Path.GetFileName(Txt_fileupload.FileName)
                     Dim SavePath As String
                     Dim Path As String = System.Configuration.ConfigurationSettings.AppSettings.GetValues("OfficeNoteAttach")(0)
                     SavePath = Server.MapPath(Path & filename)
@@ -49,6 +49,10 @@ Public Class Attachment
         Dim Client As New WebClient
         Dim FilePath As String
         Dim SavePath As String
+        If lblfilename.Text = "" Then
+            StatusLabel.Text = "View status: Upload a file first."
+            Exit Sub
+        End If
         Dim Path As String = System.Configuration.ConfigurationSettings.AppSettings.GetValues("OfficeNoteAttach")(0)
         SavePath = Server.MapPath(Path & lblfilename.Text)
         Dim rawFile As Byte() = Client.DownloadData(SavePath)

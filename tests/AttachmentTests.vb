@@ -12,8 +12,12 @@ Public Class AttachmentTests
     <Fact>
     Public Sub UploadedPdfOpensAgainFromView()
         Dim site As New Site
+        site.Get("/Attachment.aspx")
+        Assert.Contains("Upload a file first", site.Submit(New Dictionary(Of String, String) From {{"btnview", "View"}}))
         Dim name = "note" & Guid.NewGuid().ToString("N").Substring(0, 8) & ".pdf"
         Assert.Contains("File uploaded!", Upload(site, name, "application/pdf", Pdf))
+        ' Another user's upload of the same file name keeps this one.
+        Assert.Contains("File uploaded!", Upload(New Site, name, "application/pdf", Encoding.ASCII.GetBytes("%PDF-1.7 other")))
         Dim page = site.Submit(New Dictionary(Of String, String) From {{"btnview", "View"}})
         Dim m = Text.RegularExpressions.Regex.Match(page, "openWindow\('([^']*)'\)")
         Assert.True(m.Success, page)

@@ -14,8 +14,10 @@ Public Class MiscTransAddTDSCreditTests
         Dim site As New Site
         Dim note = "tds" & Guid.NewGuid().ToString("N").Substring(0, 8) & ".pdf"
         site.Get("/Attachment.aspx")
-        site.Submit(New Dictionary(Of String, String) From {{"btnupload", "Upload"}},
+        Dim page = site.Submit(New Dictionary(Of String, String) From {{"btnupload", "Upload"}},
                     New Dictionary(Of String, Tuple(Of String, String, Byte())) From {{"Txt_fileupload", Tuple.Create(note, "application/pdf", Text.Encoding.ASCII.GetBytes("%PDF-1.4" & vbLf & "%%EOF" & vbLf))}})
+        ' The upload page hands the voucher's lblfilename the name that the note is stored under.
+        note = Text.RegularExpressions.Regex.Match(page, "'lblfilename'\)\.value = '([^']*)'").Groups(1).Value
         site.OpenFromMenu("TDS Credit Voucher")
         Dim id = site.AddRecord(New Dictionary(Of String, String) From {
             {"CBOTxnType", "C"}, {"TXTGlHeadID", "GLTDS"}, {"TXTBrID", "001"}, {"TTNCrAmt", "120"}, {"MULNarration", "TDS for Q3"}, {"lblfilename", note}})

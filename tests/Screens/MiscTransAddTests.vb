@@ -5,8 +5,10 @@ Public Class MiscTransAddTests
         Dim site As New Site
         Dim note = "misc" & Guid.NewGuid().ToString("N").Substring(0, 8) & ".pdf"
         site.Get("/Attachment.aspx")
-        site.Submit(New Dictionary(Of String, String) From {{"btnupload", "Upload"}},
+        Dim page = site.Submit(New Dictionary(Of String, String) From {{"btnupload", "Upload"}},
                     New Dictionary(Of String, Tuple(Of String, String, Byte())) From {{"Txt_fileupload", Tuple.Create(note, "application/pdf", Text.Encoding.ASCII.GetBytes("%PDF-1.4" & vbLf & "%%EOF" & vbLf))}})
+        ' The upload page hands the voucher's lblfilename the name that the note is stored under.
+        note = Text.RegularExpressions.Regex.Match(page, "'lblfilename'\)\.value = '([^']*)'").Groups(1).Value
         site.OpenFromMenu("Miscellaneous Business Operation")
         Dim no = site.AddRecord(New Dictionary(Of String, String) From {
             {"CBOTxnType", "D"}, {"TXTGlHeadID", "GL200"}, {"TXTBrID", "001"}, {"TXTAcctID", "AC9"}, {"TTNDrAmt", "300"}, {"MULNarration", "misc paid"}, {"lblfilename", note}})
